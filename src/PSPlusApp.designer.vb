@@ -1,0 +1,55 @@
+Partial Class PSPlusApp
+    Inherits DevComponents.DotNetBar.Office2007RibbonForm
+
+    Friend WithEvents RibbonControlPSP As DevComponents.DotNetBar.RibbonControl
+    Friend WithEvents Office2007StartButton1 As DevComponents.DotNetBar.Office2007StartButton
+    Friend WithEvents ItemContainer1 As DevComponents.DotNetBar.ItemContainer
+    Friend WithEvents ItemContainer2 As DevComponents.DotNetBar.ItemContainer
+    Friend WithEvents ItemContainer3 As DevComponents.DotNetBar.ItemContainer
+    Friend WithEvents ButtonItemOpen As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItemNew As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItemNewPSMain As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItemNewPSM As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItemPSDNew As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItemNewXMLMain As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItemNewHTMLMain As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItemNewVBSMain As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItemNewBatchMain As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItemNewPlainTextMain As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItemNewVBMain As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItemNewCMain As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents RibbonPanel1 As DevComponents.DotNetBar.RibbonPanel
+    Friend WithEvents RibbonTabItemHome As DevComponents.DotNetBar.RibbonTabItem
+    Friend WithEvents RibbonPanel3 As DevComponents.DotNetBar.RibbonPanel
+    Friend WithEvents RibbonTabItemView As DevComponents.DotNetBar.RibbonTabItem
+    Friend WithEvents ButtonItemStartHelp As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItemClose As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents RibbonBarClipboard As DevComponents.DotNetBar.RibbonBar
+    Friend WithEvents ButtonItemQuickEdit As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItemQuickEditOnce As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItemPaste As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItemCopy As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ItemContainer5 As DevComponents.DotNetBar.ItemContainer
+    Friend WithEvents RibbonBarManage As DevComponents.DotNetBar.RibbonBar
+    Friend WithEvents ButtonItemProfiles As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItemSnapIns As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItemModules As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents RibbonBarConsole As DevComponents.DotNetBar.RibbonBar
+    Friend WithEvents ButtonItemClearScreen As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItemLogSession As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents RibbonBarMode As DevComponents.DotNetBar.RibbonBar
+    Friend WithEvents ButtonItemMinimode As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItemSaveBuffer As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItemRestoreBuffer As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItemBufferResize As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ItemContainer6 As DevComponents.DotNetBar.ItemContainer
+    Friend WithEvents BarStatus As DevComponents.DotNetBar.Bar
+    Friend WithEvents LabelItemPrivilegesWarning As DevComponents.DotNetBar.LabelItem
+    Friend WithEvents LabelItemStatus As DevComponents.DotNetBar.LabelItem
+    Friend WithEvents ButtonItemConsoleSetting As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItemCursorSetting As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ButtonItemAddfonts As DevComponents.DotNetBar.ButtonItem
+    Friend WithEvents ContextMenuStripTray As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ShowFullUIToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ButtonItemScreenshot As DevComponents.DotNetBar.ButtonItem
+End Class
