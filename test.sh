@@ -1,0 +1,14 @@
+#!/usr/bin/env bash
+# Restores and builds everything (stubs, src, tests), then runs the tests under Mono (under Xvfb
+# where there is no display) and closes with the line "N passed, N failed".
+set -uo pipefail
+cd "$(dirname "$0")"
+export MONO_IOMAP=all
+dotnet build tests/PSP.Tests/PSP.Tests.vbproj -nologo -v q -clp:ErrorsOnly || exit 1
+runner=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
+xvfb=(); [[ -z ${DISPLAY:-} ]] && xvfb=(xvfb-run -a)
+"${xvfb[@]}" mono "$runner" tests/PSP.Tests/bin/Debug/net48/PSP.Tests.dll -noshadow -xml /tmp/psp-tests.xml "$@"
+rc=$?
+count() { grep -o "$1=\"[0-9]*\"" /tmp/psp-tests.xml | head -1 | tr -dc 0-9; }
+echo "$(($(count total) - $(count failed) - $(count skipped))) passed, $(count failed) failed"
+exit $rc
