@@ -1848,8 +1848,69 @@ Partial Friend Class BATEditorControl
     End Sub
 
 
+    ''' <summary>
+    ''' Checks the batch text for a GOTO or CALL to a label the file does not define, and for a block
+    ''' opened with "(" at the end of a line that no line starting with ")" closes. The first error
+    ''' found is shown with ShowErrTooltip. With omit True an error equal to _lasterrmsg, the one
+    ''' shown last, is not shown again; edits and a click on the error line clear _lasterrmsg.
+    ''' </summary>
     Private Sub DoSyntaxCheck(ByVal omit As Boolean)
-
+        Try
+            AddErrorLayer()
+            Dim lines As New List(Of String)
+            For i As Integer = 0 To SyntaxEditorMain.Document.Lines.Count - 1
+                lines.Add(SyntaxEditorMain.Document.Lines(i).Text)
+            Next
+            ' Labels are lines starting with ":"; "::" starts a comment.
+            Dim labels As New Dictionary(Of String, Boolean)
+            For Each text As String In lines
+                Dim t As String = text.Trim
+                If t.StartsWith(":") AndAlso Not t.StartsWith("::") AndAlso t.Length > 1 Then
+                    labels(t.Substring(1).Split(" "c, ControlChars.Tab)(0).ToLower) = True
+                End If
+            Next
+            Dim message As String = ""
+            Dim errLine As Integer = -1
+            Dim errColumn As Integer = 1
+            Dim errLength As Integer = 1
+            Dim blocks As New Stack(Of Integer)
+            For i As Integer = 0 To lines.Count - 1
+                Dim t As String = lines(i).Trim
+                Dim lower As String = t.ToLower
+                If t.Length = 0 OrElse t.StartsWith(":") OrElse lower = "rem" OrElse lower.StartsWith("rem ") OrElse lower.StartsWith("@rem ") Then Continue For
+                ' A GOTO or CALL target in command position, e.g. "goto end", "if errorlevel 1 goto
+                ' fail" or "call :sub arg"; ":eof" is built in.
+                Dim m As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(lines(i), "(?i)(?:^\s*@?|[&|(]\s*|^\s*@?if\s.*\s)(goto\s+:?|call\s+:)([^\s&|()]+)")
+                If m.Success Then
+                    Dim target As String = m.Groups(2).Value.ToLower
+                    If target <> "eof" AndAlso Not target.Contains("%") AndAlso Not labels.ContainsKey(target) Then
+                        message = "The label '" & m.Groups(2).Value & "' is not defined in this file."
+                        errLine = i
+                        errColumn = m.Groups(2).Index + 1
+                        errLength = m.Groups(2).Length
+                        Exit For
+                    End If
+                End If
+                If t.StartsWith(")") AndAlso blocks.Count > 0 Then blocks.Pop()
+                If t.EndsWith("(") Then blocks.Push(i)
+            Next
+            If errLine < 0 AndAlso blocks.Count > 0 Then
+                errLine = blocks.Peek
+                message = "The block opened with '(' on this line is not closed with ')'."
+                errColumn = lines(errLine).LastIndexOf("(") + 1
+            End If
+            _errmsg = message
+            If errLine < 0 Then
+                ClearSquiggleLine()
+                _lasterrmsg = ""
+                Exit Sub
+            End If
+            If omit AndAlso message = _lasterrmsg Then Exit Sub
+            _lasterrmsg = message
+            ShowErrTooltip(message, errLine, errColumn, "Line " & (errLine + 1) & ", char " & errColumn, errLength)
+        Catch ex As Exception
+            CLog.WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
+        End Try
     End Sub
 
 End Class

@@ -1311,7 +1311,7 @@ Partial Class EditorSQL
     Private Function ShortenTip(ByVal text As String) As String
 
         Dim lineLength As Integer
-        Dim sb As New Text.StringBuilder
+        Dim sb As New StringBuilder
         lineLength = 0
 
         For charpos As Integer = 0 To text.Length - 1

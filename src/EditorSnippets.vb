@@ -29,7 +29,7 @@ Class EditorSnippets
         Help
     End Enum
 
-    Dim WithEvents languageHelper As Components.EditorSnapin.PSLanguage
+    Dim WithEvents languageHelper As PSP.Components.EditorSnapin.PSLanguage
 
     Public Sub New(ByVal parent As Object)
         MyBase.New()
@@ -61,7 +61,7 @@ Class EditorSnippets
             'language
             XMLEditor.Document.Outlining.Mode = OutliningMode.Manual
 
-            languageHelper = New Components.EditorSnapin.PSLanguage(_parent)
+            languageHelper = New PSP.Components.EditorSnapin.PSLanguage(_parent)
 
             ' The language swap and option changes are bracketed by IsUpdating so they apply as
             ' one batch.

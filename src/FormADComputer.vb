@@ -1,3 +1,4 @@
+Imports PSP.Components.ConsoleControl
 Imports System.ComponentModel
 Imports DevComponents.Editors
 Imports System.Net

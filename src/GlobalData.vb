@@ -130,6 +130,15 @@ Module GlobalData
     End Sub
 
 
+    ''' <summary>
+    ''' TestPathPermission results: 0 missing or unreadable, 1 readable but not writable, 2 usable.
+    ''' </summary>
+    Public Enum AutoSaveError
+        UndefinedError = 0
+        ReadOnlyError = 1
+        NoError = 2
+    End Enum
+
     Public Function TestPathPermission(ByVal path As String) As Integer
         ' A blank or whitespace path counts as no error. A Nothing path throws here, outside the
         ' Try.

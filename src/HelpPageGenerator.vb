@@ -367,17 +367,17 @@ Class HelpPageGenerator
         SyncLock reentry1
             busy = True
 
-            Dim obj As Management.ManagementClass = Nothing
-            Dim options As Management.ObjectGetOptions
+            Dim obj As ManagementClass = Nothing
+            Dim options As ObjectGetOptions
 
             Try
-                options = New Management.ObjectGetOptions
+                options = New ObjectGetOptions
                 ' The one-second timeout limits the wait on an unreachable or slow namespace.
                 options.Timeout = New TimeSpan(0, 0, 1)
                 ' Amended qualifiers are requested so that the Description qualifiers on the
                 ' class, its properties and its methods are returned.
                 options.UseAmendedQualifiers = True
-                obj = New Management.ManagementClass(New Management.ManagementScope(wmiinfo(1).Replace("_", "\")), New Management.ManagementPath(wmiinfo(2)), options)
+                obj = New ManagementClass(New ManagementScope(wmiinfo(1).Replace("_", "\")), New ManagementPath(wmiinfo(2)), options)
             Catch ex As Exception
                 ' With helpfile cleared and obj left Nothing, nothing is written and the method
                 ' returns Nothing.
@@ -400,7 +400,7 @@ Class HelpPageGenerator
                     Dim strdescr As String = "(no description available)"
                     Try
                         If obj.Qualifiers.Count > 0 Then
-                            For Each qual As Management.QualifierData In obj.Qualifiers
+                            For Each qual As QualifierData In obj.Qualifiers
                                 ' The qualifier name is compared without regard to case, and the
                                 ' first Description found wins.
                                 Select Case qual.Name.ToLower
@@ -466,7 +466,7 @@ Class HelpPageGenerator
                             ' reached through more than one association and lists them sorted by
                             ' namespace, then class.
                             Dim classes As New SortedDictionary(Of String, Boolean)
-                            For Each rel As Management.ManagementBaseObject In obj.GetRelatedClasses
+                            For Each rel As ManagementBaseObject In obj.GetRelatedClasses
                                 Dim path As String = rel.ClassPath.NamespacePath & vbTab & rel.ClassPath.ClassName
                                 If Not classes.ContainsKey(path) Then
                                     classes.Add(path, True)
@@ -491,10 +491,10 @@ Class HelpPageGenerator
                         BufferWriteParagraph("(none)")
                     Else
                         BufferWriteTableStart("Property", "Description")
-                        For Each mgmtProp As Management.PropertyData In obj.Properties
+                        For Each mgmtProp As PropertyData In obj.Properties
                             strdescr = "(no description available)"
                             If mgmtProp.Qualifiers.Count > 0 Then
-                                For Each qual As Management.QualifierData In mgmtProp.Qualifiers
+                                For Each qual As QualifierData In mgmtProp.Qualifiers
                                     Select Case qual.Name.ToLower
                                         Case "description"
                                             strdescr = mgmtProp.Qualifiers("Description").Value.ToString
@@ -513,10 +513,10 @@ Class HelpPageGenerator
                         BufferWriteParagraph("(none)")
                     Else
                         BufferWriteTableStart("Method", "Description")
-                        For Each mgmtMethod As Management.MethodData In obj.Methods
+                        For Each mgmtMethod As MethodData In obj.Methods
                             strdescr = "(no description available)"
                             If mgmtMethod.Qualifiers.Count > 0 Then
-                                For Each qual As Management.QualifierData In mgmtMethod.Qualifiers
+                                For Each qual As QualifierData In mgmtMethod.Qualifiers
                                     Select Case qual.Name.ToLower
                                         Case "description"
                                             strdescr = mgmtMethod.Qualifiers("Description").Value.ToString

@@ -47,7 +47,7 @@ Class MatchSetGenerator
         ' Returned as -1 on every call that gets past the blank check.
         startindex = -1
 
-        Dim lwf As New RalleNix.PowerShell.PlusHostUserInterface.LastWordFinder(sentence)
+        Dim lwf As New CodeExpansion.CodeExpansion.LastWordFinder(sentence)
         ' FindLastWord also fills replacementIndexOut and closingQuote. "replacementIndexOut = 0"
         ' is later passed to the generators as a Boolean.
         lastword = lwf.FindLastWord(replacementIndexOut, closingQuote)
@@ -239,7 +239,7 @@ Class MatchSetGenerator
 
         startindex = -1
 
-        Dim lwf As New RalleNix.PowerShell.PlusHostUserInterface.LastWordFinder(sentence)
+        Dim lwf As New CodeExpansion.CodeExpansion.LastWordFinder(sentence)
         lastword = lwf.FindLastWord(replacementIndexOut, closingQuote)
 
         _lastWord = lastword

@@ -397,7 +397,7 @@ Partial Class PSEditorControl
         If _isLoaded = True Then
             UserSettingValues.SetUserSettingBoolean(UserSettingValues.settingprops.ErrorListAutoHide, BarStatus.AutoHide)
             ' Keeps the host's copy of the auto-hide state in step with the saved setting.
-            Components.PlusHost.main.ErrorListAutohide = BarStatus.AutoHide
+            PSP.Components.PlusHost.main.ErrorListAutohide = BarStatus.AutoHide
         End If
     End Sub
 

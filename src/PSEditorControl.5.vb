@@ -219,8 +219,8 @@ Partial Class PSEditorControl
             If ButtonItemDebug.Checked And GlobalVars._mainapp.PlusHost1.PSPlusHost.IsRunspacePushed = False Then
                 'always turn on debugger
                 main._debugpreference = _parent.ExecuteSilentReturnString("$DebugPreference")
-                If Components.PlusHost.main._writeDebug Then
-                    If Components.PlusHost.main._writeDebugMode = 0 Then
+                If PSP.Components.PlusHost.main._writeDebug Then
+                    If PSP.Components.PlusHost.main._writeDebugMode = 0 Then
                         _parent.ExecuteSilent("$DebugPreference=""Continue""")
                     Else
                         _parent.ExecuteSilent("$DebugPreference=""Inquire""")
@@ -250,8 +250,8 @@ Partial Class PSEditorControl
             Else
                 'restore debug setting
                 main._debugpreference = _parent.ExecuteSilentReturnString("$DebugPreference")
-                If Components.PlusHost.main._writeDebug Then
-                    If Components.PlusHost.main._writeDebugMode = 0 Then
+                If PSP.Components.PlusHost.main._writeDebug Then
+                    If PSP.Components.PlusHost.main._writeDebugMode = 0 Then
                         _parent.ExecuteSilent("$DebugPreference=""Continue""")
                     Else
                         _parent.ExecuteSilent("$DebugPreference=""Inquire""")

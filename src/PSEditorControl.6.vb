@@ -52,7 +52,7 @@ Partial Class PSEditorControl
                 WriteStatus(My.Resources.Messages.debugStatus2 & " " & sstate, 3)
             End If
         End With
-        PlusHost.main.debugState = Components.PlusHost.main.Enumdebugstate.active
+        PlusHost.main.debugState = PSP.Components.PlusHost.main.Enumdebugstate.active
     End Sub
 
     Public Sub PRV_ButtonState_StepNoDebug()

@@ -229,12 +229,12 @@ Partial Friend Class PSEditorControl
 	''' it runs on.
 	''' </summary>
 	Friend Sub DoStepOver()
-		_stepover = Components.PlusHost.main.lastHighlightedLine
+		_stepover = PSP.Components.PlusHost.main.lastHighlightedLine
 		GlobalVars.PSBreakPointAction = System.Management.Automation.DebuggerResumeAction.StepOver
 		_parent.ReleaseHost()
 		PRV_ButtonState_Step()
 		SyntaxEditorMain.Enabled = False
-		Components.PlusHost.main._isExit = True
+		PSP.Components.PlusHost.main._isExit = True
 		' The layer exists only after a statement has been highlighted. Clearing it removes the
 		' stale current-statement marker.
 		If Me.SyntaxEditorMain.Document.SpanIndicatorLayers("Current statement") IsNot Nothing Then
@@ -543,7 +543,7 @@ Partial Friend Class PSEditorControl
 		' hash.
 		args = "-pe -r -n ""CN=" & certname & """ -eku 1.3.6.1.5.5.7.3.3 -ss ""my"" -a sha1"
 		Dim sFileName As String
-		sFileName = System.IO.Path.Combine(GetFolder(FolderType.InternalApp), "makecert.exe")
+		sFileName = System.IO.Path.Combine(FolderFactory.GetFolder(FolderFactory.FolderType.InternalApp), "makecert.exe")
 
 		If Not IO.File.Exists(sFileName) Then
 			MessageBoxEx.Show("Unable to find makecert.app at """ & sFileName & """", "Create Certificate", MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -1,3 +1,4 @@
+Imports CommonTools = PSP.PermissionCheck.PermissionChecker
 Imports System.IO
 Imports DevComponents.DotNetBar
 Imports PowerShellPlus
@@ -273,6 +274,11 @@ Partial Class PSPlusApp
         ' This formats _ActiveEditor, so it relies on OpenFile having made the new document
         ' active.
         _ActiveEditor.FormatDocument()
+    End Sub
+
+    Private Sub ButtonItemDownloadScript_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonItemDownloadScript.Click
+        ' Community scripts are downloaded from the script gallery, opened in the browser.
+        openWebPage(CommunityScripts.MediaGalleryHelper.ServiceUrl)
     End Sub
 
     Private Sub ButtonItemSubmitScript_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonItemSubmitScript.Click

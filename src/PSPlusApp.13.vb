@@ -1,3 +1,4 @@
+Imports CommonTools = PSP.PermissionCheck.PermissionChecker
 Imports System
 Imports System.IO
 Imports ActiproSoftware.SyntaxEditor

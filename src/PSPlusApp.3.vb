@@ -194,11 +194,11 @@ Partial Friend Class PSPlusApp
           End If
         End If
       Next
-      Components.PlusHost.main._writeDebug = UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.WriteDebug)
+      PSP.Components.PlusHost.main._writeDebug = UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.WriteDebug)
       ' The debug mode is limited to the range 0 to 1.
-      UserSettingValues.GetUserSettingNumeric(UserSettingValues.settingprops.WriteDebugMode, Components.PlusHost.main._writeDebugMode, 0, 1)
+      UserSettingValues.GetUserSettingNumeric(UserSettingValues.settingprops.WriteDebugMode, PSP.Components.PlusHost.main._writeDebugMode, 0, 1)
 
-      Components.PlusHost.main.ErrorListAutohide = UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.ErrorListAutoHide)
+      PSP.Components.PlusHost.main.ErrorListAutohide = UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.ErrorListAutoHide)
       ' Source-control errors are caught here so they are logged apart from the rest of the
       ' settings.
       Try
@@ -322,9 +322,9 @@ Partial Friend Class PSPlusApp
       ' On Vista and later the color is read from the console itself; earlier systems use the
       ' console color stored in the registry for this executable.
       If isVista() Then
-        ct.p6.BackColor = Components.ConsoleControl.Helper.NativeColor2Color(ct.GetBackColor)
+        ct.p6.BackColor = PSP.Components.ConsoleControl.Helper.NativeColor2Color(ct.GetBackColor)
       Else
-        ct.p6.BackColor = Components.ConsoleControl.Helper.NativeColor2Color(Components.ConsoleControl.Helper.GetConsoleBackgroundColorFromReg(System.Windows.Forms.Application.ExecutablePath))
+        ct.p6.BackColor = PSP.Components.ConsoleControl.Helper.NativeColor2Color(PSP.Components.ConsoleControl.Helper.GetConsoleBackgroundColorFromReg(System.Windows.Forms.Application.ExecutablePath))
       End If
     Catch ex As Exception
       CLog.WriteLog("Error :" & ex.Message & vbNewLine & ex.Source & vbNewLine & ex.StackTrace)

@@ -583,7 +583,7 @@ Partial Class PSPlusApp
                 .DefaultExt = ".ps1"
                 .DereferenceLinks = True
 
-                .Filter = Components.PlusHost.main._filtertext
+                .Filter = PSP.Components.PlusHost.main._filtertext
                 .Multiselect = True
                 .RestoreDirectory = True
                 .ShowHelp = False

@@ -216,7 +216,6 @@ Partial Friend Class PSPlusApp
         CLog.WriteLog("host has initialized")
         RemoveInfo()
     End Sub
-    Private Delegate Sub _LoadHelpWindow()
     Private Sub LoadHelpWindow()
         ' Invoke waits until the help window has been built on the UI thread.
         If Me.InvokeRequired Then
@@ -234,7 +233,6 @@ Partial Friend Class PSPlusApp
         End If
     End Sub
 
-    Private Delegate Sub _RemoveInfo()
     Private Sub RemoveInfo()
         Try
             If Me.InvokeRequired Then
@@ -298,7 +296,6 @@ Partial Friend Class PSPlusApp
     End Sub
 
 
-    Private Delegate Sub _UpdatePrefPanel(ByVal element As String, ByVal setting As String)
     Private Sub UpdatePrefPanel(ByVal element As String, ByVal setting As String)
         If Me.InvokeRequired Then
             ' The update is re-posted to the UI thread, so the caller returns before the icon

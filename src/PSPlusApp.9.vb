@@ -5,8 +5,6 @@ Imports PSP.PermissionCheck
 Partial Class PSPlusApp
     Inherits DevComponents.DotNetBar.Office2007RibbonForm
 
-    Const WM_NCACTIVATE As Long = &H86
-
     Public WithEvents helpform As LearningCenter
     Public WithEvents UserControlStartPage1 As UserControlStartPage
 
@@ -55,7 +53,7 @@ Partial Class PSPlusApp
         End If
     End Sub
     <DebuggerStepThrough()> _
-    Protected Overrides Sub WndProc(ByRef m As Message)
+    Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         ' Sizing messages for this window go through ct.ProcessSizeMsg, which may rewrite m before
         ' the base handler sees it.
         If m.Msg = 532 And m.HWnd.Equals(Me.Handle) Then
@@ -96,6 +94,18 @@ Partial Class PSPlusApp
 
         End If
 
+    End Sub
+
+    Private Sub PanelConsoleM_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles PanelConsoleM.Resize
+        ' The console follows the size of its panel (once it has been made).
+        If ct IsNot Nothing Then UpdateSize()
+    End Sub
+
+    Private Sub PSPlusApp_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseWheel
+        ' Ctrl+wheel makes the console font one point larger or smaller per notch, within 8 to 36.
+        If Control.ModifierKeys <> Keys.Control Then Return
+        Dim fontSize As Integer = ct.GetFontSize + Math.Sign(e.Delta)
+        If fontSize >= 8 AndAlso fontSize <= 36 Then SetFontSize(fontSize)
     End Sub
 
     Private Sub PSPlusApp_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
@@ -177,9 +187,9 @@ Partial Class PSPlusApp
 
             Try
                 CLog.WriteLog("Save Databases")
-                Components.CodeExpansion.Database.SaveEditorDatabase(_editordatabasepath)
+                PSP.Components.CodeExpansion.Database.SaveEditorDatabase(_editordatabasepath)
                 UserControlRemote.SaveRemoteSetting(True)
-                Components.CodeExpansion.Database.SaveRemoteDatabase(_remotedatabasepath)
+                PSP.Components.CodeExpansion.Database.SaveRemoteDatabase(_remotedatabasepath)
 
                 CLog.WriteLog("Releasing Host")
                 PlusHost1.ReleaseHost()
@@ -260,11 +270,11 @@ Partial Class PSPlusApp
                     BackgroundWorkerInitISense.CancelAsync()
                 End If
                 CLog.WriteLog("Close Help RunSpace")
-                Components.CodeExpansion.Database.ObjectClose()
+                PSP.Components.CodeExpansion.Database.ObjectClose()
                 CLog.WriteLog("Saving Data")
-                Components.CodeExpansion.Database.SaveMainDatabase(False)
-                Components.CodeExpansion.Database.SaveNETDatabase(True)
-                Components.CodeExpansion.Database.SaveWMIDatabase(False)
+                PSP.Components.CodeExpansion.Database.SaveMainDatabase(False)
+                PSP.Components.CodeExpansion.Database.SaveNETDatabase(True)
+                PSP.Components.CodeExpansion.Database.SaveWMIDatabase(False)
                 CLog.WriteLog("Done saving data")
 
             Catch ex As Exception

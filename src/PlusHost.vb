@@ -110,6 +110,13 @@ Friend Class PlusHost
         End Set
     End Property
 
+    ''' <summary>
+    ''' EngineState values: Busy while the runspace runs, InputLoop while it waits at the prompt.
+    ''' </summary>
+    Friend Enum HostEngineState
+        RunDirtyRunspace = PSP.Components.PlusHost.main.EngineStateMode.Busy
+        WaitPrompt = PSP.Components.PlusHost.main.EngineStateMode.InputLoop
+    End Enum
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
     ReadOnly Property EngineState() As Integer
         Get
@@ -563,7 +570,7 @@ Friend Class PlusHost
     End Function
 
     Function GetLastWord(ByVal sentence As String, ByRef replacementIndexOut As Integer, ByRef closingQuote As String) As String
-        Dim lwf As New LastWordFinder(sentence)
+        Dim lwf As New PSP.Components.CodeExpansion.CodeExpansion.LastWordFinder(sentence)
         Return lwf.FindLastWord(replacementIndexOut, closingQuote)
 
     End Function

@@ -11,10 +11,10 @@ Partial Public Class UserControlSystemExplorer
 
 
     Private _TasksDatabase As DataSet
-    Friend Delegate Sub ExecuteActionEventHandler(ByVal action As Integer)
+    Public Delegate Sub ExecuteActionEventHandler(ByVal action As Integer)
     Public Delegate Sub _Reset()
-    Friend Delegate Sub eUpdateStatusEventHandler(ByVal message As String)
-    Friend Delegate Sub eUpdatePaneEventHandler(ByVal sep As SystemExplorerProperties, ByVal path As String)
+    Public Delegate Sub eUpdateStatusEventHandler(ByVal message As String)
+    Public Delegate Sub eUpdatePaneEventHandler(ByVal sep As SystemExplorerProperties, ByVal path As String)
 
     Private _actualNode As Node
     Private _qtvisible As Boolean

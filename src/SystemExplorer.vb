@@ -51,8 +51,11 @@ Public Class SystemExplorer
         NavigationPane1.ResumeLayout()
     End Sub
 
+    ''' <summary>
+    ''' Called on exit: writes the pane list once more, so the panes open next time as they are now.
+    ''' </summary>
     Public Sub SaveSolution()
-
+        SavePlugin()
     End Sub
 
     ''' <summary>

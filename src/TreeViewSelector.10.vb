@@ -240,6 +240,11 @@ Partial Friend Class TreeViewSelector
     End Sub
 
 
+    Private Sub ToolStripMenuItemDownloadCommunityScript_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemDownloadCommunityScript.Click, ToolStripButton1.Click
+        ' Community scripts are downloaded from the script gallery, opened in the browser.
+        GlobalVars._mainapp.openWebPage(CommunityScripts.MediaGalleryHelper.ServiceUrl)
+    End Sub
+
     Private Sub PublishNetworkToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PublishNetworkToolStripMenuItem.Click, ToolStripButton5.Click
         'If QC is an embedded script, then we will allow to save as to ps1 or psm1 extension
         'If QC is a script link, we will save in the extension type it currently points to.

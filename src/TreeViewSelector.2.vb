@@ -393,6 +393,9 @@ Partial Friend Class TreeViewSelector
     ''' event is kept, so its severity decides the result. A document that cannot be loaded throws
     ''' from Load rather than returning.
     ''' </summary>
+    Private Enum IsValidResult
+        Nogood_compatible = 1
+    End Enum
     Private Function IsValidXMLSchema(ByVal path As String) As Integer
         Dim res As Integer
         Dim myXmlDocument As New XmlDocument

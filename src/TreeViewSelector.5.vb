@@ -395,8 +395,6 @@ Partial Friend Class TreeViewSelector
         End Set
     End Property
 
-    Const MSG_INVALID_SAVED_TREE As String = "Your saved tree is invalid and may have been modified outside of the application."
-
     Friend Sub OpenAPI(ByVal path As String)
         ' Only Nogood_compatible is rejected, and every other validation result goes on to load.
         ' Unlike Open, this method reports failure by throwing.

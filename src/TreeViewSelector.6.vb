@@ -364,7 +364,7 @@ Partial Class TreeViewSelector
                         Dim tname As String = "~" & FileName & TreeView1.SelectedNode.FullPath
                         Dim backupFilename As String = entry.Origin
 
-                        Dim ds As DataSet = Components.CodeExpansion.Database.GetEditorDatabase()
+                        Dim ds As DataSet = PSP.Components.CodeExpansion.Database.GetEditorDatabase()
                         ' Single quotes are doubled so a node path containing an apostrophe still
                         ' forms a valid DataTable.Select filter.
                         Dim rows() As DataRow = ds.Tables("Editor").Select("Document_Filename = '" & tname.Replace("'", "''") & "'")

@@ -198,7 +198,7 @@ Partial Class TreeViewSelector
                         targetpath = n.FullPath
                         TreeView1.SelectedNode = n
 
-                        Dim db As DataSet = Components.CodeExpansion.Database.GetEditorDatabase
+                        Dim db As DataSet = PSP.Components.CodeExpansion.Database.GetEditorDatabase
                         ' Editor rows are keyed by "~" + FileName + node path. The trailing *
                         ' makes this a prefix match that covers the node and everything below it.
                         ' Single quotes are doubled for the DataTable.Select expression.

@@ -522,6 +522,16 @@ Partial Public Class UserControlEditorBase
     Public Overridable Sub Cmd_RunScript(ByVal options As run_options, Optional ByVal range As run_range = run_range.all)
 
     End Sub
+    ''' <summary>
+    ''' Runs the whole script, dot-sourced while the tempdotsource setting is on.
+    ''' </summary>
+    Public Sub StartScript()
+        If UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.tempdotsource) Then
+            Cmd_RunScript(run_options.dotsourced)
+        Else
+            Cmd_RunScript(run_options.normal)
+        End If
+    End Sub
     Public Overridable Sub HideMenu()
     End Sub
 

@@ -6,6 +6,15 @@ Public Class UserControlFeatureItem
 
     Private _State As Int32 = -1
 
+    ''' <summary>
+    ''' The values of State: 0 collapsed, 1 expanded, 2 the news layout on a white background.
+    ''' </summary>
+    Public Enum FeatureState
+        NotOpen = 0
+        IsOpen = 1
+        NeutralizedAlternateBackColor = 2
+    End Enum
+
     Public WriteOnly Property ImageFile() As String
         Set(ByVal value As String)
             ' Load reads the file or URL at once, so a bad path throws from this setter.

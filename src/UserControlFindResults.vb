@@ -117,11 +117,11 @@ Public Class UserControlFindResults
     End Sub
 
     Private Sub PositionFindInDocument()
-        Dim thisResultItem As New Components.Editor.EditorBaseControl.FindResultItem
+        Dim thisResultItem As New PSP.Components.Editor.EditorBaseControl.FindResultItem
         Try
             ' Throws if nothing is selected or the Tag is not a FindResultItem; the exception is
             ' logged below.
-            thisResultItem = DirectCast(lstFindResults.SelectedItems(0).Tag, Components.Editor.EditorBaseControl.FindResultItem)
+            thisResultItem = DirectCast(lstFindResults.SelectedItems(0).Tag, PSP.Components.Editor.EditorBaseControl.FindResultItem)
             If thisResultItem Is Nothing = False Then
 
                 With thisResultItem

@@ -16,7 +16,7 @@ Public Class UserControlHelpList
         Try
 
             Dim resultList As DataRowCollection = Nothing
-            Dim UniversalDatabase As DataSet = CommonTools.CreateUniversalDatabase("feature", "imagepath", "title", "description", "links")
+            Dim UniversalDatabase As DataSet = PermissionChecker.CreateUniversalDatabase("feature", "imagepath", "title", "description", "links")
             UniversalDatabase.ReadXml(path)
             resultList = UniversalDatabase.Tables("feature").Rows
 
@@ -38,9 +38,9 @@ Public Class UserControlHelpList
 
                 ' Only the first row starts expanded, so one item is open after each load.
                 If th = 0 Then
-                    featureItem.State = ePanelFeature.Expand
+                    featureItem.State = UserControlFeatureItem.FeatureState.IsOpen
                 Else
-                    featureItem.State = ePanelFeature.Collapsed
+                    featureItem.State = UserControlFeatureItem.FeatureState.NotOpen
                 End If
                 th = th + 1
 
@@ -73,7 +73,7 @@ Public Class UserControlHelpList
 
     Private Sub featureItem_MouseClick(ByVal sender As Object, ByVal title As String)
         ' Clicking the open item does nothing, so one item always stays expanded.
-        If TryCast(sender, UserControlFeatureItem).State = ePanelFeature.Expand Then
+        If TryCast(sender, UserControlFeatureItem).State = UserControlFeatureItem.FeatureState.IsOpen Then
             Return
         End If
         PanelExFeature.SuspendLayout()
@@ -81,12 +81,12 @@ Public Class UserControlHelpList
         For Each ctl As Control In PanelExFeature.Controls
             ' Every child must be a UserControlFeatureItem, which holds because LoadPage adds
             ' nothing else.
-            If TryCast(ctl, UserControlFeatureItem).State = ePanelFeature.Expand Then
-                TryCast(ctl, UserControlFeatureItem).State = ePanelFeature.Collapsed
+            If TryCast(ctl, UserControlFeatureItem).State = UserControlFeatureItem.FeatureState.IsOpen Then
+                TryCast(ctl, UserControlFeatureItem).State = UserControlFeatureItem.FeatureState.NotOpen
             End If
         Next
 
-        TryCast(sender, UserControlFeatureItem).State = ePanelFeature.Expand
+        TryCast(sender, UserControlFeatureItem).State = UserControlFeatureItem.FeatureState.IsOpen
 
         PanelExFeature.ResumeLayout()
         PanelExFeature.Refresh()

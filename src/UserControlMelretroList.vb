@@ -12,7 +12,7 @@ Public Class UserControlMelretroList
             Dim tblFeature As DataSet
             Dim rows As DataRowCollection = Nothing
             'list rows must add to here
-            tblFeature = CommonTools.CreateUniversalDatabase(
+            tblFeature = CreateUniversalDatabase(
                 "feature",
                 "imagepath",
                 "title",

@@ -308,7 +308,29 @@ Partial Public Class UserControlSQLExplorer
     End Sub
 
     Public Sub setPropertyAPI(ByVal ptype As String, ByVal value As String)
-
+        Try
+            ' The file is reloaded into a setup control and saved from there, so the saved tree
+            ' holds only the configured servers and folders, not nodes added while connected.
+            Dim ss As New UserControlSQLExplorerSetup
+            ss.xmlfilename = _curPath
+            ss.loadXML()
+            Dim SQLProperties As SQLExplorerProperties = AdvTreeObject.Tag
+            Select Case ptype
+                Case "Author"
+                    SQLProperties.Author = value
+                Case "Description"
+                    SQLProperties.Description = value
+                Case "StartupScript"
+                    SQLProperties.StartupScript = value
+            End Select
+            AdvTreeObject.Tag = SQLProperties
+            ' SaveXML writes _nsep as the properties of the saved tree.
+            ss._nsep = SQLProperties
+            ss.SaveXML()
+            ss.Dispose()
+        Catch ex As Exception
+            CLog.WriteLog("Error: " & ex.Message & vbNewLine & ex.Source & vbNewLine & ex.StackTrace)
+        End Try
     End Sub
 
     Public Function AddNodeAPI(ByVal nodeinfo As SQLServerNodeProperties, ByVal parentpath As String) As String

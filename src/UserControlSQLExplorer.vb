@@ -21,6 +21,7 @@ Partial Public Class UserControlSQLExplorer
     ''' </summary>
     Private Declare Function ShowWindow Lib "user32" Alias "ShowWindow" (ByVal hwnd As Integer, ByVal nCmdShow As Integer) As Integer
     Private Const SW_SHOWNA As Integer = 8
+    Private Const SW_HIDE As Integer = 0
     Friend Declare Auto Function SetWindowPos Lib "user32.dll" ( _
    ByVal hWnd As IntPtr, _
    ByVal hWndInsertAfter As IntPtr, _

@@ -1,3 +1,4 @@
+Imports CommonTools = PSP.PermissionCheck.PermissionChecker
 Imports DevComponents.DotNetBar
 
 Public Class UserControlStartPage

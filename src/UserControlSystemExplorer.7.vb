@@ -485,14 +485,6 @@ Partial Public Class UserControlSystemExplorer
 #Region "Tooltip"
 
 
-    Private Declare Function ShowWindow _
-        Lib "user32" (ByVal hwnd As Integer, _
-        ByVal nCmdShow As Integer) As Integer
-
-    <DllImport("user32.dll", EntryPoint:="SetWindowPos", CharSet:=CharSet.Auto, CallingConvention:=CallingConvention.StdCall)>
-    Friend Shared Function SetWindowPos(ByVal hWnd As IntPtr, ByVal hWndInsertAfter As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal uFlags As Integer) As Boolean
-    End Function
-
     Private Sub TimerTooltip_Tick(sender As Object, e As EventArgs) Handles TimerTooltip.Tick
 
         Dim LeftOfScreen As Boolean = False

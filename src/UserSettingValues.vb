@@ -142,6 +142,16 @@ Friend Module UserSettingValues
         LastQCOpened
         DoBuildCache
         GetLastAccessed
+        tempdotsource
+        EditorSpaces
+        Left
+        Top
+        Width
+        Height
+        UIColorTintR
+        UIColorTintG
+        UIColorTintB
+        UIColorTintA
     End Enum
     Friend Function GetUserSettingBoolean([field] As settingprops) As Boolean
         Dim val As Boolean

@@ -38,8 +38,6 @@ Partial Friend Class VBSEditorControl : Inherits UserControlEditorBase
     Delegate Sub _ResetAutoStep()
 
     Delegate Sub _ShowBusy()
-    Delegate Sub _ShowErrTooltip(ByVal message As String, ByVal line As Integer, ByVal offset As Integer, ByVal positionalmessage As String, ByVal errlength As Integer)
-    Delegate Sub _WriteStatus(ByVal text As String, ByVal color As Integer, ByVal toolTip As String)
     Public Shadows Delegate Sub __ResetRunButtons()
 
     ''' <summary>
@@ -363,7 +361,7 @@ Partial Friend Class VBSEditorControl : Inherits UserControlEditorBase
             Dim lin As String = ""
             Me.WriteStatus(My.Resources.Messages.debugStatus2 & lin, 3, "")
         End With
-        PSP.Components.PlusHost.main.debugState = Components.PlusHost.main.Enumdebugstate.active
+        PSP.Components.PlusHost.main.debugState = PSP.Components.PlusHost.main.Enumdebugstate.active
 
     End Sub
 

@@ -15,6 +15,9 @@ Partial Friend Class VBSEditorControl
 
     Private WithEvents languageHelper As PSLanguage
 
+    ''' <summary>
+    ''' The temp script path is overwritten on every run that needs a copy.
+    ''' </summary>
     Friend mytempname As String = ""
 
     'helper

@@ -33,7 +33,6 @@ Partial Friend Class VBSEditorControl
   ''' </summary>
   Private _linecolors() As Color
   Private _isSelectionRun As Boolean
-  Friend WithEvents Execution As DevComponents.DotNetBar.RibbonBarMergeContainer
   Private _isExecuting As Boolean
   Private _typelibgenerator As PSP.Components.EditorVBS.cTypelibGenerator
   Private _helper As PSP.Components.EditorVBS.cVBScriptParse
@@ -838,10 +837,5 @@ Partial Friend Class VBSEditorControl
 
     End Try
   End Sub
-
-  ''' <summary>
-  ''' The temp script path is overwritten on every run that needs a copy.
-  ''' </summary>
-  Friend mytempname As String
 
 End Class

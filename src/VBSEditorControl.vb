@@ -18,25 +18,15 @@ Imports PSP.Components.EditorSnapin
     Friend _hasInit As Boolean
     Private _statustext As String
     Private _statuscolor As Integer
-    Private _linecolors() As System.Drawing.Color
-    Private _isSelectionRun As Boolean
     Private _dragdropfilename As String
-    Private _isExecuting As Boolean
     Private _autostep As Boolean
     Private _memberlist As IntelliPromptMemberList
     Private _errmsg As String
-    Private _typelibgenerator As cTypelibGenerator
     Private _quoteText As String
     Private _bar1v As Boolean
     Private _bar2v As Boolean
-    Private _helper As cVBScriptParse
-    Private _ismodifiedscript As Boolean
-    Private _isOldFileName As String
-    Private _iscopyscript As Boolean
     Private _funclist As Dictionary(Of String, Positioner)
     Private _htr As SyntaxEditorHitTestResult
-    Private _txtArgument As String
-    Private _skipmodification As Boolean
     Private _toCursor As Integer
     Private _includecurrent As SortedList
     Private _DataBaseQuickTip As DataSet

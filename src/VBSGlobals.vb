@@ -50,12 +50,12 @@ Module VBSGlobals
 
     Public Function FullPath(ByVal filename As String) As String
         Dim El As Integer
-        Dim FL As FixedLengthString
+        Dim FL As Runtime.CompilerServices.StrongBox(Of String)
         Dim l As Integer
 
         ' 256-character buffer, and its length is passed as nBufferLength. SearchPath writes the
         ' found path into it.
-        FL = New FixedLengthString(256)
+        FL = New Runtime.CompilerServices.StrongBox(Of String)(Space(256))
 
         If InStr(filename, "\") > 0 Then
             FullPath = filename

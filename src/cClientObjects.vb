@@ -1,5 +1,4 @@
 Imports System.Management.Automation
-Imports System.Windows.Forms
 Imports DevComponents.DotNetBar
 
 Class Test
@@ -127,7 +126,7 @@ Class HostController
                 secmessage = secmessage & (pobj).ToString & vbCrLf
             Next
         Catch ex As Exception
-            WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
+            CLog.WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
         End Try
         ' Only Yes returns True. No leaves the function without a Return statement, so it returns
         ' the default False.

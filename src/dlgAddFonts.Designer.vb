@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-<DoNotObfuscateAttribute()> _
+<DoNotObfuscate()> _
 Partial Class dlgAddFonts
 	Inherits System.Windows.Forms.Form
 

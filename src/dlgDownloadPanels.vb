@@ -1,3 +1,4 @@
+Imports PSP.Components.ConsoleControl
 Imports System.IO
 Imports System.Net
 Imports System.Xml

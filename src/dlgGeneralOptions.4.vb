@@ -144,7 +144,7 @@ Partial Class dlgGeneralOptions
                 ' (e.g. C:\Users\<user>\AppData\Local\PowerShellPlus\Templates)
                 Dim _tmplFolder As String = IO.Path.Combine(IO.Path.Combine(appdataFolder, "PowerShellPlus"), "Templates")
                 'Set reset src folder
-                Dim _resetSrcTemplateFolder As String = IO.Path.Combine(IO.Path.Combine(CommonTools.public_appfolder, "Internal"), "Templates")
+                Dim _resetSrcTemplateFolder As String = IO.Path.Combine(IO.Path.Combine(PermissionCheck.PermissionChecker.public_appfolder, "Internal"), "Templates")
                 'Call copy code to replace templage files with original ones
                 My.Computer.FileSystem.CopyDirectory(_resetSrcTemplateFolder, _tmplFolder, True)
             End If

@@ -1,3 +1,4 @@
+Imports PSP.Components.ConsoleControl
 Public Class dlgManageModules
 
 

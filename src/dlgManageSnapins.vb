@@ -1,3 +1,4 @@
+Imports PSP.Components.ConsoleControl
 Public Class dlgManageSnapins
     Public bSetup As Boolean = False
     Private lvwColumnSorter As ListViewColumnSorter

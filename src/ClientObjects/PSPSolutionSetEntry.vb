@@ -37,6 +37,14 @@ Namespace ClientObjects
             GlobalVars._mainapp.Invoke(New _ExecuteCurrentNode(AddressOf GlobalVars._CurrentSolutionSet.ExecuteCurrentNode), TreeViewSelector.InsertMode.ConsoleExecute)
             timerex.Enabled = False
         End Sub
+        ''' <summary>
+        ''' The remote twin of exElapsed: runs the node with the Invoke-Command options that
+        ''' ExecuteRemotely built.
+        ''' </summary>
+        Private Sub exrElapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs)
+            GlobalVars._mainapp.Invoke(New _ExecuteCurrentNodeRemote(AddressOf GlobalVars._CurrentSolutionSet.ExecuteRemoteCurrentNodeAPI), sInvokeCommandOption, bRunSilent)
+            timerexr.Enabled = False
+        End Sub
         <Description("Gets a property that represents the name of the Solution Set entry.")> _
        Public ReadOnly Property Name() As String
             Get

@@ -11,6 +11,7 @@ Module PermissionChecker
     Public public_appfolder As String = Microsoft.VisualBasic.FileIO.FileSystem.GetParentPath(System.Windows.Forms.Application.ExecutablePath)
     Private alwaysCommonFolder As Integer = -1
     Public recents As DataSet
+    Public lastopened As DataSet
     ''' <summary>
     ''' Install-side data root; every local path in this module is built under it.
     ''' </summary>
@@ -91,7 +92,7 @@ Module PermissionChecker
     ''' Nothing, one column is made per settingprops name; an empty array gives a table with no
     ''' columns.
     ''' </summary>
-    Public Function CreateUniversalDatabase(tablename As String, fields As String()) As DataSet
+    Public Function CreateUniversalDatabase(tablename As String, ParamArray fields As String()) As DataSet
         Dim result As New DataSet
         Dim datatable As DataTable
         Dim column As DataColumn

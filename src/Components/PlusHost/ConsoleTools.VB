@@ -121,8 +121,8 @@ Namespace Components.PlusHost
         Public _isExternallyBusy As Integer = 0
         Public _focusblock As Boolean = False
 
-        Public debugControl As PSP.Components.EditorSnapin.PSEditorControl = Nothing
-        Public activeIDE As PSP.Components.EditorSnapin.PSEditorControl = Nothing
+        Public debugControl As PSP.PSEditorControl = Nothing
+        Public activeIDE As PSP.PSEditorControl = Nothing
         Public preactiveIDE, maineditor As Object
         Public isHostVisible As Boolean
 
@@ -144,7 +144,7 @@ Namespace Components.PlusHost
         Public pHost As ConsoleHost.PSPlusHost
         Public pipeResult As System.Collections.ObjectModel.Collection(Of PSObject)
         Public pipeResultString() As String
-        Public pipeResultDict As Dictionary(Of String, Components.EditorSnapin.IntellisenseItem)
+        Public pipeResultDict As Dictionary(Of String, IntellisenseItem)
 
         Public pipeInputObject As PSObject
         Public pMainExec As PSP.RalleNix.PowerShell.PSPlusExec

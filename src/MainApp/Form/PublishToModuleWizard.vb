@@ -149,9 +149,9 @@ Friend Class PublishToModuleWizard
         FolderBrowserDialog1.RootFolder= System.Environment.SpecialFolder.MyComputer
         FolderBrowserDialog1.Description= "Select a starting path to search for PowerShell scripts."
         FolderBrowserDialog1.ShowNewFolderButton= false
-        ' The dialog is preset only when TestPathPermission reports more than NotExist for the
+        ' The dialog is preset only when TestPathPermission reports more than UndefinedError for the
         ' typed path.
-        If txtStartPath.Text.Trim() <> "" And GlobalData.TestPathPermission(txtStartPath.Text.Trim()) > GlobalData.DirectoryPermission.NotExist Then
+        If txtStartPath.Text.Trim() <> "" And GlobalData.TestPathPermission(txtStartPath.Text.Trim()) > GlobalData.AutoSaveError.UndefinedError Then
             FolderBrowserDialog1.SelectedPath= txtStartPath.Text.Trim()
         Else
             FolderBrowserDialog1.SelectedPath= ""
@@ -165,11 +165,11 @@ Friend Class PublishToModuleWizard
             txtStartPath.Text = FolderBrowserDialog1.SelectedPath
             If txtStartPath.Text.Length > 0 Then
                 Select Case GlobalData.TestPathPermission(txtStartPath.Text)
-                    Case GlobalData.DirectoryPermission.ReadOK
+                    Case GlobalData.AutoSaveError.ReadOnlyError
             
-                    Case GlobalData.DirectoryPermission.Exist    
+                    Case GlobalData.AutoSaveError.NoError    
                         
-                    Case GlobalData.DirectoryPermission.NotExist
+                    Case GlobalData.AutoSaveError.UndefinedError
                         MessageBoxEx.Show("Start path does not exist.", "Publish Scope", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         
                 End Select
@@ -989,7 +989,7 @@ Friend Class PublishToModuleWizard
     ''' The path may have been typed rather than browsed, so its existence is checked again here.
     ''' </summary>
     Private Sub PopulateSelectScripts ()
-        If GlobalData.TestPathPermission(txtStartPath.Text) = GlobalData.DirectoryPermission.NotExist
+        If GlobalData.TestPathPermission(txtStartPath.Text) = GlobalData.AutoSaveError.UndefinedError
             MessageBoxEx.Show("Publish scope is invalid.", "Publish Scope", MessageBoxButtons.OK, MessageBoxIcon.Error)
             return
         End If

@@ -1,0 +1,501 @@
+Imports System.Collections.ObjectModel
+Imports System.IO
+Imports System.Management.Automation
+Imports System.Management.Automation.Host
+Imports System.Management.Automation.Runspaces
+Imports System.Threading
+Imports PSP.RalleNix.PowerShell
+Imports ConsoleView = PSP.ST.Components.ConsoleControl
+
+Namespace Components.PlusHost.ConsoleHost
+    ''' <summary>
+    ''' The program's PowerShell host. Start runs the whole console session on the calling thread:
+    ''' it opens the runspace, shows the prompt, reads each line from the console control, runs it
+    ''' and writes the results back through the host UI. Requests of the PlusHost component
+    ''' (main.pipeCmd) are served while the prompt waits for input.
+    ''' </summary>
+    Friend Class PSPlusHost
+        Inherits PSHost
+
+        Private Shared ReadOnly _instance As New PSPlusHost
+
+        Friend Shared ReadOnly Property theConsoleHost() As PSPlusHost
+            Get
+                Return _instance
+            End Get
+        End Property
+
+        Friend Shared ReadOnly Property SingletonInstance() As PSPlusHost
+            Get
+                Return _instance
+            End Get
+        End Property
+
+        Friend ReadOnly uiP As New PlusHostUserInterface(Me)
+        Friend Runspace As Runspace
+        Friend OutputFormat As Serialization.DataFormat = Serialization.DataFormat.Text
+        Friend InputFormat As Serialization.DataFormat = Serialization.DataFormat.Text
+        Friend IsStandardInputRedirected As Boolean = False
+        Friend StandardInReader As TextReader = Nothing
+        Friend OutputSerializer As PSSerialize
+        Friend ErrorSerializer As PSSerialize
+        Private _exec As PSPlusExec
+        Private _exitCode As Integer
+        Private _nestedExit As New Stack(Of Boolean)
+        Private ReadOnly _id As Guid = Guid.NewGuid
+
+        Public Event ePopRunspace()
+        Public Event ePushRunspace()
+
+        ''' <summary>
+        ''' Set to end the session; the input loop stops at its next turn.
+        ''' </summary>
+        Friend Property ShouldEndSession As Boolean
+
+        ''' <summary>
+        ''' A remote runspace is never pushed onto this host.
+        ''' </summary>
+        Friend ReadOnly Property IsRunspacePushed() As Boolean
+            Get
+                Return False
+            End Get
+        End Property
+
+        Private Sub New()
+            OutputSerializer = New PSSerialize(Serialization.DataFormat.Text, "Output", New HostWriter(uiP, False))
+            ErrorSerializer = New PSSerialize(Serialization.DataFormat.Text, "Error", New HostWriter(uiP, True))
+        End Sub
+
+#Region "PSHost"
+
+        Public Overrides ReadOnly Property Name() As String
+            Get
+                Return "PowerShellPlus"
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property Version() As Version
+            Get
+                Return Reflection.Assembly.GetExecutingAssembly.GetName.Version
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property InstanceId() As Guid
+            Get
+                Return _id
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property UI() As PSHostUserInterface
+            Get
+                Return uiP
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property CurrentCulture() As Globalization.CultureInfo
+            Get
+                Return Thread.CurrentThread.CurrentCulture
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property CurrentUICulture() As Globalization.CultureInfo
+            Get
+                Return Thread.CurrentThread.CurrentUICulture
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' "exit" in the session: the session ends with that code.
+        ''' </summary>
+        Public Overrides Sub SetShouldExit(ByVal exitCode As Integer)
+            _exitCode = exitCode
+            ShouldEndSession = True
+        End Sub
+
+        ''' <summary>
+        ''' A prompt inside the running command, until "exit" or ExitNestedPrompt.
+        ''' </summary>
+        Public Overrides Sub EnterNestedPrompt()
+            _nestedExit.Push(False)
+            main.nestLevel += 1
+            Try
+                InputLoop(New PSPlusExec(Me, True, False))
+            Finally
+                main.nestLevel -= 1
+                _nestedExit.Pop()
+            End Try
+        End Sub
+
+        Public Overrides Sub ExitNestedPrompt()
+            If _nestedExit.Count > 0 Then
+                _nestedExit.Pop()
+                _nestedExit.Push(True)
+            End If
+        End Sub
+
+        Public Overrides Sub NotifyBeginApplication()
+            If main._hostControl IsNot Nothing Then main._hostControl.ApplicationStart(main._isExternallyBusy + 1)
+            main._isExternallyBusy += 1
+        End Sub
+
+        Public Overrides Sub NotifyEndApplication()
+            main._isExternallyBusy -= 1
+            If main._hostControl IsNot Nothing Then main._hostControl.ApplicationEnd(main._isExternallyBusy)
+        End Sub
+
+#End Region
+
+#Region "Transcript, progress, break"
+
+        Private _transcript As StreamWriter
+
+        Friend ReadOnly Property IsTranscribing() As Boolean
+            Get
+                Return _transcript IsNot Nothing
+            End Get
+        End Property
+
+        Friend Sub StartTranscribing(ByVal path As String, ByVal append As Boolean)
+            _transcript = New StreamWriter(path, append) With {.AutoFlush = True}
+            uiP.WriteLine("Transcript started, output file is " & path)
+        End Sub
+
+        Friend Sub StopTranscribing()
+            If _transcript Is Nothing Then Return
+            _transcript.Close()
+            _transcript = Nothing
+            uiP.WriteLine("Transcript stopped.")
+        End Sub
+
+        ''' <summary>
+        ''' Everything the console shows also goes to the transcript and the session log, if on.
+        ''' </summary>
+        Friend Sub Record(ByVal text As String)
+            If _transcript IsNot Nothing Then _transcript.Write(text)
+            If GlobalData.logfilename <> "" Then
+                Try
+                    File.AppendAllText(GlobalData.logfilename, text)
+                Catch ex As IOException
+                End Try
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' Runs command between the console's own commands, through the PlusHost component.
+        ''' </summary>
+        Friend Function ExecInbetween(ByVal command As String) As Collection(Of PSObject)
+            Return main._hostControl.Execute(command)
+        End Function
+
+        Friend Sub ResetProgress()
+            uiP.ClearLastMsg()
+        End Sub
+
+        ''' <summary>
+        ''' Ctrl+C in the console stops the running command, or drops the line being typed.
+        ''' </summary>
+        Friend Sub setBreakHandler()
+            NativeAPI.Native.AllocConsole()
+            AddHandler ConsoleView.Current.BreakPressed, AddressOf OnBreak
+        End Sub
+
+        Friend Sub removeBreakHandler()
+            If ConsoleView.Current IsNot Nothing Then RemoveHandler ConsoleView.Current.BreakPressed, AddressOf OnBreak
+        End Sub
+
+        Private Sub OnBreak()
+            If main.EngineState = main.EngineStateMode.Busy Then
+                PSPlusExec.CancelCurrentExecutor()
+            Else
+                ConsoleView.Current.EnqueueKey(Keys.C, ChrW(3), ControlKeyStates.LeftCtrlPressed)
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' Out of memory and stack overflow end the process; other exceptions are the caller's.
+        ''' </summary>
+        Friend Shared Sub CheckForSevereException(ByVal e As Exception)
+            If TypeOf e Is OutOfMemoryException OrElse TypeOf e Is StackOverflowException OrElse TypeOf e Is AccessViolationException Then
+                Environment.FailFast(e.Message, e)
+            End If
+        End Sub
+
+#End Region
+
+#Region "Session"
+
+        ''' <summary>
+        ''' Runs the console session until it ends and returns its exit code. The message is
+        ''' shown first; initObjects are given to scripts as $psplus.
+        ''' </summary>
+        Friend Shared Function Start(ByVal config As RunspaceConfiguration, ByVal message As String, ByVal initObjects As Microsoft.VisualBasic.Collection) As Integer
+            Return _instance.Run(config, message, initObjects)
+        End Function
+
+        Private Function Run(ByVal config As RunspaceConfiguration, ByVal message As String, ByVal initObjects As Microsoft.VisualBasic.Collection) As Integer
+            NativeAPI.Native.AllocConsole()
+            Console.SetOut(New HostWriter(uiP, False))
+            main._threadID = Thread.CurrentThread.ManagedThreadId
+            main.pHost = Me
+            main.EngineState = main.EngineStateMode.Busy
+            uiP.WriteLine(message)
+            Runspace = RunspaceFactory.CreateRunspace(Me, config)
+            Runspace.Open()
+            If initObjects IsNot Nothing Then
+                For Each o As Object In initObjects
+                    If TypeOf o Is ClientObjects.HostController Then Runspace.SessionStateProxy.SetVariable("psplus", o)
+                Next
+            End If
+            setBreakHandler()
+            AddHandler Runspace.Debugger.DebuggerStop, AddressOf OnDebuggerStop
+            _exec = New PSPlusExec(Me, False, False)
+            main.pMainExec = _exec
+            main.currentexecutor = _exec
+            If main._hostControl IsNot Nothing Then main._hostControl._onInit(_exec)
+            RunProfiles(_exec)
+            If main._hostControl IsNot Nothing Then main._hostControl.hasInitialized()
+            _nestedExit.Push(False)
+            main.nestLevel = 1
+            InputLoop(_exec)
+            removeBreakHandler()
+            Runspace.Close()
+            Return _exitCode
+        End Function
+
+        ''' <summary>
+        ''' Runs each existing profile script ($profile's four paths, ids 1-4) unless a listener of
+        ''' PlusHost.onProfileAdded cancels it.
+        ''' </summary>
+        Private Sub RunProfiles(ByVal exec As PSPlusExec)
+            Dim names As String() = {"AllUsersAllHosts", "AllUsersCurrentHost", "CurrentUserAllHosts", "CurrentUserCurrentHost"}
+            For i As Integer = 0 To names.Length - 1
+                Dim path As String = InvokeAsString(exec, "$profile." & names(i))
+                If String.IsNullOrEmpty(path) OrElse Not File.Exists(path) Then Continue For
+                Dim cancel As Boolean = False
+                If main._hostControl IsNot Nothing Then main._hostControl.AddProfile(path, i + 1, cancel)
+                If Not cancel Then RunLine(exec, ". '" & path.Replace("'", "''") & "'", False)
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' Prompt, read, run, until the session or this nested prompt ends.
+        ''' </summary>
+        Private Sub InputLoop(ByVal exec As PSPlusExec)
+            Dim pending As String = Nothing
+            While Not ShouldEndSession AndAlso Not _nestedExit.Peek
+                main._continuePrompt = (pending IsNot Nothing)
+                Dim line As String = uiP.ReadCommandLine(exec, If(pending Is Nothing, GetPrompt(exec), ">> "))
+                If line Is Nothing OrElse main._cancelparseincomplete Then
+                    pending = Nothing
+                    main._cancelparseincomplete = False
+                    Continue While
+                End If
+                ' In a continuation an empty line ends the statement.
+                Dim final As Boolean = (pending IsNot Nothing AndAlso line = "")
+                If pending IsNot Nothing Then line = pending & vbLf & line
+                pending = Nothing
+                If line.Trim = "" Then Continue While
+                If Not RunLine(exec, line, True, final) Then pending = line
+            End While
+            main._continuePrompt = False
+        End Sub
+
+        Private Function GetPrompt(ByVal exec As PSPlusExec) As String
+            Dim p As String = InvokeAsString(exec, "prompt")
+            If String.IsNullOrEmpty(p) Then p = "PS> "
+            Return p
+        End Function
+
+        ''' <summary>
+        ''' Runs command in the session as PSPlusExec.ExecuteCommand does, without its look at the
+        ''' main window, so the host also runs without one.
+        ''' </summary>
+        Friend Shared Function Invoke(ByVal exec As PSPlusExec, ByVal command As String, ByVal options As PSPlusExec.ExecutionOptions, ByRef ex As Exception) As Collection(Of PSObject)
+            Using p As Pipeline = exec.CreatePipeline(command, (options And PSPlusExec.ExecutionOptions.AddToHistory) <> 0)
+                Return exec.ExecuteCommandHelper(p, ex, options)
+            End Using
+        End Function
+
+        ''' <summary>
+        ''' The first output object as text, or Nothing.
+        ''' </summary>
+        Friend Shared Function InvokeAsString(ByVal exec As PSPlusExec, ByVal command As String) As String
+            Dim ex As Exception = Nothing
+            Dim r As Collection(Of PSObject) = Invoke(exec, command, PSPlusExec.ExecutionOptions.None, ex)
+            If r Is Nothing OrElse r.Count = 0 OrElse r(0) Is Nothing Then Return Nothing
+            Return r(0).BaseObject.ToString
+        End Function
+
+        ''' <summary>
+        ''' Runs a line typed at the prompt, formatting its output to the console. Returns False
+        ''' when the line is an unfinished statement that needs more lines.
+        ''' </summary>
+        Friend Function RunLine(ByVal exec As PSPlusExec, ByVal line As String, ByVal addToHistory As Boolean, Optional ByVal final As Boolean = True) As Boolean
+            Dim ex As Exception = Nothing
+            main.EngineState = main.EngineStateMode.Busy
+            main._isExecuting = True
+            main._lastInput = line
+            If main._hostControl IsNot Nothing Then
+                main._hostControl.ExecutionStart()
+                main._hostControl.ExecutionStart2(exec, line)
+                main._hostControl.LogCmd(line)
+            End If
+            Invoke(exec, line, PSPlusExec.ExecutionOptions.AddOutputter Or If(addToHistory, PSPlusExec.ExecutionOptions.AddToHistory, PSPlusExec.ExecutionOptions.None), ex)
+            main._isExecuting = False
+            If TypeOf ex Is IncompleteParseException AndAlso Not final Then Return False
+            If ex IsNot Nothing AndAlso Not TypeOf ex Is PipelineStoppedException Then ReportException(ex)
+            If main._hostControl IsNot Nothing Then main._hostControl.ExecutionEnd(exec)
+            Return True
+        End Function
+
+        Friend Sub ReportException(ByVal ex As Exception)
+            Dim icer As IContainsErrorRecord = TryCast(ex, IContainsErrorRecord)
+            If icer IsNot Nothing AndAlso icer.ErrorRecord IsNot Nothing Then
+                uiP.WriteErrorLine(icer.ErrorRecord.ToString)
+            Else
+                uiP.WriteErrorLine(ex.Message)
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' A breakpoint or step: the position is shown and a nested prompt takes the debugger
+        ''' commands (c, s, v, o, q); any other line runs in the stopped script's scope.
+        ''' </summary>
+        Private Sub OnDebuggerStop(ByVal sender As Object, ByVal e As DebuggerStopEventArgs)
+            Dim old As main.Enumdebugstate = main.debugState
+            main.debugState = main.Enumdebugstate.suspended
+            If e.InvocationInfo IsNot Nothing Then uiP.WriteLine(ConsoleColor.Yellow, uiP.RawUI.BackgroundColor, e.InvocationInfo.PositionMessage)
+            Dim exec As New PSPlusExec(Me, True, False)
+            e.ResumeAction = DebuggerResumeAction.Continue
+            While Not ShouldEndSession
+                If main.debugShouldExit Then
+                    e.ResumeAction = DebuggerResumeAction.Stop
+                    Exit While
+                End If
+                Dim line As String = uiP.ReadCommandLine(exec, GetPrompt(exec))
+                If line Is Nothing Then Continue While
+                Select Case line.Trim.ToLower
+                    Case "c", "continue" : e.ResumeAction = DebuggerResumeAction.Continue
+                    Case "s", "stepinto" : e.ResumeAction = DebuggerResumeAction.StepInto
+                    Case "v", "stepover" : e.ResumeAction = DebuggerResumeAction.StepOver
+                    Case "o", "stepout" : e.ResumeAction = DebuggerResumeAction.StepOut
+                    Case "q", "quit", "exit" : e.ResumeAction = DebuggerResumeAction.Stop
+                    Case "" : Continue While
+                    Case Else
+                        RunLine(exec, line, False)
+                        Continue While
+                End Select
+                Exit While
+            End While
+            main.debugState = old
+            main.EngineState = main.EngineStateMode.Busy
+        End Sub
+
+        ''' <summary>
+        ''' Serves a request of the PlusHost component (main.pipeCmd) and signals manualEvent when
+        ''' done. lineBefore and lineAfter are the prompt's input around the caret.
+        ''' </summary>
+        Friend Sub ServeRequest(ByVal exec As PSPlusExec, ByVal lineBefore As String, ByVal lineAfter As String)
+            Dim cmd As String = main.pipeCmd
+            main.pipeCmd = ""
+            Dim state As main.EngineStateMode = main.EngineState
+            main.EngineState = main.EngineStateMode.Busy
+            Try
+                Select Case cmd
+                    Case "__getline"
+                        main.pipeCmdLine1 = lineBefore
+                        main.pipeCmdLine2 = lineAfter
+                    Case "__matchset"
+                        main.advancedResult = Nothing
+                        Components.CodeExpansion.CodeExpansion.DoTabExpansion(main.pipeLastWord, main.pipeData, main._remainingSentence, exec, main.advancedResult, main.advancedResultFuncDef, False)
+                    Case "__init"
+                        MultiLoop(exec)
+                        Return
+                    Case Else
+                        RunRequest(exec, cmd)
+                End Select
+            Catch ex As Exception
+                CheckForSevereException(ex)
+                CLog.WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
+            Finally
+                main.EngineState = state
+                GlobalVars.manualEvent.Set()
+            End Try
+        End Sub
+
+        ''' <summary>
+        ''' Runs code as main.pipeFlags says: publicly (with or without echo, output to the
+        ''' console), hidden (objects to main.pipeResult), or as a string (to main.pipeData).
+        ''' </summary>
+        Private Sub RunRequest(ByVal exec As PSPlusExec, ByVal code As String)
+            Dim ex As Exception = Nothing
+            Select Case main.pipeFlags
+                Case main.EnumPipeFlags.ExecPublicly, main.EnumPipeFlags.ExecPubliclyWithoutEcho
+                    If main.pipeFlags = main.EnumPipeFlags.ExecPublicly Then uiP.WriteLine(code)
+                    RunLine(exec, code, main.pipeFlags = main.EnumPipeFlags.ExecPublicly)
+                Case main.EnumPipeFlags.ExecAsString
+                    main.pipeData = InvokeAsString(exec, code)
+                Case Else
+                    Dim silent As Boolean = (main.pipeFlags = main.EnumPipeFlags.ExecHiddenEvent)
+                    If silent AndAlso main._hostControl IsNot Nothing Then main._hostControl.ExecutionStartSilentEvent(exec)
+                    Dim p As Pipeline = exec.CreatePipeline(code, False)
+                    If main.pipeInputObject IsNot Nothing Then p.Input.Write(main.pipeInputObject)
+                    main.pipeResult = exec.ExecuteCommandHelper(p, ex, PSPlusExec.ExecutionOptions.None)
+                    main.pipeInputObject = Nothing
+                    If silent AndAlso main._hostControl IsNot Nothing Then main._hostControl.ExecutionEndSilentEvent(exec)
+            End Select
+        End Sub
+
+        ''' <summary>
+        ''' Holds the engine for a series of requests (PlusHost.AcquireHost): each
+        ''' ReleaseExecutor serves main.pipeCmd, until ReleaseHost clears main.pipeMulti.
+        ''' </summary>
+        Private Sub MultiLoop(ByVal exec As PSPlusExec)
+            main.EngineState = main.EngineStateMode.MultiLoop
+            GlobalVars.manualEvent.Set()
+            Do
+                GlobalVars.editorEvent.WaitOne()
+                GlobalVars.editorEvent.Reset()
+                If Not main.pipeMulti OrElse main.pipeCmd = "" Then Exit Do
+                ServeRequest(exec, "", "")
+                SyncLock main.pulseobject
+                    Monitor.PulseAll(main.pulseobject)
+                End SyncLock
+            Loop
+            main.EngineState = main.EngineStateMode.InputLoop
+            GlobalVars.manualEvent.Set()
+        End Sub
+
+#End Region
+
+        ''' <summary>
+        ''' Text written to it goes to the console through the host UI (errors in the error
+        ''' colours); Console.Out is one of these during the session.
+        ''' </summary>
+        Private Class HostWriter
+            Inherits TextWriter
+            Private _ui As PlusHostUserInterface
+            Private _isError As Boolean
+            Public Sub New(ByVal ui As PlusHostUserInterface, ByVal isError As Boolean)
+                _ui = ui
+                _isError = isError
+            End Sub
+            Public Overrides ReadOnly Property Encoding() As System.Text.Encoding
+                Get
+                    Return System.Text.Encoding.Unicode
+                End Get
+            End Property
+            Public Overrides Sub Write(ByVal value As Char)
+                Write(value.ToString)
+            End Sub
+            Public Overrides Sub Write(ByVal value As String)
+                If _isError Then
+                    _ui.Write(ConsoleColor.Red, _ui.RawUI.BackgroundColor, value)
+                Else
+                    _ui.Write(value)
+                End If
+            End Sub
+        End Class
+
+    End Class
+End Namespace

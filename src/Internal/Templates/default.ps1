@@ -1,0 +1,8 @@
+<#
+.SYNOPSIS
+    Short description of the script.
+.DESCRIPTION
+    Longer description of the script.
+#>
+param()
+

@@ -1,0 +1,7 @@
+Module Program
+
+    Sub Main()
+
+    End Sub
+
+End Module

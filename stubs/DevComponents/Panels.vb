@@ -1,0 +1,1332 @@
+' Replacement for the DevComponents DotNetBar library: labels and buttons, panels, splitter, item panel,
+' navigation pane, wizard, tooltips, style manager and message box.
+
+Imports System.Text.RegularExpressions
+
+Namespace DevComponents.DotNetBar
+
+    ''' <summary>
+    ''' A label. Text may hold simple markup (b, i, u, br, p, a href, font); it is drawn without the tags
+    ''' and a click on a link raises MarkupLinkClick.
+    ''' </summary>
+    Public Class LabelX
+        Inherits Label
+
+        Private Shared ReadOnly MarkupTag As New Regex("<\s*/?\s*(b|i|u|br|p|a|font|div|span|strong|em)\b[^>]*>", RegexOptions.IgnoreCase)
+        Private ReadOnly _links As New List(Of KeyValuePair(Of Rectangle, String))
+
+        Public Event MarkupLinkClick As MarkupLinkClickEventHandler
+
+        Public Sub New()
+        End Sub
+
+        Public Property Style As eDotNetBarStyle
+        Public ReadOnly Property BackgroundStyle As New ElementStyle
+        Public Property TextLineAlignment As StringAlignment = StringAlignment.Center
+        Public Property WordWrap As Boolean
+        Public Property SingleLineColor As Color
+        Public Property PaddingLeft As Integer
+        Public Property PaddingRight As Integer
+        Public Property PaddingTop As Integer
+        Public Property PaddingBottom As Integer
+
+        Public Property TextAlignment As StringAlignment
+            Get
+                Select Case TextAlign
+                    Case ContentAlignment.TopCenter, ContentAlignment.MiddleCenter, ContentAlignment.BottomCenter
+                        Return StringAlignment.Center
+                    Case ContentAlignment.TopRight, ContentAlignment.MiddleRight, ContentAlignment.BottomRight
+                        Return StringAlignment.Far
+                End Select
+                Return StringAlignment.Near
+            End Get
+            Set(value As StringAlignment)
+                Select Case value
+                    Case StringAlignment.Center : TextAlign = ContentAlignment.MiddleCenter
+                    Case StringAlignment.Far : TextAlign = ContentAlignment.MiddleRight
+                    Case Else : TextAlign = ContentAlignment.MiddleLeft
+                End Select
+            End Set
+        End Property
+
+        Private ReadOnly Property HasMarkup As Boolean
+            Get
+                Return Text IsNot Nothing AndAlso MarkupTag.IsMatch(Text)
+            End Get
+        End Property
+
+        Private Class Run
+            Public Text As String
+            Public Bold, Italic, Underline As Boolean
+            Public Href As String
+            Public Color As Color = Color.Empty
+            Public Break As Boolean
+        End Class
+
+        ''' <summary>Splits the markup into runs of text with their looks.</summary>
+        Private Function Parse(markup As String) As List(Of Run)
+            Dim runs As New List(Of Run)
+            Dim bold = 0, ital = 0, und = 0
+            Dim href As String = Nothing
+            Dim colors As New Stack(Of Color)
+            Dim pos = 0
+            Dim addText = Sub(s As String)
+                              If s = "" Then Return
+                              s = Regex.Replace(s, "\s+", " ")
+                              s = s.Replace("&lt;", "<").Replace("&gt;", ">").Replace("&nbsp;", " ").Replace("&quot;", """").Replace("&amp;", "&")
+                              runs.Add(New Run With {.Text = s, .Bold = bold > 0, .Italic = ital > 0, .Underline = und > 0 OrElse href IsNot Nothing, .Href = href, .Color = If(colors.Count > 0, colors.Peek, Color.Empty)})
+                          End Sub
+            For Each m As Match In MarkupTag.Matches(markup)
+                addText(markup.Substring(pos, m.Index - pos))
+                pos = m.Index + m.Length
+                Dim tag = m.Groups(1).Value.ToLowerInvariant
+                Dim closing = m.Value.Replace(" ", "").StartsWith("</")
+                Select Case tag
+                    Case "b", "strong" : bold += If(closing, -1, 1)
+                    Case "i", "em" : ital += If(closing, -1, 1)
+                    Case "u" : und += If(closing, -1, 1)
+                    Case "br" : runs.Add(New Run With {.Break = True})
+                    Case "p", "div"
+                        If runs.Count > 0 AndAlso Not runs(runs.Count - 1).Break Then runs.Add(New Run With {.Break = True})
+                    Case "a"
+                        If closing Then
+                            href = Nothing
+                        Else
+                            Dim h = Regex.Match(m.Value, "href\s*=\s*[""']?([^""'>\s]*)", RegexOptions.IgnoreCase)
+                            href = If(h.Success, h.Groups(1).Value, "")
+                        End If
+                    Case "font"
+                        If closing Then
+                            If colors.Count > 0 Then colors.Pop()
+                        Else
+                            Dim c = Regex.Match(m.Value, "color\s*=\s*[""']?([^""'>\s]*)", RegexOptions.IgnoreCase)
+                            Dim col = ForeColor
+                            If c.Success Then
+                                Try
+                                    col = ColorTranslator.FromHtml(c.Groups(1).Value)
+                                Catch
+                                End Try
+                            End If
+                            colors.Push(col)
+                        End If
+                End Select
+            Next
+            addText(markup.Substring(pos))
+            Return runs
+        End Function
+
+        Protected Overrides Sub OnPaint(e As PaintEventArgs)
+            If Not HasMarkup Then
+                MyBase.OnPaint(e)
+                Return
+            End If
+            _links.Clear()
+            Dim g = e.Graphics
+            Dim x = Padding.Left, y = Padding.Top
+            Dim lineH = Font.Height
+            Dim maxW = Math.Max(10, ClientSize.Width - Padding.Horizontal)
+            Dim flags = TextFormatFlags.NoPadding Or TextFormatFlags.NoPrefix
+            For Each r In Parse(Text)
+                If r.Break Then
+                    x = Padding.Left : y += lineH
+                    Continue For
+                End If
+                Dim st = FontStyle.Regular
+                If r.Bold Then st = st Or FontStyle.Bold
+                If r.Italic Then st = st Or FontStyle.Italic
+                If r.Underline Then st = st Or FontStyle.Underline
+                Using f As New Font(Font, st)
+                    Dim col = If(r.Href IsNot Nothing, Color.Blue, If(r.Color.IsEmpty, ForeColor, r.Color))
+                    Dim big As New Size(Integer.MaxValue, Integer.MaxValue)
+                    Dim spaceW = TextRenderer.MeasureText(g, "x x", f, big, flags).Width - TextRenderer.MeasureText(g, "xx", f, big, flags).Width
+                    Dim words = r.Text.Split(" "c)
+                    For k = 0 To words.Length - 1
+                        If k > 0 Then x += spaceW
+                        Dim word = words(k)
+                        If word = "" Then Continue For
+                        Dim sz = TextRenderer.MeasureText(g, word, f, big, flags)
+                        If x + sz.Width > maxW AndAlso x > Padding.Left Then
+                            x = Padding.Left : y += lineH
+                        End If
+                        TextRenderer.DrawText(g, word, f, New Point(x, y), col, flags)
+                        If r.Href IsNot Nothing Then _links.Add(New KeyValuePair(Of Rectangle, String)(New Rectangle(x, y, sz.Width, sz.Height), r.Href))
+                        x += sz.Width
+                    Next
+                End Using
+            Next
+        End Sub
+
+        Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
+            MyBase.OnMouseMove(e)
+            If _links.Count > 0 Then Cursor = If(_links.Any(Function(l) l.Key.Contains(e.Location)), Cursors.Hand, Cursors.Default)
+        End Sub
+
+        Protected Overrides Sub OnMouseClick(e As MouseEventArgs)
+            MyBase.OnMouseClick(e)
+            For Each l In _links
+                If l.Key.Contains(e.Location) Then
+                    RaiseEvent MarkupLinkClick(Me, New MarkupLinkClickEventArgs("", l.Value))
+                    Exit For
+                End If
+            Next
+        End Sub
+
+        Protected Overrides Sub OnTextChanged(e As EventArgs)
+            MyBase.OnTextChanged(e)
+            Invalidate()
+        End Sub
+    End Class
+
+    ''' <summary>A button; with sub items a click opens them as a menu.</summary>
+    Public Class ButtonX
+        Inherits Button
+
+        Private _subItems As SubItemsCollection
+
+        Public Sub New()
+        End Sub
+
+        Public Property ColorTable As eButtonColor
+        Public Property Style As eDotNetBarStyle
+        Public Property ShowSubItems As Boolean = True
+        Public Property Shape As RoundRectangleShapeDescriptor
+        Public Property Tooltip As String = ""
+        Public Property AutoCheckOnClick As Boolean
+        Public Property Checked As Boolean
+
+        Public Property TextAlignment As eButtonTextAlignment
+            Get
+                Select Case TextAlign
+                    Case ContentAlignment.MiddleLeft : Return eButtonTextAlignment.Left
+                    Case ContentAlignment.MiddleRight : Return eButtonTextAlignment.Right
+                End Select
+                Return eButtonTextAlignment.Center
+            End Get
+            Set(value As eButtonTextAlignment)
+                Select Case value
+                    Case eButtonTextAlignment.Left : TextAlign = ContentAlignment.MiddleLeft
+                    Case eButtonTextAlignment.Right : TextAlign = ContentAlignment.MiddleRight
+                    Case Else : TextAlign = ContentAlignment.MiddleCenter
+                End Select
+            End Set
+        End Property
+
+        Public ReadOnly Property SubItems As SubItemsCollection
+            Get
+                If _subItems Is Nothing Then _subItems = New SubItemsCollection(Me)
+                Return _subItems
+            End Get
+        End Property
+
+        Protected Overrides Sub OnClick(e As EventArgs)
+            If AutoCheckOnClick Then Checked = Not Checked
+            MyBase.OnClick(e)
+            If ShowSubItems AndAlso _subItems IsNot Nothing AndAlso _subItems.Count > 0 Then
+                Dim menu As New ContextMenuStrip
+                For Each t In BaseItem.BuildToolItems(_subItems, True)
+                    menu.Items.Add(t)
+                Next
+                menu.Show(Me, New Point(0, Height))
+            End If
+        End Sub
+    End Class
+
+    ''' <summary>A panel with a look; shows its text when it has no child controls.</summary>
+    Public Class PanelEx
+        Inherits Panel
+
+        Public Sub New()
+        End Sub
+
+        Public Property CanvasColor As Color
+        Public Property ColorSchemeStyle As eDotNetBarStyle
+        Public Property ThemeAware As Boolean
+        Public ReadOnly Property Style As New ItemStyle
+        Public ReadOnly Property StyleMouseDown As New ItemStyle
+        Public ReadOnly Property StyleMouseOver As New ItemStyle
+
+        <Browsable(True), EditorBrowsable(EditorBrowsableState.Always)> _
+        Public Overrides Property Text As String
+            Get
+                Return MyBase.Text
+            End Get
+            Set(value As String)
+                MyBase.Text = value
+                Invalidate()
+            End Set
+        End Property
+
+        Protected Overrides Sub OnPaint(e As PaintEventArgs)
+            MyBase.OnPaint(e)
+            If Not String.IsNullOrEmpty(Text) Then
+                Dim flags = TextFormatFlags.VerticalCenter Or TextFormatFlags.WordBreak Or TextFormatFlags.Left
+                If Style.Alignment = StringAlignment.Center Then flags = flags Or TextFormatFlags.HorizontalCenter
+                TextRenderer.DrawText(e.Graphics, Text, Font, New Rectangle(Style.MarginLeft + 2, 0, Width - Style.MarginLeft - 4, Height), ForeColor, flags)
+            End If
+        End Sub
+    End Class
+
+    ''' <summary>A panel with a title bar; clicking the title's button collapses or expands it.</summary>
+    Public Class ExpandablePanel
+        Inherits Panel
+
+        Private ReadOnly _title As New Label
+        Private _expanded As Boolean = True
+        Private _fullHeight As Integer
+
+        Public Event ExpandedChanged As EventHandler
+
+        Public Sub New()
+            _title.Dock = DockStyle.Top
+            _title.Height = 26
+            _title.TextAlign = ContentAlignment.MiddleLeft
+            _title.BackColor = SystemColors.ControlDark
+            _title.ForeColor = SystemColors.ControlLightLight
+            AddHandler _title.Click, Sub(s, e)
+                                         If ExpandButtonVisible Then Expanded = Not Expanded
+                                     End Sub
+            Controls.Add(_title)
+        End Sub
+
+        Public Property CanvasColor As Color
+        Public Property ColorSchemeStyle As eDotNetBarStyle
+        Public Property ExpandButtonVisible As Boolean = True
+        Public Property ExpandOnTitleClick As Boolean
+        Public ReadOnly Property Style As New ItemStyle
+        Public ReadOnly Property StyleMouseDown As New ItemStyle
+        Public ReadOnly Property StyleMouseOver As New ItemStyle
+        Public ReadOnly Property TitleStyle As New ItemStyle
+        Public ReadOnly Property TitleStyleMouseDown As New ItemStyle
+        Public ReadOnly Property TitleStyleMouseOver As New ItemStyle
+
+        Public Property TitleText As String
+            Get
+                Return _title.Text
+            End Get
+            Set(value As String)
+                _title.Text = value
+            End Set
+        End Property
+
+        Public Property TitleHeight As Integer
+            Get
+                Return _title.Height
+            End Get
+            Set(value As Integer)
+                _title.Height = value
+            End Set
+        End Property
+
+        Public Property Expanded As Boolean
+            Get
+                Return _expanded
+            End Get
+            Set(value As Boolean)
+                If value = _expanded Then Return
+                _expanded = value
+                If value Then
+                    Height = Math.Max(_fullHeight, _title.Height)
+                Else
+                    _fullHeight = Height
+                    Height = _title.Height
+                End If
+                RaiseEvent ExpandedChanged(Me, EventArgs.Empty)
+            End Set
+        End Property
+
+        Protected Overrides Sub OnControlAdded(e As ControlEventArgs)
+            MyBase.OnControlAdded(e)
+            If e.Control IsNot _title Then _title.SendToBack()
+        End Sub
+    End Class
+
+    ''' <summary>A splitter that can also collapse the control it sizes.</summary>
+    Public Class ExpandableSplitter
+        Inherits Splitter
+
+        Private _expanded As Boolean = True
+        Private _size As Integer
+
+        Public Event ExpandedChanged As EventHandler
+
+        Public Sub New()
+        End Sub
+
+        Public Property ExpandableControl As Control
+        Public Property Style As eSplitterStyle
+        Public Property BackColor2 As Color
+        Public Property BackColorSchemePart As eColorSchemePart
+        Public Property BackColor2SchemePart As eColorSchemePart
+        Public Property ExpandFillColor As Color
+        Public Property ExpandFillColorSchemePart As eColorSchemePart
+        Public Property ExpandLineColor As Color
+        Public Property ExpandLineColorSchemePart As eColorSchemePart
+        Public Property GripDarkColor As Color
+        Public Property GripDarkColorSchemePart As eColorSchemePart
+        Public Property GripLightColor As Color
+        Public Property GripLightColorSchemePart As eColorSchemePart
+        Public Property HotBackColor As Color
+        Public Property HotBackColor2 As Color
+        Public Property HotBackColorSchemePart As eColorSchemePart
+        Public Property HotBackColor2SchemePart As eColorSchemePart
+        Public Property HotExpandFillColor As Color
+        Public Property HotExpandFillColorSchemePart As eColorSchemePart
+        Public Property HotExpandLineColor As Color
+        Public Property HotExpandLineColorSchemePart As eColorSchemePart
+        Public Property HotGripDarkColor As Color
+        Public Property HotGripDarkColorSchemePart As eColorSchemePart
+        Public Property HotGripLightColor As Color
+        Public Property HotGripLightColorSchemePart As eColorSchemePart
+
+        ''' <summary>False hides the expandable control; True shows it again at its former size.</summary>
+        Public Property Expanded As Boolean
+            Get
+                Return _expanded
+            End Get
+            Set(value As Boolean)
+                If value = _expanded Then Return
+                _expanded = value
+                If ExpandableControl IsNot Nothing Then ExpandableControl.Visible = value
+                RaiseEvent ExpandedChanged(Me, EventArgs.Empty)
+            End Set
+        End Property
+
+        Protected Overrides Sub OnDoubleClick(e As EventArgs)
+            MyBase.OnDoubleClick(e)
+            Expanded = Not Expanded
+        End Sub
+    End Class
+
+    ''' <summary>A panel that lists items (buttons, labels, check boxes) as a strip.</summary>
+    <ToolboxItem(False)> _
+    Public Class ItemPanel
+        Inherits Control
+        Implements IItemHost
+
+        Private ReadOnly _items As SubItemsCollection
+        Private ReadOnly _strip As New ToolStrip
+
+        Public Sub New()
+            _items = New SubItemsCollection(Me)
+            _strip.GripStyle = ToolStripGripStyle.Hidden
+            _strip.Dock = DockStyle.Fill
+            _strip.LayoutStyle = ToolStripLayoutStyle.VerticalStackWithOverflow
+            AddHandler _strip.MouseClick, Sub(s, e) OnMouseClick(e)
+            Controls.Add(_strip)
+        End Sub
+
+        Public ReadOnly Property Items As SubItemsCollection
+            Get
+                Return _items
+            End Get
+        End Property
+
+        Private _orientation As eOrientation = eOrientation.Vertical
+        Public Property LayoutOrientation As eOrientation
+            Get
+                Return _orientation
+            End Get
+            Set(value As eOrientation)
+                _orientation = value
+                _strip.LayoutStyle = If(value = eOrientation.Vertical, ToolStripLayoutStyle.VerticalStackWithOverflow, ToolStripLayoutStyle.Flow)
+            End Set
+        End Property
+
+        Public Property AutoScroll As Boolean
+        Public Property LicenseKey As String = ""
+        Public Property ContainerControlProcessDialogKey As Boolean
+        Public ReadOnly Property BackgroundStyle As New ElementStyle
+
+        ''' <summary>The item at a point of the panel, or Nothing.</summary>
+        Public Function HitTest(x As Integer, y As Integer) As BaseItem
+            Dim t = _strip.GetItemAt(x, y)
+            If t Is Nothing Then Return Nothing
+            Return FindItem(_items, t)
+        End Function
+
+        Private Function FindItem(items As IEnumerable(Of BaseItem), t As ToolStripItem) As BaseItem
+            For Each i In items
+                If i._tool Is t Then Return i
+                Dim f = FindItem(i.SubItems, t)
+                If f IsNot Nothing Then Return f
+            Next
+            Return Nothing
+        End Function
+
+        ''' <summary>The checked buttons of the panel.</summary>
+        Public Function SelectedItems() As List(Of BaseItem)
+            Return _items.Where(Function(i) TypeOf i Is ButtonItem AndAlso DirectCast(i, ButtonItem).Checked).ToList()
+        End Function
+
+        Public Sub RecalcLayout()
+            RebuildItems()
+        End Sub
+
+        Public Sub RebuildItems() Implements IItemHost.RebuildItems
+            _strip.Items.Clear()
+            For Each t In BaseItem.BuildToolItems(_items, False)
+                _strip.Items.Add(t)
+            Next
+        End Sub
+    End Class
+
+    ''' <summary>The holder of the navigation buttons of a navigation pane.</summary>
+    Public Class NavigationBarContainer
+        Inherits ItemContainer
+
+        Friend Overrides Sub OnSubItemsChanged()
+            RebuildHost()
+        End Sub
+    End Class
+
+    ''' <summary>The button row of a navigation pane.</summary>
+    <ToolboxItem(False)> _
+    Public Class NavigationBar
+        Inherits Control
+        Implements IItemHost
+
+        Private ReadOnly _container As New NavigationBarContainer
+        Private ReadOnly _strip As New ToolStrip
+        Friend Owner As NavigationPane
+
+        Public Sub New()
+            _container._host = Me
+            _strip.GripStyle = ToolStripGripStyle.Hidden
+            _strip.Dock = DockStyle.Fill
+            _strip.LayoutStyle = ToolStripLayoutStyle.VerticalStackWithOverflow
+            Controls.Add(_strip)
+        End Sub
+
+        Public Property SummaryLineVisible As Boolean
+
+        Public ReadOnly Property ItemsContainer As NavigationBarContainer
+            Get
+                Return _container
+            End Get
+        End Property
+
+        Public Sub RebuildItems() Implements IItemHost.RebuildItems
+            _strip.Items.Clear()
+            For Each t In BaseItem.BuildToolItems(_container.SubItems, False)
+                t.ImageAlign = ContentAlignment.MiddleLeft
+                t.TextAlign = ContentAlignment.MiddleLeft
+                _strip.Items.Add(t)
+            Next
+            Height = Math.Max(24, _strip.PreferredSize.Height + 2)
+            If Owner IsNot Nothing Then Owner.OnItemsRebuilt()
+        End Sub
+    End Class
+
+    ''' <summary>The panel shown by a navigation pane while its button (ParentItem) is checked.</summary>
+    Public Class NavigationPanePanel
+        Inherits PanelEx
+
+        Public Sub New()
+        End Sub
+
+        Public Property ParentItem As BaseItem
+        Public Property AntiAlias As Boolean
+    End Class
+
+    ''' <summary>A pane with a title, buttons at the bottom and one panel per button.</summary>
+    <ToolboxItem(False)> _
+    Public Class NavigationPane
+        Inherits Control
+
+        Private ReadOnly _bar As New NavigationBar
+        Private ReadOnly _title As New PanelEx
+        Private ReadOnly _hooked As New HashSet(Of BaseItem)
+        Private _selected As NavigationPanePanel
+
+        Public Event PanelChanging As PanelChangingEventHandler
+
+        Public Sub New()
+            _bar.Owner = Me
+            _bar.Dock = DockStyle.Bottom
+            _title.Dock = DockStyle.Top
+            _title.Height = 24
+            Controls.Add(_bar)
+            Controls.Add(_title)
+        End Sub
+
+        Public ReadOnly Property Items As SubItemsCollection
+            Get
+                Return _bar.ItemsContainer.SubItems
+            End Get
+        End Property
+
+        Public ReadOnly Property NavigationBar As NavigationBar
+            Get
+                Return _bar
+            End Get
+        End Property
+
+        Public ReadOnly Property TitlePanel As PanelEx
+            Get
+                Return _title
+            End Get
+        End Property
+
+        Public Property Style As eDotNetBarStyle
+        Public Property CanCollapse As Boolean
+        Public Property ConfigureAddRemoveVisible As Boolean
+        Public Property ConfigureItemVisible As Boolean
+        Public Property ConfigureNavOptionsVisible As Boolean
+        Public Property ConfigureShowHideVisible As Boolean
+        Public Property ItemPaddingTop As Integer
+        Public Property ItemPaddingBottom As Integer
+        Public Property NavigationBarHeight As Integer
+
+        Public Property SelectedPanel As NavigationPanePanel
+            Get
+                Return _selected
+            End Get
+            Set(value As NavigationPanePanel)
+                If value Is _selected Then Return
+                Dim e As New PanelChangingEventArgs(_selected, value)
+                RaiseEvent PanelChanging(Me, e)
+                If e.Cancel Then Return
+                _selected = value
+                ShowSelected()
+            End Set
+        End Property
+
+        Public Sub RecalcLayout()
+            _bar.RebuildItems()
+        End Sub
+
+        Friend Sub OnItemsRebuilt()
+            For Each i In Items
+                If _hooked.Add(i) Then AddHandler i.Click, AddressOf ButtonClick
+            Next
+            If _selected Is Nothing OrElse _selected.ParentItem Is Nothing OrElse Not Items.Contains(_selected.ParentItem) Then
+                Dim first = Items.FirstOrDefault(Function(i) i.Visible)
+                If first IsNot Nothing Then
+                    Dim b = TryCast(first, ButtonItem)
+                    If b IsNot Nothing Then b.Checked = True
+                    _selected = PanelOf(first)
+                End If
+            End If
+            ShowSelected()
+        End Sub
+
+        Private Sub ButtonClick(sender As Object, e As EventArgs)
+            Dim b = TryCast(sender, ButtonItem)
+            Dim p = PanelOf(b)
+            If p Is Nothing Then Return
+            SelectedPanel = p
+            If _selected Is p AndAlso b IsNot Nothing Then b.Checked = True
+        End Sub
+
+        Private Function PanelOf(item As BaseItem) As NavigationPanePanel
+            For Each c As Control In Controls
+                Dim p = TryCast(c, NavigationPanePanel)
+                If p IsNot Nothing AndAlso p.ParentItem Is item Then Return p
+            Next
+            Return Nothing
+        End Function
+
+        Private Sub ShowSelected()
+            For Each c As Control In Controls
+                Dim p = TryCast(c, NavigationPanePanel)
+                If p IsNot Nothing Then p.Visible = p Is _selected
+            Next
+            If _selected IsNot Nothing Then
+                _selected.BringToFront()
+                If _selected.ParentItem IsNot Nothing Then _title.Text = _selected.ParentItem.Text
+            End If
+        End Sub
+
+        Protected Overrides Sub OnControlAdded(e As ControlEventArgs)
+            MyBase.OnControlAdded(e)
+            If TypeOf e.Control Is NavigationPanePanel Then
+                e.Control.Visible = e.Control Is _selected
+                e.Control.BringToFront()
+            End If
+        End Sub
+
+        Protected Overrides Sub OnHandleCreated(e As EventArgs)
+            MyBase.OnHandleCreated(e)
+            _bar.RebuildItems()
+        End Sub
+    End Class
+
+    ''' <summary>The dialog that chooses which buttons of a navigation pane are shown.</summary>
+    Public Class NavPaneOptions
+        Inherits Form
+
+        Private ReadOnly _list As New CheckedListBox
+        Private ReadOnly _ok As New Button
+        Private ReadOnly _cancel As New Button
+
+        Public Sub New()
+            Text = "Navigation Pane Options"
+            FormBorderStyle = FormBorderStyle.FixedDialog
+            MinimizeBox = False
+            MaximizeBox = False
+            ShowInTaskbar = False
+            ClientSize = New Size(300, 260)
+            _list.SetBounds(10, 10, 280, 200)
+            _list.CheckOnClick = True
+            _ok.Text = "OK"
+            _ok.SetBounds(134, 222, 75, 25)
+            _ok.DialogResult = DialogResult.OK
+            _cancel.Text = "Cancel"
+            _cancel.SetBounds(215, 222, 75, 25)
+            _cancel.DialogResult = DialogResult.Cancel
+            Controls.AddRange(New Control() {_list, _ok, _cancel})
+            AcceptButton = _ok
+            CancelButton = _cancel
+            AddHandler _ok.Click, Sub(s, e) Apply()
+        End Sub
+
+        ''' <summary>The button holder whose buttons the dialog shows and hides.</summary>
+        Public Property NavBarContainer As NavigationBarContainer
+
+        Protected Overrides Sub OnLoad(e As EventArgs)
+            MyBase.OnLoad(e)
+            If NavBarContainer Is Nothing Then Return
+            For Each i In NavBarContainer.SubItems
+                _list.Items.Add(i, i.Visible)
+            Next
+        End Sub
+
+        Private Sub Apply()
+            For n = 0 To _list.Items.Count - 1
+                DirectCast(_list.Items(n), BaseItem).Visible = _list.GetItemChecked(n)
+            Next
+        End Sub
+    End Class
+
+    ''' <summary>One page of a wizard.</summary>
+    Public Class WizardPage
+        Inherits Panel
+
+        Public Event NextButtonClick As CancelEventHandler
+        Public Event BackButtonClick As CancelEventHandler
+        Public Event FinishButtonClick As CancelEventHandler
+        Public Event CancelButtonClick As CancelEventHandler
+        Public Event AfterPageDisplayed As EventHandler
+
+        Private _next As eWizardButtonState
+        Private _back As eWizardButtonState
+        Private _finish As eWizardButtonState
+        Private _nextVisible As eWizardButtonState
+
+        Public Sub New()
+        End Sub
+
+        Public Property PageTitle As String = ""
+        Public Property PageDescription As String = ""
+        Public Property InteriorPage As Boolean = True
+        Public Property AntiAlias As Boolean
+        Public Property ColorSchemeStyle As eDotNetBarStyle
+        Public ReadOnly Property Style As New ElementStyle
+        Public ReadOnly Property StyleMouseDown As New ElementStyle
+        Public ReadOnly Property StyleMouseOver As New ElementStyle
+
+        Public Property NextButtonEnabled As eWizardButtonState
+            Get
+                Return _next
+            End Get
+            Set(value As eWizardButtonState)
+                _next = value
+                Changed()
+            End Set
+        End Property
+
+        Public Property BackButtonEnabled As eWizardButtonState
+            Get
+                Return _back
+            End Get
+            Set(value As eWizardButtonState)
+                _back = value
+                Changed()
+            End Set
+        End Property
+
+        Public Property FinishButtonEnabled As eWizardButtonState
+            Get
+                Return _finish
+            End Get
+            Set(value As eWizardButtonState)
+                _finish = value
+                Changed()
+            End Set
+        End Property
+
+        Public Property NextButtonVisible As eWizardButtonState
+            Get
+                Return _nextVisible
+            End Get
+            Set(value As eWizardButtonState)
+                _nextVisible = value
+                Changed()
+            End Set
+        End Property
+
+        Private Sub Changed()
+            Dim w = TryCast(Parent, Wizard)
+            If w IsNot Nothing Then w.UpdateButtons()
+        End Sub
+
+        Friend Sub OnNext(e As CancelEventArgs)
+            RaiseEvent NextButtonClick(Me, e)
+        End Sub
+
+        Friend Sub OnBack(e As CancelEventArgs)
+            RaiseEvent BackButtonClick(Me, e)
+        End Sub
+
+        Friend Sub OnFinish(e As CancelEventArgs)
+            RaiseEvent FinishButtonClick(Me, e)
+        End Sub
+
+        Friend Sub OnCancel(e As CancelEventArgs)
+            RaiseEvent CancelButtonClick(Me, e)
+        End Sub
+
+        Friend Sub OnShown()
+            RaiseEvent AfterPageDisplayed(Me, EventArgs.Empty)
+        End Sub
+    End Class
+
+    Public Class WizardPageCollection
+        Inherits System.Collections.ObjectModel.Collection(Of WizardPage)
+
+        Private ReadOnly _owner As Wizard
+
+        Friend Sub New(owner As Wizard)
+            _owner = owner
+        End Sub
+
+        Public Sub AddRange(pages As WizardPage())
+            For Each p In pages
+                Add(p)
+            Next
+        End Sub
+
+        Protected Overrides Sub InsertItem(index As Integer, item As WizardPage)
+            MyBase.InsertItem(index, item)
+            If item.Parent IsNot _owner Then _owner.Controls.Add(item)
+            _owner.ShowPage()
+        End Sub
+
+        Protected Overrides Sub RemoveItem(index As Integer)
+            Dim p = Me(index)
+            MyBase.RemoveItem(index)
+            _owner.Controls.Remove(p)
+            _owner.ShowPage()
+        End Sub
+    End Class
+
+    ''' <summary>A wizard: a header with the page title, the selected page, and Back, Next, Finish, Cancel buttons.</summary>
+    <ToolboxItem(False)> _
+    Public Class Wizard
+        Inherits Control
+
+        Private ReadOnly _pages As WizardPageCollection
+        Private ReadOnly _header As New Panel
+        Private ReadOnly _caption As New Label
+        Private ReadOnly _description As New Label
+        Private ReadOnly _image As New PictureBox
+        Private ReadOnly _footer As New Panel
+        Private ReadOnly _backButton As New Button
+        Private ReadOnly _nextButton As New Button
+        Private ReadOnly _finishButton As New Button
+        Private ReadOnly _cancelButton As New Button
+        Private ReadOnly _helpButton As New Button
+        Private _selected As WizardPage
+
+        Public Event FinishButtonClick As CancelEventHandler
+        Public Event CancelButtonClick As CancelEventHandler
+        Public Event BackButtonClick As CancelEventHandler
+        Public Event NextButtonClick As CancelEventHandler
+        Public Event HelpButtonClick As CancelEventHandler
+        Public Event WizardPageChanging As WizardCancelPageChangeEventHandler
+        Public Event WizardPageChanged As EventHandler
+
+        Public Sub New()
+            _pages = New WizardPageCollection(Me)
+            _header.BackColor = Color.White
+            _caption.Font = New Font(Font, FontStyle.Bold)
+            _caption.AutoSize = False
+            _description.AutoSize = False
+            _image.SizeMode = PictureBoxSizeMode.Zoom
+            _header.Controls.AddRange(New Control() {_caption, _description, _image})
+            _backButton.Text = "< Back"
+            _nextButton.Text = "Next >"
+            _finishButton.Text = "Finish"
+            _cancelButton.Text = "Cancel"
+            _helpButton.Text = "Help"
+            _helpButton.Visible = False
+            _footer.Controls.AddRange(New Control() {_helpButton, _backButton, _nextButton, _finishButton, _cancelButton})
+            AddHandler _backButton.Click, Sub(s, e) GoBack()
+            AddHandler _nextButton.Click, Sub(s, e) GoNext()
+            AddHandler _finishButton.Click, Sub(s, e) Finish()
+            AddHandler _cancelButton.Click, Sub(s, e) CancelWizard()
+            AddHandler _helpButton.Click, Sub(s, e) RaiseEvent HelpButtonClick(Me, New CancelEventArgs)
+            Controls.Add(_header)
+            Controls.Add(_footer)
+        End Sub
+
+        Public ReadOnly Property WizardPages As WizardPageCollection
+            Get
+                Return _pages
+            End Get
+        End Property
+
+        Public Property ButtonStyle As eWizardStyle
+        Public Property LicenseKey As String = ""
+        Public Property FinishButtonTabIndex As Integer
+        Public Property HeaderCaptionFont As Font
+        Public Property HeaderDescriptionFont As Font
+        Public Property HeaderDescriptionIndent As Integer
+        Public Property HeaderDescriptionVisible As Boolean = True
+        Public Property HeaderImageVisible As Boolean = True
+        Public Property BorderStyle As BorderStyle
+        Public ReadOnly Property HeaderStyle As New ElementStyle
+        Public ReadOnly Property FooterStyle As New ElementStyle
+
+        Public Property HeaderHeight As Integer
+            Get
+                Return _header.Height
+            End Get
+            Set(value As Integer)
+                _header.Height = value
+                PerformLayout()
+            End Set
+        End Property
+
+        Public Property HeaderImage As Image
+            Get
+                Return _image.Image
+            End Get
+            Set(value As Image)
+                _image.Image = value
+            End Set
+        End Property
+
+        Public Property HelpButtonVisible As Boolean
+            Get
+                Return _helpButton.Visible
+            End Get
+            Set(value As Boolean)
+                _helpButton.Visible = value
+            End Set
+        End Property
+
+        Public Property CancelButtonText As String
+            Get
+                Return _cancelButton.Text
+            End Get
+            Set(value As String)
+                _cancelButton.Text = value
+            End Set
+        End Property
+
+        Public Property NextButtonText As String
+            Get
+                Return _nextButton.Text
+            End Get
+            Set(value As String)
+                _nextButton.Text = value
+            End Set
+        End Property
+
+        Public Property BackButtonText As String
+            Get
+                Return _backButton.Text
+            End Get
+            Set(value As String)
+                _backButton.Text = value
+            End Set
+        End Property
+
+        Public Property FinishButtonText As String
+            Get
+                Return _finishButton.Text
+            End Get
+            Set(value As String)
+                _finishButton.Text = value
+            End Set
+        End Property
+
+        Public Property SelectedPage As WizardPage
+            Get
+                Return _selected
+            End Get
+            Set(value As WizardPage)
+                If value Is _selected OrElse value Is Nothing Then Return
+                Dim e As New WizardCancelPageChangeEventArgs(_selected, value)
+                RaiseEvent WizardPageChanging(Me, e)
+                If e.Cancel OrElse e.NewPage Is Nothing Then Return
+                _selected = e.NewPage
+                ShowPage()
+                RaiseEvent WizardPageChanged(Me, EventArgs.Empty)
+                _selected.OnShown()
+            End Set
+        End Property
+
+        Public Property SelectedPageIndex As Integer
+            Get
+                Return _pages.IndexOf(_selected)
+            End Get
+            Set(value As Integer)
+                If value >= 0 AndAlso value < _pages.Count Then SelectedPage = _pages(value)
+            End Set
+        End Property
+
+        Public Sub NavigateNext()
+            GoNext()
+        End Sub
+
+        Public Sub NavigateBack()
+            GoBack()
+        End Sub
+
+        Private Sub GoNext()
+            If _selected Is Nothing Then Return
+            Dim e As New CancelEventArgs
+            _selected.OnNext(e)
+            If Not e.Cancel Then RaiseEvent NextButtonClick(Me, e)
+            If e.Cancel Then Return
+            Dim i = _pages.IndexOf(_selected)
+            If i < _pages.Count - 1 Then SelectedPage = _pages(i + 1)
+        End Sub
+
+        Private Sub GoBack()
+            If _selected Is Nothing Then Return
+            Dim e As New CancelEventArgs
+            _selected.OnBack(e)
+            If Not e.Cancel Then RaiseEvent BackButtonClick(Me, e)
+            If e.Cancel Then Return
+            Dim i = _pages.IndexOf(_selected)
+            If i > 0 Then SelectedPage = _pages(i - 1)
+        End Sub
+
+        Private Sub Finish()
+            Dim e As New CancelEventArgs
+            If _selected IsNot Nothing Then _selected.OnFinish(e)
+            If Not e.Cancel Then RaiseEvent FinishButtonClick(Me, e)
+            If e.Cancel Then Return
+            Dim f = FindForm()
+            If f IsNot Nothing AndAlso f.Modal Then f.DialogResult = DialogResult.OK
+        End Sub
+
+        Private Sub CancelWizard()
+            Dim e As New CancelEventArgs
+            If _selected IsNot Nothing Then _selected.OnCancel(e)
+            If Not e.Cancel Then RaiseEvent CancelButtonClick(Me, e)
+            If e.Cancel Then Return
+            Dim f = FindForm()
+            If f IsNot Nothing AndAlso f.Modal Then f.DialogResult = DialogResult.Cancel
+        End Sub
+
+        Friend Sub ShowPage()
+            If _selected Is Nothing OrElse Not _pages.Contains(_selected) Then _selected = _pages.FirstOrDefault()
+            For Each p In _pages
+                p.Visible = p Is _selected
+            Next
+            If _selected IsNot Nothing Then
+                _caption.Text = _selected.PageTitle
+                _description.Text = _selected.PageDescription
+                _header.Visible = _selected.InteriorPage
+            End If
+            UpdateButtons()
+            PerformLayout()
+        End Sub
+
+        Private Shared Function State(s As eWizardButtonState, auto As Boolean) As Boolean
+            If s = eWizardButtonState.True Then Return True
+            If s = eWizardButtonState.False Then Return False
+            Return auto
+        End Function
+
+        Friend Sub UpdateButtons()
+            If _selected Is Nothing Then Return
+            Dim i = _pages.IndexOf(_selected)
+            Dim last = i = _pages.Count - 1
+            _backButton.Enabled = State(_selected.BackButtonEnabled, i > 0)
+            _nextButton.Enabled = State(_selected.NextButtonEnabled, Not last)
+            _nextButton.Visible = State(_selected.NextButtonVisible, True)
+            _finishButton.Enabled = State(_selected.FinishButtonEnabled, last)
+        End Sub
+
+        Protected Overrides Sub OnHandleCreated(e As EventArgs)
+            MyBase.OnHandleCreated(e)
+            ShowPage()
+            If _selected IsNot Nothing Then _selected.OnShown()
+        End Sub
+
+        Protected Overrides Sub OnLayout(e As LayoutEventArgs)
+            MyBase.OnLayout(e)
+            Dim w = ClientSize.Width, h = ClientSize.Height
+            Dim hh = If(_header.Visible, If(_header.Height > 0, _header.Height, 60), 0)
+            _header.SetBounds(0, 0, w, hh)
+            _image.SetBounds(w - hh, 4, hh - 8, hh - 8)
+            _caption.SetBounds(10, 6, Math.Max(0, w - hh - 20), 18)
+            _description.SetBounds(10 + HeaderDescriptionIndent, 26, Math.Max(0, w - hh - 30), Math.Max(0, hh - 28))
+            Dim fh = 44
+            _footer.SetBounds(0, h - fh, w, fh)
+            Dim bw = 75, bh = 24, y = 10
+            _cancelButton.SetBounds(w - bw - 10, y, bw, bh)
+            _finishButton.SetBounds(w - 2 * bw - 20, y, bw, bh)
+            _nextButton.SetBounds(w - 3 * bw - 30, y, bw, bh)
+            _backButton.SetBounds(w - 4 * bw - 32, y, bw, bh)
+            _helpButton.SetBounds(10, y, bw, bh)
+            For Each p In _pages
+                p.Dock = DockStyle.None
+                p.SetBounds(0, hh, w, Math.Max(0, h - hh - fh))
+            Next
+        End Sub
+    End Class
+
+    ''' <summary>Text of a rich tooltip.</summary>
+    Public Class SuperTooltipInfo
+        Public Property HeaderText As String = ""
+        Public Property FooterText As String = ""
+        Public Property BodyText As String = ""
+        Public Property BodyImage As Image
+        Public Property FooterImage As Image
+        Public Property Color As eTooltipColor
+        Public Property HeaderVisible As Boolean = True
+        Public Property FooterVisible As Boolean = True
+        Public Property CustomSize As Size
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(headerText As String, footerText As String, bodyText As String, bodyImage As Image, footerImage As Image, color As eTooltipColor)
+            Me.HeaderText = headerText
+            Me.FooterText = footerText
+            Me.BodyText = bodyText
+            Me.BodyImage = bodyImage
+            Me.FooterImage = footerImage
+            Me.Color = color
+        End Sub
+
+        Public Sub New(headerText As String, footerText As String, bodyText As String, bodyImage As Image, footerImage As Image, color As eTooltipColor, headerVisible As Boolean, footerVisible As Boolean, customSize As Size)
+            Me.New(headerText, footerText, bodyText, bodyImage, footerImage, color)
+            Me.HeaderVisible = headerVisible
+            Me.FooterVisible = footerVisible
+            Me.CustomSize = customSize
+        End Sub
+    End Class
+
+    ''' <summary>Shows tooltips for controls and items.</summary>
+    Public Class SuperTooltip
+        Inherits Component
+
+        Private ReadOnly _tip As New ToolTip
+        Private ReadOnly _infos As New Dictionary(Of Object, SuperTooltipInfo)
+
+        Public Event BeforeTooltipDisplay As SuperTooltipEventHandler
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(container As IContainer)
+            container.Add(Me)
+        End Sub
+
+        Public Property LicenseKey As String = ""
+        Public Property DefaultFont As Font
+        Public Property MinimumTooltipSize As Size
+        Public Property DefaultTooltipSettings As SuperTooltipInfo
+
+        Public Function GetSuperTooltip(source As Object) As SuperTooltipInfo
+            Dim info As SuperTooltipInfo = Nothing
+            _infos.TryGetValue(source, info)
+            Return info
+        End Function
+
+        ''' <summary>Gives a control or item a tooltip; Nothing takes it away.</summary>
+        Public Sub SetSuperTooltip(source As Object, info As SuperTooltipInfo)
+            If info Is Nothing Then
+                _infos.Remove(source)
+            Else
+                _infos(source) = info
+            End If
+            Dim text = If(info Is Nothing, "", TooltipText(info))
+            Dim c = TryCast(source, Control)
+            If c IsNot Nothing Then
+                _tip.SetToolTip(c, text)
+                RemoveHandler c.MouseEnter, AddressOf ControlEnter
+                AddHandler c.MouseEnter, AddressOf ControlEnter
+            End If
+            Dim i = TryCast(source, BaseItem)
+            If i IsNot Nothing AndAlso i.Tooltip = "" Then i.Tooltip = text
+        End Sub
+
+        Private Shared Function TooltipText(info As SuperTooltipInfo) As String
+            Dim parts As New List(Of String)
+            If Not String.IsNullOrEmpty(info.HeaderText) Then parts.Add(info.HeaderText)
+            If Not String.IsNullOrEmpty(info.BodyText) Then parts.Add(Regex.Replace(info.BodyText, "<[^>]+>", ""))
+            Return String.Join(vbCrLf, parts)
+        End Function
+
+        Private Sub ControlEnter(sender As Object, e As EventArgs)
+            Dim info = GetSuperTooltip(sender)
+            If info Is Nothing Then Return
+            Dim a As New SuperTooltipEventArgs(sender, info, Control.MousePosition)
+            RaiseEvent BeforeTooltipDisplay(Me, a)
+            _tip.SetToolTip(DirectCast(sender, Control), If(a.Cancel, "", TooltipText(a.TooltipInfo)))
+        End Sub
+
+        Protected Overrides Sub Dispose(disposing As Boolean)
+            If disposing Then _tip.Dispose()
+            MyBase.Dispose(disposing)
+        End Sub
+    End Class
+
+    ''' <summary>Keeps the application's look; changing it changes no picture here.</summary>
+    Public Class StyleManager
+        Inherits Component
+
+        Private Shared _style As eStyle
+        Private Shared _tint As Color = Color.Empty
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(container As IContainer)
+            container.Add(Me)
+        End Sub
+
+        Public Shared Property Style As eStyle
+            Get
+                Return _style
+            End Get
+            Set(value As eStyle)
+                _style = value
+            End Set
+        End Property
+
+        Public Shared Property ColorTint As Color
+            Get
+                Return _tint
+            End Get
+            Set(value As Color)
+                _tint = value
+            End Set
+        End Property
+
+        Public Property ManagerStyle As eStyle
+            Get
+                Return _style
+            End Get
+            Set(value As eStyle)
+                _style = value
+            End Set
+        End Property
+
+        Public Property ManagerColorTint As Color
+            Get
+                Return _tint
+            End Get
+            Set(value As Color)
+                _tint = value
+            End Set
+        End Property
+
+        Public Shared Sub ChangeStyle(newStyle As eStyle, colorTint As Color)
+            _style = newStyle
+            _tint = colorTint
+        End Sub
+    End Class
+
+    ''' <summary>The message box; shows the system message box.</summary>
+    Public NotInheritable Class MessageBoxEx
+        Private Sub New()
+        End Sub
+
+        Public Shared Property UseSystemLocalizedString As Boolean
+        Public Shared Property EnableGlass As Boolean
+        Public Shared Property AntiAlias As Boolean
+
+        Public Shared Function Show(text As String) As DialogResult
+            Return MessageBox.Show(text)
+        End Function
+
+        Public Shared Function Show(text As String, caption As String) As DialogResult
+            Return MessageBox.Show(text, caption)
+        End Function
+
+        Public Shared Function Show(text As String, caption As String, buttons As MessageBoxButtons) As DialogResult
+            Return MessageBox.Show(text, caption, buttons)
+        End Function
+
+        Public Shared Function Show(text As String, caption As String, buttons As MessageBoxButtons, icon As MessageBoxIcon) As DialogResult
+            Return MessageBox.Show(text, caption, buttons, icon)
+        End Function
+
+        Public Shared Function Show(text As String, caption As String, buttons As MessageBoxButtons, icon As MessageBoxIcon, defaultButton As MessageBoxDefaultButton) As DialogResult
+            Return MessageBox.Show(text, caption, buttons, icon, defaultButton)
+        End Function
+
+        Public Shared Function Show(owner As IWin32Window, text As String) As DialogResult
+            Return MessageBox.Show(owner, text)
+        End Function
+
+        Public Shared Function Show(owner As IWin32Window, text As String, caption As String) As DialogResult
+            Return MessageBox.Show(owner, text, caption)
+        End Function
+
+        Public Shared Function Show(owner As IWin32Window, text As String, caption As String, buttons As MessageBoxButtons) As DialogResult
+            Return MessageBox.Show(owner, text, caption, buttons)
+        End Function
+
+        Public Shared Function Show(owner As IWin32Window, text As String, caption As String, buttons As MessageBoxButtons, icon As MessageBoxIcon) As DialogResult
+            Return MessageBox.Show(owner, text, caption, buttons, icon)
+        End Function
+
+        Public Shared Function Show(owner As IWin32Window, text As String, caption As String, buttons As MessageBoxButtons, icon As MessageBoxIcon, defaultButton As MessageBoxDefaultButton) As DialogResult
+            Return MessageBox.Show(owner, text, caption, buttons, icon, defaultButton)
+        End Function
+
+        ''' <summary>topMost keeps the box above other windows; with an owner the box is above it anyway.</summary>
+        Public Shared Function Show(owner As IWin32Window, text As String, caption As String, buttons As MessageBoxButtons, icon As MessageBoxIcon, defaultButton As MessageBoxDefaultButton, topMost As Boolean) As DialogResult
+            If owner Is Nothing AndAlso topMost Then
+                Using top As New Form
+                    top.TopMost = True
+                    Return MessageBox.Show(top, text, caption, buttons, icon, defaultButton)
+                End Using
+            End If
+            Return MessageBox.Show(owner, text, caption, buttons, icon, defaultButton)
+        End Function
+    End Class
+
+End Namespace
+
+Namespace DevComponents.DotNetBar.Validator
+
+    Public Enum eHighlightColor
+        None
+        Red
+        Blue
+        Green
+        Orange
+    End Enum
+
+    ''' <summary>Checks a control's text against a regular expression.</summary>
+    Public Class RegularExpressionValidator
+        Inherits Component
+
+        Public Sub New()
+        End Sub
+
+        Public Property ValidationExpression As String = ""
+        Public Property ErrorMessage As String = ""
+        Public Property HighlightColor As eHighlightColor
+        Public Property EmptyValueIsValid As Boolean
+
+        ''' <summary>True when the text matches the expression.</summary>
+        Public Function Validate(input As Control) As Boolean
+            Dim t = If(input Is Nothing, "", input.Text)
+            If t = "" AndAlso EmptyValueIsValid Then Return True
+            Return Regex.IsMatch(t, ValidationExpression)
+        End Function
+    End Class
+
+End Namespace

@@ -1,0 +1,489 @@
+' Replacement for the DevComponents DotNetBar library: forms, ribbon control, ribbon tabs, panels and bars.
+
+Namespace DevComponents.DotNetBar
+
+    ''' <summary>Dispatches item shortcuts of the controls on a form.</summary>
+    Friend Module ShortcutDispatch
+
+        ''' <summary>Runs the item that has the key as shortcut; False when there is none.</summary>
+        Friend Function Dispatch(form As Form, keyData As Keys) As Boolean
+            If DotNetBarManager.AutoDispatches(form, keyData) Then Return False
+            Dim item = Find(form, keyData)
+            If item Is Nothing Then Return False
+            item.RaiseClick()
+            Return True
+        End Function
+
+        Private Function Find(c As Control, key As Keys) As BaseItem
+            Dim items As IEnumerable(Of BaseItem) = Nothing
+            If TypeOf c Is Bar Then items = DirectCast(c, Bar).Items
+            If TypeOf c Is RibbonBar Then items = DirectCast(c, RibbonBar).Items
+            If TypeOf c Is ItemPanel Then items = DirectCast(c, ItemPanel).Items
+            If TypeOf c Is RibbonControl Then items = DirectCast(c, RibbonControl).Items
+            If items IsNot Nothing AndAlso Active(c) Then
+                For Each i In items
+                    If Not i.Enabled Then Continue For
+                    Dim f = i.FindShortcut(key)
+                    If f IsNot Nothing AndAlso f.Enabled Then Return f
+                Next
+            End If
+            For Each child As Control In c.Controls
+                Dim f = Find(child, key)
+                If f IsNot Nothing Then Return f
+            Next
+            Return Nothing
+        End Function
+
+        ''' <summary>Items count while shown, or while they sit in a ribbon (any tab).</summary>
+        Private Function Active(c As Control) As Boolean
+            Dim p = c
+            While p IsNot Nothing
+                If TypeOf p Is RibbonControl Then Return p.Visible
+                If Not p.Visible AndAlso Not TypeOf p Is Form Then Return False
+                p = p.Parent
+            End While
+            Return True
+        End Function
+    End Module
+
+    ''' <summary>A form in the Office 2007 look; a plain form here.</summary>
+    Public Class Office2007Form
+        Inherits Form
+
+        Public Property EnableGlass As Boolean
+
+        Protected Overrides Function ProcessCmdKey(ByRef msg As Message, keyData As Keys) As Boolean
+            If MyBase.ProcessCmdKey(msg, keyData) Then Return True
+            Return ShortcutDispatch.Dispatch(Me, keyData)
+        End Function
+    End Class
+
+    ''' <summary>A form that holds a ribbon; a plain form here.</summary>
+    Public Class Office2007RibbonForm
+        Inherits Form
+
+        Public Property EnableGlass As Boolean
+
+        Protected Overrides Function ProcessCmdKey(ByRef msg As Message, keyData As Keys) As Boolean
+            If MyBase.ProcessCmdKey(msg, keyData) Then Return True
+            Return ShortcutDispatch.Dispatch(Me, keyData)
+        End Function
+    End Class
+
+    ''' <summary>A tab of the ribbon; selecting it shows its panel.</summary>
+    Public Class RibbonTabItem
+        Inherits BaseItem
+
+        Private _panel As RibbonPanel
+        Private _checked As Boolean
+
+        Public Sub New()
+        End Sub
+
+        Public Property ColorTable As eRibbonTabColor
+
+        Public Property Panel As RibbonPanel
+            Get
+                Return _panel
+            End Get
+            Set(value As RibbonPanel)
+                _panel = value
+                If value IsNot Nothing Then value.RibbonTabItem = Me
+                RebuildHost()
+            End Set
+        End Property
+
+        ''' <summary>True while this tab is the selected tab.</summary>
+        Public Property Checked As Boolean
+            Get
+                Return _checked
+            End Get
+            Set(value As Boolean)
+                Dim r = TryCast(ContainerControl, RibbonControl)
+                If value AndAlso r IsNot Nothing Then
+                    r.SelectedRibbonTabItem = Me
+                Else
+                    _checked = value
+                End If
+            End Set
+        End Property
+
+        Friend Sub SetChecked(value As Boolean)
+            _checked = value
+            Dim b = TryCast(_tool, ToolStripButton)
+            If b IsNot Nothing Then b.Checked = value
+        End Sub
+
+        Public Sub [Select]()
+            Checked = True
+        End Sub
+
+        Protected Overrides Function CreateToolItem(inMenu As Boolean) As ToolStripItem
+            Dim b As New ToolStripButton
+            AddHandler b.Click, Sub(s, e)
+                                    Dim r = TryCast(ContainerControl, RibbonControl)
+                                    If r IsNot Nothing Then r.SelectedRibbonTabItem = Me
+                                    RaiseClick()
+                                End Sub
+            Return b
+        End Function
+
+        Friend Overrides Sub UpdateTool()
+            MyBase.UpdateTool()
+            Dim b = TryCast(_tool, ToolStripButton)
+            If b IsNot Nothing Then b.Checked = _checked
+        End Sub
+
+        Friend Overrides Sub OnVisibleChanged()
+            Dim r = TryCast(ContainerControl, RibbonControl)
+            If r IsNot Nothing AndAlso Not Visible AndAlso r.SelectedRibbonTabItem Is Me Then r.SelectFirstVisibleRibbonTab()
+        End Sub
+    End Class
+
+    Public Enum eRibbonTabColor
+        [Default]
+        Blue
+        Orange
+        Green
+        Magenta
+    End Enum
+
+    ''' <summary>The ribbon: a header row (application button, quick access items, tabs) and the selected tab's panel.</summary>
+    <ToolboxItem(False)> _
+    Public Class RibbonControl
+        Inherits Control
+        Implements IItemHost
+
+        Private ReadOnly _items As SubItemsCollection
+        Private ReadOnly _qat As SubItemsCollection
+        Private ReadOnly _header As New ToolStrip
+        Private _selected As RibbonTabItem
+        Private _expanded As Boolean = True
+        Private _expandedHeight As Integer
+
+        Public Event AfterQatDialogChangesApplied As EventHandler
+        Public Event SelectedRibbonTabChanged As EventHandler
+        Public Event ExpandedChanged As EventHandler
+
+        Public Sub New()
+            _items = New SubItemsCollection(Me)
+            _qat = New SubItemsCollection(Me)
+            _header.GripStyle = ToolStripGripStyle.Hidden
+            _header.Dock = DockStyle.None
+            AddHandler _header.MouseDoubleClick, Sub(s, e) Expanded = Not Expanded
+            Controls.Add(_header)
+        End Sub
+
+        Public ReadOnly Property Items As SubItemsCollection
+            Get
+                Return _items
+            End Get
+        End Property
+
+        Public ReadOnly Property QuickToolbarItems As SubItemsCollection
+            Get
+                Return _qat
+            End Get
+        End Property
+
+        Public Property Style As eDotNetBarStyle
+        Public Property CaptionVisible As Boolean
+        Public Property KeyTipsFont As Font
+        Public Property LicenseKey As String = ""
+        Public Property CanCustomize As Boolean = True
+        Public Property MdiSystemItemVisible As Boolean
+        Public Property TabGroupHeight As Integer
+        Public Property CaptionFont As Font
+
+        ''' <summary>Names of the quick access items, separated by commas; setting it shows only those.</summary>
+        Public Property QatLayout As String
+            Get
+                Return String.Join(",", _qat.Where(Function(i) i.Visible).Select(Function(i) i.Name))
+            End Get
+            Set(value As String)
+                If String.IsNullOrEmpty(value) Then Return
+                Dim names = value.Split(","c)
+                For Each i In _qat
+                    If Not TypeOf i Is QatCustomizeItem AndAlso Not TypeOf i Is Office2007StartButton Then i.Visible = names.Contains(i.Name)
+                Next
+                RaiseEvent AfterQatDialogChangesApplied(Me, EventArgs.Empty)
+            End Set
+        End Property
+
+        Public Property Expanded As Boolean
+            Get
+                Return _expanded
+            End Get
+            Set(value As Boolean)
+                If value = _expanded Then Return
+                If Not value Then _expandedHeight = Height
+                _expanded = value
+                If value Then
+                    If _expandedHeight > 0 Then Height = _expandedHeight
+                Else
+                    Height = _header.PreferredSize.Height + 2
+                End If
+                PerformLayout()
+                RaiseEvent ExpandedChanged(Me, EventArgs.Empty)
+            End Set
+        End Property
+
+        Public Property SelectedRibbonTabItem As RibbonTabItem
+            Get
+                Return _selected
+            End Get
+            Set(value As RibbonTabItem)
+                If value Is _selected Then Return
+                If _selected IsNot Nothing Then _selected.SetChecked(False)
+                _selected = value
+                If value IsNot Nothing Then value.SetChecked(True)
+                ShowSelectedPanel()
+                RaiseEvent SelectedRibbonTabChanged(Me, EventArgs.Empty)
+            End Set
+        End Property
+
+        Public Sub SelectFirstVisibleRibbonTab()
+            For Each i In _items
+                Dim t = TryCast(i, RibbonTabItem)
+                If t IsNot Nothing AndAlso t.Visible Then
+                    SelectedRibbonTabItem = t
+                    Return
+                End If
+            Next
+            SelectedRibbonTabItem = Nothing
+        End Sub
+
+        Public Sub RecalcLayout()
+            RebuildItems()
+        End Sub
+
+        Public Sub RebuildItems() Implements IItemHost.RebuildItems
+            _header.Items.Clear()
+            Dim tabs As New List(Of BaseItem)
+            Dim others As New List(Of BaseItem)
+            For Each i In _items
+                If TypeOf i Is RibbonTabItem Then tabs.Add(i) Else others.Add(i)
+            Next
+            For Each t In BaseItem.BuildToolItems(others.Concat(_qat).Where(Function(i) TypeOf i Is Office2007StartButton), False)
+                _header.Items.Add(t)
+            Next
+            For Each t In BaseItem.BuildToolItems(_qat.Where(Function(i) Not TypeOf i Is Office2007StartButton), False)
+                _header.Items.Add(t)
+            Next
+            If _header.Items.Count > 0 Then _header.Items.Add(New ToolStripSeparator)
+            For Each t In BaseItem.BuildToolItems(tabs, False)
+                _header.Items.Add(t)
+            Next
+            For Each t In BaseItem.BuildToolItems(others.Where(Function(i) Not TypeOf i Is Office2007StartButton), False)
+                t.Alignment = ToolStripItemAlignment.Right
+                _header.Items.Add(t)
+            Next
+            If _selected IsNot Nothing AndAlso Not _items.Contains(_selected) Then _selected = Nothing
+            If _selected Is Nothing Then SelectFirstVisibleRibbonTab()
+            ShowSelectedPanel()
+        End Sub
+
+        Private Sub ShowSelectedPanel()
+            For Each c As Control In Controls
+                Dim p = TryCast(c, RibbonPanel)
+                If p IsNot Nothing Then p.Visible = _selected IsNot Nothing AndAlso _selected.Panel Is p
+            Next
+            For Each i In _items
+                Dim t = TryCast(i, RibbonTabItem)
+                If t IsNot Nothing AndAlso t.Panel IsNot Nothing AndAlso t.Panel.Parent IsNot Me Then
+                    Controls.Add(t.Panel)
+                    t.Panel.Visible = t Is _selected
+                End If
+            Next
+            PerformLayout()
+        End Sub
+
+        Protected Overrides Sub OnHandleCreated(e As EventArgs)
+            MyBase.OnHandleCreated(e)
+            RebuildItems()
+        End Sub
+
+        Protected Overrides Sub OnLayout(e As LayoutEventArgs)
+            MyBase.OnLayout(e)
+            Dim h = _header.PreferredSize.Height
+            _header.SetBounds(0, 0, Width, h)
+            For Each c As Control In Controls
+                If TypeOf c Is RibbonPanel Then
+                    c.Dock = DockStyle.None
+                    c.SetBounds(0, h, Width, Math.Max(0, Height - h))
+                End If
+            Next
+        End Sub
+    End Class
+
+    ''' <summary>The panel of a ribbon tab; holds ribbon bars side by side.</summary>
+    Public Class RibbonPanel
+        Inherits Panel
+
+        Public Sub New()
+        End Sub
+
+        Public Property RibbonTabItem As RibbonTabItem
+        Public Property ColorSchemeStyle As eDotNetBarStyle
+        Public ReadOnly Property Style As New ElementStyle
+        Public ReadOnly Property StyleMouseDown As New ElementStyle
+        Public ReadOnly Property StyleMouseOver As New ElementStyle
+    End Class
+
+    ''' <summary>
+    ''' A panel of ribbon bars that an editor brings into the main ribbon as an extra tab while it is active.
+    ''' </summary>
+    Public Class RibbonBarMergeContainer
+        Inherits RibbonPanel
+
+        Private _homeParent As Control
+        Private _homeIndex As Integer
+
+        Public Property RibbonTabText As String = ""
+        Public Property MergeIntoRibbonTab As String = ""
+
+        ''' <summary>Adds a tab named RibbonTabText to the ribbon and shows this panel as its panel.</summary>
+        Public Sub MergeRibbonBars(ribbon As RibbonControl)
+            If ribbon Is Nothing Then Return
+            If RibbonTabItem IsNot Nothing AndAlso ribbon.Items.Contains(RibbonTabItem) Then Return
+            If Parent IsNot ribbon Then
+                _homeParent = Parent
+                If _homeParent IsNot Nothing Then _homeIndex = _homeParent.Controls.GetChildIndex(Me)
+            End If
+            Dim tab As New RibbonTabItem
+            tab.Name = Name
+            tab.Text = RibbonTabText
+            ribbon.Controls.Add(Me)
+            tab.Panel = Me
+            ribbon.Items.Add(tab)
+        End Sub
+
+        ''' <summary>Takes this panel's tab out of the ribbon and puts the panel back where it was.</summary>
+        Public Sub RemoveMergedRibbonBars(ribbon As RibbonControl)
+            If ribbon Is Nothing Then Return
+            Dim tab = RibbonTabItem
+            If tab IsNot Nothing AndAlso ribbon.Items.Contains(tab) Then
+                If ribbon.SelectedRibbonTabItem Is tab Then ribbon.SelectFirstVisibleRibbonTab()
+                ribbon.Items.Remove(tab)
+            End If
+            If Parent Is ribbon Then
+                ribbon.Controls.Remove(Me)
+                Visible = False
+                If _homeParent IsNot Nothing AndAlso Not _homeParent.IsDisposed Then
+                    _homeParent.Controls.Add(Me)
+                    _homeParent.Controls.SetChildIndex(Me, _homeIndex)
+                End If
+            End If
+        End Sub
+    End Class
+
+    ''' <summary>A group of items in a ribbon panel, with its title under the items.</summary>
+    <ToolboxItem(False)> _
+    Public Class RibbonBar
+        Inherits Control
+        Implements IItemHost
+
+        Private ReadOnly _items As SubItemsCollection
+        Private ReadOnly _strip As New ToolStrip
+        Private ReadOnly _title As New Label
+
+        Public Event DialogLauncherMouseDown As MouseEventHandler
+        Public Event LaunchDialog As EventHandler
+
+        Public Sub New()
+            _items = New SubItemsCollection(Me)
+            _strip.GripStyle = ToolStripGripStyle.Hidden
+            _strip.Dock = DockStyle.None
+            _strip.AutoSize = False
+            _strip.LayoutStyle = ToolStripLayoutStyle.HorizontalStackWithOverflow
+            _title.AutoSize = False
+            _title.TextAlign = ContentAlignment.MiddleCenter
+            AddHandler _title.MouseDown, Sub(s, e) RaiseEvent DialogLauncherMouseDown(Me, e)
+            Controls.Add(_strip)
+            Controls.Add(_title)
+        End Sub
+
+        Public ReadOnly Property Items As SubItemsCollection
+            Get
+                Return _items
+            End Get
+        End Property
+
+        Public Property AutoOverflowEnabled As Boolean
+        Public Property CanCustomize As Boolean = True
+        Public Property ContainerControlProcessDialogKey As Boolean
+        Public Property LicenseKey As String = ""
+        Public Property ResizeOrderIndex As Integer
+        Public Property Style As eDotNetBarStyle
+        Public Property DialogLauncherVisible As Boolean
+        Public ReadOnly Property BackgroundStyle As New ElementStyle
+        Public ReadOnly Property BackgroundMouseOverStyle As New ElementStyle
+        Public ReadOnly Property TitleStyle As New ElementStyle
+        Public ReadOnly Property TitleStyleMouseOver As New ElementStyle
+
+        Protected Overrides Sub OnTextChanged(e As EventArgs)
+            MyBase.OnTextChanged(e)
+            _title.Text = Text
+        End Sub
+
+        Public Sub RecalcLayout()
+            RebuildItems()
+        End Sub
+
+        Public Sub RebuildItems() Implements IItemHost.RebuildItems
+            _strip.Items.Clear()
+            For Each i In _items
+                If i.BeginGroup AndAlso _strip.Items.Count > 0 Then _strip.Items.Add(New ToolStripSeparator)
+                Dim c = TryCast(i, ItemContainer)
+                If c IsNot Nothing Then
+                    Dim inner = ContainerStrip(c)
+                    _strip.Items.Add(inner)
+                Else
+                    Dim t = i.GetToolItem(False)
+                    If t IsNot Nothing Then _strip.Items.Add(t)
+                End If
+            Next
+            If Dock = DockStyle.Left OrElse Dock = DockStyle.Right Then
+                Dim w = 0
+                For Each t As ToolStripItem In _strip.Items
+                    If t.Available OrElse t.Visible Then w += t.Width + t.Margin.Horizontal
+                Next
+                Width = Math.Max(Math.Max(w + 8, TextRenderer.MeasureText(Text, Font).Width + 10), 40)
+            End If
+            PerformLayout()
+        End Sub
+
+        ''' <summary>An item container is shown as a small strip of its own, stacked as its orientation says.</summary>
+        Private Function ContainerStrip(c As ItemContainer) As ToolStripItem
+            Dim ts As New ToolStrip
+            ts.GripStyle = ToolStripGripStyle.Hidden
+            ts.Dock = DockStyle.None
+            ts.BackColor = SystemColors.Control
+            ts.RenderMode = ToolStripRenderMode.System
+            ts.Padding = New Padding(0)
+            ts.LayoutStyle = If(c.LayoutOrientation = eOrientation.Vertical, ToolStripLayoutStyle.VerticalStackWithOverflow, ToolStripLayoutStyle.HorizontalStackWithOverflow)
+            For Each t In BaseItem.BuildToolItems(c.SubItems, False)
+                ts.Items.Add(t)
+            Next
+            ts.AutoSize = True
+            Dim host = Keep(New ToolStripControlHost(ts))
+            host.AutoSize = False
+            host.Size = ts.PreferredSize
+            host.Visible = c.Visible
+            Return host
+        End Function
+
+        Protected Overrides Sub OnHandleCreated(e As EventArgs)
+            MyBase.OnHandleCreated(e)
+            RebuildItems()
+        End Sub
+
+        Protected Overrides Sub OnLayout(e As LayoutEventArgs)
+            MyBase.OnLayout(e)
+            Dim th = Font.Height + 4
+            _strip.SetBounds(0, 0, Width, Math.Max(0, Height - th))
+            _title.SetBounds(0, Math.Max(0, Height - th), Width, th)
+        End Sub
+    End Class
+
+End Namespace
