@@ -528,6 +528,19 @@ Friend Class MyPropertyDescriptor
 
     Friend _norecurse As Boolean = False
 
+    Private _entryDescription As String
+
+    ''' <summary>
+    ''' A row of a MoreInfo list: the entry at index gives the name, value, category and
+    ''' description.
+    ''' </summary>
+    Public Sub New(ByVal list As MoreInfo, ByVal index As Integer)
+        MyBase.New(list(index).Name, New Attribute() {New System.ComponentModel.CategoryAttribute(list(index).Category)})
+        _propValue = list(index).Value
+        _cachedProperties = list(index).Name
+        _entryDescription = list(index).Description
+    End Sub
+
     Public Sub New(ByVal _myTypeDescriptor As MyTypeDescriptor, ByVal _theValue As Object, ByVal _theName As String, ByVal norecurse As Boolean)
 
         MyBase.New(_myTypeDescriptor.ToString & _theName, Nothing)
@@ -543,6 +556,7 @@ Friend Class MyPropertyDescriptor
 
     Public Overrides ReadOnly Property ComponentType() As System.Type
         Get
+            If __myTypeDescriptor Is Nothing Then Return GetType(MoreInfo)
             Return __myTypeDescriptor.GetType()
         End Get
     End Property
@@ -622,6 +636,7 @@ Friend Class MyPropertyDescriptor
         Get
             ' For example, owner type System.IO.FileInfo with property Length gives
             ' "System.IO.FileInfo.Length".
+            If __myTypeDescriptor Is Nothing Then Return _entryDescription
             Return __myTypeDescriptor.GetObjectType & "." & _cachedProperties
         End Get
     End Property

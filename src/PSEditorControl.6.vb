@@ -134,7 +134,7 @@ Partial Class PSEditorControl
                     Try
                         ' Restores the margin colour saved per line index; a line without a saved
                         ' entry is logged and the loop goes on.
-                        selline.SelectionMarginMarkColor = _linecolors.Item(selline.Index)
+                        selline.SelectionMarginMarkColor = _linecolors(selline.Index)
                     Catch ex As Exception
                         CLog.WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
                     End Try

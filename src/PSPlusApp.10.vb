@@ -39,7 +39,7 @@ Partial Friend Class PSPlusApp
 
 #Region "ISense DB"
 
-    Private Sub BackgroundWorkerInitISense_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs)
+    Private Sub BackgroundWorkerInitISense_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorkerInitISense.DoWork
 
         ' The flag is set before any work, so every later call returns here, even when the first
         ' run logged an error and stopped early.
@@ -161,14 +161,14 @@ Partial Friend Class PSPlusApp
         End Try
     End Sub
 
-    Private Sub BackgroundWorkerInitISense_ProgressChanged(sender As Object, e As System.ComponentModel.ProgressChangedEventArgs)
+    Private Sub BackgroundWorkerInitISense_ProgressChanged(sender As Object, e As System.ComponentModel.ProgressChangedEventArgs) Handles BackgroundWorkerInitISense.ProgressChanged
     End Sub
 
     ''' <summary>
     ''' This runs even when DoWork returned early or caught an error, because DoWork catches
     ''' everything. IntelliSense is marked initialized either way.
     ''' </summary>
-    Private Sub BackgroundWorkerInitISense_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
+    Private Sub BackgroundWorkerInitISense_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorkerInitISense.RunWorkerCompleted
         Try
             ShowProgressPanel("", True)
             PSP.Components.PlusHost.main.isIsenseInitialized = True
@@ -408,7 +408,7 @@ Partial Friend Class PSPlusApp
         End Try
     End Sub
 
-    Private Sub ButtonItemSaveFile_Click(sender As Object, e As System.EventArgs)
+    Private Sub ButtonItemSaveFile_Click(sender As Object, e As System.EventArgs) Handles ButtonItemSaveFile.Click
         SaveFile()
     End Sub
 
@@ -511,7 +511,7 @@ Partial Friend Class PSPlusApp
         End If
     End Sub
 
-    Private Sub ButtonItemExit_Click(sender As Object, e As System.EventArgs)
+    Private Sub ButtonItemExit_Click(sender As Object, e As System.EventArgs) Handles ButtonItemExit.Click
         Me.Close()
     End Sub
 

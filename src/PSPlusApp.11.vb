@@ -82,7 +82,7 @@ Partial Class PSPlusApp
     End Sub
 #End Region
 
-    Private Sub ButtonItemOptionsMain_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonItemOptionsMain_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonItemOptionsMain.Click
         ShowPSSettings(PSPLUSSETTINGTAB.General)
     End Sub
 
@@ -141,7 +141,7 @@ Partial Class PSPlusApp
         _DoScreenShot()
     End Sub
 
-    Private Sub ButtonItemRunElevated_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonItemRunElevated_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonItemRunElevated.Click
         CLog.WriteLog("RunElevated()")
         RunElevated(Application.ExecutablePath, "")
     End Sub
@@ -166,7 +166,7 @@ Partial Class PSPlusApp
         End Try
     End Sub
 
-    Private Sub ButtonItemStopExecution_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonItemStopExecution_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonItemStopExecution.Click
         StopExecution()
     End Sub
 
@@ -674,7 +674,7 @@ Partial Class PSPlusApp
         End If
     End Sub
 #Region "edit command menu handlers"
-    Private Sub ButtonItemCut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonItemCut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonItemCut.Click
         Me._ActiveEditor.SyntaxEditorMainCut()
     End Sub
     Private Sub ButtonItemFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonItemFind.Click

@@ -259,7 +259,7 @@ Partial Class PSPlusApp
         End Try
     End Sub
 
-    Private Sub ButtonItemShowConsole_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonItemShowConsole_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonItemShowConsole.Click
         Try
             If BarMainApp.SelectedDockContainerItem IsNot DockContainerItemConsole Then
                 BarMainApp.SelectedDockContainerItem = DockContainerItemConsole

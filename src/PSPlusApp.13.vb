@@ -213,7 +213,7 @@ Partial Class PSPlusApp
         End Try
 
     End Sub
-    Private Sub ButtonItemClear_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub ButtonItemClear_Click(sender As System.Object, e As System.EventArgs) Handles ButtonItemClear.Click
         Dim count As Integer = 0
         Dim btn1, btn1next, btn3, btn3next As DevComponents.DotNetBar.ButtonItem
         ' Locked entries move up to slots 1..count in their current order. Everything after them
@@ -247,7 +247,7 @@ Partial Class PSPlusApp
         UserControlStartPage1.InitRecents(_recentsfile)
 
     End Sub
-    Private Sub Lockbut_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lockBut6.MouseDown, lockBut7.MouseDown, LockBut8.MouseDown, LockBut9.MouseDown, LockBut10.MouseDown, LockBut11.MouseDown
+    Private Sub Lockbut_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lockbut1.MouseDown, lockbut2.MouseDown, lockbut3.MouseDown, lockBut4.MouseDown, lockBut5.MouseDown, lockBut6.MouseDown, lockBut7.MouseDown, LockBut8.MouseDown, LockBut9.MouseDown, LockBut10.MouseDown, LockBut11.MouseDown
         Dim but As DevComponents.DotNetBar.ButtonItem = sender
         ' An empty Tag means unlocked and "locked" means pinned. SaveRecents and AddToRecent read
         ' only the Tag, not the image.
@@ -259,7 +259,7 @@ Partial Class PSPlusApp
             but.Tag = ""
         End If
     End Sub
-    Private Sub ButDoc_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ButDoc_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButDoc1.Click, ButDoc2.Click, ButDoc3.Click, ButDoc4.Click, ButDoc5.Click, ButDoc6.Click, ButDoc7.Click, ButDoc8.Click, ButDoc9.Click, ButDoc10.Click, ButDoc11.Click
         If sender.tag.ToString.Contains("EmbedScript\.EMS.\") Then
             Dim tagtext As String = sender.tag.ToString
             Dim eval As String()
@@ -404,7 +404,7 @@ Partial Class PSPlusApp
         ' they moved or were copied.
         e.Effect = DragDropEffects.None  'return effect to none
     End Sub
-    Private Sub BarMainApp_ControlAdded(ByVal sender As Object, ByVal e As System.Windows.Forms.ControlEventArgs)
+    Private Sub BarMainApp_ControlAdded(ByVal sender As Object, ByVal e As System.Windows.Forms.ControlEventArgs) Handles BarMainApp.ControlAdded
         Try
             If TypeOf e.Control Is TabStrip Then
                 _tabStrip = e.Control

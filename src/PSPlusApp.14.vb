@@ -18,7 +18,7 @@ Partial Class PSPlusApp
 
 #Region "BarMainApp"
 
-    Private Sub BarMainApp_DockTabChange(sender As Object, e As DockTabChangeEventArgs)
+    Private Sub BarMainApp_DockTabChange(sender As Object, e As DockTabChangeEventArgs) Handles BarMainApp.DockTabChange
         Try
             'requery tab changes
             GlobalVars._CurrentTab = e.NewTab
@@ -339,11 +339,11 @@ Partial Class PSPlusApp
     ''' After a tab closes, the start page button is kept in step with the Getting Started tab's
     ''' visibility.
     ''' </summary>
-    Private Sub BarMainApp_DockTabClosed(sender As Object, e As DevComponents.DotNetBar.DockTabClosingEventArgs)
+    Private Sub BarMainApp_DockTabClosed(sender As Object, e As DevComponents.DotNetBar.DockTabClosingEventArgs) Handles BarMainApp.DockTabClosed
 
         ButtonItemStartPage.Checked = DockContainerItemGettingStarted.Visible
     End Sub
-    Private Sub BarMainApp_DockTabClosing(sender As Object, e As DevComponents.DotNetBar.DockTabClosingEventArgs)
+    Private Sub BarMainApp_DockTabClosing(sender As Object, e As DevComponents.DotNetBar.DockTabClosingEventArgs) Handles BarMainApp.DockTabClosing
         Try
             If e.DockContainerItem Is DockContainerItemConsole Then
                 meMessageBox("The Console tab can't be closed because it is used to run PowerShell commands and scripts.", "Close Tab", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1, False)

@@ -261,7 +261,7 @@ Partial Friend Class PSPlusApp
 
     Public Sub CreateStartPage()
         Try
-            Dim resources As New System.ComponentModel.ComponentResourceManager(GetType(FindReplaceForm))
+            Dim resources As New System.ComponentModel.ComponentResourceManager(GetType(PSP.Components.Editor.EditorBaseControl.FindReplaceForm2))
             UserControlStartPage1 = New UserControlStartPage
             UserControlStartPage1.BackColor = System.Drawing.Color.Transparent
             resources.ApplyResources(UserControlStartPage1, "UserControlStartPage1")
@@ -408,15 +408,15 @@ Partial Friend Class PSPlusApp
 #Region "TabControls"
 
 
-    Private Sub ButtonItemTabLeft_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonItemTabLeft_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonItemTabLeft.Click
         Me.CycleLeft()
     End Sub
 
-    Private Sub ButtonItemTabRight_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonItemTabRight_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonItemTabRight.Click
         Me.CycleRight()
     End Sub
 
-    Private Sub ButtonItemTabClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ButtonItemTabClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonItemTabClose.Click
         Me.CloseTab()
     End Sub
 

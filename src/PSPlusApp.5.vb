@@ -436,12 +436,12 @@ Partial Friend Class PSPlusApp
         End Try
     End Sub
 
-    Private Sub DotNetBarManager1_AutoHideChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DotNetBarManager1_AutoHideChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DotNetBarManager1.AutoHideChanged
         ct.UpdateSize(False)
         ct.AdjustBlank()
     End Sub
 
-    Private Sub DotNetBarManager1_BarClosing(ByVal sender As Object, ByVal e As DevComponents.DotNetBar.BarClosingEventArgs)
+    Private Sub DotNetBarManager1_BarClosing(ByVal sender As Object, ByVal e As DevComponents.DotNetBar.BarClosingEventArgs) Handles DotNetBarManager1.BarClosing
         Try
             ' The console resize is delayed 200 ms on a timer, so it runs after the dock change
             ' finishes.
@@ -452,7 +452,7 @@ Partial Friend Class PSPlusApp
         End Try
     End Sub
 
-    Private Sub DotNetBarManager1_DockTabClosed(ByVal sender As Object, ByVal e As DevComponents.DotNetBar.DockTabClosingEventArgs)
+    Private Sub DotNetBarManager1_DockTabClosed(ByVal sender As Object, ByVal e As DevComponents.DotNetBar.DockTabClosingEventArgs) Handles DotNetBarManager1.DockTabClosed
         'Check the view menu states on main form
         Try
             ' Each View menu check follows whether its tool window is still visible after a tab
@@ -480,17 +480,17 @@ Partial Friend Class PSPlusApp
         End Try
     End Sub
 
-    Private Sub DotNetBarManager1_BarDock(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DotNetBarManager1_BarDock(ByVal sender As Object, ByVal e As System.EventArgs) Handles DotNetBarManager1.BarDock
         'Called when a bar is docked
         consolesizeTimer.Interval = 200
         consolesizeTimer.Enabled = True
     End Sub
 
-    Private Sub DotNetBarManager1_BarTearOff(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DotNetBarManager1_BarTearOff(ByVal sender As Object, ByVal e As System.EventArgs) Handles DotNetBarManager1.BarTearOff
         ct.AdjustBlank()
     End Sub
 
-    Private Sub DotNetBarManager1_BarUndock(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub DotNetBarManager1_BarUndock(ByVal sender As Object, ByVal e As System.EventArgs) Handles DotNetBarManager1.BarUndock
         Dim mybar As DevComponents.DotNetBar.Bar = DirectCast(sender, DevComponents.DotNetBar.Bar)
         If mybar.DockSide = eDockSide.None Then
             ' Floating bars are kept at least 200 by 200 pixels.

@@ -322,7 +322,7 @@ Partial Class PSPlusApp
     End Sub
 
 
-    Private Sub UserControlRemote_eExecuteStatementAndReturn(code As String)
+    Private Sub UserControlRemote_eExecuteStatementAndReturn(code As String) Handles UserControlRemote.eExecuteStatementAndReturn
 
         Try
             ' Any running debug execution is cancelled first. The wait for the engine to leave
@@ -405,7 +405,7 @@ Partial Class PSPlusApp
 
     End Sub
 
-    Private Sub UserControlVar_onTabMenuChanged(defaultmenu As Boolean)
+    Private Sub UserControlVar_onTabMenuChanged(defaultmenu As Boolean) Handles UserControlVar.onTabMenuChanged
         Dim res As Integer = -1
         ' IntellisenseMode is read in the range 0 to 2. Mode 0, or an unreadable setting, leaves
         ' the menu unchanged.
@@ -421,7 +421,7 @@ Partial Class PSPlusApp
     End Sub
 
 
-    Private Sub UserControlVar_onItemDblClick(info As GridItem)
+    Private Sub UserControlVar_onItemDblClick(info As GridItem) Handles UserControlVar.onItemDblClick
         ' Requires Shift alone; Ctrl+Shift or Alt+Shift fails this equality test.
         Dim b1 As Boolean = (Control.ModifierKeys = Keys.Shift)
         Dim res As Object = info
@@ -441,7 +441,7 @@ Partial Class PSPlusApp
         ct.SendTextToConsole("$" & fres, False)
         ct.p1.Focus()
     End Sub
-    Private Sub UserControlVar_onTabExpansionChanged(setting As Boolean)
+    Private Sub UserControlVar_onTabExpansionChanged(setting As Boolean) Handles UserControlVar.onTabExpansionChanged
         If setting Then
 
         Else
@@ -450,13 +450,13 @@ Partial Class PSPlusApp
 
     End Sub
 
-    Private Sub PlusHost1_afterHostClosed()
+    Private Sub PlusHost1_afterHostClosed() Handles PlusHost1.afterHostClosed
         ' Set before Close so the flag is already true while the form closes.
         _exitClosed = True
         Me.Close()
     End Sub
 
-    Private Sub PlusHost1_afterNativeAppEnd(count As Integer)
+    Private Sub PlusHost1_afterNativeAppEnd(count As Integer) Handles PlusHost1.afterNativeAppEnd
         Me.BeginInvoke(New _DisableMonitorTimer(AddressOf DisableMonitorTimer))
         ' Restored from the user setting, not from the value held before the native app started.
         ct.ListenTrigger = UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.AutomaticIntellisense)
@@ -465,7 +465,7 @@ Partial Class PSPlusApp
         UpdateSize()
     End Sub
 
-    Private Sub PlusHost1_beforeNativeAppStart(count As Integer)
+    Private Sub PlusHost1_beforeNativeAppStart(count As Integer) Handles PlusHost1.beforeNativeAppStart
         ' Intellisense triggering and automatic resizing stay off while a native console
         ' application owns the console.
         ct.ListenTrigger = False
@@ -476,7 +476,7 @@ Partial Class PSPlusApp
 
     End Sub
 
-    Private Sub PlusHost1_beforeSpecialKeyPress(ascii As String, ByRef cancel As Boolean)
+    Private Sub PlusHost1_beforeSpecialKeyPress(ascii As String, ByRef cancel As Boolean) Handles PlusHost1.beforeSpecialKeyPress
         Select Case ascii
             ' Only the space key is cancelled; every other key passes through.
             Case " " : cancel = True
@@ -485,7 +485,7 @@ Partial Class PSPlusApp
         Return
     End Sub
 
-    Private Sub PlusHost1_ExecutionStatus(reason As PlusHost._ExecutionError)
+    Private Sub PlusHost1_ExecutionStatus(reason As PlusHost._ExecutionError) Handles PlusHost1.ExecutionStatus
         Select Case reason
             Case PlusHost._ExecutionError.ExecutionFailed
 
@@ -500,25 +500,25 @@ Partial Class PSPlusApp
         Return
     End Sub
 
-    Private Sub PlusHost1_onAdjustSize()
+    Private Sub PlusHost1_onAdjustSize() Handles PlusHost1.onAdjustSize
 
         UpdateSizeFixed()
         Return
     End Sub
 
-    Private Sub PlusHost1_onCmdExecute(ByVal cmd As String)
+    Private Sub PlusHost1_onCmdExecute(ByVal cmd As String) Handles PlusHost1.onCmdExecute
         CLog.WriteLog(cmd)
     End Sub
 
-    Private Sub PlusHost1_onContextOpened(ByRef info As String)
+    Private Sub PlusHost1_onContextOpened(ByRef info As String) Handles PlusHost1.onContextOpened
         ' Hands the pending input to the caller and clears it from the console.
         info = ct.CurrentInput
         ct.CurrentInput = ""
     End Sub
-    Private Sub PlusHost1_onCtrlC(ByVal hwnd As Integer)
+    Private Sub PlusHost1_onCtrlC(ByVal hwnd As Integer) Handles PlusHost1.onCtrlC
 
     End Sub
-    Private Sub PlusHost1_onExecutionEndSilentEvent(ByVal exec As PSP.RalleNix.PowerShell.PSPlusExec)
+    Private Sub PlusHost1_onExecutionEndSilentEvent(ByVal exec As PSP.RalleNix.PowerShell.PSPlusExec) Handles PlusHost1.onExecutionEndSilentEvent
         Try
             Me.BeginInvoke(New _StopButtonDisable(AddressOf StopButtonDisable))
             If GlobalVars.isScriptExecuting Then

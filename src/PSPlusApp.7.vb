@@ -32,7 +32,7 @@ Imports System.Reflection.Emit
 Partial Friend Class PSPlusApp
     Inherits DevComponents.DotNetBar.Office2007RibbonForm
 
-    Private Sub PlusHost1_onExecutionEnd(ByVal exec As PSPlusExec)
+    Private Sub PlusHost1_onExecutionEnd(ByVal exec As PSPlusExec) Handles PlusHost1.onExecutionEnd
         Try
             ' BeginInvoke queues the button change on the UI thread and does not wait for it.
             Me.BeginInvoke(New _StopButtonDisable(AddressOf StopButtonDisable))
@@ -116,8 +116,8 @@ Partial Friend Class PSPlusApp
                                                             ' With the example above, pos becomes 5 - 1 = 4 and
                                                             ' line becomes 12 - 1 = 11, so both parsed values
                                                             ' are zero-based.
-                                                            pos = Integer.Parse(r.Exception.Message.ToLower.Substring(r.Exception.Message.ToLower.Substring(1, r.Exception.Message.ToLower.LastIndexOf(" char:")).LastIndexOf(":") + 2, r.Exception.Message.ToLower.Substring(r.Exception.Message.ToLower.Substring(1, r.Exception.Message.ToLower.LastIndexOf(" char:")).LastIndexOf(":") + 2).IndexOf(vbLf)).Split(separators, StringSplitOptions.RemoveEmptyEntries).Item(1).Trim) - 1
-                                                            line = Integer.Parse(r.Exception.Message.ToLower.Substring(r.Exception.Message.ToLower.Substring(1, r.Exception.Message.ToLower.LastIndexOf(" char:")).LastIndexOf(":") + 2, r.Exception.Message.ToLower.Substring(r.Exception.Message.ToLower.Substring(1, r.Exception.Message.ToLower.LastIndexOf(" char:")).LastIndexOf(":") + 2).IndexOf(vbLf)).Split(separators, StringSplitOptions.RemoveEmptyEntries).Item(0).Trim) - 1
+                                                            pos = Integer.Parse(r.Exception.Message.ToLower.Substring(r.Exception.Message.ToLower.Substring(1, r.Exception.Message.ToLower.LastIndexOf(" char:")).LastIndexOf(":") + 2, r.Exception.Message.ToLower.Substring(r.Exception.Message.ToLower.Substring(1, r.Exception.Message.ToLower.LastIndexOf(" char:")).LastIndexOf(":") + 2).IndexOf(vbLf)).Split(separators, StringSplitOptions.RemoveEmptyEntries)(1).Trim) - 1
+                                                            line = Integer.Parse(r.Exception.Message.ToLower.Substring(r.Exception.Message.ToLower.Substring(1, r.Exception.Message.ToLower.LastIndexOf(" char:")).LastIndexOf(":") + 2, r.Exception.Message.ToLower.Substring(r.Exception.Message.ToLower.Substring(1, r.Exception.Message.ToLower.LastIndexOf(" char:")).LastIndexOf(":") + 2).IndexOf(vbLf)).Split(separators, StringSplitOptions.RemoveEmptyEntries)(0).Trim) - 1
                                                         End If
                                                     End If
                                                 End If
@@ -142,7 +142,7 @@ Partial Friend Class PSPlusApp
         GlobalVars.isScriptExecuting = False
     End Sub
 
-    Private Sub PlusHost1_onExecutionStartSilentEvent(ByVal exec As PSPlusExec)
+    Private Sub PlusHost1_onExecutionStartSilentEvent(ByVal exec As PSPlusExec) Handles PlusHost1.onExecutionStartSilentEvent
         Try
             Me.BeginInvoke(New _StopButtonEnable(AddressOf StopButtonEnable))
             If GlobalVars.isScriptExecuting Then
@@ -153,7 +153,7 @@ Partial Friend Class PSPlusApp
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub PlusHost1_onExecutionStart()
+    Private Sub PlusHost1_onExecutionStart() Handles PlusHost1.onExecutionStart
         Try
             Me.BeginInvoke(New _StopButtonEnable(AddressOf StopButtonEnable))
             GlobalVars.bExecuteWait = True
@@ -161,7 +161,7 @@ Partial Friend Class PSPlusApp
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub PlusHost1_onExecutionStart2(ByVal exec As PSPlusExec, ByVal cmd As String)
+    Private Sub PlusHost1_onExecutionStart2(ByVal exec As PSPlusExec, ByVal cmd As String) Handles PlusHost1.onExecutionStart2
         Try
             If GlobalVars.isScriptExecuting Then
                 ' Same baseline as the silent start. A failure is logged, and the history is still
@@ -179,11 +179,11 @@ Partial Friend Class PSPlusApp
             CLog.WriteLog("Error :" & ex.Message & vbCr + vbLf & ex.Source & vbCr + vbLf & ex.StackTrace)
         End Try
     End Sub
-    Private Sub PlusHost1_onFocusBlock(ByVal mode As Boolean)
+    Private Sub PlusHost1_onFocusBlock(ByVal mode As Boolean) Handles PlusHost1.onFocusBlock
         GlobalVars._nodeactivate = mode
     End Sub
 
-    Private Sub PlusHost1_onFontRequest(ByRef face As String, ByRef size As Integer)
+    Private Sub PlusHost1_onFontRequest(ByRef face As String, ByRef size As Integer) Handles PlusHost1.onFontRequest
         face = "Tahoma" 'console window font face
         Dim realfontsize As Integer
         realfontsize = ct.GetFontSize
@@ -194,7 +194,7 @@ Partial Friend Class PSPlusApp
         If size < 8 Then size = 8
     End Sub
 #Region "راه اندازی کنسول , تنظیم ظاهر پوسته و تشخیص از ایجاد پوسته"
-    Private Sub PlusHost1_onHostInitialize(ByVal exec As PSPlusExec)
+    Private Sub PlusHost1_onHostInitialize(ByVal exec As PSPlusExec) Handles PlusHost1.onHostInitialize
         Dim oo As System.Collections.ObjectModel.Collection(Of PSObject)
         ' The variables present when the host starts are handed to the variable panel as the
         ' system set.
@@ -203,7 +203,7 @@ Partial Friend Class PSPlusApp
     End Sub
 
 
-    Private Sub PlusHost1_onHostReady()
+    Private Sub PlusHost1_onHostReady() Handles PlusHost1.onHostReady
         CLog.WriteLog("starting code completion thread")
         GlobalVars._formloaded = True
         ct.ShowCursor()
@@ -349,12 +349,12 @@ Partial Friend Class PSPlusApp
         End If
     End Sub
 #End Region
-    Private Sub PlusHost1_onIntelliModeChange(ByVal value As Boolean)
+    Private Sub PlusHost1_onIntelliModeChange(ByVal value As Boolean) Handles PlusHost1.onIntelliModeChange
         UserControlVar.SkipNextIntellisenseEvent()
     End Sub
-    Private Sub PlusHost1_onIntellisenseSettingChange(ByVal enabled As Boolean)
+    Private Sub PlusHost1_onIntellisenseSettingChange(ByVal enabled As Boolean) Handles PlusHost1.onIntellisenseSettingChange
     End Sub
-    Private Sub PlusHost1_onMatchGeneration(ByVal active As Boolean)
+    Private Sub PlusHost1_onMatchGeneration(ByVal active As Boolean) Handles PlusHost1.onMatchGeneration
         If active Then
             Me.BeginInvoke(New _WaitCursor(AddressOf PRV_WaitCursor))
         Else
@@ -362,13 +362,13 @@ Partial Friend Class PSPlusApp
         End If
 
     End Sub
-    Private Sub PlusHost1_onMOWPresent()
+    Private Sub PlusHost1_onMOWPresent() Handles PlusHost1.onMOWPresent
         'Not used in PRV
     End Sub
-    Private Sub PlusHost1_onNativeAppEnd(ByVal name As String, ByVal pid As Integer)
+    Private Sub PlusHost1_onNativeAppEnd(ByVal name As String, ByVal pid As Integer) Handles PlusHost1.onNativeAppEnd
         Me.BeginInvoke(New SetConsoleTitle(AddressOf _SetConsoleTitle), "EXTERNAL: " & name)
     End Sub
-    Private Sub PlusHost1_onNativeAppStart(ByVal name As String, ByVal pid As Integer)
+    Private Sub PlusHost1_onNativeAppStart(ByVal name As String, ByVal pid As Integer) Handles PlusHost1.onNativeAppStart
         ' ntvdm.exe hosts 16-bit programs, so the title shows a generic label instead of the host
         ' executable.
         If Path.GetFileName(name).ToLower = "ntvdm.exe" Then
@@ -376,7 +376,7 @@ Partial Friend Class PSPlusApp
         End If
         Me.BeginInvoke(New SetConsoleTitle(AddressOf _SetConsoleTitle), "EXTERNAL: " & name)
     End Sub
-    Private Sub PlusHost1_onProfileAdded(ByVal text As String, ByVal id As Integer, ByRef cancel As Boolean)
+    Private Sub PlusHost1_onProfileAdded(ByVal text As String, ByVal id As Integer, ByRef cancel As Boolean) Handles PlusHost1.onProfileAdded
         Try
             ' A failed add is logged, and cancel is left unchanged.
             GlobalVars._profilesetting.Add(id, text)
@@ -391,7 +391,7 @@ Partial Friend Class PSPlusApp
         GlobalVars.splash.msg.Refresh()
         GlobalVars.splash.Refresh()
     End Sub
-    Private Sub PlusHost1_onTitleChange(ByVal Text As String)
+    Private Sub PlusHost1_onTitleChange(ByVal Text As String) Handles PlusHost1.onTitleChange
         Me.BeginInvoke(New SetConsoleTitle(AddressOf _SetConsoleTitle), Text)
     End Sub
     ''' <summary>
@@ -403,7 +403,7 @@ Partial Friend Class PSPlusApp
     ''' <param name="addquotes">Determines if the returned match will have quotes added by the caller.  If the match is a file and this is set to True, the match will have quotes added.</param>
     ''' <param name="matchset">Optionally, this subroutine can provide a set of possible matches by reference.</param>
     ''' <remarks>This can be used as a "black box" to replace the default TAB processing, or can check for special cases and call the base handling.</remarks>
-    Private Sub PlusHost1_overrideTabCompletion(ByRef cancel As Boolean, ByVal _specialCharPressed As String, ByVal input As String, ByVal exec As PSPlusExec, ByRef addQuotes As Boolean, ByRef matchset() As String, ByRef matchtype As PlusHost.matchsettype, ByRef lastword As String)
+    Private Sub PlusHost1_overrideTabCompletion(ByRef cancel As Boolean, ByVal _specialCharPressed As String, ByVal input As String, ByVal exec As PSPlusExec, ByRef addQuotes As Boolean, ByRef matchset() As String, ByRef matchtype As PlusHost.matchsettype, ByRef lastword As String) Handles PlusHost1.overrideTabCompletion
 
 
         Dim arrayidx As Integer
@@ -485,7 +485,7 @@ Partial Friend Class PSPlusApp
         End Select
     End Sub
 #Region "رویداد های کنسول های مختلف"
-    Private Sub ConsoleControl1_onALTENTER()
+    Private Sub ConsoleControl1_onALTENTER() Handles ct.onALTENTER
         If Me.WindowState = FormWindowState.Maximized Then
             Me.WindowState = FormWindowState.Normal
         Else
@@ -496,14 +496,14 @@ Partial Friend Class PSPlusApp
     End Sub
 
 
-    Private Sub ConsoleControl1_onCursorKey(ByVal keycode As System.Windows.Forms.Keys, ByRef cancel As Boolean)
+    Private Sub ConsoleControl1_onCursorKey(ByVal keycode As System.Windows.Forms.Keys, ByRef cancel As Boolean) Handles ct.onCursorKey
         Select Case keycode
             Case Keys.Up
             Case Keys.Right
             Case Keys.Down
         End Select
     End Sub
-    Private Sub ConsoleControl1_onDoubleClick()
+    Private Sub ConsoleControl1_onDoubleClick() Handles ct.onDoubleClick
         Dim ds As Boolean = True
         Dim shift As Boolean = System.Windows.Forms.Control.ModifierKeys = Keys.Shift
         If ct.QuickEditMode Then
@@ -513,10 +513,10 @@ Partial Friend Class PSPlusApp
             Exit Sub
         End If
     End Sub
-    Private Sub ConsoleControl1_onEnter()
+    Private Sub ConsoleControl1_onEnter() Handles ct.onEnter
         PlusHost1.ReleaseHost()
     End Sub
-    Private Sub ConsoleControl1_onExit()
+    Private Sub ConsoleControl1_onExit() Handles ct.onExit
         ' Shift closes the window, Ctrl alone does nothing, and any other state toggles the
         ' display mode. The local ct hides the console field ct in this method.
         Dim ds As Boolean = System.Windows.Forms.Control.ModifierKeys = Keys.Shift
@@ -531,7 +531,7 @@ Partial Friend Class PSPlusApp
         ToggleDisplayMode()
 
     End Sub
-    Private Sub ConsoleControl1_onFunctionKey(ByVal keycode As System.Windows.Forms.Keys, ByRef cancel As Boolean)
+    Private Sub ConsoleControl1_onFunctionKey(ByVal keycode As System.Windows.Forms.Keys, ByRef cancel As Boolean) Handles ct.onFunctionKey
         Select Case keycode
             Case Keys.F11
                 cancel = True
@@ -541,7 +541,7 @@ Partial Friend Class PSPlusApp
                 DoF1()
         End Select
     End Sub
-    Private Sub ConsoleControl1_onMenuRequest(ByVal request As PSP.ST.Components.ConsoleControl.Request, ByRef data As Integer)
+    Private Sub ConsoleControl1_onMenuRequest(ByVal request As PSP.ST.Components.ConsoleControl.Request, ByRef data As Integer) Handles ct.onMenuRequest
         Select Case request
             Case ConsoleControl.Request.ExitMiniMode
                 ToggleDisplayMode()
@@ -580,7 +580,7 @@ Partial Friend Class PSPlusApp
 
         End Select
     End Sub
-    Private Sub ConsoleControl1_onTrigger(ByVal key As String, ByRef cancel As Boolean)
+    Private Sub ConsoleControl1_onTrigger(ByVal key As String, ByRef cancel As Boolean) Handles ct.onTrigger
         ' Only the TAB right after a solutions list moves focus to the library tree. The flag is
         ' cleared on every trigger, so any other key ends that mode and goes to the host.
         If (key = vbTab AndAlso Me._returnSolutions) Then
@@ -595,7 +595,7 @@ Partial Friend Class PSPlusApp
         Me.PlusHost1.ProcessTrigger(key)
     End Sub
 
-    Private Sub ConsoleControl1_QuickEditModeChanged(ByVal active As Boolean)
+    Private Sub ConsoleControl1_QuickEditModeChanged(ByVal active As Boolean) Handles ct.QuickEditModeChanged
         If active Then
             Me.ButtonItemQuickEdit.Checked = True
         Else
@@ -603,25 +603,25 @@ Partial Friend Class PSPlusApp
             Me.ButtonItemQuickEditOnce.Checked = False
         End If
     End Sub
-    Private Sub ct_onTitleChange(ByVal text As String)
+    Private Sub ct_onTitleChange(ByVal text As String) Handles ct.onTitleChange
         Me.BeginInvoke(New SetConsoleTitle(AddressOf _SetConsoleTitle), text)
     End Sub
-    Private Sub ConsoleControl1_onOneQuickEditDone()
+    Private Sub ConsoleControl1_onOneQuickEditDone() Handles ct.onOneQuickEditDone
         Me.ButtonItemQuickEditOnce.Checked = False
     End Sub
-    Private Sub ct_onClipCopy()
+    Private Sub ct_onClipCopy() Handles ct.onClipCopy
         CopyToClipboard()
     End Sub
-    Private Sub ct_onESC()
+    Private Sub ct_onESC() Handles ct.onESC
         Me.PlusHost1.ESCDelete()
     End Sub
-    Private Sub ct_onKeepFocus(ByVal mode As Boolean)
+    Private Sub ct_onKeepFocus(ByVal mode As Boolean) Handles ct.onKeepFocus
         GlobalVars._nodeactivate = mode
     End Sub
-    Private Sub ct_onPrintScreen()
+    Private Sub ct_onPrintScreen() Handles ct.onPrintScreen
         TimerPrintScreen.Enabled = True
     End Sub
-    Private Sub ct_onCtrlC(ByRef cancel As Boolean)
+    Private Sub ct_onCtrlC(ByRef cancel As Boolean) Handles ct.onCtrlC
         Try
             ' Ctrl+C is cancelled only at an idle prompt that is not a continuation prompt, while
             ' nothing runs and the AllowCtrlCForClip setting is on. If anything throws, Ctrl+C is
@@ -632,7 +632,7 @@ Partial Friend Class PSPlusApp
             Exit Sub
         End Try
     End Sub
-    Private Sub ct_onPropertyPageExit()
+    Private Sub ct_onPropertyPageExit() Handles ct.onPropertyPageExit
         AdjustColor()
         ct.CoverHide()
         Me.ButtonItemConsoleSetting.Enabled = True
@@ -644,7 +644,7 @@ Partial Friend Class PSPlusApp
         ' Stores the QuickEdit state as the console reports it after the property page closed.
         UserSettingValues.SetUserSettingBoolean(UserSettingValues.settingprops.QuickEditEnabled, Me.ButtonItemQuickEdit.Checked)
     End Sub
-    Private Sub ct_onPropertyPageShow(ByRef cancel As Boolean)
+    Private Sub ct_onPropertyPageShow(ByRef cancel As Boolean) Handles ct.onPropertyPageShow
         ct.CoverShow()
     End Sub
 #End Region

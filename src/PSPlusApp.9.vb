@@ -321,7 +321,7 @@ Partial Class PSPlusApp
 
 #Region "Form Theme"
 
-    Private Sub AppCommandTheme_Executed(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub AppCommandTheme_Executed(ByVal sender As Object, ByVal e As EventArgs) Handles AppCommandTheme.Executed
         Dim Source As DevComponents.DotNetBar.ICommandSource = DirectCast(sender, DevComponents.DotNetBar.ICommandSource)
         If TypeOf Source.CommandParameter Is [String] Then
             ' Enum.Parse throws on a name that is not an eStyle member, and nothing here catches
@@ -349,7 +349,7 @@ Partial Class PSPlusApp
 
 #Region "Select theme color"
 
-    Private Sub buttonStyleCustom_ExpandChange(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub buttonStyleCustom_ExpandChange(ByVal sender As Object, ByVal e As EventArgs) Handles buttonStyleCustom.ExpandChange
         ' The current style is remembered when the picker opens. If it closes with no color
         ' chosen, that style is restored, undoing the live preview tint.
         If buttonStyleCustom.Expanded Then
@@ -362,11 +362,11 @@ Partial Class PSPlusApp
         End If
     End Sub
 
-    Private Sub buttonStyleCustom_ColorPreview(ByVal sender As Object, ByVal e As DevComponents.DotNetBar.ColorPreviewEventArgs)
+    Private Sub buttonStyleCustom_ColorPreview(ByVal sender As Object, ByVal e As DevComponents.DotNetBar.ColorPreviewEventArgs) Handles buttonStyleCustom.ColorPreview
         DevComponents.DotNetBar.StyleManager.ColorTint = e.Color
     End Sub
 
-    Private Sub buttonStyleCustom_SelectedColorChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub buttonStyleCustom_SelectedColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles buttonStyleCustom.SelectedColorChanged
         m_ColorSelected = True
         ' Storing the color as CommandParameter sends it to the Color branch of
         ' AppCommandTheme_Executed.

@@ -286,8 +286,8 @@ Public Class QuickClickLibrary
 
         Dim tvs As New TreeViewSelector
         tvs.Dock = DockStyle.Fill
-        AddHandler tvs.ExecuteStatement, AddressOf GlobalVars._mainapp.ExecuteStatement
-        AddHandler tvs.ExecuteStatementAndReturn, AddressOf GlobalVars._mainapp.ExecuteStatementAndReturn
+        AddHandler tvs.ExecuteStatement, AddressOf Pane_ExecuteStatement
+        AddHandler tvs.ExecuteStatementAndReturn, AddressOf Pane_ExecuteStatementAndReturn
         AddHandler tvs.QueryConsoleText, AddressOf Pane_QueryConsoleText
         AddHandler tvs.QueryScriptPath, AddressOf Pane_QueryScriptPath
         AddHandler tvs.Saved, AddressOf Pane_Saved
@@ -490,6 +490,14 @@ Public Class QuickClickLibrary
         Catch ex As Exception
             CLog.WriteLog("Error :" + ex.Message + vbCrLf + ex.Source + vbCrLf + ex.StackTrace)
         End Try
+    End Sub
+
+    Private Sub Pane_ExecuteStatement(ByVal code As String, ByVal silent As Boolean, ByVal type As TreeEntry.EntryType, ByVal mode As TreeViewSelector.InsertMode, ByVal language As String, ByVal nodeIndex As Integer, ByVal QCPath As String, ByVal nodeFullPath As String)
+        GlobalVars._mainapp.ExecuteStatement(code, silent, type, mode, language, nodeIndex, QCPath, nodeFullPath)
+    End Sub
+
+    Private Sub Pane_ExecuteStatementAndReturn(ByVal code As String, ByVal silent As Boolean, ByVal type As TreeEntry.EntryType, ByVal mode As TreeViewSelector.InsertMode, ByVal language As String, ByVal nodeIndex As Integer, ByVal QCPath As String, ByVal nodeFullPath As String)
+        GlobalVars._mainapp.ExecuteStatementAndReturn(code, silent, type, mode, language, nodeIndex, QCPath, nodeFullPath)
     End Sub
 
     Private Sub Pane_QueryConsoleText(ByRef code As String)

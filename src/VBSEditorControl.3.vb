@@ -234,7 +234,7 @@ Partial Friend Class VBSEditorControl
             ' Arguments are separated by "#" and fields by "|". The loop stops at the first empty
             ' piece, so a trailing "#" ends the list and an empty piece in the middle drops every
             ' argument after it.
-            strargs = Split(drXML.Item(0).Item("Arguments").ToString, "#")
+            strargs = Split(drXML(0).Item("Arguments").ToString, "#")
             Dim strA As String
             Dim c As Reflection.PropertyInfo
             Dim cmemb() As Reflection.PropertyInfo

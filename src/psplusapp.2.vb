@@ -358,7 +358,7 @@ Partial Friend Class PSPlusApp
         Private _editorLaunchFile As String = ""
         Private _opacityConsole As Integer = 100
 
-        Private Sub TimerRefreshSizeNativeApp_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Private Sub TimerRefreshSizeNativeApp_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerRefreshSizeNativeApp.Tick
             _updateRuns += 1
             Dim excess As Size = ct.GetExcessSpace()
 
@@ -387,7 +387,7 @@ Partial Friend Class PSPlusApp
         Private _titleTemplate As String = "PowerShellPlus Professional Edition {0}"
 
 
-        Private Sub consolesizeTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Private Sub consolesizeTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles consolesizeTimer.Tick
             ' The update waits until the left mouse button is up, so it does not run in the middle
             ' of a drag. The timer keeps ticking until then.
             If      Control.MouseButtons <> Windows.Forms.MouseButtons.Left Then
@@ -427,7 +427,7 @@ Partial Friend Class PSPlusApp
             End If
         End Sub
 
-        Private Sub TimerPrintScreen_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Private Sub TimerPrintScreen_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerPrintScreen.Tick
             TimerPrintScreen.Enabled = False
             ' Uses equality, not a flag test. Ctrl must be the only modifier held when the tick
             ' fires; Ctrl+Shift does not take a screenshot.
@@ -440,7 +440,7 @@ Partial Friend Class PSPlusApp
 
         End Sub
 
-        Private Sub TimerWS_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Private Sub TimerWS_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerWS.Tick
             ' The working set is only changed while the engine sits in its input loop.
             If PSP.Components.PlusHost.main.EngineState = PSP.Components.PlusHost.main.EngineStateMode.InputLoop Then
                 Try
@@ -463,7 +463,7 @@ Partial Friend Class PSPlusApp
             End If
 
         End Sub
-        Private Sub TimerHostReady_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Private Sub TimerHostReady_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerHostReady.Tick
             TimerHostReady.Enabled = False
             ' The cursor is saved first so the user's position is restored after blanking row 3
             ' (column 0) with spaces as long as loadmsg2.
@@ -476,7 +476,7 @@ Partial Friend Class PSPlusApp
 
         End Sub
 
-        Private Sub TimerFocusInlineEditor_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Private Sub TimerFocusInlineEditor_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerFocusInlineEditor.Tick
             ' One-shot. It fires once and focuses the library tree.
             TimerFocusInlineEditor.Enabled = False
             Me.QuickClickLibrary.NavSelectedPanel().TreeView1.Focus()
@@ -484,13 +484,13 @@ Partial Friend Class PSPlusApp
 
         End Sub
 
-        Private Sub CtrlCTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Private Sub CtrlCTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CtrlCTimer.Tick
             ' One-shot. The console selection is checked once after the delay.
             CtrlCTimer.Enabled = False
             ct.CheckForSelection(False)
         End Sub
 
-        Private Sub TimerAutoSave_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Private Sub TimerAutoSave_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TimerAutoSave.Tick
             ' Stopped for the whole pass and restarted at the end, so the next interval counts
             ' from the end of the save.
             TimerAutoSave.Enabled = False

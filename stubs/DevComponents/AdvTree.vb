@@ -626,6 +626,7 @@ Namespace DevComponents.AdvTree
     <ToolboxItem(False)> _
     Public Class AdvTree
         Inherits Control
+        Implements ISupportInitialize
 
         Friend ReadOnly View As New TreeView
         Private ReadOnly _nodes As NodeCollection
@@ -868,6 +869,12 @@ Namespace DevComponents.AdvTree
 
         Public Sub CollapseAll()
             View.CollapseAll()
+        End Sub
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
         End Sub
 
         Public Sub BeginUpdate()

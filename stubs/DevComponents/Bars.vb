@@ -97,14 +97,16 @@ Namespace DevComponents.DotNetBar
     <ToolboxItem(False)> _
     Public Class Bar
         Inherits Control
-        Implements IItemHost
+        Implements IItemHost, ISupportInitialize
 
         Private ReadOnly _items As SubItemsCollection
         Private ReadOnly _strip As New ToolStrip
         Private _tabs As TabStrip
         Private _syncingTabs As Boolean
-        Private ReadOnly _caption As New Label
-        Private ReadOnly _captionClose As New Button
+        Private ReadOnly _caption As New Panel
+        Private ReadOnly _captionText As New Label
+        Private ReadOnly _captionClose As New SmallButton
+        Private ReadOnly _captionPin As New SmallButton
         Private _selected As DockContainerItem
         Private _autoHide As Boolean
         Private _shown As Boolean = True
@@ -122,10 +124,12 @@ Namespace DevComponents.DotNetBar
             _strip.GripStyle = ToolStripGripStyle.Hidden
             _strip.Dock = DockStyle.None
             _strip.CanOverflow = True
-            _caption.AutoSize = False
-            _caption.TextAlign = ContentAlignment.MiddleLeft
+            _captionText.AutoSize = False
+            _captionText.Dock = DockStyle.Fill
+            _captionText.TextAlign = ContentAlignment.MiddleLeft
             _caption.BackColor = SystemColors.ActiveCaption
             _caption.ForeColor = SystemColors.ActiveCaptionText
+            _caption.Controls.Add(_captionText)
             _captionClose.Text = "x"
             _captionClose.FlatStyle = FlatStyle.Flat
             _captionClose.FlatAppearance.BorderSize = 0
@@ -133,6 +137,13 @@ Namespace DevComponents.DotNetBar
             _captionClose.Dock = DockStyle.Right
             _caption.Controls.Add(_captionClose)
             AddHandler _captionClose.Click, Sub(s, e) CloseFromCaption()
+            _captionPin.Text = "_"
+            _captionPin.FlatStyle = FlatStyle.Flat
+            _captionPin.FlatAppearance.BorderSize = 0
+            _captionPin.Size = New Size(18, 18)
+            _captionPin.Dock = DockStyle.Right
+            _caption.Controls.Add(_captionPin)
+            AddHandler _captionPin.Click, Sub(s, e) AutoHide = Not AutoHide
             Controls.Add(_strip)
             Controls.Add(_caption)
         End Sub
@@ -159,7 +170,7 @@ Namespace DevComponents.DotNetBar
         Public Property PaddingRight As Integer
         Public Property RoundCorners As Boolean
         Public Property AntiAlias As Boolean
-        Public Property CanHide As Boolean = True
+        Public Property CanHide As Boolean
         Public Property CloseSingleTab As Boolean
         Public Property HideFloatingInactive As Boolean
         Public Property DockSide As eDockSide
@@ -174,6 +185,8 @@ Namespace DevComponents.DotNetBar
             Set(value As Boolean)
                 If value = _autoHide Then Return
                 _autoHide = value
+                Dim site = DockedSite
+                If site IsNot Nothing Then site.UpdateCollapsed()
                 RaiseEvent AutoHideChanged(Me, EventArgs.Empty)
                 Dim m = Manager
                 If m IsNot Nothing Then m.OnAutoHideChanged(Me)
@@ -195,7 +208,7 @@ Namespace DevComponents.DotNetBar
             End Get
         End Property
 
-        Private ReadOnly Property IsDockContainer As Boolean
+        Friend ReadOnly Property IsDockContainer As Boolean
             Get
                 If LayoutType = eLayoutType.DockContainer Then Return True
                 For Each i In _items
@@ -269,6 +282,13 @@ Namespace DevComponents.DotNetBar
         Public Sub RecalcLayout()
             RebuildItems()
             PerformLayout()
+        End Sub
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+            RebuildItems()
         End Sub
 
         ''' <summary>Puts a floating bar back into its dock site.</summary>
@@ -362,6 +382,7 @@ Namespace DevComponents.DotNetBar
                                                      SelectedDockContainerItem = TryCast(e.NewTab.Tag, DockContainerItem)
                                                  End Sub
             AddHandler _tabs.TabItemClose, Sub(s, e)
+                                               If Not CanHide Then Return
                                                Dim d = TryCast(e.TabItem.Tag, DockContainerItem)
                                                If d IsNot Nothing Then CloseDockTab(d)
                                            End Sub
@@ -396,7 +417,7 @@ Namespace DevComponents.DotNetBar
                 If d.Control.Parent IsNot Me Then Controls.Add(d.Control)
                 d.Control.Visible = d Is _selected AndAlso d.Visible
             Next
-            _caption.Text = If(_selected IsNot Nothing, _selected.Text, Text)
+            _captionText.Text = If(_selected IsNot Nothing, _selected.Text, Text)
             PerformLayout()
         End Sub
 
@@ -518,6 +539,27 @@ Namespace DevComponents.DotNetBar
 
         Friend Property Manager As DotNetBarManager
 
+        Private _fullExtent As Integer
+
+        ''' <summary>
+        ''' While every shown bar of a side site is set to auto-hide, the site shrinks to the bars'
+        ''' caption row; it gets its size back when one of them stops hiding.
+        ''' </summary>
+        Friend Sub UpdateCollapsed()
+            If Dock = DockStyle.Fill OrElse Dock = DockStyle.None Then Return
+            Dim list = Bars()
+            Dim collapse = list.Count > 0 AndAlso list.All(Function(b) b.AutoHide)
+            Dim horizontal = Dock = DockStyle.Top OrElse Dock = DockStyle.Bottom
+            Dim extent = If(horizontal, Height, Width)
+            If collapse AndAlso _fullExtent = 0 Then
+                _fullExtent = extent
+                If horizontal Then Height = 22 Else Width = 22
+            ElseIf Not collapse AndAlso _fullExtent > 0 Then
+                If horizontal Then Height = _fullExtent Else Width = _fullExtent
+                _fullExtent = 0
+            End If
+        End Sub
+
         Public Property DocumentDockContainer As DocumentDockContainer
             Get
                 Return _doc
@@ -575,7 +617,7 @@ Namespace DevComponents.DotNetBar
 
         ''' <summary>A side site with bars gets a splitter next to it so the user can resize it.</summary>
         Private Sub AddSplitter()
-            If Parent Is Nothing OrElse Dock = DockStyle.None OrElse Dock = DockStyle.Fill OrElse Not Controls.OfType(Of Bar)().Any() Then Return
+            If Parent Is Nothing OrElse Dock = DockStyle.None OrElse Dock = DockStyle.Fill OrElse Not Controls.OfType(Of Bar)().Any(Function(b) b.IsDockContainer) Then Return
             If _splitter Is Nothing Then
                 _splitter = New Splitter
                 _splitter.Width = 3

@@ -1,84 +1,85 @@
 ' Replacement for the DevComponents DotNetBar library: the DotNetBar.Controls namespace (text, combo and
 ' check boxes, grid, list view, group panel) built on the matching WinForms controls.
 
-Imports DevComponents.DotNetBar
-
 Namespace DevComponents.DotNetBar.Controls
 
-    ''' <summary>Settings of a button shown inside a text box.</summary>
+    ''' <summary>Settings of a button shown at the right end of a text box.</summary>
     Public Class InputButtonSettings
-        Private ReadOnly _button As Button
+        Friend ReadOnly Button As New SmallButton
+        Private ReadOnly _owner As TextBoxX
+        Private _visible As Boolean
 
-        Friend Sub New(button As Button)
-            _button = button
+        Friend Sub New(owner As TextBoxX, text As String)
+            _owner = owner
+            Button.Text = text
+            Button.Visible = False
+            Button.Cursor = Cursors.Default
+            Button.FlatStyle = FlatStyle.Flat
+            Button.FlatAppearance.BorderSize = 0
+            Button.ImageAlign = ContentAlignment.MiddleCenter
+            Button.TabStop = False
+            Button.Padding = Padding.Empty
+            Button.BackColor = SystemColors.Control
+            Button.TextAlign = ContentAlignment.MiddleCenter
         End Sub
 
         Public Property Visible As Boolean
             Get
-                Return _button.Visible
+                Return _visible
             End Get
             Set(value As Boolean)
-                _button.Visible = value
-                If _button.Parent IsNot Nothing Then _button.Parent.PerformLayout()
+                _visible = value
+                _owner.PlaceButtons()
             End Set
         End Property
 
         Public Property Image As Image
             Get
-                Return _button.Image
+                Return Button.Image
             End Get
             Set(value As Image)
-                _button.Image = value
-                If value IsNot Nothing Then _button.Text = ""
+                Button.Image = value
+                If value IsNot Nothing Then Button.Text = ""
             End Set
         End Property
 
         Public Property Text As String
             Get
-                Return _button.Text
+                Return Button.Text
             End Get
             Set(value As String)
-                _button.Text = value
+                Button.Text = value
             End Set
         End Property
 
         Public Property Enabled As Boolean
             Get
-                Return _button.Enabled
+                Return Button.Enabled
             End Get
             Set(value As Boolean)
-                _button.Enabled = value
+                Button.Enabled = value
             End Set
         End Property
     End Class
 
-    ''' <summary>A text box with optional watermark text and up to two buttons at its right edge.</summary>
+    ''' <summary>
+    ''' A text box with optional watermark text and buttons at its right end. The buttons sit on the
+    ''' text box's parent, over the box's right edge, and follow the box.
+    ''' </summary>
     Public Class TextBoxX
         Inherits TextBox
 
-        Private ReadOnly _b1 As New Button
-        Private ReadOnly _b2 As New Button
         Private _watermark As String = ""
+        Private _buttonParent As Control
 
         Public Event ButtonCustomClick As EventHandler
         Public Event ButtonCustom2Click As EventHandler
 
         Public Sub New()
-            For Each b In New Button() {_b1, _b2}
-                b.Visible = False
-                b.Text = "..."
-                b.Cursor = Cursors.Default
-                b.FlatStyle = FlatStyle.Flat
-                b.FlatAppearance.BorderSize = 0
-                b.Width = 20
-                b.Dock = DockStyle.Right
-                b.ImageAlign = ContentAlignment.MiddleCenter
-                Controls.Add(b)
-            Next
-            AddHandler _b1.Click, Sub(s, e) RaiseEvent ButtonCustomClick(Me, e)
-            AddHandler _b2.Click, Sub(s, e) RaiseEvent ButtonCustom2Click(Me, e)
-            ButtonCustom = New InputButtonSettings(_b1)
-            ButtonCustom2 = New InputButtonSettings(_b2)
+            ButtonCustom = New InputButtonSettings(Me, "...")
+            ButtonCustom2 = New InputButtonSettings(Me, "...")
+            AddHandler ButtonCustom.Button.Click, Sub(s, e) RaiseEvent ButtonCustomClick(Me, e)
+            AddHandler ButtonCustom2.Button.Click, Sub(s, e) RaiseEvent ButtonCustom2Click(Me, e)
         End Sub
 
         Public ReadOnly Property ButtonCustom As InputButtonSettings
@@ -99,6 +100,54 @@ Namespace DevComponents.DotNetBar.Controls
                 Invalidate()
             End Set
         End Property
+
+        Protected Overridable Function Buttons() As IEnumerable(Of InputButtonSettings)
+            Return New InputButtonSettings() {ButtonCustom, ButtonCustom2}
+        End Function
+
+        ''' <summary>Puts the shown buttons over the right end of the box, from right to left.</summary>
+        Friend Sub PlaceButtons()
+            Dim list = Buttons().Where(Function(b) b IsNot Nothing).ToList()
+            If _buttonParent IsNot Parent Then
+                For Each b In list
+                    If _buttonParent IsNot Nothing Then _buttonParent.Controls.Remove(b.Button)
+                    If Parent IsNot Nothing Then Parent.Controls.Add(b.Button)
+                Next
+                _buttonParent = Parent
+            End If
+            Dim x = Right - 2
+            For Each b In list
+                Dim show = b.Visible AndAlso Visible AndAlso Parent IsNot Nothing
+                b.Button.Visible = show
+                If Not show Then Continue For
+                Dim h = Math.Max(4, Height - 4)
+                Dim w = Math.Max(h, 20)
+                x -= w
+                b.Button.SetBounds(x, Top + 2, w, h)
+                b.Button.Anchor = Anchor
+                b.Button.BringToFront()
+            Next
+        End Sub
+
+        Protected Overrides Sub OnParentChanged(e As EventArgs)
+            MyBase.OnParentChanged(e)
+            PlaceButtons()
+        End Sub
+
+        Protected Overrides Sub OnLocationChanged(e As EventArgs)
+            MyBase.OnLocationChanged(e)
+            PlaceButtons()
+        End Sub
+
+        Protected Overrides Sub OnSizeChanged(e As EventArgs)
+            MyBase.OnSizeChanged(e)
+            PlaceButtons()
+        End Sub
+
+        Protected Overrides Sub OnVisibleChanged(e As EventArgs)
+            MyBase.OnVisibleChanged(e)
+            PlaceButtons()
+        End Sub
 
         Protected Overrides Sub WndProc(ByRef m As Message)
             MyBase.WndProc(m)
@@ -125,27 +174,22 @@ Namespace DevComponents.DotNetBar.Controls
     Public Class TextBoxDropDown
         Inherits TextBoxX
 
-        Private ReadOnly _drop As New Button
         Private _host As ToolStripDropDown
 
         Public Event ButtonDropDownClick As CancelEventHandler
 
         Public Sub New()
-            _drop.Text = "v"
-            _drop.Width = 18
-            _drop.Dock = DockStyle.Right
-            _drop.FlatStyle = FlatStyle.Flat
-            _drop.FlatAppearance.BorderSize = 0
-            _drop.Cursor = Cursors.Default
-            _drop.Visible = False
-            Controls.Add(_drop)
-            ButtonDropDown = New InputButtonSettings(_drop)
-            AddHandler _drop.Click, Sub(s, e) ShowDropDown()
+            ButtonDropDown = New InputButtonSettings(Me, "v")
+            AddHandler ButtonDropDown.Button.Click, Sub(s, e) ShowDropDown()
         End Sub
 
         Public ReadOnly Property ButtonDropDown As InputButtonSettings
         Public ReadOnly Property BackgroundStyle As New ElementStyle
         Public Property DropDownControl As Control
+
+        Protected Overrides Function Buttons() As IEnumerable(Of InputButtonSettings)
+            Return New InputButtonSettings() {ButtonDropDown, ButtonCustom, ButtonCustom2}
+        End Function
 
         ''' <summary>Shows the drop-down control under the box.</summary>
         Public Sub ShowDropDown()
@@ -176,6 +220,23 @@ Namespace DevComponents.DotNetBar.Controls
         Public Property WatermarkBehavior As eWatermarkBehavior
         Public ReadOnly Property Border As New ElementStyle
         Public Property FocusHighlightEnabled As Boolean
+
+        ''' <summary>An owner-drawn box draws its items' text (and ComboItem images) itself.</summary>
+        Protected Overrides Sub OnDrawItem(e As DrawItemEventArgs)
+            e.DrawBackground()
+            If e.Index >= 0 AndAlso e.Index < Items.Count Then
+                Dim item = Items(e.Index)
+                Dim x = e.Bounds.Left + 2
+                Dim ci = TryCast(item, DevComponents.Editors.ComboItem)
+                If ci IsNot Nothing AndAlso ci.Image IsNot Nothing Then
+                    e.Graphics.DrawImage(ci.Image, x, e.Bounds.Top, e.Bounds.Height, e.Bounds.Height)
+                    x += e.Bounds.Height + 2
+                End If
+                TextRenderer.DrawText(e.Graphics, GetItemText(item), e.Font, New Rectangle(x, e.Bounds.Top, e.Bounds.Right - x, e.Bounds.Height), e.ForeColor, TextFormatFlags.VerticalCenter Or TextFormatFlags.Left Or TextFormatFlags.NoPrefix)
+            End If
+            e.DrawFocusRectangle()
+            MyBase.OnDrawItem(e)
+        End Sub
     End Class
 
     ''' <summary>A check box or radio button.</summary>

@@ -16,6 +16,21 @@ Namespace DevComponents.DotNetBar
         End Function
     End Module
 
+    ''' <summary>A small flat button that draws its image or text centred without padding.</summary>
+    Friend Class SmallButton
+        Inherits Button
+
+        Protected Overrides Sub OnPaint(e As PaintEventArgs)
+            e.Graphics.Clear(If(ClientRectangle.Contains(PointToClient(MousePosition)), SystemColors.ControlLight, BackColor))
+            If Image IsNot Nothing Then
+                Dim sz = Math.Min(Math.Min(Image.Width, Width), Height)
+                e.Graphics.DrawImage(Image, (Width - sz) \ 2, (Height - sz) \ 2, sz, sz)
+            Else
+                TextRenderer.DrawText(e.Graphics, Text, Font, ClientRectangle, If(Enabled, ForeColor, SystemColors.GrayText), TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter Or TextFormatFlags.NoPadding)
+            End If
+        End Sub
+    End Class
+
     ''' <summary>A control that shows items; it rebuilds its strip when its item tree changes.</summary>
     Friend Interface IItemHost
         Sub RebuildItems()
@@ -536,6 +551,7 @@ Namespace DevComponents.DotNetBar
                 If String.IsNullOrEmpty(Tooltip) Then _tool.ToolTipText = Text
             End If
             _tool.TextImageRelation = If(ImagePosition = eImagePosition.Top, TextImageRelation.ImageAboveText, TextImageRelation.ImageBeforeText)
+            _tool.ImageScaling = If(ImagePosition = eImagePosition.Top, ToolStripItemImageScaling.None, ToolStripItemImageScaling.SizeToFit)
             Dim b = TryCast(_tool, ToolStripButton)
             If b IsNot Nothing Then b.Checked = _checked
             Dim m = TryCast(_tool, ToolStripMenuItem)

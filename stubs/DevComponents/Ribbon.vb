@@ -206,7 +206,6 @@ Namespace DevComponents.DotNetBar
                 For Each i In _qat
                     If Not TypeOf i Is QatCustomizeItem AndAlso Not TypeOf i Is Office2007StartButton Then i.Visible = names.Contains(i.Name)
                 Next
-                RaiseEvent AfterQatDialogChangesApplied(Me, EventArgs.Empty)
             End Set
         End Property
 
@@ -335,9 +334,16 @@ Namespace DevComponents.DotNetBar
     ''' </summary>
     Public Class RibbonBarMergeContainer
         Inherits RibbonPanel
+        Implements ISupportInitialize
 
         Private _homeParent As Control
         Private _homeIndex As Integer
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
 
         Public Property RibbonTabText As String = ""
         Public Property MergeIntoRibbonTab As String = ""
@@ -446,7 +452,7 @@ Namespace DevComponents.DotNetBar
             If Dock = DockStyle.Left OrElse Dock = DockStyle.Right Then
                 Dim w = 0
                 For Each t As ToolStripItem In _strip.Items
-                    If t.Available OrElse t.Visible Then w += t.Width + t.Margin.Horizontal
+                    If t.Available Then w += t.GetPreferredSize(Size.Empty).Width + t.Margin.Horizontal
                 Next
                 Width = Math.Max(Math.Max(w + 8, TextRenderer.MeasureText(Text, Font).Width + 10), 40)
             End If

@@ -134,6 +134,7 @@ Namespace DevComponents.DotNetBar
         Private ReadOnly _tabs As TabsCollection
         Private _selected As TabItem
         Private _hot As TabItem
+        Private _pendingIndex As Integer = -1
         Private _rects As New List(Of KeyValuePair(Of TabItem, Rectangle))
 
         Public Event SelectedTabChanged As SelectedTabChangedEventHandler
@@ -186,6 +187,8 @@ Namespace DevComponents.DotNetBar
                 Return If(_selected Is Nothing, -1, _tabs.IndexOf(_selected))
             End Get
             Set(value As Integer)
+                ' An index set before its tab is added (as designer code does) is applied when the tab comes.
+                _pendingIndex = If(value >= _tabs.Count, value, -1)
                 SelectedTab = If(value >= 0 AndAlso value < _tabs.Count, _tabs(value), Nothing)
             End Set
         End Property
@@ -205,6 +208,11 @@ Namespace DevComponents.DotNetBar
         End Sub
 
         Friend Sub OnTabsChanged()
+            If _pendingIndex >= 0 AndAlso _pendingIndex < _tabs.Count Then
+                Dim i = _pendingIndex
+                _pendingIndex = -1
+                SelectedTab = _tabs(i)
+            End If
             If _selected IsNot Nothing AndAlso (Not _tabs.Contains(_selected) OrElse Not _selected.Visible) Then
                 Dim nextTab = _tabs.FirstOrDefault(Function(t) t.Visible)
                 Dim old = _selected
@@ -334,6 +342,7 @@ Namespace DevComponents.DotNetBar
     <ToolboxItem(False)> _
     Public Class TabControl
         Inherits Control
+        Implements ISupportInitialize
 
         Private ReadOnly _strip As New TabStrip
 
@@ -478,6 +487,13 @@ Namespace DevComponents.DotNetBar
         End Property
 
         Public Sub RecalcLayout()
+            ShowSelected()
+        End Sub
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
             ShowSelected()
         End Sub
 

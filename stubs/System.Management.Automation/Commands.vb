@@ -85,6 +85,7 @@ Namespace System.Management.Automation
         Public Property Name() As String = ""
         Public Property Description() As String = ""
         Public Property ModuleBase() As String = ""
+        Public Property Path() As String = ""
         Public Property Version() As Version = New Version(0, 0)
         Public Property PrivateData() As Object
         Public Overrides Function ToString() As String
@@ -172,6 +173,8 @@ Namespace System.Management.Automation
         Friend Sub New()
         End Sub
         Public Property CompletionMatches() As Collection(Of CompletionResult) = New Collection(Of CompletionResult)
+        Public Property ReplacementIndex() As Integer
+        Public Property ReplacementLength() As Integer
     End Class
 
     ''' <summary>One frame of Get-PSCallStack.</summary>

@@ -557,14 +557,15 @@ Namespace ST.Components
         End Sub
 
         ''' <summary>
-        ''' Nothing pops up over the console here, so there is nothing to close.
+        ''' Closes the console menu if it is open.
         ''' </summary>
         Public Sub CancelContext()
             _menu.Close()
         End Sub
 
         ''' <summary>
-        ''' Keys reach the console through its own key events; there is no hook to end.
+        ''' Keys reach the console through its own key events, so there is no keyboard hook; this
+        ''' stops the repaint timer when the program closes.
         ''' </summary>
         Public Sub EndHook()
             Timer1.Enabled = False
@@ -618,6 +619,9 @@ Namespace ST.Components
             CloseButtonVisible = False
         End Sub
 
+        ''' <summary>
+        ''' The form may size freely; the console shows the whole cells that fit.
+        ''' </summary>
         Public Function ProcessSizeMsg(ByVal m As Message) As Message
             Return m
         End Function
