@@ -2133,6 +2133,10 @@ Partial Class PSPlusApp
         Me.BarMainApp.LayoutType = DevComponents.DotNetBar.eLayoutType.DockContainer
         Me.BarMainApp.Name = "BarMainApp"
         Me.BarMainApp.Text = "Documents"
+        'The document tabs go in once everything their change handler touches is in place: adding
+        'them selects the console tab and raises BarMainApp.DockTabChange. The dock sites join the
+        'form only after that, so the handler still reads the console bar as shown.
+        Me.BarMainApp.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.DockContainerItemConsole, Me.DockContainerItemGettingStarted, Me.DockContainerItemWeb})
         '
         'PSPlusApp
         '
@@ -2150,9 +2154,6 @@ Partial Class PSPlusApp
         Me.Controls.Add(Me.RibbonControlPSP)
         Me.Name = "PSPlusApp"
         Me.Text = "PowerShellPlus"
-        'The document tabs go in last, once everything their change handler touches is in place:
-        'adding them selects the console tab and raises BarMainApp.DockTabChange.
-        Me.BarMainApp.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.DockContainerItemConsole, Me.DockContainerItemGettingStarted, Me.DockContainerItemWeb})
         Me.ResumeLayout(False)
         Me.PerformLayout()
 

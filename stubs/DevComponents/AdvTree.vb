@@ -9,12 +9,10 @@ Namespace DevComponents.AdvTree
     Public Enum eNodeExpandVisibility
         Auto
         Visible
-        Hidden
     End Enum
 
     Public Enum eExpandButtonType
         Ellipse
-        Rectangle
         Triangle
     End Enum
 
@@ -24,11 +22,6 @@ Namespace DevComponents.AdvTree
         Keyboard
         Expand
         Collapse
-    End Enum
-
-    Public Enum eGridLines
-        None
-        Full
     End Enum
 
     ''' <summary>One cell of a node; the first cell holds the node's own text.</summary>
@@ -215,9 +208,7 @@ Namespace DevComponents.AdvTree
         End Sub
 
         Public Property Tag As Object
-        Public Property DataKey As Object
         Public Property CheckBoxThreeState As Boolean
-        Public Property Style As ElementStyle
 
         Public ReadOnly Property Nodes As NodeCollection
             Get
@@ -381,10 +372,6 @@ Namespace DevComponents.AdvTree
             Expanded = False
         End Sub
 
-        Public Sub Toggle()
-            Expanded = Not Expanded
-        End Sub
-
         Public Sub ExpandAll()
             Expanded = True
             For Each n In _nodes
@@ -420,18 +407,6 @@ Namespace DevComponents.AdvTree
             Get
                 If _ownerCollection Is Nothing Then Return -1
                 Return _ownerCollection.IndexOf(Me)
-            End Get
-        End Property
-
-        Public ReadOnly Property Level As Integer
-            Get
-                Dim l = 0
-                Dim p = _parent
-                While p IsNot Nothing
-                    l += 1
-                    p = p._parent
-                End While
-                Return l
             End Get
         End Property
 
@@ -472,17 +447,6 @@ Namespace DevComponents.AdvTree
             Get
                 Return TreeNode.Bounds
             End Get
-        End Property
-
-        Public Property IsSelected As Boolean
-            Get
-                Dim t = TreeControl
-                Return t IsNot Nothing AndAlso t.SelectedNode Is Me
-            End Get
-            Set(value As Boolean)
-                Dim t = TreeControl
-                If value AndAlso t IsNot Nothing Then t.SelectedNode = Me
-            End Set
         End Property
 
         Public Sub EnsureVisible()
@@ -597,7 +561,6 @@ Namespace DevComponents.AdvTree
         Public ReadOnly Property OldParentNode As Node
         Public Property NewParentNode As Node
         Public Property InsertPosition As Integer
-        Public Property IsCopy As Boolean
         Public Sub New(action As eTreeAction, node As Node, oldParent As Node, newParent As Node, insertPosition As Integer)
             MyBase.New(action, node)
             OldParentNode = oldParent
@@ -636,19 +599,15 @@ Namespace DevComponents.AdvTree
         Private _hoverNode As Node
 
         Public Event AfterNodeSelect As AdvTreeNodeEventHandler
-        Public Event BeforeNodeSelect As AdvTreeNodeCancelEventHandler
         Public Event BeforeExpand As AdvTreeNodeCancelEventHandler
         Public Event AfterExpand As AdvTreeNodeEventHandler
         Public Event BeforeCollapse As AdvTreeNodeCancelEventHandler
         Public Event AfterCollapse As AdvTreeNodeEventHandler
         Public Event AfterCheck As AdvTreeCellEventHandler
-        Public Event NodeClick As TreeNodeMouseEventHandler
-        Public Event NodeDoubleClick As TreeNodeMouseEventHandler
         Public Event NodeMouseDown As TreeNodeMouseEventHandler
         Public Event NodeMouseUp As TreeNodeMouseEventHandler
         Public Event NodeMouseHover As TreeNodeMouseEventHandler
         Public Event BeforeNodeDrop As TreeDragDropEventHandler
-        Public Event AfterNodeDrop As TreeDragDropEventHandler
         Public Event NodeDragFeedback As TreeDragFeedbackEventHandler
 
         Public Sub New()
@@ -661,11 +620,6 @@ Namespace DevComponents.AdvTree
             View.ImageList = _images
             Controls.Add(View)
             AddHandler View.AfterSelect, Sub(s, e) RaiseEvent AfterNodeSelect(Me, New AdvTreeNodeEventArgs(ActionOf(e.Action), NodeOf(e.Node)))
-            AddHandler View.BeforeSelect, Sub(s, e)
-                                              Dim a As New AdvTreeNodeCancelEventArgs(ActionOf(e.Action), NodeOf(e.Node))
-                                              RaiseEvent BeforeNodeSelect(Me, a)
-                                              e.Cancel = a.Cancel
-                                          End Sub
             AddHandler View.BeforeExpand, Sub(s, e)
                                               Dim n = NodeOf(e.Node)
                                               Dim a As New AdvTreeNodeCancelEventArgs(eTreeAction.Expand, n)
@@ -684,8 +638,6 @@ Namespace DevComponents.AdvTree
                                             Dim n = NodeOf(e.Node)
                                             If n IsNot Nothing Then RaiseEvent AfterCheck(Me, New AdvTreeCellEventArgs(ActionOf(e.Action), n.Cells(0)))
                                         End Sub
-            AddHandler View.NodeMouseClick, Sub(s, e) RaiseEvent NodeClick(Me, NodeArgs(NodeOf(e.Node), e))
-            AddHandler View.NodeMouseDoubleClick, Sub(s, e) RaiseEvent NodeDoubleClick(Me, NodeArgs(NodeOf(e.Node), e))
             AddHandler View.NodeMouseHover, Sub(s, e)
                                                 Dim p = View.PointToClient(MousePosition)
                                                 RaiseEvent NodeMouseHover(Me, New TreeNodeMouseEventArgs(NodeOf(e.Node), MouseButtons.None, 0, 0, p.X, p.Y))
@@ -939,7 +891,6 @@ Namespace DevComponents.AdvTree
             Dim into = If(a.NewParentNode Is Nothing, _nodes, a.NewParentNode.Nodes)
             into.Insert(Math.Min(Math.Max(0, a.InsertPosition), into.Count), drag)
             SelectedNode = drag
-            RaiseEvent AfterNodeDrop(Me, a)
         End Sub
     End Class
 

@@ -101,6 +101,12 @@ Namespace DevComponents.DotNetBar
 
         Private ReadOnly _items As SubItemsCollection
         Private ReadOnly _strip As New ToolStrip
+
+        ''' <summary>The strip shows its items in the control's font.</summary>
+        Protected Overrides Sub OnFontChanged(e As EventArgs)
+            MyBase.OnFontChanged(e)
+            _strip.Font = Font
+        End Sub
         Private _tabs As TabStrip
         Private _syncingTabs As Boolean
         Private ReadOnly _caption As New Panel
@@ -120,8 +126,10 @@ Namespace DevComponents.DotNetBar
         Public Event BarClosing As BarClosingEventHandler
 
         Public Sub New()
+            SetStyle(ControlStyles.SupportsTransparentBackColor, True)
             _items = New SubItemsCollection(Me)
             _strip.GripStyle = ToolStripGripStyle.Hidden
+            _strip.Font = Font
             _strip.Dock = DockStyle.None
             _strip.CanOverflow = True
             _captionText.AutoSize = False
@@ -171,7 +179,6 @@ Namespace DevComponents.DotNetBar
         Public Property RoundCorners As Boolean
         Public Property AntiAlias As Boolean
         Public Property CanHide As Boolean
-        Public Property CloseSingleTab As Boolean
         Public Property HideFloatingInactive As Boolean
         Public Property DockSide As eDockSide
         Public Property BarState As eBarState
@@ -338,7 +345,7 @@ Namespace DevComponents.DotNetBar
             If s IsNot Nothing Then s.UpdateSiteVisibility()
         End Sub
 
-        Public Sub RebuildItems() Implements IItemHost.RebuildItems
+        Friend Sub RebuildItems() Implements IItemHost.RebuildItems
             If _rebuilding Then
                 _rebuildAgain = True
                 Return
@@ -474,7 +481,6 @@ Namespace DevComponents.DotNetBar
 
     ''' <summary>Layout description of a dock site: how its bars are arranged.</summary>
     Public Class DocumentBaseContainer
-        Public Property LayoutBounds As Rectangle
     End Class
 
     Public Class DocumentBarContainer
@@ -535,6 +541,7 @@ Namespace DevComponents.DotNetBar
         Private _splitter As Splitter
 
         Public Sub New()
+            SetStyle(ControlStyles.SupportsTransparentBackColor, True)
         End Sub
 
         Friend Property Manager As DotNetBarManager
@@ -660,7 +667,7 @@ Namespace DevComponents.DotNetBar
     Public Class DotNetBarManager
         Inherits Component
 
-        Private _left, _right, _top, _bottom, _fill As DockSite
+        Private _left, _right, _top, _bottom As DockSite
 
         Public Event DockTabClosing As DockTabClosingEventHandler
         Public Event DockTabClosed As DockTabClosingEventHandler
@@ -749,22 +756,13 @@ Namespace DevComponents.DotNetBar
             End Set
         End Property
 
-        Public Property FillDockSite As DockSite
-            Get
-                Return _fill
-            End Get
-            Set(value As DockSite)
-                _fill = Own(value)
-            End Set
-        End Property
-
         Private Function Own(site As DockSite) As DockSite
             If site IsNot Nothing Then site.Manager = Me
             Return site
         End Function
 
         Private Function Sites() As DockSite()
-            Return New DockSite() {_left, _right, _top, _bottom, _fill, ToolbarTopDockSite, ToolbarBottomDockSite, ToolbarLeftDockSite, ToolbarRightDockSite}
+            Return New DockSite() {_left, _right, _top, _bottom, ToolbarTopDockSite, ToolbarBottomDockSite, ToolbarLeftDockSite, ToolbarRightDockSite}
         End Function
 
         ''' <summary>All bars in the manager's dock sites.</summary>

@@ -9,7 +9,6 @@ Namespace DevComponents.DotNetBar
         VS2005
         Office2007
         Office2010
-        Windows7
         Metro
         StyleManagerControlled
     End Enum
@@ -23,25 +22,17 @@ Namespace DevComponents.DotNetBar
         Office2010Blue
         Office2010Black
         Windows7Blue
-        VisualStudio2010Blue
-        Metro
     End Enum
 
     Public Enum eCornerType
         Inherit
         Square
         Rounded
-        Diagonal
     End Enum
 
     Public Enum eBorderType
         None
         SingleLine
-        DoubleLine
-        Sunken
-        Raised
-        Etched
-        Bump
         RaisedInner
     End Enum
 
@@ -58,18 +49,11 @@ Namespace DevComponents.DotNetBar
     Public Enum eStyleBorderType
         None
         Solid
-        Dash
-        Dot
-        DashDot
-        DashDotDot
-        [Double]
-        Etched
     End Enum
 
     Public Enum eStyleTextAlignment
         Near
         Center
-        Far
     End Enum
 
     Public Enum eOrientation
@@ -91,9 +75,7 @@ Namespace DevComponents.DotNetBar
 
     Public Enum eButtonColor
         None
-        Blue
         BlueWithBackground
-        Orange
         OrangeWithBackground
         Office2007WithBackground
         BlueOrb
@@ -104,32 +86,26 @@ Namespace DevComponents.DotNetBar
         Left
         Right
         Top
-        Bottom
     End Enum
 
     Public Enum eHotTrackingStyle
         [Default]
-        None
         Image
-        Color
     End Enum
 
     Public Enum eItemAlignment
         Near
-        Center
         Far
     End Enum
 
     Public Enum eVerticalItemsAlignment
         Top
         Middle
-        Bottom
         Near = Top
     End Enum
 
     Public Enum eMenuVisibility
         VisibleAlways
-        VisibleIfRecentlyUsed
     End Enum
 
     Public Enum eCheckBoxStyle
@@ -139,7 +115,6 @@ Namespace DevComponents.DotNetBar
 
     Public Enum eLayoutType
         Toolbar
-        TaskList
         DockContainer
     End Enum
 
@@ -152,23 +127,17 @@ Namespace DevComponents.DotNetBar
 
     Public Enum eDockSide
         None
-        Left
-        Right
         Top
-        Bottom
-        Document
     End Enum
 
     Public Enum eBarState
         Docked
         Floating
-        Popup
         AutoHide
     End Enum
 
     Public Enum eBackgroundImagePosition
         Stretch
-        Center
         Tile
     End Enum
 
@@ -180,15 +149,12 @@ Namespace DevComponents.DotNetBar
     Public Enum eTabLayoutType
         FitContainer
         FixedWithNavigationBox
-        MultiLine
         MultiLineWithNavigationBox
     End Enum
 
     Public Enum eTabStripAlignment
         Top
         Bottom
-        Left
-        Right
     End Enum
 
     Public Enum eTabStripStyle

@@ -176,8 +176,6 @@ Namespace DevComponents.DotNetBar.Controls
 
         Private _host As ToolStripDropDown
 
-        Public Event ButtonDropDownClick As CancelEventHandler
-
         Public Sub New()
             ButtonDropDown = New InputButtonSettings(Me, "v")
             AddHandler ButtonDropDown.Button.Click, Sub(s, e) ShowDropDown()
@@ -193,9 +191,7 @@ Namespace DevComponents.DotNetBar.Controls
 
         ''' <summary>Shows the drop-down control under the box.</summary>
         Public Sub ShowDropDown()
-            Dim e As New CancelEventArgs
-            RaiseEvent ButtonDropDownClick(Me, e)
-            If e.Cancel OrElse DropDownControl Is Nothing Then Return
+            If DropDownControl Is Nothing Then Return
             If _host Is Nothing Then
                 _host = New ToolStripDropDown
                 _host.Items.Add(Keep(New ToolStripControlHost(DropDownControl)))
@@ -203,10 +199,7 @@ Namespace DevComponents.DotNetBar.Controls
             _host.Show(Me, New Point(0, Height))
         End Sub
 
-        Public Sub CloseDropDown()
-            If _host IsNot Nothing Then _host.Close()
-        End Sub
-    End Class
+   End Class
 
     ''' <summary>A combo box with a watermark; its items may be ComboItems.</summary>
     Public Class ComboBoxEx
@@ -219,20 +212,13 @@ Namespace DevComponents.DotNetBar.Controls
         Public Property WatermarkText As String = ""
         Public Property WatermarkBehavior As eWatermarkBehavior
         Public ReadOnly Property Border As New ElementStyle
-        Public Property FocusHighlightEnabled As Boolean
 
-        ''' <summary>An owner-drawn box draws its items' text (and ComboItem images) itself.</summary>
+        ''' <summary>An owner-drawn box draws its items' text itself.</summary>
         Protected Overrides Sub OnDrawItem(e As DrawItemEventArgs)
             e.DrawBackground()
             If e.Index >= 0 AndAlso e.Index < Items.Count Then
-                Dim item = Items(e.Index)
-                Dim x = e.Bounds.Left + 2
-                Dim ci = TryCast(item, DevComponents.Editors.ComboItem)
-                If ci IsNot Nothing AndAlso ci.Image IsNot Nothing Then
-                    e.Graphics.DrawImage(ci.Image, x, e.Bounds.Top, e.Bounds.Height, e.Bounds.Height)
-                    x += e.Bounds.Height + 2
-                End If
-                TextRenderer.DrawText(e.Graphics, GetItemText(item), e.Font, New Rectangle(x, e.Bounds.Top, e.Bounds.Right - x, e.Bounds.Height), e.ForeColor, TextFormatFlags.VerticalCenter Or TextFormatFlags.Left Or TextFormatFlags.NoPrefix)
+                Dim r = New Rectangle(e.Bounds.Left + 2, e.Bounds.Top, e.Bounds.Width - 2, e.Bounds.Height)
+                TextRenderer.DrawText(e.Graphics, GetItemText(Items(e.Index)), e.Font, r, e.ForeColor, TextFormatFlags.VerticalCenter Or TextFormatFlags.Left Or TextFormatFlags.NoPrefix)
             End If
             e.DrawFocusRectangle()
             MyBase.OnDrawItem(e)
@@ -290,9 +276,6 @@ Namespace DevComponents.DotNetBar.Controls
         Public Sub New()
         End Sub
 
-        Public Property SelectAllSignVisible As Boolean
-        Public Property PaintEnhancedSelection As Boolean
-        Public Property HighlightSelectedColumnHeaders As Boolean
     End Class
 
     Public Class ListViewEx
@@ -302,7 +285,6 @@ Namespace DevComponents.DotNetBar.Controls
         End Sub
 
         Public ReadOnly Property Border As New ElementStyle
-        Public Property DisabledBackColor As Color
     End Class
 
     ''' <summary>A panel with a caption (its Text) drawn at the top.</summary>
@@ -315,7 +297,6 @@ Namespace DevComponents.DotNetBar.Controls
 
         Public Property CanvasColor As Color
         Public Property ColorSchemeStyle As eDotNetBarStyle
-        Public Property DrawTitleBox As Boolean
         Public ReadOnly Property Style As New ElementStyle
         Public ReadOnly Property StyleMouseDown As New ElementStyle
         Public ReadOnly Property StyleMouseOver As New ElementStyle

@@ -15,12 +15,6 @@ Namespace DevComponents.Editors
 
         Public Property Text As String = ""
         Public Property Tag As Object
-        Public Property Value As Object
-        Public Property Image As Image
-        Public Property ImageIndex As Integer = -1
-        Public Property ForeColor As Color = Color.Empty
-        Public Property TextAlignment As StringAlignment
-        Public Property TextLineAlignment As StringAlignment
 
         Public Overrides Function ToString() As String
             Return Text

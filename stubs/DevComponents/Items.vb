@@ -188,8 +188,6 @@ Namespace DevComponents.DotNetBar
         Public Property Tag As Object
         Public Property Category As String = ""
         Public Property Description As String = ""
-        Public Property GlobalItem As Boolean
-        Public Property GlobalName As String = ""
         Public Property CanCustomize As Boolean = True
         Public Property Style As eDotNetBarStyle
         Public Property ItemAlignment As eItemAlignment
@@ -302,7 +300,7 @@ Namespace DevComponents.DotNetBar
         End Sub
 
         ''' <summary>Runs the item's action as if the user clicked it.</summary>
-        Public Sub RaiseClick()
+        Friend Sub RaiseClick()
             OnClick()
         End Sub
 
@@ -630,8 +628,6 @@ Namespace DevComponents.DotNetBar
         Private _checked As Boolean
         Private _box As CheckBox
 
-        Public Event CheckedChanged As CheckBoxChangeEventHandler
-
         Public Sub New()
         End Sub
 
@@ -663,7 +659,6 @@ Namespace DevComponents.DotNetBar
                     End If
                 End If
                 UpdateTool()
-                RaiseEvent CheckedChanged(Me, New CheckBoxChangeEventArgs(Nothing, False))
             End Set
         End Property
 
@@ -698,17 +693,6 @@ Namespace DevComponents.DotNetBar
             End If
         End Sub
     End Class
-
-    Public Class CheckBoxChangeEventArgs
-        Inherits EventArgs
-        Public ReadOnly Property EventSource As Object
-        Public ReadOnly Property Cancel As Boolean
-        Public Sub New(source As Object, cancel As Boolean)
-            EventSource = source
-            Me.Cancel = cancel
-        End Sub
-    End Class
-    Public Delegate Sub CheckBoxChangeEventHandler(sender As Object, e As CheckBoxChangeEventArgs)
 
     ''' <summary>A text label item.</summary>
     Public Class LabelItem
@@ -854,7 +838,6 @@ Namespace DevComponents.DotNetBar
         Public Property WatermarkColor As Color
         Public Property WatermarkFont As Font
         Public Property WatermarkText As String = ""
-        Public Property Caption As String = ""
 
         ''' <summary>The text box control of the item.</summary>
         Public ReadOnly Property TextBox As TextBox
@@ -944,13 +927,6 @@ Namespace DevComponents.DotNetBar
         Public ReadOnly Property Items As ComboBox.ObjectCollection
             Get
                 Return _combo.Items
-            End Get
-        End Property
-
-        ''' <summary>The combo box control of the item.</summary>
-        Public ReadOnly Property ComboBoxEx As ComboBox
-            Get
-                Return _combo.ComboBox
             End Get
         End Property
 
@@ -1050,15 +1026,6 @@ Namespace DevComponents.DotNetBar
         End Sub
 
         Public Property LabelVisible As Boolean = True
-
-        Public Property Minimum As Integer
-            Get
-                Return _bar.Minimum
-            End Get
-            Set(value As Integer)
-                _bar.Minimum = value
-            End Set
-        End Property
 
         Public Property Maximum As Integer
             Get

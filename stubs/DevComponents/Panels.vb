@@ -24,11 +24,6 @@ Namespace DevComponents.DotNetBar
         Public ReadOnly Property BackgroundStyle As New ElementStyle
         Public Property TextLineAlignment As StringAlignment = StringAlignment.Center
         Public Property WordWrap As Boolean
-        Public Property SingleLineColor As Color
-        Public Property PaddingLeft As Integer
-        Public Property PaddingRight As Integer
-        Public Property PaddingTop As Integer
-        Public Property PaddingBottom As Integer
 
         Public Property TextAlignment As StringAlignment
             Get
@@ -274,7 +269,6 @@ Namespace DevComponents.DotNetBar
         Private _expanded As Boolean = True
         Private _fullHeight As Integer
 
-        Public Event ExpandedChanged As EventHandler
 
         Public Sub New()
             _title.Dock = DockStyle.Top
@@ -291,13 +285,10 @@ Namespace DevComponents.DotNetBar
         Public Property CanvasColor As Color
         Public Property ColorSchemeStyle As eDotNetBarStyle
         Public Property ExpandButtonVisible As Boolean = True
-        Public Property ExpandOnTitleClick As Boolean
         Public ReadOnly Property Style As New ItemStyle
         Public ReadOnly Property StyleMouseDown As New ItemStyle
         Public ReadOnly Property StyleMouseOver As New ItemStyle
         Public ReadOnly Property TitleStyle As New ItemStyle
-        Public ReadOnly Property TitleStyleMouseDown As New ItemStyle
-        Public ReadOnly Property TitleStyleMouseOver As New ItemStyle
 
         Public Property TitleText As String
             Get
@@ -330,7 +321,6 @@ Namespace DevComponents.DotNetBar
                     _fullHeight = Height
                     Height = _title.Height
                 End If
-                RaiseEvent ExpandedChanged(Me, EventArgs.Empty)
             End Set
         End Property
 
@@ -406,9 +396,17 @@ Namespace DevComponents.DotNetBar
         Private ReadOnly _items As SubItemsCollection
         Private ReadOnly _strip As New ToolStrip
 
+        ''' <summary>The strip shows its items in the control's font.</summary>
+        Protected Overrides Sub OnFontChanged(e As EventArgs)
+            MyBase.OnFontChanged(e)
+            _strip.Font = Font
+        End Sub
+
         Public Sub New()
+            SetStyle(ControlStyles.SupportsTransparentBackColor, True)
             _items = New SubItemsCollection(Me)
             _strip.GripStyle = ToolStripGripStyle.Hidden
+            _strip.Font = Font
             _strip.Dock = DockStyle.Fill
             _strip.LayoutStyle = ToolStripLayoutStyle.VerticalStackWithOverflow
             AddHandler _strip.MouseClick, Sub(s, e) OnMouseClick(e)
@@ -462,7 +460,7 @@ Namespace DevComponents.DotNetBar
             RebuildItems()
         End Sub
 
-        Public Sub RebuildItems() Implements IItemHost.RebuildItems
+        Friend Sub RebuildItems() Implements IItemHost.RebuildItems
             _strip.Items.Clear()
             For Each t In BaseItem.BuildToolItems(_items, False)
                 _strip.Items.Add(t)
@@ -487,11 +485,19 @@ Namespace DevComponents.DotNetBar
 
         Private ReadOnly _container As New NavigationBarContainer
         Private ReadOnly _strip As New ToolStrip
+
+        ''' <summary>The strip shows its items in the control's font.</summary>
+        Protected Overrides Sub OnFontChanged(e As EventArgs)
+            MyBase.OnFontChanged(e)
+            _strip.Font = Font
+        End Sub
         Friend Owner As NavigationPane
 
         Public Sub New()
+            SetStyle(ControlStyles.SupportsTransparentBackColor, True)
             _container._host = Me
             _strip.GripStyle = ToolStripGripStyle.Hidden
+            _strip.Font = Font
             _strip.Dock = DockStyle.Fill
             _strip.LayoutStyle = ToolStripLayoutStyle.VerticalStackWithOverflow
             Controls.Add(_strip)
@@ -505,7 +511,7 @@ Namespace DevComponents.DotNetBar
             End Get
         End Property
 
-        Public Sub RebuildItems() Implements IItemHost.RebuildItems
+        Friend Sub RebuildItems() Implements IItemHost.RebuildItems
             _strip.Items.Clear()
             For Each t In BaseItem.BuildToolItems(_container.SubItems, False)
                 t.ImageAlign = ContentAlignment.MiddleLeft
@@ -541,6 +547,7 @@ Namespace DevComponents.DotNetBar
         Public Event PanelChanging As PanelChangingEventHandler
 
         Public Sub New()
+            SetStyle(ControlStyles.SupportsTransparentBackColor, True)
             _bar.Owner = Me
             _bar.Dock = DockStyle.Bottom
             _title.Dock = DockStyle.Top
@@ -703,13 +710,10 @@ Namespace DevComponents.DotNetBar
         Inherits Panel
 
         Public Event NextButtonClick As CancelEventHandler
-        Public Event BackButtonClick As CancelEventHandler
         Public Event FinishButtonClick As CancelEventHandler
         Public Event CancelButtonClick As CancelEventHandler
-        Public Event AfterPageDisplayed As EventHandler
 
         Private _next As eWizardButtonState
-        Private _back As eWizardButtonState
         Private _finish As eWizardButtonState
         Private _nextVisible As eWizardButtonState
 
@@ -731,16 +735,6 @@ Namespace DevComponents.DotNetBar
             End Get
             Set(value As eWizardButtonState)
                 _next = value
-                Changed()
-            End Set
-        End Property
-
-        Public Property BackButtonEnabled As eWizardButtonState
-            Get
-                Return _back
-            End Get
-            Set(value As eWizardButtonState)
-                _back = value
                 Changed()
             End Set
         End Property
@@ -774,10 +768,6 @@ Namespace DevComponents.DotNetBar
             RaiseEvent NextButtonClick(Me, e)
         End Sub
 
-        Friend Sub OnBack(e As CancelEventArgs)
-            RaiseEvent BackButtonClick(Me, e)
-        End Sub
-
         Friend Sub OnFinish(e As CancelEventArgs)
             RaiseEvent FinishButtonClick(Me, e)
         End Sub
@@ -786,10 +776,7 @@ Namespace DevComponents.DotNetBar
             RaiseEvent CancelButtonClick(Me, e)
         End Sub
 
-        Friend Sub OnShown()
-            RaiseEvent AfterPageDisplayed(Me, EventArgs.Empty)
-        End Sub
-    End Class
+   End Class
 
     Public Class WizardPageCollection
         Inherits System.Collections.ObjectModel.Collection(Of WizardPage)
@@ -842,11 +829,10 @@ Namespace DevComponents.DotNetBar
         Public Event CancelButtonClick As CancelEventHandler
         Public Event BackButtonClick As CancelEventHandler
         Public Event NextButtonClick As CancelEventHandler
-        Public Event HelpButtonClick As CancelEventHandler
         Public Event WizardPageChanging As WizardCancelPageChangeEventHandler
-        Public Event WizardPageChanged As EventHandler
 
         Public Sub New()
+            SetStyle(ControlStyles.SupportsTransparentBackColor, True)
             _pages = New WizardPageCollection(Me)
             _header.BackColor = Color.White
             _caption.Font = New Font(Font, FontStyle.Bold)
@@ -865,7 +851,6 @@ Namespace DevComponents.DotNetBar
             AddHandler _nextButton.Click, Sub(s, e) GoNext()
             AddHandler _finishButton.Click, Sub(s, e) Finish()
             AddHandler _cancelButton.Click, Sub(s, e) CancelWizard()
-            AddHandler _helpButton.Click, Sub(s, e) RaiseEvent HelpButtonClick(Me, New CancelEventArgs)
             Controls.Add(_header)
             Controls.Add(_footer)
         End Sub
@@ -925,34 +910,7 @@ Namespace DevComponents.DotNetBar
             End Set
         End Property
 
-        Public Property NextButtonText As String
-            Get
-                Return _nextButton.Text
-            End Get
-            Set(value As String)
-                _nextButton.Text = value
-            End Set
-        End Property
-
-        Public Property BackButtonText As String
-            Get
-                Return _backButton.Text
-            End Get
-            Set(value As String)
-                _backButton.Text = value
-            End Set
-        End Property
-
-        Public Property FinishButtonText As String
-            Get
-                Return _finishButton.Text
-            End Get
-            Set(value As String)
-                _finishButton.Text = value
-            End Set
-        End Property
-
-        Public Property SelectedPage As WizardPage
+        Private Property SelectedPage As WizardPage
             Get
                 Return _selected
             End Get
@@ -963,27 +921,8 @@ Namespace DevComponents.DotNetBar
                 If e.Cancel OrElse e.NewPage Is Nothing Then Return
                 _selected = e.NewPage
                 ShowPage()
-                RaiseEvent WizardPageChanged(Me, EventArgs.Empty)
-                _selected.OnShown()
             End Set
         End Property
-
-        Public Property SelectedPageIndex As Integer
-            Get
-                Return _pages.IndexOf(_selected)
-            End Get
-            Set(value As Integer)
-                If value >= 0 AndAlso value < _pages.Count Then SelectedPage = _pages(value)
-            End Set
-        End Property
-
-        Public Sub NavigateNext()
-            GoNext()
-        End Sub
-
-        Public Sub NavigateBack()
-            GoBack()
-        End Sub
 
         Private Sub GoNext()
             If _selected Is Nothing Then Return
@@ -997,10 +936,6 @@ Namespace DevComponents.DotNetBar
 
         Private Sub GoBack()
             If _selected Is Nothing Then Return
-            Dim e As New CancelEventArgs
-            _selected.OnBack(e)
-            If Not e.Cancel Then RaiseEvent BackButtonClick(Me, e)
-            If e.Cancel Then Return
             Dim i = _pages.IndexOf(_selected)
             If i > 0 Then SelectedPage = _pages(i - 1)
         End Sub
@@ -1047,7 +982,7 @@ Namespace DevComponents.DotNetBar
             If _selected Is Nothing Then Return
             Dim i = _pages.IndexOf(_selected)
             Dim last = i = _pages.Count - 1
-            _backButton.Enabled = State(_selected.BackButtonEnabled, i > 0)
+            _backButton.Enabled = i > 0
             _nextButton.Enabled = State(_selected.NextButtonEnabled, Not last)
             _nextButton.Visible = State(_selected.NextButtonVisible, True)
             _finishButton.Enabled = State(_selected.FinishButtonEnabled, last)
@@ -1056,7 +991,6 @@ Namespace DevComponents.DotNetBar
         Protected Overrides Sub OnHandleCreated(e As EventArgs)
             MyBase.OnHandleCreated(e)
             ShowPage()
-            If _selected IsNot Nothing Then _selected.OnShown()
         End Sub
 
         Protected Overrides Sub OnLayout(e As LayoutEventArgs)
@@ -1131,11 +1065,8 @@ Namespace DevComponents.DotNetBar
         End Sub
 
         Public Property LicenseKey As String = ""
-        Public Property DefaultFont As Font
-        Public Property MinimumTooltipSize As Size
-        Public Property DefaultTooltipSettings As SuperTooltipInfo
 
-        Public Function GetSuperTooltip(source As Object) As SuperTooltipInfo
+        Private Function GetSuperTooltip(source As Object) As SuperTooltipInfo
             Dim info As SuperTooltipInfo = Nothing
             _infos.TryGetValue(source, info)
             Return info
@@ -1241,9 +1172,6 @@ Namespace DevComponents.DotNetBar
         Private Sub New()
         End Sub
 
-        Public Shared Property UseSystemLocalizedString As Boolean
-        Public Shared Property EnableGlass As Boolean
-        Public Shared Property AntiAlias As Boolean
 
         Public Shared Function Show(text As String) As DialogResult
             Return MessageBox.Show(text)
@@ -1304,9 +1232,6 @@ Namespace DevComponents.DotNetBar.Validator
     Public Enum eHighlightColor
         None
         Red
-        Blue
-        Green
-        Orange
     End Enum
 
     ''' <summary>Checks a control's text against a regular expression.</summary>
@@ -1316,17 +1241,9 @@ Namespace DevComponents.DotNetBar.Validator
         Public Sub New()
         End Sub
 
-        Public Property ValidationExpression As String = ""
         Public Property ErrorMessage As String = ""
         Public Property HighlightColor As eHighlightColor
-        Public Property EmptyValueIsValid As Boolean
 
-        ''' <summary>True when the text matches the expression.</summary>
-        Public Function Validate(input As Control) As Boolean
-            Dim t = If(input Is Nothing, "", input.Text)
-            If t = "" AndAlso EmptyValueIsValid Then Return True
-            Return Regex.IsMatch(t, ValidationExpression)
-        End Function
     End Class
 
 End Namespace

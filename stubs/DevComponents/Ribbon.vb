@@ -80,8 +80,6 @@ Namespace DevComponents.DotNetBar
         Public Sub New()
         End Sub
 
-        Public Property ColorTable As eRibbonTabColor
-
         Public Property Panel As RibbonPanel
             Get
                 Return _panel
@@ -140,14 +138,6 @@ Namespace DevComponents.DotNetBar
         End Sub
     End Class
 
-    Public Enum eRibbonTabColor
-        [Default]
-        Blue
-        Orange
-        Green
-        Magenta
-    End Enum
-
     ''' <summary>The ribbon: a header row (application button, quick access items, tabs) and the selected tab's panel.</summary>
     <ToolboxItem(False)> _
     Public Class RibbonControl
@@ -157,18 +147,24 @@ Namespace DevComponents.DotNetBar
         Private ReadOnly _items As SubItemsCollection
         Private ReadOnly _qat As SubItemsCollection
         Private ReadOnly _header As New ToolStrip
+
+        ''' <summary>The strip shows its items in the control's font.</summary>
+        Protected Overrides Sub OnFontChanged(e As EventArgs)
+            MyBase.OnFontChanged(e)
+            _header.Font = Font
+        End Sub
         Private _selected As RibbonTabItem
         Private _expanded As Boolean = True
         Private _expandedHeight As Integer
 
         Public Event AfterQatDialogChangesApplied As EventHandler
-        Public Event SelectedRibbonTabChanged As EventHandler
-        Public Event ExpandedChanged As EventHandler
 
         Public Sub New()
+            SetStyle(ControlStyles.SupportsTransparentBackColor, True)
             _items = New SubItemsCollection(Me)
             _qat = New SubItemsCollection(Me)
             _header.GripStyle = ToolStripGripStyle.Hidden
+            _header.Font = Font
             _header.Dock = DockStyle.None
             AddHandler _header.MouseDoubleClick, Sub(s, e) Expanded = Not Expanded
             Controls.Add(_header)
@@ -187,13 +183,8 @@ Namespace DevComponents.DotNetBar
         End Property
 
         Public Property Style As eDotNetBarStyle
-        Public Property CaptionVisible As Boolean
-        Public Property KeyTipsFont As Font
         Public Property LicenseKey As String = ""
         Public Property CanCustomize As Boolean = True
-        Public Property MdiSystemItemVisible As Boolean
-        Public Property TabGroupHeight As Integer
-        Public Property CaptionFont As Font
 
         ''' <summary>Names of the quick access items, separated by commas; setting it shows only those.</summary>
         Public Property QatLayout As String
@@ -223,7 +214,6 @@ Namespace DevComponents.DotNetBar
                     Height = _header.PreferredSize.Height + 2
                 End If
                 PerformLayout()
-                RaiseEvent ExpandedChanged(Me, EventArgs.Empty)
             End Set
         End Property
 
@@ -237,7 +227,6 @@ Namespace DevComponents.DotNetBar
                 _selected = value
                 If value IsNot Nothing Then value.SetChecked(True)
                 ShowSelectedPanel()
-                RaiseEvent SelectedRibbonTabChanged(Me, EventArgs.Empty)
             End Set
         End Property
 
@@ -256,7 +245,7 @@ Namespace DevComponents.DotNetBar
             RebuildItems()
         End Sub
 
-        Public Sub RebuildItems() Implements IItemHost.RebuildItems
+        Friend Sub RebuildItems() Implements IItemHost.RebuildItems
             _header.Items.Clear()
             Dim tabs As New List(Of BaseItem)
             Dim others As New List(Of BaseItem)
@@ -346,7 +335,6 @@ Namespace DevComponents.DotNetBar
         End Sub
 
         Public Property RibbonTabText As String = ""
-        Public Property MergeIntoRibbonTab As String = ""
 
         ''' <summary>Adds a tab named RibbonTabText to the ribbon and shows this panel as its panel.</summary>
         Public Sub MergeRibbonBars(ribbon As RibbonControl)
@@ -391,14 +379,21 @@ Namespace DevComponents.DotNetBar
 
         Private ReadOnly _items As SubItemsCollection
         Private ReadOnly _strip As New ToolStrip
+
+        ''' <summary>The strip shows its items in the control's font.</summary>
+        Protected Overrides Sub OnFontChanged(e As EventArgs)
+            MyBase.OnFontChanged(e)
+            _strip.Font = Font
+        End Sub
         Private ReadOnly _title As New Label
 
         Public Event DialogLauncherMouseDown As MouseEventHandler
-        Public Event LaunchDialog As EventHandler
 
         Public Sub New()
+            SetStyle(ControlStyles.SupportsTransparentBackColor, True)
             _items = New SubItemsCollection(Me)
             _strip.GripStyle = ToolStripGripStyle.Hidden
+            _strip.Font = Font
             _strip.Dock = DockStyle.None
             _strip.AutoSize = False
             _strip.LayoutStyle = ToolStripLayoutStyle.HorizontalStackWithOverflow
@@ -421,7 +416,6 @@ Namespace DevComponents.DotNetBar
         Public Property LicenseKey As String = ""
         Public Property ResizeOrderIndex As Integer
         Public Property Style As eDotNetBarStyle
-        Public Property DialogLauncherVisible As Boolean
         Public ReadOnly Property BackgroundStyle As New ElementStyle
         Public ReadOnly Property BackgroundMouseOverStyle As New ElementStyle
         Public ReadOnly Property TitleStyle As New ElementStyle
@@ -436,7 +430,7 @@ Namespace DevComponents.DotNetBar
             RebuildItems()
         End Sub
 
-        Public Sub RebuildItems() Implements IItemHost.RebuildItems
+        Friend Sub RebuildItems() Implements IItemHost.RebuildItems
             _strip.Items.Clear()
             For Each i In _items
                 If i.BeginGroup AndAlso _strip.Items.Count > 0 Then _strip.Items.Add(New ToolStripSeparator)
@@ -463,6 +457,7 @@ Namespace DevComponents.DotNetBar
         Private Function ContainerStrip(c As ItemContainer) As ToolStripItem
             Dim ts As New ToolStrip
             ts.GripStyle = ToolStripGripStyle.Hidden
+            ts.Font = Font
             ts.Dock = DockStyle.None
             ts.BackColor = SystemColors.Control
             ts.RenderMode = ToolStripRenderMode.System

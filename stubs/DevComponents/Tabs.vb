@@ -142,6 +142,7 @@ Namespace DevComponents.DotNetBar
         Public Event TabItemClose As UserActionEventHandler
 
         Public Sub New()
+            SetStyle(ControlStyles.SupportsTransparentBackColor, True)
             _tabs = New TabsCollection(Me)
             SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.ResizeRedraw Or ControlStyles.UserPaint, True)
         End Sub
@@ -350,6 +351,7 @@ Namespace DevComponents.DotNetBar
         Public Event SelectedTabChanging As TabStrip.SelectedTabChangingEventHandler
 
         Public Sub New()
+            SetStyle(ControlStyles.SupportsTransparentBackColor, True)
             AddHandler _strip.SelectedTabChanging, Sub(s, e) RaiseEvent SelectedTabChanging(Me, e)
             AddHandler _strip.SelectedTabChanged, Sub(s, e)
                                                       ShowSelected()
