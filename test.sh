@@ -5,11 +5,13 @@ set -uo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 dotnet build tests/PSP.Tests/PSP.Tests.vbproj -nologo -v q -clp:ErrorsOnly || exit 1
-runner=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
+out=tests/PSP.Tests/bin/Debug/net48
+# the program finds its Internal folder beside the running exe: the runner runs from the tests' folder
+cp ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/* "$out/"
 xvfb=(); [[ -z ${DISPLAY:-} ]] && xvfb=(xvfb-run -a -s "-screen 0 1400x1000x24")
 # the program keeps its settings and caches under the home folder: the tests get a fresh one
 home=$(mktemp -d)
-HOME=$home XDG_DATA_HOME=$home/.local/share XDG_CONFIG_HOME=$home/.config "${xvfb[@]}" mono "$runner" tests/PSP.Tests/bin/Debug/net48/PSP.Tests.dll -noshadow -xml /tmp/psp-tests.xml "$@"
+HOME=$home XDG_DATA_HOME=$home/.local/share XDG_CONFIG_HOME=$home/.config "${xvfb[@]}" mono "$out/xunit.console.exe" "$out/PSP.Tests.dll" -noshadow -xml /tmp/psp-tests.xml "$@"
 rc=$?
 count() { grep -o "$1=\"[0-9]*\"" /tmp/psp-tests.xml | head -1 | tr -dc 0-9; }
 echo "$(($(count total) - $(count failed) - $(count skipped))) passed, $(count failed) failed"

@@ -835,11 +835,11 @@ Partial Friend Class BATEditorControl
                 SyntaxEditorMain.SelectedView.Selection.SelectRange(txtr)
             End If
 
-            ' Unsaved documents, selection runs and .snippet files run from mytempname instead of
+            ' Unsaved documents, selection runs and .snippet files run from _mytempname instead of
             ' their own file. The real file name and modified flag are kept here, and
             ' _ResetRunButtons puts them back once execution ends.
             If name = "" Or SyntaxEditorMain.SelectedView.SelectedText <> "" Or name.ToLower.EndsWith(".snippet") Then
-                name = mytempname
+                name = _mytempname
                 _isOldFileName = SyntaxEditorMain.Document.Filename
                 _ismodifiedscript = SyntaxEditorMain.Document.Modified
                 _iscopyscript = True

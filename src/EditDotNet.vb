@@ -437,9 +437,9 @@ Partial Friend Class EditDotNet
             ' The first column holds the compiler line number set in CompileCode. Integer.Parse
             ' throws if it is not numeric.
             Dim tmp As Object = Integer.Parse(item.Text)
-            ' Line numbers above 2 are moved down by one before being used as an index into the
-            ' document lines.
-            If tmp > 2 Then
+            ' The one-based line number is moved down by one before being used as an index into
+            ' the document lines.
+            If tmp > 0 Then
                 tmp = tmp - 1
             End If
             Dim offset As Integer = Me.SyntaxEditorMain.Document.Lines.Item(CInt(tmp)).StartOffset

@@ -342,11 +342,10 @@ Partial Friend Class EditHTM
     Private Sub UserControlErrorList1_ErrorDoubleClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles UserControlErrorList1.ErrorDoubleClick
         Dim item As ListViewItem = UserControlErrorList1.errorsListViewEX.HitTest(e.Location).Item
         If Not item Is Nothing Then
-            ' The row's first column is the one-based line number. Values above 2 are reduced by
-            ' one before indexing Lines; 1 and 2 are used as they are. Example: row "5" highlights
-            ' Lines(4).
+            ' The row's first column is the one-based line number; it is reduced by one before
+            ' indexing Lines. Example: row "5" highlights Lines(4).
             Dim line As Object = Integer.Parse(item.Text)
-            If line > 2 Then
+            If line > 0 Then
                 line = line - 1
             End If
             Dim startOff As Integer = SyntaxEditorMain.Document.Lines(CInt(line)).StartOffset

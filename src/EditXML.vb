@@ -294,7 +294,7 @@ Partial Class EditXML
         If Not row Is Nothing Then
             ' Get line
             Dim rowNum As Object = Int32.Parse(row.Text)
-            If (rowNum > 2) Then
+            If (rowNum > 0) Then
                 rowNum = rowNum - 1
             End If
             Dim offset As Integer = Me.SyntaxEditorMain.Document.Lines(rowNum).StartOffset

@@ -221,7 +221,7 @@ Friend Class FolderView
                 Else
                     Directory.CreateDirectory(newfolderpath)
                     ' new node
-                    pathnode = _contextnode.Nodes.Add(newfolderpath, newfolderpath.Substring(newfolderpath.LastIndexOf("\") + 1), 0)
+                    pathnode = _contextnode.Nodes.Add(newfolderpath, newfolderpath.Substring(newfolderpath.LastIndexOf(Path.DirectorySeparatorChar) + 1), 0)
                     pathnode.SelectedImageIndex = 0
 
                     Dim content As String = ""
@@ -391,7 +391,7 @@ Friend Class FolderView
             ' delete treenode and file
             Try
                 Directory.Delete(deletefolder, True)
-                Me.TreeView1.Nodes.Remove(_contextnode)
+                _contextnode.Remove()
             Catch ex As System.Exception
                 CLog.WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
             End Try
@@ -409,7 +409,7 @@ Friend Class FolderView
             Try
 
                 File.Delete(deletefilename)
-                Me.TreeView1.Nodes.Remove(Me.TreeView1.SelectedNode)
+                Me.TreeView1.SelectedNode.Remove()
             Catch ex As System.Exception
                 CLog.WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
             End Try
@@ -543,7 +543,7 @@ Friend Class FolderView
                 _tentry.Description = description
 
                 ' remove rootnodekey
-                shortfilename = filePath.Replace(_rootnodekey, "")
+                shortfilename = filePath.Replace(_rootnodekey, "").Replace(Path.DirectorySeparatorChar, "\"c)
                 ' remove filename snippet
                 shortfilename = shortfilename.Remove(shortfilename.LastIndexOf("\")) & "\" & snippet.Title
             Else
@@ -562,7 +562,7 @@ Friend Class FolderView
                 _tentry.Description = description
 
                 ' remove rootnodekey
-                shortfilename = filePath.Replace(_rootnodekey, "")
+                shortfilename = filePath.Replace(_rootnodekey, "").Replace(Path.DirectorySeparatorChar, "\"c)
             End If
 
             'insert in tree

@@ -85,7 +85,7 @@ Module GlobalData
         Dim start As Integer = 1
         Dim temp As String = ""
         Do
-            temp = System.IO.Path.Combine(System.Environment.GetEnvironmentVariable("temp"), My.Resources.Messages.Untitledtxt3 & CStr(start) & extension)
+            temp = System.IO.Path.Combine(System.IO.Path.GetTempPath(), My.Resources.Messages.Untitledtxt3 & CStr(start) & extension)
             start += 1
         Loop While IO.File.Exists(temp)
         ' Add throws if the path is already registered. The file must therefore exist on disk
@@ -187,7 +187,7 @@ Module GlobalData
                     'FF FE - UTF-16, little-endian
                     '2B 2F 76 - UTF-7
                     If (bom(0) = &H0 And bom(1) = &H0 And bom(2) = &HFE And bom(3) = &HFF) Or (bom(0) = &HFF And bom(1) = &HFE And bom(2) = &H0 And bom(3) = &H0) Then
-                        encoding = Text.Encoding.UTF32
+                        encoding = If(bom(0) = &H0, New Text.UTF32Encoding(True, True), Text.Encoding.UTF32)
                     ElseIf (bom(0) = &HEF And bom(1) = &HBB And bom(2) = &HBF) Then
                         encoding = Text.Encoding.UTF8
                     ElseIf (bom(0) = &H2B And bom(1) = &H2F And bom(2) = &H76) Then

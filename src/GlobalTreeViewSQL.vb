@@ -32,8 +32,8 @@ Module GlobalTreeViewSQL
     Private Const XmlNodeImageAtt As String = "Image"
 #End Region
     ''' <summary>
-    ''' Lists server nodes at any depth, children before their parent, with each name wrapped in
-    ''' pipes, so servers A and B give "|A||B|".
+    ''' Lists the PSDrive names of the server nodes at any depth, children before their parent,
+    ''' each wrapped in pipes, so servers A and B give "|A||B|".
     ''' </summary>
     Public Function getserverlist(ByVal nodes As NodeCollection) As String
         Dim serverlist As String = ""
@@ -42,7 +42,7 @@ Module GlobalTreeViewSQL
                 serverlist = serverlist & getserverlist(childNode.Nodes)
             End If
             If TypeOf childNode.Tag Is SQLServerNodeProperties Then
-                serverlist = serverlist & "|" & childNode.Text & "|"
+                serverlist = serverlist & "|" & CType(childNode.Tag, SQLServerNodeProperties).Name & "|"
             End If
 
         Next

@@ -178,7 +178,9 @@ Partial Class PSEditorControl
                     Case "<#"
                         ' Strips the first four characters, the "<#" and line break that
                         ' CommentLine writes. With "<#\r\nx\r\n#>\r\n" selected, this leaves
-                        ' "x\r\n#>\r\n".
+                        ' "x\r\n#>\r\n". The editor hands back bare line feeds, so they are
+                        ' turned into CRLF first for these counts to hold.
+                        text = text.Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)
                         text = text.Substring(4)
                         ' Drops the last four characters, the "#>" and its line break, so the
                         ' example becomes "x\r\n". This assumes the selection is exactly the block
@@ -280,9 +282,8 @@ Partial Class PSEditorControl
         If Not item Is Nothing Then
             ' The first column of an error-list row is expected to hold the line number.
             Dim line As Integer = Integer.Parse(item.Text)
-            ' Numbers above 2 are shifted down by one before indexing the document: 5 becomes 4,
-            ' while 1 and 2 are used as they are.
-            If line > 2 Then
+            ' The one-based number is shifted down by one before indexing the document: 5 becomes 4.
+            If line > 0 Then
                 line -= 1
             End If
             Dim startoffset As Integer = SyntaxEditorMain.Document.Lines(line).StartOffset

@@ -453,7 +453,7 @@ Partial Friend Class PSEditorControl
 		End If
 
 		r = _parent.ExecuteSilent(s)
-		If r Is Nothing Then
+		If r Is Nothing OrElse r.Count = 0 Then
 			MessageBoxEx.Show("Code signing failed. Check that you are using a valid certificate and/or timestamp server", "Code Signing", MessageBoxButtons.OK, MessageBoxIcon.Error)
 		Else
 			' A signature without a TimeStamperCertificate while timestamping is enabled means the

@@ -34,7 +34,7 @@ Partial Class PSPlusApp
         If _activeEdit Is Nothing Then Return
         Dim p As ActiproSoftware.SyntaxEditor.PrintSettings
         p = _activeEdit.PrintSettings
-        If _activeEdit.Document.Filename Is Nothing Then
+        If _activeEdit.Document.Filename = "" Then
             p.DocumentTitle = My.Resources.Messages.Untitled & " - " & Date.Now.ToLongDateString & " " & My.Resources.Messages.txtPrint1 & " " & Date.Now.ToLongTimeString & vbCrLf & "visit http://www.scripting-console.example"
         Else
             p.DocumentTitle = System.IO.Path.GetFileName(_activeEdit.Document.Filename).ToLower & " " & My.Resources.Messages.txtPrint1 & " " & Date.Now.ToLongDateString & " " & Date.Now.ToLongTimeString & vbCrLf & "visit http://www.scripting-console.example"

@@ -101,10 +101,10 @@ Partial Friend Class PSPlusApp
       'save folder/files settings
       UserSettingValues.SetUserSettingBoolean(UserSettingValues.settingprops.RibbonControlPSPExpanded, RibbonControlPSP.Expanded)
       UserSettingValues.SetUserSettingNumeric(UserSettingValues.settingprops.UIStyle, Me.StyleManager1.ManagerStyle)
-      UserSettingValues.SetUserSettingNumeric(UserSettingValues.settingprops.UIColorTintA, Me.StyleManager1.ManagerColorTint.A)
-      UserSettingValues.SetUserSettingNumeric(UserSettingValues.settingprops.UIColorTintR, Me.StyleManager1.ManagerColorTint.R)
-      UserSettingValues.SetUserSettingNumeric(UserSettingValues.settingprops.UIColorTintG, Me.StyleManager1.ManagerColorTint.G)
-      UserSettingValues.SetUserSettingNumeric(UserSettingValues.settingprops.UIColorTintB, Me.StyleManager1.ManagerColorTint.B)
+      UserSettingValues.SetUserSettingNumeric(UserSettingValues.settingprops.UIColorA, Me.StyleManager1.ManagerColorTint.A)
+      UserSettingValues.SetUserSettingNumeric(UserSettingValues.settingprops.UIColorR, Me.StyleManager1.ManagerColorTint.R)
+      UserSettingValues.SetUserSettingNumeric(UserSettingValues.settingprops.UIColorG, Me.StyleManager1.ManagerColorTint.G)
+      UserSettingValues.SetUserSettingNumeric(UserSettingValues.settingprops.UIColorB, Me.StyleManager1.ManagerColorTint.B)
       'save form size and location
       If UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.SaveWindowPosition) Then
         If Me.WindowState = FormWindowState.Normal Then
@@ -129,7 +129,7 @@ Partial Friend Class PSPlusApp
       ' Settings are written only when SaveSettings is on; history and aliases have their own
       ' switches.
       If UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.SaveSettings) Then
-        UserSettingValues._SaveUserSettings("default")
+        UserSettingValues._SaveUserSettings("Default")
       End If
       'save history settings
       If UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.SaveHistory) Then
@@ -631,7 +631,7 @@ Partial Friend Class PSPlusApp
     ' Settings are applied and saved to "default" every time, whether or not the dialog was
     ' cancelled and regardless of SaveSettings.
     ApplySettings()
-    UserSettingValues._SaveUserSettings("default")
+    UserSettingValues._SaveUserSettings("Default")
   End Sub
 
   Friend Sub resetBreakHandler()

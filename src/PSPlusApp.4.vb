@@ -648,7 +648,7 @@ Partial Class PSPlusApp
 
                     ' Unsaved documents have no file name, so they can be found by their temp name
                     ' instead.
-                    If ctrl.mytempname.ToLower = path.ToLower Then
+                    If ctrl._mytempname.ToLower = path.ToLower Then
                         Me.SelectBarTab(cnt)
                         Return ctrl
                     End If

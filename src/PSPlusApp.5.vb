@@ -49,9 +49,10 @@ Partial Friend Class PSPlusApp
             Dim filename As String = syntaxeditor1.Document.Filename
             If filename Is Nothing Then filename = ""
 
-            ' Documents whose filename starts with "~{" are stored in the system explorer, not on
-            ' disk. A Save As (alwaysAsk) skips this branch and goes to the file dialog.
-            If filename.StartsWith("~{") And alwaysAsk = False Then
+            ' Documents whose key (Document.Tag, set when a task is opened in the editor) starts
+            ' with "~{" are stored in the system explorer, not on disk. A Save As (alwaysAsk) skips
+            ' this branch and goes to the file dialog.
+            If quickclick AndAlso syntaxeditor1.Document.Tag.ToString.StartsWith("~{") And alwaysAsk = False Then
                 Try
                     If TypeOf editor Is PSEditorControl Then
                         Dim pseditor As PSEditorControl = CType(editor, PSEditorControl)

@@ -90,7 +90,7 @@ Partial Friend Class PSPlusApp
                         ' string starts with "3". This must stay before the version is overwritten
                         ' below.
                         Dim defaultdir As String = FolderFactory.GetFolder(PSP.FolderFactory.FolderType.Settings)
-                        Dim defaultfn As String = Path.Combine(defaultdir, "usersetting_default.xml")
+                        Dim defaultfn As String = Path.Combine(defaultdir, "usersetting_Default.xml")
 
                         If File.Exists(defaultfn) Then
                             File.Delete(defaultfn)

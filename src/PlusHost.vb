@@ -45,6 +45,8 @@ Friend Class PlusHost
         InitializeComponent()
 
         'Add any initialization after the InitializeComponent() call
+        ' Mono's ManagementEventWatcher finalizer throws NotImplementedException and ends the process.
+        GC.SuppressFinalize(WMI_watcher) : GC.SuppressFinalize(WMI_watcher_End)
 
     End Sub
 

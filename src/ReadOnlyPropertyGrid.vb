@@ -39,6 +39,8 @@ Class ReadOnlyPropertyGrid
                         ' ReadOnlyAttribute has no public setter, so the field is found by name
                         ' through reflection.
                         Dim isReadOnlyField As FieldInfo = RoAttr.[GetType]().GetField("isReadOnly", BindingFlags.NonPublic Or BindingFlags.Instance)
+                        ' Mono keeps the flag in the backing field of IsReadOnly.
+                        If isReadOnlyField Is Nothing Then isReadOnlyField = RoAttr.[GetType]().GetField("<IsReadOnly>k__BackingField", BindingFlags.NonPublic Or BindingFlags.Instance)
                         isReadOnlyField.SetValue(RoAttr, isReadOnly, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, Nothing)
                     End If
                 End If

@@ -644,7 +644,7 @@ Partial Public Class UserControlSystemExplorer
 
                 Case "StartupScript"
                     SysExplorerProperties.StartupScript = value
-                    ss._nsep.Description = value
+                    ss._nsep.StartupScript = value
 
             End Select
             AdvTreeObject.Tag = SysExplorerProperties

@@ -170,7 +170,7 @@ Partial Friend Class TreeViewSelector
             End If
 
 
-            If paNode.Nodes.Count > 0 Then
+            If paNode.Nodes.Count > 0 AndAlso Not endSearch Then
                 SearchTree(ToolStripTextBox1.Text.ToLower, paNode.Nodes)
             End If
 

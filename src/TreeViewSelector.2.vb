@@ -401,7 +401,7 @@ Partial Friend Class TreeViewSelector
         Dim myXmlDocument As New XmlDocument
         Dim tsPath As String = cGetFolder.GetAppFolder(PermissionCheck.PermissionChecker.FolderType.TreeSchema)
         Dim xsdPath As String = ""
-        If Not File.Exists(tsPath) Then Return 0
+        If Not Directory.Exists(tsPath) Then Return 0
         ' With no resolver, Load does not fetch external resources that the file references.
         myXmlDocument.XmlResolver = Nothing
         myXmlDocument.Load(path)

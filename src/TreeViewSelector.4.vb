@@ -25,13 +25,13 @@ Partial Friend Class TreeViewSelector
                 If prompt Then
                     If MessageBoxEx.Show(Me.MSG_CONFIRM_SELECTED_DELETE, DIALOG_TITLE_DELETE, Windows.Forms.MessageBoxButtons.OKCancel, Windows.Forms.MessageBoxIcon.Question) = DialogResult.OK Then
                         For Each node As TreeNode In _delnodes
-                            TreeView1.Nodes.Remove(node)
+                            node.Remove()
                         Next
                         Save()
                     End If
                 Else
                     For Each node As TreeNode In _delnodes
-                        TreeView1.Nodes.Remove(node)
+                        node.Remove()
                     Next
                     Save()
                 End If
@@ -74,7 +74,7 @@ Partial Friend Class TreeViewSelector
                                 EditorDataset.Tables("Editor").Rows.Remove(r)
                             Next
                         End If
-                        TreeView1.Nodes.Remove(TreeView1.SelectedNode)
+                        TreeView1.SelectedNode.Remove()
                     End If
                     Save()
                 Else
@@ -92,7 +92,7 @@ Partial Friend Class TreeViewSelector
                             EditorDataset.Tables("Editor").Rows.Remove(r)
                         Next
                     End If
-                    TreeView1.Nodes.Remove(TreeView1.SelectedNode)
+                    TreeView1.SelectedNode.Remove()
 
                     Save()
                 End If

@@ -592,7 +592,7 @@ Partial Class TreeViewSelector
         'within our program
         Clipboard.SetData("myTreeNode", Serialize(TreeView1.SelectedNode))
 
-        TreeView1.Nodes.Remove(TreeView1.SelectedNode)
+        TreeView1.SelectedNode.Remove()
         Save()
     End Sub
 

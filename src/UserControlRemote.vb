@@ -490,7 +490,7 @@ Public Class UserControlRemote
             Dim indexplace As Integer = 0
             indexplace = DataGridViewXRemote.SelectedRows(0).Index
             maxrows = DataGridViewXRemote.SelectedRows(0).Index - 1
-            DataGridViewXRemote.Rows.InsertCopy(indexplace, maxrows)
+            DataGridViewXRemote.Rows.Insert(maxrows, CType(DataGridViewXRemote.Rows(indexplace).Clone, DataGridViewRow))
             DataGridViewXRemote.Rows.RemoveAt(DataGridViewXRemote.SelectedRows(0).Index)
             ' The row at the target index is filled in again from the entry in its Tag, so name
             ' and computer list always match that entry.
@@ -539,7 +539,7 @@ Public Class UserControlRemote
             Dim indexplace As Integer = 0
             indexplace = DataGridViewXRemote.SelectedRows(0).Index + 1
             maxrows = DataGridViewXRemote.SelectedRows(0).Index
-            DataGridViewXRemote.Rows.InsertCopy(indexplace, maxrows)
+            DataGridViewXRemote.Rows.Insert(maxrows, CType(DataGridViewXRemote.Rows(indexplace).Clone, DataGridViewRow))
             DataGridViewXRemote.Rows.RemoveAt(indexplace + 1)
             Dim re As ClassRemoteEntry = TryCast(DataGridViewXRemote.Rows(maxrows).Tag, ClassRemoteEntry)
             Dim nameCell As DataGridViewTextBoxCell = DirectCast(DataGridViewXRemote.Rows(maxrows).Cells(0), DataGridViewTextBoxCell)

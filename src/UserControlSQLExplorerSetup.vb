@@ -105,10 +105,10 @@ Public Class UserControlSQLExplorerSetup
                 fwizard.Password = snp._password
                 fwizard.Description = snp.Description
                 fwizard.Key = snp.Key
-                ' Drops this node's own "|caption|" entry from the list handed to the wizard, so
+                ' Drops this node's own "|drive name|" entry from the list handed to the wizard, so
                 ' the node being edited is left out of it. Adding passes the full list, since the
                 ' new node is not in the tree yet.
-                fwizard.currentnodes = GlobalTreeViewSQL.getserverlist(AdvTreeSetting.Nodes).Replace("|" & cnode.Text & "|", "")
+                fwizard.currentnodes = GlobalTreeViewSQL.getserverlist(AdvTreeSetting.Nodes).Replace("|" & snp.Name & "|", "")
 
                 If fwizard.ShowDialog() = DialogResult.OK Then
 

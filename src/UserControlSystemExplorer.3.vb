@@ -301,6 +301,21 @@ Partial Public Class UserControlSystemExplorer
             ' This reads a private field and invokes a non-public method of the Windows Forms
             ' PropertyGrid. If either is missing, the exception is logged and Nothing is returned,
             ' because ritems is never assigned.
+            ' Mono's grid has no gridView: there the entries are its root's categories and their
+            ' properties, gathered into a collection of the same kind.
+            If grid.[GetType]().GetField("gridView", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) Is Nothing Then
+                ritems = CType(Activator.CreateInstance(GetType(GridItemCollection), True), GridItemCollection)
+                Dim add As Reflection.MethodInfo = GetType(GridItemCollection).GetMethod("Add", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public)
+                For Each entry As GridItem In CType(grid.[GetType]().GetProperty("RootGridItem", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(grid, Nothing), GridItem).GridItems
+                    add.Invoke(ritems, New Object() {entry})
+                    If entry.GridItemType = GridItemType.Category Then
+                        For Each item As GridItem In entry.GridItems
+                            add.Invoke(ritems, New Object() {item})
+                        Next
+                    End If
+                Next
+                Return ritems
+            End If
             Dim view As Object =
             grid.[GetType]().GetField("gridView", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(grid)
             Return TryCast(view.[GetType]().InvokeMember("GetAllGridEntries", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.InvokeMethod, Nothing,

@@ -34,8 +34,8 @@ Partial Friend Class VBSEditorControl
   Private _linecolors() As Color
   Private _isSelectionRun As Boolean
   Private _isExecuting As Boolean
-  Private _typelibgenerator As PSP.Components.EditorVBS.cTypelibGenerator
-  Private _helper As PSP.Components.EditorVBS.cVBScriptParse
+  Private _typelibgenerator As New PSP.Components.EditorVBS.cTypelibGenerator
+  Private _helper As New PSP.Components.EditorVBS.cVBScriptParse
 
 
   ''' <summary>
@@ -433,7 +433,7 @@ Partial Friend Class VBSEditorControl
 
       'create snippet file (is readonly!)
       If filename = "" Or SyntaxEditorMain.SelectedView.SelectedText <> "" Or filename.ToLower.EndsWith(".snippet") Then
-        filename = mytempname
+        filename = _mytempname
         _isOldFileName = SyntaxEditorMain.Document.Filename
         _ismodifiedscript = SyntaxEditorMain.Document.Modified
         _iscopyscript = True

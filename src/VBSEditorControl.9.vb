@@ -619,10 +619,13 @@ Partial Class VBSEditorControl
             _DataBaseQuickTip.Tables("keyword").Rows.Clear()
 
             Dim blubl As DataSet = _typelibgenerator.GetObjectXML(New cRequestInfo("vbscript", "", ""), False, "").DataSet
-            Dim rows() As DataRow = blubl.Tables("Typelib").Select("isEvent is null")
-            For Each row As DataRow In rows
-                AddKey(row("Entry").ToString, 1, False, "")
-            Next
+            ' Without COM (off Windows) there is no VBScript type library; only the entries below are added.
+            If blubl IsNot Nothing Then
+                Dim rows() As DataRow = blubl.Tables("Typelib").Select("isEvent is null")
+                For Each row As DataRow In rows
+                    AddKey(row("Entry").ToString, 1, False, "")
+                Next
+            End If
             AddKey("On Error Resume Next", 1, False, "")
             AddKey("On Error Goto 0", 1, False, "")
             AddKey("Option Explicit", 1, False, "")

@@ -25,14 +25,14 @@ Imports PSP.Components.EditorSnapin
     Private _quoteText As String
     Private _bar1v As Boolean
     Private _bar2v As Boolean
-    Private _funclist As Dictionary(Of String, Positioner)
+    Private _funclist As New Dictionary(Of String, Positioner)
     Private _htr As SyntaxEditorHitTestResult
     Private _toCursor As Integer
     Private _includecurrent As SortedList
-    Private _DataBaseQuickTip As DataSet
+    Private _DataBaseQuickTip As New DataSet
     Private _DataBaseQuickTipWork As DataSet
-    Private _nodeStatus As SortedList
-    Private _oldlist As String
+    Private _nodeStatus As New SortedList
+    Private _oldlist As String = ""
 #End Region
 
     'UserControl overrides dispose to clean up the component list.

@@ -52,7 +52,7 @@ Public Class dlgDiagnoseOptions
                 If IO.File.Exists(blacklistfile) Then
                     IO.File.Delete(blacklistfile)
                 End If
-                Dim userfile As String = IO.Path.Combine(setfolder, "usersetting_default.xml")
+                Dim userfile As String = IO.Path.Combine(setfolder, "usersetting_Default.xml")
                 If IO.File.Exists(userfile) Then
                     'delete file
                     IO.File.Delete(userfile)

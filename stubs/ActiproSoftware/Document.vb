@@ -379,8 +379,9 @@ Namespace ActiproSoftware.SyntaxEditor
             Return ReplaceText(type, range, text, DocumentModificationOptions.Default)
         End Function
 
+        ''' <summary>An edit, not a programmatic text replacement (only Text and LoadFile are those).</summary>
         Public Function ReplaceText(ByVal type As DocumentModificationType, ByVal range As TextRange, ByVal text As String, ByVal options As DocumentModificationOptions) As Boolean
-            Return ReplaceText(type, range, text, options, True)
+            Return ReplaceText(type, range, text, options, False)
         End Function
 
         ''' <summary>Replaces a range; raises TextChanging (which may cancel) and TextChanged.</summary>
@@ -517,8 +518,8 @@ Namespace ActiproSoftware.SyntaxEditor
         End Sub
 
         Public Sub SaveFile(ByVal path As String, ByVal encoding As Encoding, ByVal lineTerminator As LineTerminator)
+            ' Writing a copy (backup, temp script) leaves the document's own file name alone.
             File.WriteAllText(path, GetText(lineTerminator), If(encoding, Encoding.Default))
-            _filename = path
             Modified = False
         End Sub
 

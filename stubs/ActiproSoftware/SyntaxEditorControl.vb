@@ -422,7 +422,6 @@ Namespace ActiproSoftware.SyntaxEditor
             Invalidate()
             If changed Then
                 RaiseEvent SelectionChanged(Me, New SelectionEventArgs(_view.Selection, oldCaret, _document.OffsetToPosition(caret)))
-                RaiseEvent UserInterfaceUpdate(Me, EventArgs.Empty)
             End If
         End Sub
 
@@ -491,7 +490,7 @@ Namespace ActiproSoftware.SyntaxEditor
             Invalidate()
             RaiseEvent DocumentTextChanged(Me, e)
             OnTextChanged(EventArgs.Empty)
-            RaiseEvent UserInterfaceUpdate(Me, EventArgs.Empty)
+            RaiseUserInterfaceUpdate()
         End Sub
 
         Private Shared Function ShiftOffset(ByVal offset As Integer, ByVal m As DocumentModification) As Integer
@@ -519,6 +518,46 @@ Namespace ActiproSoftware.SyntaxEditor
 
         Private Sub Document_LanguageChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _document.LanguageChanged
             Invalidate()
+        End Sub
+
+        ' A finished semantic parse is when the UI (outlines, error lists) should be updated.
+        Private Sub Document_SemanticParseDataChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _document.SemanticParseDataChanged
+            RaiseUserInterfaceUpdate()
+        End Sub
+
+        ' The real control raises the update from its own timer, so never while the editor is
+        ' not yet on a window (a file loaded into a new editor): then it comes once the pending
+        ' messages are done.
+        Private _uiUpdatePending As Boolean
+        Private _uiUpdateQueued As Boolean
+
+        Private Sub RaiseUserInterfaceUpdate()
+            If IsHandleCreated AndAlso TopLevelControl IsNot Nothing Then
+                ' This update also stands for any that was still waiting.
+                _uiUpdatePending = False
+                _uiUpdateQueued = False
+                RaiseEvent UserInterfaceUpdate(Me, EventArgs.Empty)
+            ElseIf Not IsHandleCreated Then
+                _uiUpdatePending = True
+            ElseIf Not _uiUpdateQueued Then
+                _uiUpdateQueued = True
+                BeginInvoke(New MethodInvoker(AddressOf UserInterfaceUpdateNow))
+            End If
+        End Sub
+
+        Private Sub UserInterfaceUpdateNow()
+            If Not _uiUpdateQueued Then Return
+            _uiUpdateQueued = False
+            RaiseEvent UserInterfaceUpdate(Me, EventArgs.Empty)
+        End Sub
+
+        Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
+            MyBase.OnHandleCreated(e)
+            If _uiUpdatePending Then
+                _uiUpdatePending = False
+                _uiUpdateQueued = True
+                BeginInvoke(New MethodInvoker(AddressOf UserInterfaceUpdateNow))
+            End If
         End Sub
 
 #End Region

@@ -157,6 +157,8 @@ Namespace DevComponents.AdvTree
             n._parent = Nothing
             n._ownerCollection = Nothing
             n.TreeNode.Remove()
+            ' A node emptied this way shows its expand mark again, as after Clear.
+            If _ownerNode IsNot Nothing AndAlso Count = 0 Then _ownerNode.UpdatePlaceholder()
         End Sub
 
         Protected Overrides Sub ClearItems()

@@ -236,13 +236,17 @@ Namespace DevComponents.DotNetBar.Controls
         Public Property CheckBoxStyle As eCheckBoxStyle
         Public ReadOnly Property BackgroundStyle As New ElementStyle
 
-        ''' <summary>The value of the check box: True when checked, False when not.</summary>
+        ''' <summary>The value of the check box: True when checked, False when not; the designer's text values are "Y" (checked) and "N".</summary>
         Public Property CheckValue As Object
             Get
                 Return Checked
             End Get
             Set(value As Object)
-                Checked = value IsNot Nothing AndAlso Not TypeOf value Is DBNull AndAlso CBool(value)
+                If TypeOf value Is String AndAlso (CStr(value) = "Y" OrElse CStr(value) = "N") Then
+                    Checked = CStr(value) = "Y"
+                Else
+                    Checked = value IsNot Nothing AndAlso Not TypeOf value Is DBNull AndAlso CBool(value)
+                End If
             End Set
         End Property
 

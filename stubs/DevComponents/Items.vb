@@ -84,6 +84,10 @@ Namespace DevComponents.DotNetBar
             If i IsNot Nothing Then Remove(i)
         End Sub
 
+        Public Overloads Sub Remove(index As Integer)
+            RemoveAt(index)
+        End Sub
+
         Protected Overrides Sub InsertItem(index As Integer, item As BaseItem)
             MyBase.InsertItem(index, item)
             Attach(item)
@@ -483,6 +487,9 @@ Namespace DevComponents.DotNetBar
                         If b IsNot Nothing AndAlso b IsNot Me AndAlso b.OptionGroup = OptionGroup Then b.Checked = False
                     Next
                 End If
+                ' A checked navigation button shows its panel in the navigation pane.
+                Dim bar = TryCast(If(Parent Is Nothing, Nothing, Parent._host), NavigationBar)
+                If value AndAlso bar IsNot Nothing AndAlso bar.Owner IsNot Nothing Then bar.Owner.SelectPanelOf(Me)
                 UpdateTool()
             End Set
         End Property

@@ -617,6 +617,11 @@ Namespace DevComponents.DotNetBar
             ShowSelected()
         End Sub
 
+        Friend Sub SelectPanelOf(item As BaseItem)
+            Dim p = PanelOf(item)
+            If p IsNot Nothing Then SelectedPanel = p
+        End Sub
+
         Private Sub ButtonClick(sender As Object, e As EventArgs)
             Dim b = TryCast(sender, ButtonItem)
             Dim p = PanelOf(b)

@@ -64,6 +64,18 @@ Namespace DevComponents.DotNetBar
 
         Public Property EnableGlass As Boolean
 
+        Private _loadRaised As Boolean
+
+        ''' <summary>
+        ''' Load is raised once, at the first showing, as in .NET; Mono raises it again when the
+        ''' window handle is made anew (e.g. after ShowInTaskbar changes).
+        ''' </summary>
+        Protected Overrides Sub OnLoad(e As EventArgs)
+            If _loadRaised Then Return
+            _loadRaised = True
+            MyBase.OnLoad(e)
+        End Sub
+
         Protected Overrides Function ProcessCmdKey(ByRef msg As Message, keyData As Keys) As Boolean
             If MyBase.ProcessCmdKey(msg, keyData) Then Return True
             Return ShortcutDispatch.Dispatch(Me, keyData)

@@ -111,10 +111,75 @@ Namespace System.Management.Automation
         End Function
     End Class
 
+    ''' <summary>Lets a property grid show a PSObject's properties (by name and value).</summary>
+    Friend Class PSObjectTypeDescriptionProvider
+        Inherits ComponentModel.TypeDescriptionProvider
+
+        Public Overrides Function GetTypeDescriptor(ByVal objectType As Type, ByVal instance As Object) As ComponentModel.ICustomTypeDescriptor
+            Return New Descriptor(TryCast(instance, PSObject))
+        End Function
+
+        Private Class Descriptor
+            Inherits ComponentModel.CustomTypeDescriptor
+            Private ReadOnly _obj As PSObject
+            Public Sub New(ByVal obj As PSObject)
+                _obj = obj
+            End Sub
+            Public Overrides Function GetProperties() As ComponentModel.PropertyDescriptorCollection
+                Return GetProperties(Nothing)
+            End Function
+            Public Overrides Function GetProperties(ByVal attributes As Attribute()) As ComponentModel.PropertyDescriptorCollection
+                If _obj Is Nothing Then Return ComponentModel.PropertyDescriptorCollection.Empty
+                Return New ComponentModel.PropertyDescriptorCollection(_obj.Properties.Select(Function(p) CType(New Prop(p), ComponentModel.PropertyDescriptor)).ToArray())
+            End Function
+            Public Overrides Function GetPropertyOwner(ByVal pd As ComponentModel.PropertyDescriptor) As Object
+                Return _obj
+            End Function
+        End Class
+
+        Private Class Prop
+            Inherits ComponentModel.PropertyDescriptor
+            Private ReadOnly _p As PSPropertyInfo
+            Public Sub New(ByVal p As PSPropertyInfo)
+                MyBase.New(p.Name, Nothing)
+                _p = p
+            End Sub
+            Public Overrides ReadOnly Property ComponentType() As Type
+                Get
+                    Return GetType(PSObject)
+                End Get
+            End Property
+            Public Overrides ReadOnly Property IsReadOnly() As Boolean
+                Get
+                    Return True
+                End Get
+            End Property
+            Public Overrides ReadOnly Property PropertyType() As Type
+                Get
+                    Return If(_p.Value Is Nothing, GetType(Object), _p.Value.GetType())
+                End Get
+            End Property
+            Public Overrides Function GetValue(ByVal component As Object) As Object
+                Return _p.Value
+            End Function
+            Public Overrides Function CanResetValue(ByVal component As Object) As Boolean
+                Return False
+            End Function
+            Public Overrides Sub ResetValue(ByVal component As Object)
+            End Sub
+            Public Overrides Sub SetValue(ByVal component As Object, ByVal value As Object)
+            End Sub
+            Public Overrides Function ShouldSerializeValue(ByVal component As Object) As Boolean
+                Return False
+            End Function
+        End Class
+    End Class
+
     ''' <summary>
     ''' Wraps an object with its properties. Objects that came from pwsh carry the properties,
     ''' type names and ToString text pwsh gave them.
     ''' </summary>
+    <ComponentModel.TypeDescriptionProvider(GetType(PSObjectTypeDescriptionProvider))>
     Public Class PSObject
         Private _base As Object
         Private _members As New PSMemberInfoCollection(Of PSMemberInfo)

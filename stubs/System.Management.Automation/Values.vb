@@ -379,6 +379,9 @@ Namespace System.Management.Automation
             For Each p As PropertyInfo In t.GetProperties(BindingFlags.Public Or BindingFlags.Instance)
                 If p.GetIndexParameters().Length = 0 AndAlso p.CanRead Then h.Add(New XElement("pn", p.Name))
             Next
+            For Each f As FieldInfo In t.GetFields(BindingFlags.Public Or BindingFlags.Instance)
+                h.Add(New XElement("pn", f.Name))
+            Next
             For Each n As String In t.GetMethods(BindingFlags.Public Or BindingFlags.Instance).Where(Function(m) Not m.IsSpecialName).Select(Function(m) m.Name).Distinct()
                 h.Add(New XElement("mn", n))
             Next

@@ -372,8 +372,8 @@ Friend Class PublishToModuleWizard
         Dim dirinfo As IO.DirectoryInfo
         
         Try
-            value= "$env:PSModulePath.split(';')[0]"
-            _modulePath= GlobalVars._mainapp.ExecuteSilentReturnString("$env:PSModulePath.split(';')[0]")
+            value= "$env:PSModulePath.split([IO.Path]::PathSeparator)[0]"
+            _modulePath= GlobalVars._mainapp.ExecuteSilentReturnString("$env:PSModulePath.split([IO.Path]::PathSeparator)[0]")
             If _modulePath <> "" Then
                 If IO.Directory.Exists(_modulePath) = False Then
                     dirinfo= IO.Directory.CreateDirectory(_modulePath)

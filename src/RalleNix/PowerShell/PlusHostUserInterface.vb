@@ -331,6 +331,10 @@ Namespace RalleNix.PowerShell
         ''' The IntelliSense list under the cursor; returns the chosen text or Nothing.
         ''' </summary>
         Private Function ShowPopup(ByVal matches As String(), ByVal lastWord As String) As String
+            ' Typed on to Enter before the list could show: the line stands as typed.
+            If Con.EnterPending Then Return Nothing
+            ' Shown on the console's own thread: a second thread's list hangs under Mono.
+            If Con.InvokeRequired Then Return CStr(Con.Invoke(New Func(Of String)(Function() ShowPopup(matches, lastWord))))
             Dim face As String = "Tahoma"
             Dim size As Integer = 8
             main._hostControl.GetFontInformation(face, size)
@@ -343,8 +347,14 @@ Namespace RalleNix.PowerShell
                 menu.SetAnchor(_rawUI.CursorPosition)
                 Dim c As System.Drawing.Point = Con.CursorPosition
                 menu.SetPositionForConsole(Native.GetWindowLocation(Native.GetConsoleWindow), c.X, c.Y - Con.WindowTop, Native.GetCurrentFontSize)
-                AddHandler menu.onContextOpened, Sub(ByRef info As String) info = main._hostControl.GetTypedText()
-                If menu.ShowDialog() <> DialogResult.OK Then Return Nothing
+                ' Keys typed while the list was made go into it: taken now, as the list empties the
+                ' console's input when it opens.
+                Dim typed As String = main._hostControl.GetTypedText()
+                AddHandler menu.onContextOpened, Sub(ByRef info As String) info = typed
+                Dim result As DialogResult = menu.ShowDialog()
+                ' Without a window manager the focus does not return to the console by itself.
+                Con.p1.Focus()
+                If result <> DialogResult.OK Then Return Nothing
                 Return menu.SelectedValue & menu.addchar
             End Using
         End Function

@@ -106,7 +106,8 @@ Namespace ST.Components
         Private _buf As Size
         Private _cx, _cy, _winTop As Integer
         Private _dirty As Boolean
-        Private _title As String = ""
+        ' A new console window is titled with the program that started it.
+        Private _title As String = Application.ExecutablePath
         Friend Foreground As ConsoleColor = ConsoleColor.DarkYellow
         Friend Background As ConsoleColor = ConsoleColor.DarkMagenta
         Private _colors(15) As Color
@@ -402,6 +403,18 @@ Namespace ST.Components
                 End SyncLock
             End Get
         End Property
+
+        ''' <summary>
+        ''' True when an Enter waits in the queue.
+        ''' </summary>
+        Friend Function EnterPending() As Boolean
+            SyncLock _keys
+                For Each k As Host.KeyInfo In _keys
+                    If k.VirtualKeyCode = Keys.Enter Then Return True
+                Next
+            End SyncLock
+            Return False
+        End Function
 
         Friend Sub FlushInput()
             SyncLock _keys

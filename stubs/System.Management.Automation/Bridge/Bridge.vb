@@ -34,6 +34,8 @@ Namespace PspPwshBridge
             Dim reader As New StreamReader(Console.OpenStandardInput(), New UTF8Encoding(False))
             _out = New StreamWriter(Console.OpenStandardOutput(), New UTF8Encoding(False))
             _out.AutoFlush = True
+            ' Standard output is the wire: console writes of scripts must not reach it.
+            Console.SetOut(TextWriter.Null)
             Dim hello As XElement = Wire.Parse(reader.ReadLine())
             Dim executor As New Thread(Sub() Execute(hello))
             executor.IsBackground = True
@@ -56,6 +58,10 @@ Namespace PspPwshBridge
         Private Shared Sub Execute(ByVal hello As XElement)
             Dim host As New BridgeHost(hello)
             Dim iss As InitialSessionState = InitialSessionState.CreateDefault()
+            ' Clear-Host as the Windows engine has it, through the host's RawUI (pwsh's own writes the
+            ' clear program's output to the console).
+            iss.Commands.Remove("Clear-Host", GetType(SessionStateFunctionEntry))
+            iss.Commands.Add(New SessionStateFunctionEntry("Clear-Host", "$RawUI = $Host.UI.RawUI; $RawUI.CursorPosition = @{X=0;Y=0}; $RawUI.SetBufferContents(@{Top = -1; Bottom = -1; Right = -1; Left = -1}, @{Character = ' '; ForegroundColor = $RawUI.ForegroundColor; BackgroundColor = $RawUI.BackgroundColor})"))
             _rs = RunspaceFactory.CreateRunspace(host, iss)
             _rs.ThreadOptions = PSThreadOptions.UseCurrentThread
             _rs.Open()
@@ -259,6 +265,8 @@ Namespace PspPwshBridge
             Dim pso As PSObject = TryCast(value, PSObject)
             Dim obj As Object = If(pso Is Nothing, value, pso.BaseObject)
             If obj Is Nothing Then Return New XElement("n")
+            ' A switch ($append in a function) reaches the program as the Boolean it stands for.
+            If TypeOf obj Is SwitchParameter Then obj = DirectCast(obj, SwitchParameter).IsPresent
             Dim handle As Object = Nothing
             If pso IsNot Nothing AndAlso _proxies.TryGetValue(pso, handle) Then Return New XElement("h", New XAttribute("id", handle))
             If Wire.PrimitiveType(obj) IsNot Nothing Then Return Wire.PrimitiveNode(obj)

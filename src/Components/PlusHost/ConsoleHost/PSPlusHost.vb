@@ -248,12 +248,19 @@ Namespace Components.PlusHost.ConsoleHost
             End If
             setBreakHandler()
             AddHandler Runspace.Debugger.DebuggerStop, AddressOf OnDebuggerStop
+            AddHandler Runspace.Debugger.BreakpointUpdated, AddressOf OnBreakpointUpdated
+            GlobalVars.breakpintDictionary = New Dictionary(Of String, Dictionary(Of Integer, LineBreakpoint))
             _exec = New PSPlusExec(Me, False, False)
             main.pMainExec = _exec
             main.currentexecutor = _exec
             If main._hostControl IsNot Nothing Then main._hostControl._onInit(_exec)
-            RunProfiles(_exec)
-            If main._hostControl IsNot Nothing Then main._hostControl.hasInitialized()
+            GlobalVars._historyList = New Collection(Of PSObject)
+            ' Command line: -noprofile skips the profiles, -command runs its script in the console.
+            If Not GlobalVars._noProfile Then RunProfiles(_exec)
+            If GlobalVars._cmdscript <> "" Then RunLine(_exec, GlobalVars._cmdscript, True)
+            ' Its listener waits on the UI thread until the engine has left Busy (the prompt), so
+            ' it must not hold this thread.
+            If main._hostControl IsNot Nothing Then ThreadPool.QueueUserWorkItem(Sub(state) main._hostControl.hasInitialized())
             _nestedExit.Push(False)
             main.nestLevel = 1
             InputLoop(_exec)
@@ -263,17 +270,22 @@ Namespace Components.PlusHost.ConsoleHost
         End Function
 
         ''' <summary>
-        ''' Runs each existing profile script ($profile's four paths, ids 1-4) unless a listener of
-        ''' PlusHost.onProfileAdded cancels it.
+        ''' Reports the five profiles ($profile's four paths and the program's own profile.ps1 in
+        ''' its Profile folder, ids 1-5) and runs each existing one that is not skipped in the
+        ''' settings and that no listener of PlusHost.onProfileAdded cancels.
         ''' </summary>
         Private Sub RunProfiles(ByVal exec As PSPlusExec)
-            Dim names As String() = {"AllUsersAllHosts", "AllUsersCurrentHost", "CurrentUserAllHosts", "CurrentUserCurrentHost"}
-            For i As Integer = 0 To names.Length - 1
-                Dim path As String = InvokeAsString(exec, "$profile." & names(i))
-                If String.IsNullOrEmpty(path) OrElse Not File.Exists(path) Then Continue For
-                Dim cancel As Boolean = False
+            ' All users' profiles are in $PSHOME, the current user's in Documents\WindowsPowerShell.
+            Dim shellHome As String = InvokeAsString(exec, "$PSHOME")
+            Dim user As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "WindowsPowerShell")
+            Dim dirs As String() = {shellHome, shellHome, user, user}
+            Dim files As String() = {"profile.ps1", "Microsoft.PowerShell_profile.ps1", "profile.ps1", "Microsoft.PowerShell_profile.ps1"}
+            For i As Integer = 0 To 4
+                Dim path As String = If(i < 4, IO.Path.Combine(dirs(i), files(i)), IO.Path.Combine(cGetFolder.GetAppFolder(PermissionCheck.PermissionChecker.FolderType.Profile), "profile.ps1"))
+                If String.IsNullOrEmpty(path) Then Continue For
+                Dim cancel As Boolean = UserSettingValues.GetUserSettingBoolean(CType(UserSettingValues.settingprops.SkipProfile1 + i, UserSettingValues.settingprops))
                 If main._hostControl IsNot Nothing Then main._hostControl.AddProfile(path, i + 1, cancel)
-                If Not cancel Then RunLine(exec, ". '" & path.Replace("'", "''") & "'", False)
+                If Not cancel AndAlso File.Exists(path) Then RunLine(exec, ". '" & path.Replace("'", "''") & "'", False)
             Next
         End Sub
 
@@ -341,6 +353,8 @@ Namespace Components.PlusHost.ConsoleHost
                 main._hostControl.LogCmd(line)
             End If
             Invoke(exec, line, PSPlusExec.ExecutionOptions.AddOutputter Or If(addToHistory, PSPlusExec.ExecutionOptions.AddToHistory, PSPlusExec.ExecutionOptions.None), ex)
+            ' The history panel reads the session's history from this cache.
+            If addToHistory Then GlobalVars._historyList = Invoke(exec, "Get-History", PSPlusExec.ExecutionOptions.None, Nothing)
             main._isExecuting = False
             If TypeOf ex Is IncompleteParseException AndAlso Not final Then Return False
             If ex IsNot Nothing AndAlso Not TypeOf ex Is PipelineStoppedException Then ReportException(ex)
@@ -358,15 +372,20 @@ Namespace Components.PlusHost.ConsoleHost
         End Sub
 
         ''' <summary>
-        ''' A breakpoint or step: the position is shown and a nested prompt takes the debugger
-        ''' commands (c, s, v, o, q); any other line runs in the stopped script's scope.
+        ''' A breakpoint or step: the position is shown, the editor marks the line and enables its
+        ''' step buttons, the call stack window is filled, and a nested prompt takes the debugger
+        ''' commands (c, s, v, o, q); "exit" (sent by the editor's Continue/Step buttons) resumes with
+        ''' GlobalVars.PSBreakPointAction, or stops when debugShouldExit is set. Any other line runs
+        ''' in the stopped script's scope.
         ''' </summary>
         Private Sub OnDebuggerStop(ByVal sender As Object, ByVal e As DebuggerStopEventArgs)
             Dim old As main.Enumdebugstate = main.debugState
             main.debugState = main.Enumdebugstate.suspended
             If e.InvocationInfo IsNot Nothing Then uiP.WriteLine(ConsoleColor.Yellow, uiP.RawUI.BackgroundColor, e.InvocationInfo.PositionMessage)
             Dim exec As New PSPlusExec(Me, True, False)
+            ShowStop(e.InvocationInfo, Invoke(exec, "Get-PSCallStack", PSPlusExec.ExecutionOptions.None, Nothing))
             e.ResumeAction = DebuggerResumeAction.Continue
+            main.nestLevel += 1
             While Not ShouldEndSession
                 If main.debugShouldExit Then
                     e.ResumeAction = DebuggerResumeAction.Stop
@@ -379,7 +398,10 @@ Namespace Components.PlusHost.ConsoleHost
                     Case "s", "stepinto" : e.ResumeAction = DebuggerResumeAction.StepInto
                     Case "v", "stepover" : e.ResumeAction = DebuggerResumeAction.StepOver
                     Case "o", "stepout" : e.ResumeAction = DebuggerResumeAction.StepOut
-                    Case "q", "quit", "exit" : e.ResumeAction = DebuggerResumeAction.Stop
+                    Case "q", "quit" : e.ResumeAction = DebuggerResumeAction.Stop
+                    Case "exit"
+                        main._isExit = False
+                        e.ResumeAction = If(main.debugShouldExit, DebuggerResumeAction.Stop, GlobalVars.PSBreakPointAction)
                     Case "" : Continue While
                     Case Else
                         RunLine(exec, line, False)
@@ -387,8 +409,64 @@ Namespace Components.PlusHost.ConsoleHost
                 End Select
                 Exit While
             End While
+            main.nestLevel -= 1
             main.debugState = old
             main.EngineState = main.EngineStateMode.Busy
+        End Sub
+
+        ''' <summary>
+        ''' On the UI thread: marks the stopped line in its editor (or the debugged one), enables
+        ''' the step buttons and fills the call stack window.
+        ''' </summary>
+        Private Sub ShowStop(ByVal inv As InvocationInfo, ByVal callstack As Collection(Of PSObject))
+            Dim app As PSPlusApp = GlobalVars._mainapp
+            If app Is Nothing OrElse inv Is Nothing Then Return
+            app.BeginInvoke(New MethodInvoker(Sub()
+                                                  Dim ed As PSEditorControl = If(String.IsNullOrEmpty(inv.ScriptName), Nothing, app.GetEditorForPath(inv.ScriptName))
+                                                  If ed Is Nothing Then ed = main.debugControl
+                                                  If ed IsNot Nothing AndAlso inv.ScriptLineNumber > 0 AndAlso inv.ScriptLineNumber <= ed.SyntaxEditorMain.Document.Lines.Count Then
+                                                      If ed.SyntaxEditorMain.Document.SpanIndicatorLayers("Current statement") IsNot Nothing Then ed.SyntaxEditorMain.Document.SpanIndicatorLayers("Current statement").Clear()
+                                                      ed.AddSpanIndicator("Current statement", 300, New CustomSpanIndicator, ed.SyntaxEditorMain.Document.Lines(inv.ScriptLineNumber - 1).TextRange)
+                                                      main.lastHighlightedLine = inv.ScriptLineNumber - 1
+                                                      ed.PRV_ButtonState_Suspend()
+                                                  End If
+                                                  If callstack IsNot Nothing Then app.UserControlCallStack1.RefreshInfo(callstack)
+                                              End Sub))
+        End Sub
+
+        ''' <summary>
+        ''' A breakpoint set, removed, enabled or disabled: GlobalVars.breakpintDictionary (script,
+        ''' id) follows line breakpoints, the breakpoints window gets the update and the script's
+        ''' editor shows its marks again. Runs on the UI thread, which reads the dictionary.
+        ''' </summary>
+        Private Sub OnBreakpointUpdated(ByVal sender As Object, ByVal e As BreakpointUpdatedEventArgs)
+            Dim app As PSPlusApp = GlobalVars._mainapp
+            If app Is Nothing Then
+                UpdateBreakpointDictionary(e)
+                Return
+            End If
+            app.BeginInvoke(New MethodInvoker(Sub()
+                                                  UpdateBreakpointDictionary(e)
+                                                  app.UserControlBreakpoint1.RefreshInfo(e)
+                                                  Dim bp As LineBreakpoint = TryCast(e.Breakpoint, LineBreakpoint)
+                                                  Dim ed As PSEditorControl = If(bp Is Nothing OrElse String.IsNullOrEmpty(bp.Script), Nothing, app.GetEditorForPath(bp.Script))
+                                                  If ed Is Nothing Then Return
+                                                  For Each layer As String In New String() {"Breakpoint", "Code snippets"}
+                                                      If ed.SyntaxEditorMain.Document.SpanIndicatorLayers(layer) IsNot Nothing Then ed.SyntaxEditorMain.Document.SpanIndicatorLayers(layer).Clear()
+                                                  Next
+                                                  ed.SyncBreakpointInEditor()
+                                              End Sub))
+        End Sub
+
+        Private Shared Sub UpdateBreakpointDictionary(ByVal e As BreakpointUpdatedEventArgs)
+            Dim bp As LineBreakpoint = TryCast(e.Breakpoint, LineBreakpoint)
+            If bp Is Nothing OrElse String.IsNullOrEmpty(bp.Script) Then Return
+            If Not GlobalVars.breakpintDictionary.ContainsKey(bp.Script) Then GlobalVars.breakpintDictionary.Add(bp.Script, New Dictionary(Of Integer, LineBreakpoint))
+            If e.UpdateType = BreakpointUpdateType.Removed Then
+                GlobalVars.breakpintDictionary(bp.Script).Remove(bp.Id)
+            Else
+                GlobalVars.breakpintDictionary(bp.Script)(bp.Id) = bp
+            End If
         End Sub
 
         ''' <summary>

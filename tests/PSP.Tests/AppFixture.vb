@@ -1,0 +1,110 @@
+' The running program, shared by the tests that need the main window or the console host.
+' Use: put <Collection("App")> on the test class and take an AppFixture in its constructor.
+'   fixture.App                      the main window (PSPlusApp, its default instance)
+'   fixture.Ui(Function() ...)       runs code on the window's UI thread and returns its result
+'   fixture.Ui(Sub() ...)            the same without a result
+'   fixture.TypeLine("1+1")          types the line and Enter into the console, as the keyboard
+'                                    does, waits for the next prompt, returns what followed it
+'   fixture.ConsoleText              all the console shows
+'   fixture.Click(App.ButtonItemX)   clicks a ribbon button (raises its Click on the UI thread)
+' The program starts once for all these tests (the first run's welcome wizard is closed); at the
+' end the fixture types "exit", which must end the program.
+Imports System.Linq
+Imports System.Threading
+Imports PSP.Components.PlusHost
+
+Public Class AppFixture
+    Implements IDisposable
+
+    Friend App As PSPlusApp
+    Private ReadOnly _ui As Thread
+    Private _prompts As Integer
+    Private _shown As Boolean
+
+    Public Sub New()
+        ' The program finds its data files (Internal\, Profile\) beside the running exe.
+        If Not Directory.Exists(Path.Combine(Application.StartupPath, "Internal")) Then Throw New InvalidOperationException("run the xunit runner copied next to PSP.Tests.dll: the program's Internal folder must be beside the exe")
+        _ui = New Thread(Sub()
+                             App = PSP.My.MyProject.Forms.PSPlusApp
+                             AddHandler App.Shown, Sub() _shown = True
+                             Application.Run(App)
+                         End Sub)
+        _ui.SetApartmentState(ApartmentState.STA)
+        _ui.IsBackground = True
+        _ui.Start()
+        WaitFor(Function() _shown AndAlso main.EngineState = main.EngineStateMode.InputLoop, "the console prompt")
+        AddHandler App.PlusHost1.onInputLoop, Sub(exec) Interlocked.Increment(_prompts)
+        ' The host is ready once its ready handler has run; on a first run it shows the wizard.
+        WaitFor(Function() Ui(Function()
+                                  For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
+                                      If TypeOf f Is WizardForm Then f.Close()
+                                  Next
+                                  Return App.ButtonItemProfiles.Enabled
+                              End Function), "the host's ready handler")
+    End Sub
+
+    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean), ByVal what As String, Optional ByVal seconds As Integer = 120)
+        Dim until As Date = Date.Now.AddSeconds(seconds)
+        While Not condition()
+            If Date.Now > until Then Throw New TimeoutException("waited in vain for " & what)
+            Thread.Sleep(100)
+        End While
+    End Sub
+
+    Public Function Ui(Of T)(ByVal f As Func(Of T)) As T
+        Return CType(App.Invoke(f), T)
+    End Function
+
+    Public Sub Ui(ByVal a As Action)
+        App.Invoke(a)
+    End Sub
+
+    Public Sub Click(ByVal item As Object)
+        Ui(Sub() item.GetType.GetMethod("RaiseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(item, Nothing))
+    End Sub
+
+    Public ReadOnly Property ConsoleText() As String
+        Get
+            Return App.ct.GetText()
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Types line and Enter into the console and waits until the prompt is back; returns the
+    ''' console rows below the one the line was typed on.
+    ''' </summary>
+    Public Function TypeLine(ByVal line As String, Optional ByVal seconds As Integer = 60) As String
+        Dim n As Integer = _prompts
+        Dim row As Integer = App.ct.CursorPosition.Y
+        NativeAPI.Native.SendText(line & vbCr)
+        WaitFor(Function() _prompts > n, "the prompt after " & line, seconds)
+        Dim rows As String() = ConsoleText.Split({vbCrLf}, StringSplitOptions.None)
+        Return String.Join(vbCrLf, rows, Math.Min(row + 1, rows.Length), Math.Max(0, rows.Length - row - 1))
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        NativeAPI.Native.SendText("exit" & vbCr)
+        ' Documents the tests left modified are not saved: the save prompt at exit is answered No.
+        ' If the console does not end it (it may still be busy with what a test left), the window
+        ' is closed as the user would; the program must end then.
+        For i As Integer = 1 To 60
+            If _ui.Join(1000) Then Return
+            If i = 30 Then Ui(Sub() App.Close())
+            Try
+                Ui(Sub()
+                       For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray
+                           If TypeOf f Is SaveAllDialog Then f.DialogResult = DialogResult.No
+                       Next
+                   End Sub)
+            Catch ex As Exception
+            End Try
+        Next
+        Throw New Exception("neither exit nor closing the window ended the program")
+    End Sub
+
+End Class
+
+<CollectionDefinition("App")>
+Public Class AppCollection
+    Implements ICollectionFixture(Of AppFixture)
+End Class

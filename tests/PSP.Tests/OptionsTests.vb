@@ -1,0 +1,273 @@
+Imports System.Reflection
+Imports DevComponents.DotNetBar
+Imports PSP.MainApp.Form
+Imports PSP.UserSettingValues
+
+<Collection("App")>
+Public Class OptionsTests
+    Private ReadOnly _app As AppFixture
+
+    Public Sub New(ByVal app As AppFixture)
+        _app = app
+    End Sub
+
+    Private Shared Function Run(target As Object, name As String, ParamArray args() As Object) As Object
+        Return target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
+    End Function
+
+    ' Moves the wizard from one page to the next through its page-changing handler.
+    Private Shared Sub Turn(wiz As Object, fromPage As WizardPage, toPage As WizardPage)
+        Run(wiz, "Wizard1_WizardPageChanging", Nothing, New WizardCancelPageChangeEventArgs(fromPage, toPage))
+    End Sub
+
+    ' Runs show on the UI thread; inDialog runs inside the modal dialog it opens. A dialog still
+    ' open afterwards is closed, so a failure cannot hang the run.
+    Private Sub WithDialog(show As Action, inDialog As Action)
+        Dim err As Exception = Nothing
+        _app.Ui(Sub()
+                    _app.App.BeginInvoke(Sub()
+                                             Try
+                                                 inDialog()
+                                             Catch ex As Exception
+                                                 err = ex
+                                             End Try
+                                             For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                                 If f.Modal Then f.Close()
+                                             Next
+                                         End Sub)
+                    show()
+                End Sub)
+        _app.Ui(Sub()
+                End Sub)
+        If err IsNot Nothing Then Throw New Exception("in the dialog: " & err.Message, err)
+    End Sub
+
+    ' Opens the options dialog as the ribbon does (ShowPSSettings), edits it and presses OK.
+    Private Sub EditOptions(page As Integer, edit As Action(Of PSP.dlgGeneralOptions))
+        WithDialog(Sub() _app.App.ShowPSSettings(page),
+                   Sub()
+                       Dim dlg As PSP.dlgGeneralOptions = PSP.My.MyProject.Forms.dlgGeneralOptions
+                       edit(dlg)
+                       Run(dlg, "OK_Button_Click", Nothing, EventArgs.Empty)
+                   End Sub)
+    End Sub
+
+    ' Options: OK stores the edited values, and the next start reads them back from the settings
+    ' file.
+    <Fact>
+    Public Sub OptionsAreSavedAndReadAgainAtTheNextStart()
+        Try
+            EditOptions(3, Sub(d)
+                               d.checkUseWordWrap.Checked = True
+                               d.TextTabSize.Text = "7"
+                           End Sub)
+            Assert.True(GetUserSettingBoolean(settingprops.EditorPSWordWrap), "not stored by OK")
+            ' The next start: the settings store is chosen and loaded afresh.
+            _app.Ui(Sub()
+                        PSP.PermissionCheck.PermissionChecker._storeInGlobalPath = -1
+                        GetType(PSP.PermissionCheck.PermissionChecker).GetMethod("storeInGlobalPath", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
+                    End Sub)
+            Assert.True(GetUserSettingBoolean(settingprops.EditorPSWordWrap), "not read at the next start")
+            Assert.Equal("7", GetUserSettingString(settingprops.TabSize))
+        Finally
+            _app.Ui(Sub()
+                        SetUserSettingBoolean(settingprops.EditorPSWordWrap, False)
+                        SetUserSettingString(settingprops.TabSize, "4")
+                        _app.App.SettingsChanged()
+                    End Sub)
+        End Try
+    End Sub
+
+    ' E-mail options and the proxy password are stored encrypted, and the dialog shows them again.
+    <Fact>
+    Public Sub MailSettingsAndProxyPasswordAreStoredEncrypted()
+        EditOptions(6, Sub(d)
+                           d.ControlSMTPEmailConfig1.TextBoxXServer.Text = "smtp.test.invalid"
+                           d.ControlSMTPEmailConfig1.CheckBoxRequiresAuthentication.Checked = True
+                           d.ControlSMTPEmailConfig1.TextBoxXUserName.Text = "me"
+                           d.ControlSMTPEmailConfig1.TextBoxXPassword.Text = "mail-secret"
+                           d.TextBoxProxyPassword.Text = "proxy-secret"
+                       End Sub)
+        Dim stored As String = GetUserSettingString(settingprops.EmailSetting)
+        Assert.DoesNotContain("mail-secret", stored)
+        Dim fields() As String = PSP.ClassEncrypt.Decrypt(stored).Split(New String() {"|ESSetting|"}, StringSplitOptions.None)
+        Assert.Equal("smtp.test.invalid", fields(2))
+        Assert.Equal("mail-secret", fields(5))
+        Assert.Equal("True", fields(7))
+        Assert.NotEqual("proxy-secret", GetUserSettingString(settingprops.ProxyPassword))
+        Assert.Equal("proxy-secret", _app.Ui(Function()
+                                                 Dim dlg As PSP.dlgGeneralOptions = PSP.My.MyProject.Forms.dlgGeneralOptions
+                                                 dlg.SelectIndex(4)
+                                                 Return dlg.TextBoxProxyPassword.Text.Trim()
+                                             End Function))
+    End Sub
+
+    ' Page numbers outside 0 to 9 open the first or last page; the e-mail page cannot be left
+    ' while its values are invalid.
+    <Fact>
+    Public Sub OptionsPagesAndTheEmailPageCheck()
+        _app.Ui(Sub()
+                    Using dlg As New PSP.dlgGeneralOptions()
+                        dlg.SelectIndex(12)
+                        Assert.Same(dlg.TabControlPanelResources, dlg.TabControl1.SelectedPanel)
+                        dlg.SelectIndex(-3)
+                        Assert.Same(dlg.TabControlPanelStartup, dlg.TabControl1.SelectedPanel)
+                        dlg.SelectIndex(6)
+                        dlg.ControlSMTPEmailConfig1.TextBoxXPort.Text = "0"
+                        Run(dlg, "ButtonItemEditor_Click", Nothing, EventArgs.Empty)
+                        Assert.Same(dlg.TabItemEmail, dlg.TabControl1.SelectedTab)
+                    End Using
+                End Sub)
+    End Sub
+
+    ' Publish to module: the checked scripts that pass the analysis (not runs.ps1, which would
+    ' print "hi" on import) become a module in the user's module folder, which the engine imports.
+    <Fact>
+    Public Sub PublishWizardWritesAModuleTheEngineImports()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        File.WriteAllText(Path.Combine(dir, "tools.ps1"), "function Get-H12A { 'from module' }")
+        File.WriteAllText(Path.Combine(dir, "runs.ps1"), "Write-Output hi")
+        Try
+            Dim summary As String = _app.Ui(Function()
+                                                Using wiz As New PublishToModuleWizard()
+                                                    wiz.Show()
+                                                    wiz.txtStartPath.Text = dir
+                                                    Turn(wiz, wiz.WizardPageScope, wiz.WizardPageSelectScripts)
+                                                    wiz.tvwSelectScripts.Nodes(0).Checked = True
+                                                    Turn(wiz, wiz.WizardPageSelectScripts, wiz.WizardPageAnalysis)
+                                                    Turn(wiz, wiz.WizardPageAnalysis, wiz.WizardPageManifest)
+                                                    wiz.txtModuleName.Text = "H12Mod"
+                                                    Turn(wiz, wiz.WizardPageManifest, wiz.WizardPageFinish)
+                                                    Return wiz.lblSummary.Text
+                                                End Using
+                                            End Function)
+            Assert.Contains("succeeded", summary)
+            Assert.Equal("from module", _app.Ui(Function() _app.App.ExecuteSilentReturnString("Import-Module H12Mod; Get-H12A")))
+        Finally
+            _app.Ui(Function() _app.App.ExecuteSilentReturnString("Get-Module H12Mod | ForEach-Object { Remove-Module $_; Remove-Item -Recurse (Split-Path $_.Path) }"))
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ' The module file wraps each script in a region naming it and leaves out signature blocks.
+    <Fact>
+    Public Sub PublishedModuleDropsSignatureBlocks()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Dim a As String = Path.Combine(dir, "a.ps1"), b As String = Path.Combine(dir, "b.ps1"), psm1 As String = Path.Combine(dir, "m.psm1")
+        File.WriteAllText(a, "function A { 1 }")
+        File.WriteAllText(b, "function B { 2 }" & vbCrLf & "# SIG # Begin signature block" & vbCrLf & "# MIIabc" & vbCrLf & "# SIG # End signature block" & vbCrLf)
+        File.WriteAllText(psm1, "old")
+        Try
+            _app.Ui(Sub()
+                        Using wiz As New PublishToModuleWizard()
+                            Assert.True(CBool(Run(wiz, "CreateModule", psm1, New String() {a, b})))
+                        End Using
+                    End Sub)
+            Dim text As String = File.ReadAllText(psm1)
+            Assert.Contains("#region Originating script: '" & a & "'", text)
+            Assert.Contains("function A { 1 }", text)
+            Assert.Contains("function B { 2 }", text)
+            Assert.DoesNotContain("SIG #", text)
+            Assert.DoesNotContain("old", text)
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ' Publish to module, analysis: every checked script is listed; scripts that run commands
+    ' outside functions, or have none, start unchecked; the function counts are summed.
+    <Fact>
+    Public Sub PublishWizardAnalysesTheSelectedScripts()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(dir, "sub"))
+        File.WriteAllText(Path.Combine(dir, "tools.ps1"), "function Get-A { if ($true) { 'a' } }")
+        File.WriteAllText(Path.Combine(dir, "runs.ps1"), "function Get-C { 1 }" & vbLf & "Write-Output hi")
+        File.WriteAllText(Path.Combine(dir, "sub", "more.ps1"), "function Get-B { 1 }" & vbLf & "filter F { 2 }")
+        File.WriteAllText(Path.Combine(dir, "types.ps1xml"), "<x/>")
+        Try
+            _app.Ui(Sub()
+                        Using wiz As New PublishToModuleWizard()
+                            wiz.Show()
+                            wiz.txtStartPath.Text = dir
+                            Turn(wiz, wiz.WizardPageScope, wiz.WizardPageSelectScripts)
+                            wiz.tvwSelectScripts.Nodes(0).Checked = True
+                            Turn(wiz, wiz.WizardPageSelectScripts, wiz.WizardPageAnalysis)
+                            Dim rows = wiz.DataGridViewXScript.Rows.Cast(Of DataGridViewRow)().ToDictionary(Function(r) CStr(r.Cells(2).Value))
+                            Assert.Equal(New String() {"more", "runs", "tools"}, rows.Keys.OrderBy(Function(k) k).ToArray())
+                            Assert.Equal("2", rows("more").Cells(5).Value)
+                            Assert.Equal("1", rows("tools").Cells(5).Value)
+                            Assert.Equal("X", rows("runs").Cells(4).Value)
+                            Assert.False(CBool(rows("runs").Cells(0).Value))
+                            Assert.True(CBool(rows("tools").Cells(0).Value))
+                            Assert.Equal("Selected scripts: 2  functions: 3", wiz.lblTotals.Text)
+                        End Using
+                    End Sub)
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ' Welcome wizard: the policy page shows the engine's current policy; Finish stores the
+    ' start-up choices and the e-mail settings (keeping the policy, no Set-ExecutionPolicy).
+    <Fact>
+    Public Sub WelcomeWizardStoresTheChoices()
+        _app.Ui(Sub()
+                    Using wiz As New PSP.WizardForm()
+                        wiz.Show()
+                        Turn(wiz, wiz.WizardPageStart, wiz.WizardPageExecutionPolicy)
+                        Assert.Equal("Unrestricted", wiz.LabelCurrentPolicy.Text)
+                        wiz.RadioButton3.Checked = True
+                        wiz.CheckBox2.Checked = True
+                        wiz.ControlSMTPEmailConfig1.TextBoxXServer.Text = "smtp.test.invalid"
+                        wiz.ControlSMTPEmailConfig1.TextBoxXPort.Text = "587"
+                        Turn(wiz, wiz.WizardPageEmail, wiz.WizardPageFinish)
+                        Assert.Contains("Unrestricted", wiz.SummaryItem1.Text)
+                        Run(wiz, "Wizard1_FinishButtonClick", Nothing, New System.ComponentModel.CancelEventArgs())
+                        Assert.Equal(DialogResult.OK, wiz.DialogResult)
+                    End Using
+                End Sub)
+        Assert.True(GetUserSettingBoolean(settingprops.DoNotAskSetupRemoting))
+        Assert.Equal("smtp.test.invalid", PSP.GlobalVars.SMTPProvider.ServerName)
+        Assert.Equal(587, PSP.GlobalVars.SMTPProvider.Port)
+    End Sub
+
+    ' Clone parameters: the chosen cmdlet's param block comes back from the engine.
+    <Fact>
+    Public Sub CloneParamGetsTheParamBlock()
+        Dim block As String = _app.Ui(Function()
+                                          Using dlg As New PSP.dlgCloneParam()
+                                              dlg.Show()
+                                              Run(dlg, "ComboBoxExName_DropDown", Nothing, EventArgs.Empty)
+                                              dlg.ComboBoxExName.SelectedItem = "Get-ChildItem"
+                                              Run(dlg, "Clone_Button_Click", Nothing, EventArgs.Empty)
+                                              Return dlg.TextBoxXResult.Text
+                                          End Using
+                                      End Function)
+        Assert.Contains("LiteralPath", block)
+        Assert.Contains("[Parameter(", block)
+    End Sub
+
+    ' Profiles: the ribbon button opens the dialog with the five profiles; OK stores which of them
+    ' are skipped (the check box means "run").
+    <Fact>
+    Public Sub ProfilesDialogStoresTheSkippedProfiles()
+        Dim shown As Boolean = False
+        Try
+            WithDialog(Sub() Run(_app.App, "ButtonItemProfiles_Click", Nothing, EventArgs.Empty),
+                       Sub()
+                           Dim dlg As PSP.dlgManageProfiles = PSP.My.MyProject.Forms.dlgManageProfiles
+                           shown = dlg.Visible
+                           dlg.CheckProfile3.Checked = False
+                           dlg.CheckProfile4.Checked = True
+                           Run(dlg, "OK_Button_Click", Nothing, EventArgs.Empty)
+                       End Sub)
+            Assert.True(shown, "the profiles dialog did not open")
+            Assert.True(GetUserSettingBoolean(settingprops.SkipProfile3))
+            Assert.False(GetUserSettingBoolean(settingprops.SkipProfile4))
+        Finally
+            _app.Ui(Sub() SetUserSettingBoolean(settingprops.SkipProfile3, False))
+        End Try
+    End Sub
+End Class

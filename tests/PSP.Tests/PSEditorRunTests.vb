@@ -1,0 +1,320 @@
+Imports System.Reflection
+Imports System.Text.RegularExpressions
+Imports System.Threading
+Imports ActiproSoftware.SyntaxEditor
+
+' The PowerShell editor's jobs that need the main window and the console host.
+<Collection("App")>
+Public Class PSEditorRunTests
+    Implements IDisposable
+
+    Private ReadOnly fx As AppFixture
+    Private ReadOnly app As PSPlusApp
+    Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+
+    Public Sub New(ByVal fixture As AppFixture)
+        fx = fixture
+        app = fixture.App
+        Directory.CreateDirectory(dir)
+    End Sub
+
+    ' Each test closes the editors it opened.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ' Nothing resets an editor after its run yet, so closing one that ran asks about the debugger.
+        Answering(DialogResult.OK, Sub()
+                                       For Each d In app.BarMainApp.Items.OfType(Of DevComponents.DotNetBar.DockContainerItem).ToList()
+                                           Dim ed = If(d.Control IsNot Nothing AndAlso d.Control.Controls.Count > 0, TryCast(d.Control.Controls(0), PSEditorControl), Nothing)
+                                           If ed IsNot Nothing AndAlso ed.SyntaxEditorMain.Document.Filename.StartsWith(dir) Then
+                                               ed.SyntaxEditorMain.Document.Modified = False
+                                               app.BarMainApp.CloseDockTab(d)
+                                           End If
+                                       Next
+                                   End Sub)
+        For Each f In Directory.GetFiles(dir)
+            File.SetAttributes(f, FileAttributes.Normal)
+        Next
+        Directory.Delete(dir, True)
+    End Sub
+
+    Private Function Open(name As String, text As String) As PSEditorControl
+        Dim f = Path.Combine(dir, name)
+        File.WriteAllText(f, text)
+        fx.Ui(Sub() app.OpenFile(f))
+        Return fx.Ui(Function() app.GetEditorForPath(f))
+    End Function
+
+    ' A private event handler, run as its button or menu item does (call it on the UI thread).
+    Private Shared Function Click(o As Object, name As String) As Action
+        Return Sub() o.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(o, New Object() {Nothing, EventArgs.Empty})
+    End Function
+
+    Private Sub Handler(o As Object, name As String)
+        fx.Ui(Click(o, name))
+    End Sub
+
+    ' Runs act on the UI thread and answers the dialogs it opens (setting them up first);
+    ' returns their captions.
+    Private Function Answering(answer As DialogResult, act As Action, Optional fill As Action(Of Form) = Nothing) As List(Of String)
+        Return fx.Ui(Function()
+                         Dim captions As New List(Of String)
+                         Dim t As New System.Windows.Forms.Timer With {.Interval = 50}
+                         AddHandler t.Tick, Sub()
+                                                For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
+                                                    captions.Add(f.Text)
+                                                    If fill IsNot Nothing Then fill(f)
+                                                    f.DialogResult = answer
+                                                Next
+                                            End Sub
+                         t.Start()
+                         act()
+                         t.Stop()
+                         Return captions
+                     End Function)
+    End Function
+
+    Private Function Count(text As String, word As String) As Integer
+        Return Regex.Matches(text, Regex.Escape(word)).Count
+    End Function
+
+    ' Runs act on the UI thread and waits until the console shows marker once more and the prompt
+    ' is back; returns the console text.
+    Private Function RunAndWait(act As Action, marker As String) As String
+        Dim before = Count(fx.ConsoleText, marker)
+        fx.Ui(act)
+        Dim until = Date.Now.AddSeconds(30)
+        Dim t = fx.ConsoleText
+        While Date.Now < until AndAlso Not (Count(t, marker) > before AndAlso t.TrimEnd().EndsWith(">"))
+            Thread.Sleep(200)
+            t = fx.ConsoleText
+        End While
+        Return t
+    End Function
+
+    Private Function WaitUntil(cond As Func(Of Boolean), Optional seconds As Integer = 20) As Boolean
+        Dim until = Date.Now.AddSeconds(seconds)
+        While Not cond()
+            If Date.Now > until Then Return False
+            Thread.Sleep(200)
+        End While
+        Return True
+    End Function
+
+    ' Run all, the selection, up to the caret and from the caret each run just that code.
+    <Fact>
+    Public Sub RunsAllSelectionUpToAndFromTheCaret()
+        Dim ed = Open("run.ps1", "Write-Output ('psed' + '-one')" & vbCrLf & "Write-Output ('psed' + '-two')" & vbCrLf)
+        Dim one = "psed-one", two = "psed-two"
+        Dim c1 = Count(fx.ConsoleText, one), c2 = Count(fx.ConsoleText, two)
+        Dim t = RunAndWait(Click(ed, "AllToolStripMenuItem_Click"), two)
+        Assert.Equal({c1 + 1, c2 + 1}, {Count(t, one), Count(t, two)})
+
+        fx.Ui(Sub() ed.SyntaxEditorMain.SelectedView.Selection.SelectRange(31, 30))
+        t = RunAndWait(Click(ed, "SelectionToolStripMenuItem_Click"), two)
+        Assert.Equal({c1 + 1, c2 + 2}, {Count(t, one), Count(t, two)})
+
+        fx.Ui(Sub() ed.SyntaxEditorMain.Caret.Offset = 31)
+        t = RunAndWait(Click(ed, "UpToHereToolStripMenuItem_Click"), one)
+        Assert.Equal({c1 + 2, c2 + 2}, {Count(t, one), Count(t, two)})
+
+        fx.Ui(Sub() ed.SyntaxEditorMain.Caret.Offset = 31)
+        t = RunAndWait(Click(ed, "FromHereToolStripMenuItem_Click"), two)
+        Assert.Equal({c1 + 2, c2 + 3}, {Count(t, one), Count(t, two)})
+    End Sub
+
+    ' "Global" runs dot-source the script so its variables stay; "isolated" runs do not. Modules are imported.
+    <Fact>
+    Public Sub GlobalRunsKeepVariablesIsolatedRunsDoNot()
+        Dim ed = Open("scope.ps1", "$psedScope = 'kept'; Write-Output ('scope' + '-ran')" & vbCrLf)
+        fx.TypeLine("$psedScope = $null")
+        Handler(ed, "ButtonItem19_Click")
+        RunAndWait(Sub() ed.Cmd_RunScript(UserControlEditorBase.run_options.normal), "scope-ran")
+        Assert.Contains("[]", fx.TypeLine("""[$psedScope]"""))
+        Handler(ed, "ButtonItem10_Click")
+        Assert.True(UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.ScriptDotSource))
+        RunAndWait(Sub() ed.Cmd_RunScript(UserControlEditorBase.run_options.normal), "scope-ran")
+        Assert.Contains("[kept]", fx.TypeLine("""[$psedScope]"""))
+
+        Dim m = Open("PsedMod.psm1", "function Get-PsedMod { 'mod' + '-ok' }" & vbCrLf)
+        RunAndWait(Sub() m.Cmd_RunScript(UserControlEditorBase.run_options.normal), "Import-Module")
+        Assert.Contains("mod-ok", fx.TypeLine("Get-PsedMod"))
+    End Sub
+
+    ' Arguments entered for the script are passed to each run until they are deleted.
+    <Fact>
+    Public Sub ArgumentsArePassedToTheScript()
+        Dim ed = Open("args.ps1", "param($n) Write-Output ""psed-arg[$n]""" & vbCrLf)
+        Assert.Equal({"Arguments"}, Answering(DialogResult.OK, Click(ed, "ButtonArgumentsNew_Click"),
+                                              Sub(f) CType(f, FormInputBox).TextBoxInput.Text = "-n 42").ToArray())
+        Assert.True(fx.Ui(Function() ed.ButtonArgumentsEdit.Enabled And ed.ButtonArgumentsDelete.Enabled And Not ed.ButtonArgumentsNew.Enabled))
+        Dim t = RunAndWait(Sub() ed.Cmd_RunScript(UserControlEditorBase.run_options.normal), "psed-arg[")
+        Assert.EndsWith("psed-arg[42]", t.Substring(0, t.LastIndexOf("psed-arg[") + 12))
+        Handler(ed, "ButtonArgumentsDelete_Click")
+        t = RunAndWait(Sub() ed.Cmd_RunScript(UserControlEditorBase.run_options.normal), "psed-arg[")
+        Assert.Contains("psed-arg[]", t.Substring(t.LastIndexOf("psed-arg[")))
+    End Sub
+
+    ' After a run that fails, the failing line is marked in the script's editor.
+    <Fact>
+    Public Sub RunErrorMarksTheFailingLine()
+        Dim ed = Open("fail.ps1", "Write-Output ('fail' + '-start')" & vbCrLf & "Get-Item -Path '/psed/no/such/file'" & vbCrLf)
+        RunAndWait(Sub() ed.Cmd_RunScript(UserControlEditorBase.run_options.normal), "fail-start")
+        Assert.True(WaitUntil(Function() fx.Ui(Function() ed.ErrorLayer.Count > 0)))
+        Assert.Equal(1, fx.Ui(Function() ed.SyntaxEditorMain.Document.OffsetToPosition(ed.ErrorLayer(0).TextRange.StartOffset).Line))
+        Assert.Equal("Runtime Error", fx.Ui(Function() ed.ToolTip1.ToolTipTitle))
+    End Sub
+
+    ' F1 shows the help page of the word at the caret.
+    <Fact>
+    Public Sub F1ShowsHelpForTheWordAtTheCaret()
+        Dim ed = Open("help.ps1", "Get-ChildItem -Path ." & vbCrLf)
+        fx.Ui(Sub()
+                  ed.SyntaxEditorMain.Caret.Offset = 3
+                  ed.InvokeHelp()
+              End Sub)
+        Assert.True(fx.Ui(Function() app.helpform.Visible))
+        Assert.Contains("Get-ChildItem", fx.Ui(Function() app.helpform.WebHelp1.TextBoxPlain.Text))
+    End Sub
+
+    ' Bookmarks: toggle, disable, move between them and clear, from the editor's menu.
+    <Fact>
+    Public Sub BookmarksToggleEnableNavigateAndClear()
+        Dim ed = Open("bm.ps1", "$a = 1" & vbCrLf & "$b = 2" & vbCrLf & "$c = 3" & vbCrLf & "$d = 4" & vbCrLf)
+        Dim lines = Function() fx.Ui(Function() ed.SyntaxEditorMain.Document.LineIndicators.Cast(Of LineIndicator).Where(Function(l) l.Name = "Bookmark").Select(Function(l) l.DocumentLineIndex).OrderBy(Function(i) i).ToArray())
+        fx.Ui(Sub() ed.SyntaxEditorMain.Caret.Offset = 7)
+        Handler(ed, "ToolStripMenuItemToggleBookmark_Click")
+        fx.Ui(Sub() ed.SyntaxEditorMain.Caret.Offset = 21)
+        Handler(ed, "ToolStripMenuItemToggleBookmark_Click")
+        Assert.Equal({1, 3}, lines())
+        Assert.Equal(2, fx.Ui(Function() app.UserControlBookmark1.DataGridViewXBookmark.Rows.Count))
+
+        Handler(ed, "ToolStripMenuItemMovePrevBookmark_Click")
+        Assert.Equal(1, fx.Ui(Function() ed.SyntaxEditorMain.Caret.DocumentPosition.Line))
+        Handler(ed, "ToolStripMenuItemMoveNextBookmark_Click")
+        Assert.Equal(3, fx.Ui(Function() ed.SyntaxEditorMain.Caret.DocumentPosition.Line))
+
+        Handler(ed, "ToolStripEnableBookmark_Click")
+        Assert.Equal("Disabled", fx.Ui(Function() app.UserControlBookmark1.DataGridViewXBookmark.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("Line").Value) = "4").Cells("EnabledState").ToolTipText))
+
+        Handler(ed, "ToolStripMenuItemToggleBookmark_Click")
+        Assert.Equal({1}, lines())
+        Handler(ed, "ToolStripMenuItemClearAllBookmarks_Click")
+        Assert.Empty(lines())
+        Assert.Equal(0, fx.Ui(Function() app.UserControlBookmark1.DataGridViewXBookmark.Rows.Count))
+    End Sub
+
+    ' The bookmarks window lists the bookmarks, jumps to one on double-click, and disables and deletes the selected ones.
+    <Fact>
+    Public Sub BookmarksWindowListsJumpsDisablesAndDeletes()
+        Dim ed = Open("bmw.ps1", "$a = 1" & vbCrLf & "$b = 2" & vbCrLf & "$c = 3" & vbCrLf)
+        Dim grid = fx.Ui(Function() app.UserControlBookmark1.DataGridViewXBookmark)
+        fx.Ui(Sub() ed.SyntaxEditorMain.Caret.Offset = 14)
+        Handler(app.UserControlBookmark1, "ButtonItemToogle_Click")
+        Assert.Equal(1, fx.Ui(Function() grid.Rows.Count))
+        Assert.Equal({ed.SyntaxEditorMain.Document.Filename, "3"}, fx.Ui(Function() New String() {CStr(grid.Rows(0).Cells("Script").Value), CStr(grid.Rows(0).Cells("Line").Value)}))
+
+        fx.Ui(Sub()
+                  ed.SyntaxEditorMain.Caret.Offset = 0
+                  grid.Rows(0).Selected = True
+              End Sub)
+        Handler(app.UserControlBookmark1, "DataGridViewXBookmark_DoubleClick")
+        Assert.Equal(2, fx.Ui(Function() ed.SyntaxEditorMain.Caret.DocumentPosition.Line))
+
+        fx.Ui(Sub() grid.Rows(0).Selected = True)
+        Handler(app.UserControlBookmark1, "ButtonItemEnable_Click")
+        Assert.False(fx.Ui(Function() CType(ed.SyntaxEditorMain.Document.Lines(2).LineIndicators(0), BookmarkLineIndicator).CanNavigateTo))
+
+        fx.Ui(Sub() grid.Rows(0).Selected = True)
+        Handler(app.UserControlBookmark1, "ButtonItemDelete_Click")
+        Assert.False(fx.Ui(Function() ed.SyntaxEditorMain.Document.Lines(2).LineIndicators.Contains(BookmarkLineIndicator.DefaultName)))
+        Assert.Equal(0, fx.Ui(Function() grid.Rows.Count))
+    End Sub
+
+    ' Typing into a read-only file asks for a source-control checkout; with no provider set up the
+    ' edit is refused with a message.
+    <Fact>
+    Public Sub EditingAReadOnlyFileWithoutSourceControlIsRefused()
+        Dim f = Path.Combine(dir, "locked.ps1")
+        File.WriteAllText(f, "$a = 1" & vbCrLf)
+        File.SetAttributes(f, FileAttributes.ReadOnly)
+        fx.Ui(Sub() app.OpenFile(f))
+        Dim ed = fx.Ui(Function() app.GetEditorForPath(f))
+        Assert.Equal({"Editor"}, Answering(DialogResult.OK, Sub() ed.SyntaxEditorMain.SelectedView.InsertText("x")).ToArray())
+        Assert.Equal("$a = 1" & vbLf, fx.Ui(Function() ed.SyntaxEditorMain.Document.Text))
+    End Sub
+
+    ' Signing with a certificate the store does not hold fails with a message and leaves the script as it was.
+    <Fact>
+    Public Sub SigningWithAMissingCertificateFailsWithAMessage()
+        Dim ed = Open("sign.ps1", "Get-ChildItem" & vbCrLf)
+        Dim f = ed.SyntaxEditorMain.Document.Filename
+        GlobalVars.certSignature = "00FF00FF00FF00FF00FF00FF00FF00FF00FF00FF"
+        Try
+            Assert.Equal({"Code Signing"}, Answering(DialogResult.OK, Click(ed, "ButtonItem14_Click")).ToArray())
+        Finally
+            GlobalVars.certSignature = ""
+        End Try
+        Assert.Equal("Get-ChildItem" & vbLf, fx.Ui(Function() ed.SyntaxEditorMain.Document.Text))
+        Assert.Equal(f, fx.Ui(Function() ed.SyntaxEditorMain.Document.Filename))
+    End Sub
+
+    ' Toggle breakpoint sets a PowerShell breakpoint on the caret line and marks it; the run stops
+    ' there with the line highlighted, and Continue runs the script to its end.
+    <Fact>
+    Public Sub BreakpointStopsTheRunAndContinueFinishesIt()
+        Dim ed = Open("bp.ps1", "$x = 1" & vbCrLf & "$y = 2" & vbCrLf & "Write-Output ('bp' + '-end')" & vbCrLf)
+        fx.Ui(Sub() ed.ButtonItemDebug.Checked = True)
+        Handler(ed, "ButtonItemDebug_Click")
+        fx.Ui(Sub() ed.SyntaxEditorMain.Caret.Offset = 8)
+        Handler(ed, "ButtonItem1_Click")
+        Assert.Contains("bpline=2", fx.TypeLine("Get-PSBreakpoint | ForEach-Object { 'bpline=' + $_.Line }"))
+        Assert.True(WaitUntil(Function() fx.Ui(Function() ed.SyntaxEditorMain.Document.Lines(1).SpanIndicators.Contains("Breakpoint"))))
+
+        Handler(ed, "AllToolStripMenuItem_Click")
+        Assert.True(WaitUntil(Function() PSP.Components.PlusHost.main.debugState = PSP.Components.PlusHost.main.Enumdebugstate.suspended))
+        Assert.True(WaitUntil(Function() fx.Ui(Function() ed.SyntaxEditorMain.Document.SpanIndicatorLayers("Current statement") IsNot Nothing AndAlso ed.SyntaxEditorMain.Document.SpanIndicatorLayers("Current statement").OverlapsWith(ed.SyntaxEditorMain.Document.Lines(1).TextRange))))
+        Dim t = RunAndWait(Click(ed, "ButtonItem11_Click"), "bp-end")
+        Assert.Contains("bp-end", t)
+        fx.TypeLine("Get-PSBreakpoint | Remove-PSBreakpoint")
+    End Sub
+
+    ' The breakpoints window lists the breakpoints set in the editor and removes the selected ones.
+    <Fact>
+    Public Sub BreakpointsWindowListsAndRemovesBreakpoints()
+        Dim ed = Open("bpw.ps1", "$x = 1" & vbCrLf & "$y = 2" & vbCrLf)
+        Dim grid = fx.Ui(Function() app.UserControlBreakpoint1.DataGridViewXBreakpoint)
+        fx.Ui(Sub() ed.ButtonItemDebug.Checked = True)
+        Handler(ed, "ButtonItemDebug_Click")
+        fx.Ui(Sub() ed.SyntaxEditorMain.Caret.Offset = 8)
+        Handler(ed, "ButtonItem1_Click")
+        Assert.True(WaitUntil(Function() fx.Ui(Function() grid.Rows.Count) = 1))
+        Assert.Equal({ed.SyntaxEditorMain.Document.Filename, "2"}, fx.Ui(Function() New String() {CStr(grid.Rows(0).Cells("Script").Value), CStr(grid.Rows(0).Cells("Line").Value)}))
+        fx.Ui(Sub() grid.Rows(0).Selected = True)
+        Handler(app.UserControlBreakpoint1, "ButtonItemRemoveSelected_Click")
+        Assert.True(WaitUntil(Function() fx.Ui(Function() grid.Rows.Count) = 0))
+        Assert.DoesNotContain("bpline", fx.TypeLine("Get-PSBreakpoint | ForEach-Object { 'bpline=' + $_.Line }"))
+        Assert.False(fx.Ui(Function() ed.SyntaxEditorMain.Document.Lines(1).SpanIndicators.Contains("Breakpoint")))
+    End Sub
+
+    ' Typing "." after a variable lists the members of its value.
+    <Fact>
+    Public Sub TypingADotListsTheMembers()
+        Dim ed = Open("complete.ps1", "$host" & vbCrLf)
+        fx.Ui(Sub()
+                  ed.SyntaxEditorMain.Caret.Offset = 5
+                  GetType(Control).GetMethod("OnKeyPress", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(ed.SyntaxEditorMain, {New KeyPressEventArgs("."c)})
+              End Sub)
+        Dim names = fx.Ui(Function()
+                              Dim ml = ed.SyntaxEditorMain.IntelliPrompt.MemberList
+                              Dim l As New List(Of String)
+                              For i = 0 To ml.Count - 1
+                                  l.Add(ml(i).Text)
+                              Next
+                              ml.Abort()
+                              Return l
+                          End Function)
+        ' Going back to the console hands the engine back to it.
+        fx.Ui(Sub() GetType(PSPlusApp).GetMethod("ConsoleControl1_onEnter", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing))
+        Assert.Contains("Version", names)
+        Assert.Equal("$host." & vbLf, fx.Ui(Function() ed.SyntaxEditorMain.Document.Text))
+    End Sub
+End Class

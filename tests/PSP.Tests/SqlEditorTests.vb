@@ -1,0 +1,83 @@
+Imports System.Reflection
+Imports System.Threading
+
+' The SQL editor in the main window: the T-SQL syntax check and its error list, format, and run,
+' which hands the file to the console.
+<Collection("App")>
+Public Class SqlEditorTests
+    Implements IDisposable
+
+    Private ReadOnly fx As AppFixture
+    Private ReadOnly file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".sql")
+    Private ReadOnly ed As EditorSQL
+
+    Public Sub New(ByVal fixture As AppFixture)
+        fx = fixture
+        IO.File.WriteAllText(file, "SELECT 1" & vbCrLf)
+        ed = fx.Ui(Function()
+                       fx.App.OpenFile(file)
+                       Return CType(fx.App.BarMainApp.SelectedDockContainerItem.Control.Controls(0), EditorSQL)
+                   End Function)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        fx.Ui(Sub()
+                  ed.SyntaxEditorMain.Document.Modified = False
+                  fx.App.BarMainApp.CloseDockTab(fx.App.BarMainApp.SelectedDockContainerItem)
+              End Sub)
+        IO.File.Delete(file)
+    End Sub
+
+    Private Sub Handler(ByVal name As String)
+        fx.Ui(Sub() ed.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(ed, {Nothing, EventArgs.Empty}))
+    End Sub
+
+    ' Sets the text and moves the caret off the edited line, which runs the check; returns the
+    ' error list rows as "line:column" and the lines marked.
+    Private Function Check(ByVal text As String) As String
+        Return fx.Ui(Function()
+                         ed.SyntaxEditorMain.Document.Text = text
+                         ed.SyntaxEditorMain.Caret.Offset = 0
+                         Application.DoEvents()
+                         Dim rows = ed.UserControlErrorList1.errorsListViewEX.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & ":" & i.SubItems(1).Text)
+                         Dim marks = Enumerable.Range(0, ed.ErrorLayer.Count).Select(Function(i) ed.SyntaxEditorMain.Document.OffsetToPosition(ed.ErrorLayer(i).TextRange.StartOffset).Line + 1)
+                         Return String.Join(",", rows) & "|" & String.Join(",", marks)
+                     End Function)
+    End Function
+
+    ' With the check on, a syntax error is listed with its place and marked; correct SQL clears
+    ' both. With the check off nothing is listed.
+    <Fact>
+    Public Sub SyntaxCheckListsAndMarksErrors()
+        fx.Ui(Sub() ed.SyntaxCheckToolStripMenuItem.Checked = True)
+        Assert.Equal("2:3|2", Check("SELECT name," & vbLf & "  FROM t" & vbLf))
+        Assert.Equal("|", Check("SELECT name" & vbLf & "  FROM t" & vbLf))
+        fx.Ui(Sub() ed.SyntaxCheckToolStripMenuItem.Checked = False)
+        Assert.Equal("|", Check("SELECT name," & vbLf & "  FROM t" & vbLf))
+        fx.Ui(Sub() ed.SyntaxCheckToolStripMenuItem.Checked = True)
+    End Sub
+
+    ' Run saves the script and types its path into the console.
+    <Fact>
+    Public Sub RunSavesAndHandsTheFileToTheConsole()
+        fx.Ui(Sub() ed.SyntaxEditorMain.Document.Text = "SELECT 2" & vbLf)
+        Handler("ButtonItemRun_Click")
+        Assert.Equal("SELECT 2" & vbCrLf, IO.File.ReadAllText(file))
+        Dim until As Date = Date.Now.AddSeconds(30)
+        While Not fx.Ui(Function() fx.ConsoleText).Contains("> " & file) AndAlso Date.Now < until
+            Thread.Sleep(200)
+        End While
+        Assert.Contains("> " & file, fx.Ui(Function() fx.ConsoleText))
+    End Sub
+
+    ' Format indents the lines inside brackets by one tab per level.
+    <Fact>
+    Public Sub FormatIndentsBracketedLines()
+        fx.Ui(Sub()
+                  ed.SyntaxEditorMain.Document.Text = "SELECT *" & vbLf & "FROM (" & vbLf & "SELECT 1 AS x" & vbLf & ") t" & vbLf
+                  ed.SyntaxEditorMain.Caret.Offset = 0
+              End Sub)
+        Handler("AutoformatToolStripMenuItem_Click")
+        Assert.Equal("SELECT *" & vbLf & "FROM (" & vbLf & vbTab & "SELECT 1 AS x" & vbLf & ") t" & vbLf, ed.SyntaxEditorMain.Document.Text)
+    End Sub
+End Class

@@ -1,0 +1,132 @@
+Imports System.Reflection
+Imports System.Threading
+
+' The VBScript editor in the main window: run through cscript in the console (there is no
+' cscript here, so the console reports it), moniker parsing and variable tracking for
+' completion (no COM here), comments and breakpoints.
+<Collection("App")>
+Public Class VBScriptEditorTests
+    Implements IDisposable
+
+    Private ReadOnly fx As AppFixture
+    Private ReadOnly ed As VBSEditorControl
+
+    ' Each test gets a new, unsaved .vbs document, as File > New > VBScript makes it.
+    Public Sub New(ByVal fixture As AppFixture)
+        fx = fixture
+        ed = fx.Ui(Function()
+                       fx.App.OpenFile("*.vbs")
+                       Return CType(fx.App.BarMainApp.SelectedDockContainerItem.Control.Controls(0), VBSEditorControl)
+                   End Function)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        fx.Ui(Sub()
+                  ed.SyntaxEditorMain.Document.Modified = False
+                  fx.App.BarMainApp.CloseDockTab(fx.App.BarMainApp.SelectedDockContainerItem)
+              End Sub)
+    End Sub
+
+    Private Sub Handler(ByVal name As String)
+        fx.Ui(Sub() ed.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(ed, {Nothing, EventArgs.Empty}))
+    End Sub
+
+    Private Function ConsoleShows(ByVal text As String) As Boolean
+        Dim until As Date = Date.Now.AddSeconds(30)
+        While Date.Now < until
+            If fx.Ui(Function() fx.ConsoleText).Contains(text) Then Return True
+            Thread.Sleep(200)
+        End While
+        Return False
+    End Function
+
+    ' Run writes the script to its temp .vbs file and has the console start cscript on it with
+    ' the arguments.
+    <Fact>
+    Public Sub RunSendsCscriptWithTheScriptAndArguments()
+        fx.Ui(Sub() ed.SyntaxEditorMain.Document.Text = "WScript.Echo ""hi""" & vbLf)
+        Dim t As New Timer(Sub() fx.Ui(Sub()
+                                           For Each f In Application.OpenForms.OfType(Of FormInputBox).ToList()
+                                               f.TextBoxInput.Text = "/x 1"
+                                               f.DialogResult = DialogResult.OK
+                                           Next
+                                       End Sub), Nothing, 300, 300)
+        Handler("ButtonArgumentsNew_Click")
+        t.Dispose()
+        Handler("ButtonItem3_Click")
+        Dim temp As String = ed._mytempname
+        Assert.EndsWith(".vbs", temp)
+        Assert.Equal("WScript.Echo ""hi""" & vbCrLf, File.ReadAllText(temp))
+        Assert.True(ConsoleShows("cscript.exe '" & temp & "' /x 1"))
+        Assert.True(ConsoleShows("'cscript.exe' is not recognized"))
+    End Sub
+
+    ' GetObject monikers are split into server, namespace, class and key (WMI), server and path
+    ' (LDAP) and path and class (WinNT); WQL gives the queried class. Bad ones carry an error.
+    <Fact>
+    Public Sub MonikersAreParsedForCompletion()
+        Dim w = ed.ParseWMI("winmgmts:")
+        Assert.Equal({".", "root\CIMV2", ""}, {w.Server, w.WMINamespace, w.WMIClass})
+        w = ed.ParseWMI("winmgmts:Win32_Service.Name='x'")
+        Assert.Equal({"root\CIMV2", "Win32_Service", "Name='x'"}, {w.WMINamespace, w.WMIClass, w.Key})
+        w = ed.ParseWMI("winmgmts:{impersonationLevel=impersonate}!//srv/root/default:StdRegProv")
+        Assert.Equal({"{impersonationLevel=impersonate}", "srv", "root\default", "StdRegProv"}, {w.Attributes, w.Server, w.WMINamespace, w.WMIClass})
+        Assert.Equal(PSP.Components.EditorVBS.cWMIInfo.errorcodes.attributes_incomplete, ed.ParseWMI("winmgmts:impersonationLevel=impersonate!\\.").ErrorCode)
+
+        Dim l = ed.ParseLDAP("LDAP://dc1/cn=Users,dc=example,dc=com")
+        Assert.Equal({"dc1", "cn=Users,dc=example,dc=com", "container"}, {l.Server, l.ADsPath, l.ADSIClass})
+        Assert.Equal("dc=example,dc=com", ed.ParseLDAP("LDAP://dc=example,dc=com").ADsPath)
+        Assert.Equal("namespace", ed.ParseLDAP("LDAP:").ADSIClass)
+        Assert.Equal(PSP.Components.EditorVBS.cLDAPInfo.errorcodes.url_wrong_prefix, ed.ParseLDAP("GC://dc1").ErrorCode)
+
+        Dim n = ed.ParseWinNT("WinNT://WORKGROUP/pc1/bob,user")
+        Assert.Equal({"WORKGROUP/pc1/bob", "user"}, {n.URL, n.ADSIClass})
+        Assert.Equal("container", ed.ParseWinNT("WinNT://WORKGROUP").ADSIClass)
+        Assert.Equal(PSP.Components.EditorVBS.cWinNTInfo.errorcodes.moniker_case_wrong, ed.ParseWinNT("winnt://x").ErrorCode)
+
+        Assert.Equal("Win32_Service", ed.ParseWQL("SELECT Name FROM Win32_Service WHERE State='Running'").WMIClass)
+        Assert.Equal(PSP.Components.EditorVBS.cWQLInfo.EnumErrors.NoFrom, ed.ParseWQL("select * form x").ErrorCode)
+        Assert.Equal(PSP.Components.EditorVBS.cWQLInfo.EnumErrors.NoSelect, ed.ParseWQL("delete from x").ErrorCode)
+    End Sub
+
+    ' Comment puts "' " before the line; uncomment takes it away. A breakpoint toggles on a
+    ' line with text, never on an empty one.
+    <Fact>
+    Public Sub CommentLinesAndToggleBreakpoints()
+        fx.Ui(Sub()
+                  ed.SyntaxEditorMain.Document.Text = "x = 1" & vbLf & vbLf & "y = 2" & vbLf
+                  ed.SyntaxEditorMain.Caret.Offset = 0
+              End Sub)
+        Handler("ButtonItem14_Click_1")
+        Assert.Equal("' x = 1" & vbLf & vbLf & "y = 2" & vbLf, ed.SyntaxEditorMain.Document.Text)
+        Handler("ButtonItem20_Click_4")
+        Assert.Equal("x = 1" & vbLf & vbLf & "y = 2" & vbLf, ed.SyntaxEditorMain.Document.Text)
+
+        Dim marked = Function(line As Integer) fx.Ui(Function() ed.SyntaxEditorMain.Document.Lines(line).SpanIndicators.Contains("Breakpoint"))
+        Dim toggle = GetType(VBSEditorControl).GetMethod("ToggleBreakpoint", BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {GetType(Integer)}, Nothing)
+        fx.Ui(Sub() toggle.Invoke(ed, {2}))
+        Assert.True(marked(2))
+        fx.Ui(Sub() toggle.Invoke(ed, {1}))
+        Assert.False(marked(1))
+        fx.Ui(Sub() toggle.Invoke(ed, {2}))
+        Assert.False(marked(2))
+    End Sub
+
+    ' Variable tracking: when the caret leaves an edited line the script's declared variables and
+    ' routines are collected, and their later uses are shown as variables and routines.
+    <Fact>
+    Public Sub DeclaredVariablesAndRoutinesAreTracked()
+        Dim text = "Dim total, count" & vbLf & "Sub Report()" & vbLf & "End Sub" & vbLf & "count = total + other" & vbLf & "Report" & vbLf
+        Dim keyOfLast = Function(word As String) fx.Ui(Function()
+                                                           Dim tokens = ed.SyntaxEditorMain.Document.Tokens
+                                                           Return tokens(tokens.IndexOf(text.LastIndexOf(word))).Key
+                                                       End Function)
+        fx.Ui(Sub() ed.SyntaxEditorMain.Document.Text = text)
+        Assert.Equal("IdentifierToken", keyOfLast("total"))
+        fx.Ui(Sub() ed.SyntaxEditorMain.Caret.Offset = 0)
+        Assert.StartsWith("VariableAssignment", keyOfLast("total"))
+        Assert.StartsWith("VariableAssignment", keyOfLast("count"))
+        Assert.Equal("SubNameObject", keyOfLast("Report"))
+        Assert.Equal("IdentifierToken", keyOfLast("other"))
+    End Sub
+End Class
