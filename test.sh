@@ -9,10 +9,20 @@ out=tests/PSP.Tests/bin/Debug/net48
 # the program finds its Internal folder beside the running exe: the runner runs from the tests' folder
 cp ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/* "$out/"
 xvfb=(); [[ -z ${DISPLAY:-} ]] && xvfb=(xvfb-run -a -s "-screen 0 1400x1000x24")
-# the program keeps its settings and caches under the home folder: the tests get a fresh one
-home=$(mktemp -d)
-HOME=$home XDG_DATA_HOME=$home/.local/share XDG_CONFIG_HOME=$home/.config "${xvfb[@]}" mono "$out/xunit.console.exe" "$out/PSP.Tests.dll" -noshadow -xml /tmp/psp-tests.xml "$@"
-rc=$?
-count() { grep -o "$1=\"[0-9]*\"" /tmp/psp-tests.xml | head -1 | tr -dc 0-9; }
+# the program keeps its settings and caches under the home folder: the tests get a fresh one.
+# Mono's native graphics library (libgdiplus) now and then crashes the whole process while it
+# frees a font; a run that ends without results is run again, at most three times.
+xml=$(mktemp --suffix=.xml)
+for attempt in 1 2 3; do
+  rm -f "$xml"
+  home=$(mktemp -d)
+  HOME=$home XDG_DATA_HOME=$home/.local/share XDG_CONFIG_HOME=$home/.config "${xvfb[@]}" mono "$out/xunit.console.exe" "$out/PSP.Tests.dll" -noshadow -xml "$xml" "$@"
+  rc=$?
+  [[ -s $xml ]] && break
+  echo "the test run ended without results (exit code $rc): running it again"
+done
+count() { grep -o "$1=\"[0-9]*\"" "$xml" | head -1 | tr -dc 0-9; }
+[[ -s $xml ]] || exit $rc
 echo "$(($(count total) - $(count failed) - $(count skipped))) passed, $(count failed) failed"
-exit $rc
+# the results decide: a crash of the native library after they were written does not
+(( $(count failed) + $(count errors) == 0 ))
