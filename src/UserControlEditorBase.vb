@@ -129,6 +129,8 @@ Partial Public Class UserControlEditorBase
             GlobalVars._isHiding = False
 
         Catch ex As Exception
+            ' A failure must not leave _isHiding set, or no editor is ever entered again.
+            GlobalVars._isHiding = False
             CLog.WriteLog("Error :" + ex.Message + vbCrLf + ex.Source + vbCrLf + ex.StackTrace)
         End Try
     End Sub

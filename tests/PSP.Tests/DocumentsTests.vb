@@ -635,6 +635,9 @@ Public Class DocumentsTests
     ' script (and converts tabs when that is set).
     <Fact>
     Public Sub FormatAndTabsToSpaces()
+        Dim spaces As Integer = 4
+        Dim convert As Boolean = fx.Ui(Function() UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.AutoConvertTabs))
+        fx.Ui(Sub() UserSettingValues.GetUserSettingNumeric(UserSettingValues.settingprops.EditorSpaces, spaces, 1, 9))
         fx.Ui(Sub() UserSettingValues.SetUserSettingNumeric(UserSettingValues.settingprops.EditorSpaces, 3))
         Open(NewFile("fmt.ps1", vbTab & "x"))
         Handler("ButtonItemTabtoSpace_Click")
@@ -644,12 +647,22 @@ Public Class DocumentsTests
         fx.Ui(Sub() UserSettingValues.SetUserSettingBoolean(UserSettingValues.settingprops.AutoConvertTabs, True))
         Handler("ButtonItemFormat_Click")
         Assert.Contains(vbLf & "   x", SelectedText())
+        fx.Ui(Sub()
+                  UserSettingValues.SetUserSettingNumeric(UserSettingValues.settingprops.EditorSpaces, spaces)
+                  UserSettingValues.SetUserSettingBoolean(UserSettingValues.settingprops.AutoConvertTabs, convert)
+              End Sub)
     End Sub
 
     ' Font opens the font dialog on the stored editor font; the chosen font goes to the editor
     ' and into the settings.
     <Fact>
     Public Sub FontChosenGoesToTheEditorAndTheSettings()
+        Dim face As String = fx.Ui(Function() UserSettingValues.GetUserSettingString(UserSettingValues.settingprops.EditorFontFace))
+        Dim oldSize As Integer = 12, oldStyle As Integer = 0
+        fx.Ui(Sub()
+                  UserSettingValues.GetUserSettingNumeric(UserSettingValues.settingprops.EditorFontSize, oldSize, 6, 30)
+                  UserSettingValues.GetUserSettingNumeric(UserSettingValues.settingprops.EditorFontStyle, oldStyle, 0, 16)
+              End Sub)
         Open(NewFile("font.ps1", "1"))
         Answering(Sub(f)
                       Dim lists = f.Controls.Cast(Of Control).SelectMany(Function(c) c.Controls.Cast(Of Control).Concat({c})).OfType(Of ListBox).ToList()
@@ -667,6 +680,11 @@ Public Class DocumentsTests
               End Sub)
         Assert.Equal(16, size)
         Assert.Equal(CInt(Drawing.FontStyle.Bold), style)
+        fx.Ui(Sub()
+                  UserSettingValues.SetUserSettingString(UserSettingValues.settingprops.EditorFontFace, face)
+                  UserSettingValues.SetUserSettingNumeric(UserSettingValues.settingprops.EditorFontSize, oldSize)
+                  UserSettingValues.SetUserSettingNumeric(UserSettingValues.settingprops.EditorFontStyle, oldStyle)
+              End Sub)
     End Sub
 
     ' Exit first offers to save modified documents; cancelling that keeps the program running.

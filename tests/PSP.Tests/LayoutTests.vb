@@ -79,6 +79,7 @@ Public Class LayoutTests
             Assert.True(fx.Ui(Function() Shown(v.Item2)), v.Item1)
         Next
         Dim consoleButton = CType(GetType(PSPlusApp).GetProperty("ButtonItemConsole", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(app), CheckBoxItem)
+        Dim consoleWas As Boolean = fx.Ui(Function() consoleButton.Checked)
         fx.Ui(Sub() consoleButton.Checked = False)
         Handler("ButtonItemConsole_Click")
         Assert.False(fx.Ui(Function() CType(app.PanelConsoleM.Parent, PanelDockContainer).DockContainerItem.Visible))
@@ -93,6 +94,8 @@ Public Class LayoutTests
         Assert.False(fx.Ui(Function() app.ButtonItemVariablesView.Checked))
         Assert.True(fx.Ui(Function() app.ButtonItemLibraryView.Checked))
         Restore(before)
+        fx.Ui(Sub() consoleButton.Checked = consoleWas)
+        Handler("ButtonItemConsole_Click")
     End Sub
 
     ' The start page button shows or hides the Getting Started tab and remembers that choice.
@@ -177,6 +180,7 @@ Public Class LayoutTests
                                           Setting(UserSettingValues.settingprops.UIColorG), Setting(UserSettingValues.settingprops.UIColorB)})
         fx.Ui(Sub() app.AppCommandTheme.Execute(app.buttonStyleOffice2007Blue))
         fx.Ui(Sub() StyleManager.ColorTint = Drawing.Color.Empty)
+        Method("SaveUserSettings", "default")
     End Sub
 
     ' Mini mode hides the ribbon, the tabs and the tool windows, shows the tray icon and uses the

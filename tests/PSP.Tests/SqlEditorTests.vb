@@ -32,6 +32,19 @@ Public Class SqlEditorTests
         fx.Ui(Sub() ed.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(ed, {Nothing, EventArgs.Empty}))
     End Sub
 
+    ' True once the console shows text and, after it, its prompt again (so the next test types
+    ' into a console that is waiting for input).
+    Private Function ConsoleShows(ByVal text As String) As Boolean
+        Dim until As Date = Date.Now.AddSeconds(30)
+        While Date.Now < until
+            Dim all As String = fx.Ui(Function() fx.ConsoleText)
+            Dim i As Integer = all.LastIndexOf(text)
+            If i >= 0 AndAlso all.IndexOf(vbCrLf & "PS ", i) > 0 AndAlso PSP.Components.PlusHost.main.EngineState = PSP.Components.PlusHost.main.EngineStateMode.InputLoop Then Return True
+            Thread.Sleep(200)
+        End While
+        Return False
+    End Function
+
     ' Sets the text and moves the caret off the edited line, which runs the check; returns the
     ' error list rows as "line:column" and the lines marked.
     Private Function Check(ByVal text As String) As String
@@ -49,6 +62,8 @@ Public Class SqlEditorTests
     ' both. With the check off nothing is listed.
     <Fact>
     Public Sub SyntaxCheckListsAndMarksErrors()
+        ' No check runs while a debug session is on; earlier runs may have left one marked.
+        PSP.Components.PlusHost.main.debugState = PSP.Components.PlusHost.main.Enumdebugstate.inactive
         fx.Ui(Sub() ed.SyntaxCheckToolStripMenuItem.Checked = True)
         Assert.Equal("2:3|2", Check("SELECT name," & vbLf & "  FROM t" & vbLf))
         Assert.Equal("|", Check("SELECT name" & vbLf & "  FROM t" & vbLf))
@@ -63,11 +78,7 @@ Public Class SqlEditorTests
         fx.Ui(Sub() ed.SyntaxEditorMain.Document.Text = "SELECT 2" & vbLf)
         Handler("ButtonItemRun_Click")
         Assert.Equal("SELECT 2" & vbCrLf, IO.File.ReadAllText(file))
-        Dim until As Date = Date.Now.AddSeconds(30)
-        While Not fx.Ui(Function() fx.ConsoleText).Contains("> " & file) AndAlso Date.Now < until
-            Thread.Sleep(200)
-        End While
-        Assert.Contains("> " & file, fx.Ui(Function() fx.ConsoleText))
+        Assert.True(ConsoleShows("> " & file))
     End Sub
 
     ' Format indents the lines inside brackets by one tab per level.

@@ -31,10 +31,14 @@ Public Class VBScriptEditorTests
         fx.Ui(Sub() ed.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(ed, {Nothing, EventArgs.Empty}))
     End Sub
 
+    ' True once the console shows text and, after it, its prompt again (so the next test types
+    ' into a console that is waiting for input).
     Private Function ConsoleShows(ByVal text As String) As Boolean
         Dim until As Date = Date.Now.AddSeconds(30)
         While Date.Now < until
-            If fx.Ui(Function() fx.ConsoleText).Contains(text) Then Return True
+            Dim all As String = fx.Ui(Function() fx.ConsoleText)
+            Dim i As Integer = all.LastIndexOf(text)
+            If i >= 0 AndAlso all.IndexOf(vbCrLf & "PS ", i) > 0 AndAlso PSP.Components.PlusHost.main.EngineState = PSP.Components.PlusHost.main.EngineStateMode.InputLoop Then Return True
             Thread.Sleep(200)
         End While
         Return False
