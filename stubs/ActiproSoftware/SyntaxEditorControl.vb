@@ -546,7 +546,7 @@ Namespace ActiproSoftware.SyntaxEditor
         End Sub
 
         Private Sub UserInterfaceUpdateNow()
-            If Not _uiUpdateQueued Then Return
+            If Not _uiUpdateQueued OrElse IsDisposed Then Return
             _uiUpdateQueued = False
             RaiseEvent UserInterfaceUpdate(Me, EventArgs.Empty)
         End Sub

@@ -13,7 +13,7 @@ Imports System.Linq
 Imports System.Threading
 Imports PSP.Components.PlusHost
 
-Public Class AppFixture
+Partial Public Class AppFixture
     Implements IDisposable
 
     Friend App As PSPlusApp
