@@ -246,6 +246,8 @@ Partial Class PSEditorControl
         Dim sResult() As DataRow = pDb.Tables("Editor").Select("Document_Filename='" + Replace(SyntaxEditorMain.Document.Filename, "'", "''") + "'")
         Dim sRow As DataRow
         Try
+            ' Whether the session holds breakpoints of this file already (it does not after a restart).
+            Dim held As Boolean = GlobalVars.breakpintDictionary.ContainsKey(SyntaxEditorMain.Document.Filename)
             For Each sRow In sResult
                 Select Case sRow("Type")
                     Case "LineIndicator"
@@ -255,11 +257,14 @@ Partial Class PSEditorControl
                     Case "OutliningNode"
                         ExpendCollapsedTextOutline(sRow, SyntaxEditorMain.Document.Outlining.RootNode)
 
+                    Case "SpanIndicator"
+                        ' A saved breakpoint the session does not hold is set again.
+                        If Not held Then SetPsId(SyntaxEditorMain.Document.OffsetToPosition(CInt(sRow("StartOff"))).Line + 1)
+
                 End Select
             Next
 
-            ' Saved SpanIndicator rows are not read back here; breakpoint markers are rebuilt from
-            ' the global breakpoint dictionary instead.
+            ' Breakpoint markers are rebuilt from the global breakpoint dictionary.
             SyncBreakpointInEditor()
 
 

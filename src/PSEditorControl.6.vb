@@ -192,6 +192,11 @@ Partial Class PSEditorControl
         End If
     End Sub
 
+    Private Sub _host_onExecutionEnd() Handles _parent.onExecutionEnd
+        _isExecuting = False
+        _ResetRunButtons()
+    End Sub
+
     Sub OpenFile(ByVal path As String)
         Me._parent.OpenFile(path)
     End Sub

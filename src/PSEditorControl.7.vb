@@ -299,7 +299,7 @@ Partial Friend Class PSEditorControl
     Public Overrides Sub SyntaxEditorMain_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         If e.Button = Windows.Forms.MouseButtons.Right Then
             Select Case Me.SyntaxEditorMain.HitTest(e.Location).Target
-                Case ActiproSoftware.SyntaxEditor.SyntaxEditorHitTestTarget.Text
+                Case ActiproSoftware.SyntaxEditor.SyntaxEditorHitTestTarget.Text, ActiproSoftware.SyntaxEditor.SyntaxEditorHitTestTarget.DocumentSelection
                     Dim myLocation As Point = e.Location
                     ' While the function panel is visible, the point is moved down by its height
                     ' before the hit test and menu placement.

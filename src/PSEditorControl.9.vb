@@ -256,7 +256,7 @@ Partial Friend Class PSEditorControl
 	Private Sub Cmd_DebugToCursor()
 		Try
 			' If reading the caret fails, _toCursor keeps its previous value.
-			_toCursor = Me.SyntaxEditorMain.Caret.DisplayDocumentPosition.Line - 1
+			_toCursor = Me.SyntaxEditorMain.Caret.DisplayDocumentPosition.Line
 		Catch ex As Exception
 			CLog.WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
 		End Try

@@ -187,7 +187,6 @@ Partial Class PSPlusApp
 
             Try
                 CLog.WriteLog("Save Databases")
-                PSP.Components.CodeExpansion.Database.SaveEditorDatabase(_editordatabasepath)
                 UserControlRemote.SaveRemoteSetting(True)
                 PSP.Components.CodeExpansion.Database.SaveRemoteDatabase(_remotedatabasepath)
 
@@ -245,6 +244,8 @@ Partial Class PSPlusApp
                         If groupDocuments(x).Visible Then Me.BarMainApp.CloseDockTab(groupDocuments(x))
                     End If
                 Next
+                ' Written once the closing tabs have put their documents' settings in it.
+                PSP.Components.CodeExpansion.Database.SaveEditorDatabase(_editordatabasepath)
 
                 CLog.WriteLog("Save Solution")
                 QuickClickLibrary.SaveSolution()

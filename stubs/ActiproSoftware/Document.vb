@@ -80,7 +80,8 @@ Namespace ActiproSoftware.SyntaxEditor
             Set(ByVal value As SyntaxLanguage)
                 If value Is Nothing Then value = SyntaxLanguage.PlainText
                 _language = value
-                Invalidate()
+                ' The text is read again in the new language: tokens, outlining, semantic parse.
+                Reparse()
                 RaiseEvent LanguageChanged(Me, EventArgs.Empty)
             End Set
         End Property

@@ -335,7 +335,8 @@ Namespace ActiproSoftware.SyntaxEditor
         Public Sub Complete()
             Dim item As IntelliPromptMemberListItem = SelectedItem
             If Not Visible Then Return
-            If Not Close(False) Then Return
+            ' With no item selected the list closes as cancelled: nothing is inserted.
+            If Not Close(item Is Nothing) Then Return
             If item Is Nothing Then Return
             Dim pre As String = If(String.IsNullOrEmpty(item.AutoCompletePreText), item.Text, item.AutoCompletePreText)
             Dim post As String = If(item.AutoCompletePostText, "")

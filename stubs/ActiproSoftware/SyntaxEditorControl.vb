@@ -75,7 +75,7 @@ Namespace ActiproSoftware.SyntaxEditor
             _hScroll = New HScrollBar()
             _hScroll.Dock = DockStyle.Bottom
             AddHandler _vScroll.Scroll, Sub(s, e)
-                                            _firstLine = _vScroll.Value
+                                            _firstLine = LineAtRow(_vScroll.Value)
                                             Invalidate()
                                         End Sub
             AddHandler _hScroll.Scroll, Sub(s, e)
@@ -101,6 +101,7 @@ Namespace ActiproSoftware.SyntaxEditor
             Set(ByVal value As Document)
                 If value Is Nothing Then value = New Document()
                 _document = value
+                _folds = Nothing
                 _caretOffset = 0
                 _anchorOffset = 0
                 _firstLine = 0
@@ -246,7 +247,7 @@ Namespace ActiproSoftware.SyntaxEditor
                 Return _firstLine
             End Get
             Set(ByVal value As Integer)
-                _firstLine = Math.Max(0, Math.Min(value, _document.Lines.Count - 1))
+                _firstLine = LineAtRow(RowOf(Math.Max(0, Math.Min(value, _document.Lines.Count - 1))))
                 UpdateScrollBars()
                 Invalidate()
             End Set
@@ -285,11 +286,97 @@ Namespace ActiproSoftware.SyntaxEditor
             End Get
         End Property
 
-        Private ReadOnly Property TextLeft() As Integer
+        Private ReadOnly Property OutliningMarginWidth() As Integer
             Get
-                Return IndicatorMarginWidth + LineNumberWidth + 4
+                Return If(OutliningIndicatorsVisible AndAlso _document.Outlining.Mode <> OutliningMode.None, 14, 0)
             End Get
         End Property
+
+        Private ReadOnly Property TextLeft() As Integer
+            Get
+                Return IndicatorMarginWidth + LineNumberWidth + OutliningMarginWidth + 4
+            End Get
+        End Property
+
+#Region "Outlining"
+
+        ''' <summary>A collapsed node: the lines after First up to Last are not shown.</summary>
+        Private Class Fold
+            Public First As Integer
+            Public Last As Integer
+            Public Node As OutliningNode
+        End Class
+
+        Private _folds As List(Of Fold)
+        Private _foldsRoot As OutliningNode
+        ''' <summary>The outermost node of more than one line that starts on a line.</summary>
+        Private _foldStarts As Dictionary(Of Integer, OutliningNode)
+
+        Private Function Folds() As List(Of Fold)
+            If _folds Is Nothing OrElse _foldsRoot IsNot _document.Outlining.RootNode Then
+                _folds = New List(Of Fold)
+                _foldStarts = New Dictionary(Of Integer, OutliningNode)
+                _foldsRoot = _document.Outlining.RootNode
+                If _document.Outlining.Mode <> OutliningMode.None Then AddFolds(_foldsRoot, False)
+            End If
+            Return _folds
+        End Function
+
+        Private Sub AddFolds(ByVal node As OutliningNode, ByVal hidden As Boolean)
+            For i As Integer = 0 To node.Count - 1
+                Dim n As OutliningNode = node(i)
+                Dim first As Integer = n.StartLine, last As Integer = n.EndLine
+                If last > first AndAlso Not _foldStarts.ContainsKey(first) Then _foldStarts.Add(first, n)
+                If last > first AndAlso Not n.Expanded AndAlso Not hidden Then _folds.Add(New Fold With {.First = first, .Last = last, .Node = n})
+                AddFolds(n, hidden OrElse (last > first AndAlso Not n.Expanded))
+            Next
+        End Sub
+
+        Private Function FoldStarts() As Dictionary(Of Integer, OutliningNode)
+            Folds()
+            Return _foldStarts
+        End Function
+
+        ''' <summary>The row a line is shown on (a hidden line: the row of its collapsed node).</summary>
+        Friend Function RowOf(ByVal line As Integer) As Integer
+            Dim row As Integer = line
+            For Each f As Fold In Folds()
+                If f.First >= line Then Exit For
+                row -= Math.Min(line, f.Last) - f.First
+            Next
+            Return row
+        End Function
+
+        ''' <summary>The line shown on a row.</summary>
+        Friend Function LineAtRow(ByVal row As Integer) As Integer
+            Dim line As Integer = Math.Max(0, row)
+            For Each f As Fold In Folds()
+                If f.First >= line Then Exit For
+                line += f.Last - f.First
+            Next
+            Return Math.Min(line, _document.Lines.Count - 1)
+        End Function
+
+        Private ReadOnly Property RowCount() As Integer
+            Get
+                Return RowOf(_document.Lines.Count - 1) + 1
+            End Get
+        End Property
+
+        Private Sub ScrollRows(ByVal rows As Integer)
+            FirstVisibleLine = LineAtRow(RowOf(_firstLine) + rows)
+        End Sub
+
+        ''' <summary>Collapses or expands the node that starts on the line; a caret it hides goes to its start.</summary>
+        Private Sub ToggleFold(ByVal line As Integer)
+            Dim n As OutliningNode = Nothing
+            If Not FoldStarts().TryGetValue(line, n) Then Return
+            n.ToggleExpansion()
+            Dim caretLine As Integer = _caret.DocumentPosition.Line
+            If caretLine > 0 AndAlso RowOf(caretLine) = RowOf(caretLine - 1) Then SetCaret(n.StartOffset, False)
+        End Sub
+
+#End Region
 
         ''' <summary>The display column of a character, with tabs expanded.</summary>
         Friend Function ColumnOf(ByVal line As Integer, ByVal character As Integer) As Integer
@@ -318,11 +405,11 @@ Namespace ActiproSoftware.SyntaxEditor
 
         Friend Function OffsetToPoint(ByVal offset As Integer) As Point
             Dim p As DocumentPosition = _document.OffsetToPosition(offset)
-            Return New Point(TextLeft + ColumnOf(p.Line, p.Character) * _charWidth - _scrollX, (p.Line - _firstLine) * _lineHeight)
+            Return New Point(TextLeft + ColumnOf(p.Line, p.Character) * _charWidth - _scrollX, (RowOf(p.Line) - RowOf(_firstLine)) * _lineHeight)
         End Function
 
         Friend Function PointToOffset(ByVal pt As Point) As Integer
-            Dim line As Integer = Math.Max(0, Math.Min(_firstLine + Math.Max(0, pt.Y) \ _lineHeight, _document.Lines.Count - 1))
+            Dim line As Integer = LineAtRow(RowOf(_firstLine) + Math.Max(0, pt.Y) \ _lineHeight)
             Dim column As Integer = Math.Max(0, (pt.X - TextLeft + _scrollX)) \ Math.Max(1, _charWidth)
             Return _document.Lines(line).StartOffset + CharacterAtColumn(line, column)
         End Function
@@ -332,14 +419,17 @@ Namespace ActiproSoftware.SyntaxEditor
         End Function
 
         Public Function HitTest(ByVal location As Point) As SyntaxEditorHitTestResult
-            Dim line As Integer = _firstLine + Math.Max(0, location.Y) \ _lineHeight
+            Dim row As Integer = RowOf(_firstLine) + Math.Max(0, location.Y) \ _lineHeight
+            Dim line As Integer = LineAtRow(row)
             Dim docLine As DocumentLine = Nothing
-            If line < _document.Lines.Count Then docLine = _document.Lines(line)
+            If row < RowCount Then docLine = _document.Lines(line)
             Dim target As SyntaxEditorHitTestTarget
             If location.X < IndicatorMarginWidth Then
                 target = SyntaxEditorHitTestTarget.IndicatorMargin
             ElseIf location.X < IndicatorMarginWidth + LineNumberWidth Then
                 target = SyntaxEditorHitTestTarget.LineNumberMargin
+            ElseIf location.X < IndicatorMarginWidth + LineNumberWidth + OutliningMarginWidth Then
+                target = If(docLine IsNot Nothing AndAlso FoldStarts().ContainsKey(line), SyntaxEditorHitTestTarget.OutliningIndicator, SyntaxEditorHitTestTarget.OutliningMargin)
             ElseIf docLine Is Nothing Then
                 target = SyntaxEditorHitTestTarget.None
             Else
@@ -431,10 +521,11 @@ Namespace ActiproSoftware.SyntaxEditor
 
         Friend Sub ScrollToOffset(ByVal offset As Integer)
             Dim p As DocumentPosition = _document.OffsetToPosition(offset)
-            If p.Line < _firstLine Then
+            If p.Line > 0 AndAlso RowOf(p.Line) = RowOf(p.Line - 1) Then _document.Outlining.EnsureVisible(offset)
+            If RowOf(p.Line) < RowOf(_firstLine) Then
                 _firstLine = p.Line
-            ElseIf p.Line >= _firstLine + VisibleLineCount Then
-                _firstLine = p.Line - VisibleLineCount + 1
+            ElseIf RowOf(p.Line) >= RowOf(_firstLine) + VisibleLineCount Then
+                _firstLine = LineAtRow(RowOf(p.Line) - VisibleLineCount + 1)
             End If
             Dim x As Integer = ColumnOf(p.Line, p.Character) * _charWidth
             Dim width As Integer = ClientSize.Width - TextLeft - If(_vScroll.Visible, _vScroll.Width, 0) - _charWidth
@@ -450,12 +541,12 @@ Namespace ActiproSoftware.SyntaxEditor
         Private Sub UpdateScrollBars()
             If _vScroll Is Nothing OrElse _document Is Nothing Then Return
             Dim lines As Integer = _document.Lines.Count
-            _firstLine = Math.Max(0, Math.Min(_firstLine, lines - 1))
+            _firstLine = LineAtRow(RowOf(Math.Max(0, Math.Min(_firstLine, lines - 1))))
             _vScroll.Minimum = 0
-            _vScroll.Maximum = Math.Max(0, lines - 1 + VisibleLineCount - 1)
+            _vScroll.Maximum = Math.Max(0, RowCount - 1 + VisibleLineCount - 1)
             _vScroll.LargeChange = Math.Max(1, VisibleLineCount)
             _vScroll.SmallChange = 1
-            _vScroll.Value = Math.Min(_firstLine, _vScroll.Maximum)
+            _vScroll.Value = Math.Min(RowOf(_firstLine), _vScroll.Maximum)
             _vScroll.Visible = (ScrollBarType And ScrollBarType.Vertical) = ScrollBarType.Vertical
             Dim longest As Integer = 0
             For i As Integer = 0 To Math.Min(lines, 2000) - 1
@@ -479,6 +570,7 @@ Namespace ActiproSoftware.SyntaxEditor
 
         Private Sub Document_TextChanged(ByVal sender As Object, ByVal e As DocumentModificationEventArgs) Handles _document.TextChanged
             Dim m As DocumentModification = e.Modification
+            _folds = Nothing
             ' Keep the caret and anchor where they were relative to the text around them.
             _caretOffset = ShiftOffset(_caretOffset, m)
             _anchorOffset = ShiftOffset(_anchorOffset, m)
@@ -508,6 +600,8 @@ Namespace ActiproSoftware.SyntaxEditor
         End Sub
 
         Private Sub Document_OutliningNodeExpandedChanged(ByVal sender As Object, ByVal e As OutliningNodeEventArgs) Handles _document.OutliningNodeExpandedChanged
+            _folds = Nothing
+            UpdateScrollBars()
             RaiseEvent DocumentOutliningNodeExpandedChanged(Me, e)
             Invalidate()
         End Sub
@@ -625,14 +719,16 @@ Namespace ActiproSoftware.SyntaxEditor
             Dim g As Graphics = e.Graphics
             g.Clear(BackColor)
             Dim lines As Integer = _document.Lines.Count
-            Dim last As Integer = Math.Min(lines - 1, _firstLine + VisibleLineCount)
+            Dim firstRow As Integer = RowOf(_firstLine)
+            Dim lastRow As Integer = Math.Min(RowCount - 1, firstRow + VisibleLineCount)
             Dim selStart As Integer = _view.Selection.StartOffset, selEnd As Integer = _view.Selection.EndOffset
             Dim spans As List(Of SpanIndicator) = _document.SpanIndicatorLayers.AllIndicators()
             Dim tokens As TokenCollection = _document.Tokens
             Dim textClip As New Rectangle(TextLeft, 0, Math.Max(0, ClientSize.Width - TextLeft), TextAreaHeight)
 
-            For line As Integer = _firstLine To last
-                Dim y As Integer = (line - _firstLine) * _lineHeight
+            For row As Integer = firstRow To lastRow
+                Dim line As Integer = LineAtRow(row)
+                Dim y As Integer = (row - firstRow) * _lineHeight
                 Dim dl As DocumentLine = _document.Lines(line)
                 Dim lineStart As Integer = dl.StartOffset, lineEnd As Integer = dl.EndOffset
                 Dim text As String = dl.Text
@@ -650,10 +746,11 @@ Namespace ActiproSoftware.SyntaxEditor
                 ' Span indicator backgrounds and adornments.
                 For Each si As SpanIndicator In spans
                     Dim s As Integer = Math.Max(si.TextRange.FirstOffset, lineStart), en As Integer = Math.Min(si.TextRange.LastOffset, lineEnd)
-                    If s > en OrElse (s = en AndAlso si.TextRange.Length > 0) Then Continue For
+                    ' A span that holds the line's end (its line break) is drawn one character wide there.
+                    If s > en OrElse (s = en AndAlso si.TextRange.Length > 0 AndAlso si.TextRange.LastOffset <= lineEnd) Then Continue For
                     Dim r As HighlightingStyleResolver = si.Resolve()
                     Dim x1 As Integer = OffsetToPoint(s).X, x2 As Integer = OffsetToPoint(en).X
-                    If si.TextRange.Length = 0 Then x2 = x1 + _charWidth
+                    If s = en Then x2 = x1 + _charWidth
                     If Not r.BackColor.IsEmpty Then
                         Using b As New SolidBrush(r.BackColor)
                             g.FillRectangle(b, x1, y, Math.Max(1, x2 - x1), _lineHeight)
@@ -694,6 +791,14 @@ Namespace ActiproSoftware.SyntaxEditor
                         i += 1
                     End While
                 End If
+                Dim folded As Fold = _folds.Find(Function(f) f.First = line)
+                If folded IsNot Nothing Then
+                    ' The collapsed text in a box after the line.
+                    Dim bx As Integer = OffsetToPoint(lineEnd).X + _charWidth
+                    Dim bw As Integer = TextRenderer.MeasureText(folded.Node.CollapsedText, Font, New Size(1000, 100), TextFormatFlags.NoPadding).Width + 4
+                    g.DrawRectangle(Pens.Gray, bx, y + 1, bw, _lineHeight - 3)
+                    TextRenderer.DrawText(g, folded.Node.CollapsedText, Font, New Point(bx + 2, y), Color.Gray, TextFormatFlags.NoPadding Or TextFormatFlags.NoPrefix)
+                End If
                 If WhitespaceLineEndsVisible AndAlso line < lines - 1 Then
                     TextRenderer.DrawText(g, "¶", Font, New Point(OffsetToPoint(lineEnd).X, y), Color.LightGray, TextFormatFlags.NoPadding)
                 End If
@@ -704,9 +809,17 @@ Namespace ActiproSoftware.SyntaxEditor
                     Dim r As New Rectangle(IndicatorMarginWidth, y, LineNumberWidth, _lineHeight)
                     TextRenderer.DrawText(g, (line + 1).ToString(), LineNumberMarginFont, r, Color.Teal, TextFormatFlags.Right Or TextFormatFlags.NoPadding)
                 End If
+                If OutliningMarginWidth > 0 AndAlso _foldStarts.ContainsKey(line) Then
+                    ' The box that collapses (-) or expands (+) the node starting here.
+                    Dim bx As Integer = IndicatorMarginWidth + LineNumberWidth + 2, by As Integer = y + (_lineHeight - 9) \ 2
+                    g.FillRectangle(Brushes.White, bx, by, 8, 8)
+                    g.DrawRectangle(Pens.Gray, bx, by, 8, 8)
+                    g.DrawLine(Pens.Black, bx + 2, by + 4, bx + 6, by + 4)
+                    If Not _foldStarts(line).Expanded Then g.DrawLine(Pens.Black, bx + 4, by + 2, bx + 4, by + 6)
+                End If
                 If Not dl.SelectionMarginMarkColor.IsEmpty Then
                     Using b As New SolidBrush(dl.SelectionMarginMarkColor)
-                        g.FillRectangle(b, IndicatorMarginWidth + LineNumberWidth, y, 3, _lineHeight)
+                        g.FillRectangle(b, IndicatorMarginWidth + LineNumberWidth + OutliningMarginWidth, y, 3, _lineHeight)
                     End Using
                 End If
                 If IndicatorMarginVisible Then
@@ -854,7 +967,7 @@ Namespace ActiproSoftware.SyntaxEditor
                     ElseIf _intelliPrompt.ParameterInfo.Visible AndAlso _intelliPrompt.ParameterInfo.ArrowKeySelectionEnabled AndAlso _intelliPrompt.ParameterInfo.Info.Count > 1 Then
                         _intelliPrompt.ParameterInfo.SelectedIndex += If(e.KeyCode = Keys.Up, -1, 1)
                     ElseIf ctrl Then
-                        FirstVisibleLine = _firstLine + If(e.KeyCode = Keys.Up, -1, 1)
+                        ScrollRows(If(e.KeyCode = Keys.Up, -1, 1))
                     Else
                         MoveLines(If(e.KeyCode = Keys.Up, -1, 1), shift)
                         keepColumn = True
@@ -864,7 +977,7 @@ Namespace ActiproSoftware.SyntaxEditor
                         ml.MoveSelection(If(e.KeyCode = Keys.PageUp, -8, 8))
                     Else
                         Dim n As Integer = VisibleLineCount - 1
-                        FirstVisibleLine = _firstLine + If(e.KeyCode = Keys.PageUp, -n, n)
+                        ScrollRows(If(e.KeyCode = Keys.PageUp, -n, n))
                         MoveLines(If(e.KeyCode = Keys.PageUp, -n, n), shift)
                         keepColumn = True
                     End If
@@ -892,11 +1005,13 @@ Namespace ActiproSoftware.SyntaxEditor
                 Case Keys.End
                     SetCaret(If(ctrl, _document.Length, _view.CurrentDocumentLine.EndOffset), shift)
                 Case Keys.Enter
-                    If ml.Visible Then
+                    If ml.Visible AndAlso ml.SelectedItem IsNot Nothing Then
                         ml.Complete()
                     ElseIf _document.ReadOnly Then
                         handled = True
                     Else
+                        ' A list with no item selected closes unused: the Enter breaks the line.
+                        ml.Abort()
                         If _intelliPrompt.CodeSnippets.IsActive Then _intelliPrompt.CodeSnippets.Cancel()
                         If Not RaiseTyping(ControlChars.Lf, e.KeyData) Then
                             _view.InsertLineBreak()
@@ -965,7 +1080,7 @@ Namespace ActiproSoftware.SyntaxEditor
         Private Sub MoveLines(ByVal delta As Integer, ByVal extend As Boolean)
             Dim p As DocumentPosition = _caret.DocumentPosition
             If _desiredColumn < 0 Then _desiredColumn = ColumnOf(p.Line, p.Character)
-            Dim line As Integer = Math.Max(0, Math.Min(p.Line + delta, _document.Lines.Count - 1))
+            Dim line As Integer = LineAtRow(RowOf(p.Line) + delta)
             Dim col As Integer = _desiredColumn
             SetCaret(_document.Lines(line).StartOffset + CharacterAtColumn(line, col), extend)
             _desiredColumn = col
@@ -1031,7 +1146,9 @@ Namespace ActiproSoftware.SyntaxEditor
             If args.Cancel Then Return
             _intelliPrompt.MemberList.Abort()
             If e.Button = MouseButtons.Left Then
-                If hit.Target = SyntaxEditorHitTestTarget.IndicatorMargin OrElse hit.Target = SyntaxEditorHitTestTarget.LineNumberMargin Then
+                If hit.Target = SyntaxEditorHitTestTarget.OutliningIndicator Then
+                    ToggleFold(hit.DocumentLine.Index)
+                ElseIf hit.Target = SyntaxEditorHitTestTarget.IndicatorMargin OrElse hit.Target = SyntaxEditorHitTestTarget.LineNumberMargin Then
                     If hit.DocumentLine IsNot Nothing Then SetSelection(hit.DocumentLine.StartOffset, Math.Min(_document.Length, hit.DocumentLine.EndOffset + 1))
                 ElseIf e.Clicks >= 2 Then
                     Dim r As TextRange = _document.GetWordTextRange(hit.Offset)
@@ -1080,7 +1197,7 @@ Namespace ActiproSoftware.SyntaxEditor
 
         Protected Overrides Sub OnMouseWheel(ByVal e As MouseEventArgs)
             MyBase.OnMouseWheel(e)
-            FirstVisibleLine = _firstLine - Math.Sign(e.Delta) * 3
+            ScrollRows(-Math.Sign(e.Delta) * 3)
         End Sub
 
         Private Sub ShowDefaultContextMenu(ByVal location As Point)

@@ -193,6 +193,8 @@ Namespace DevComponents.DotNetBar
                 If value = _autoHide Then Return
                 _autoHide = value
                 Dim site = DockedSite
+                ' Docked, or hidden away to its caption tab, the bar is shown either way.
+                If site IsNot Nothing Then Visible = True
                 If site IsNot Nothing Then site.UpdateCollapsed()
                 RaiseEvent AutoHideChanged(Me, EventArgs.Empty)
                 Dim m = Manager

@@ -18,9 +18,8 @@ Public Class PSEditorRunTests
         Directory.CreateDirectory(dir)
     End Sub
 
-    ' Each test closes the editors it opened.
+    ' Each test closes the editors it opened (a question about a run left in the debugger is answered).
     Public Sub Dispose() Implements IDisposable.Dispose
-        ' Nothing resets an editor after its run yet, so closing one that ran asks about the debugger.
         Answering(DialogResult.OK, Sub()
                                        For Each d In app.BarMainApp.Items.OfType(Of DevComponents.DotNetBar.DockContainerItem).ToList()
                                            Dim ed = If(d.Control IsNot Nothing AndAlso d.Control.Controls.Count > 0, TryCast(d.Control.Controls(0), PSEditorControl), Nothing)
@@ -90,6 +89,18 @@ Public Class PSEditorRunTests
         Return t
     End Function
 
+    ' A key pressed in the editor, as an action for the UI thread.
+    Private Shared Function Key(ed As PSEditorControl, k As Keys) As Action
+        Return Sub() GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(ed.SyntaxEditorMain, {New KeyEventArgs(k)})
+    End Function
+
+    ' The editor is ready for the next run: Run offered, Stop not, text open for input, no debugger
+    ' session left.
+    Private Function Ready(ed As PSEditorControl) As Boolean
+        Return fx.Ui(Function() ed.ButtonItemRun.Enabled AndAlso Not ed.ButtonItem6.Enabled AndAlso ed.SyntaxEditorMain.Enabled) AndAlso
+            PSP.Components.PlusHost.main.debugState = PSP.Components.PlusHost.main.Enumdebugstate.inactive
+    End Function
+
     Private Function WaitUntil(cond As Func(Of Boolean), Optional seconds As Integer = 20) As Boolean
         Dim until = Date.Now.AddSeconds(seconds)
         While Not cond()
@@ -99,26 +110,78 @@ Public Class PSEditorRunTests
         Return True
     End Function
 
-    ' Run all, the selection, up to the caret and from the caret each run just that code.
+    ' F5 runs the script, and again after an edit: after each run the editor is ready again. The
+    ' Run selection menu runs the selection, up to the caret and from the caret: just that code.
     <Fact>
-    Public Sub RunsAllSelectionUpToAndFromTheCaret()
-        Dim ed = Open("run.ps1", "Write-Output ('psed' + '-one')" & vbCrLf & "Write-Output ('psed' + '-two')" & vbCrLf)
+    Public Sub RunsAgainAfterAnEditAndRunsSelectionUpToAndFromTheCaret()
+        Dim ed = Open("run.ps1", "Write-Output ('psed' + '-one')" & vbCrLf)
         Dim one = "psed-one", two = "psed-two"
         Dim c1 = Count(fx.ConsoleText, one), c2 = Count(fx.ConsoleText, two)
-        Dim t = RunAndWait(Click(ed, "AllToolStripMenuItem_Click"), two)
-        Assert.Equal({c1 + 1, c2 + 1}, {Count(t, one), Count(t, two)})
+        Dim t = RunAndWait(Key(ed, Keys.F5), one)
+        Assert.Equal({c1 + 1, c2}, {Count(t, one), Count(t, two)})
+        Assert.True(Ready(ed))
+
+        fx.Ui(Sub()
+                  ed.SyntaxEditorMain.Caret.Offset = ed.SyntaxEditorMain.Document.Length
+                  ed.SyntaxEditorMain.SelectedView.InsertText("Write-Output ('psed' + '-two')" & vbCrLf)
+              End Sub)
+        t = RunAndWait(Key(ed, Keys.F5), two)
+        Assert.Equal({c1 + 2, c2 + 1}, {Count(t, one), Count(t, two)})
+        Assert.True(Ready(ed))
 
         fx.Ui(Sub() ed.SyntaxEditorMain.SelectedView.Selection.SelectRange(31, 30))
-        t = RunAndWait(Click(ed, "SelectionToolStripMenuItem_Click"), two)
-        Assert.Equal({c1 + 1, c2 + 2}, {Count(t, one), Count(t, two)})
-
-        fx.Ui(Sub() ed.SyntaxEditorMain.Caret.Offset = 31)
-        t = RunAndWait(Click(ed, "UpToHereToolStripMenuItem_Click"), one)
+        t = RunAndWait(Sub() ed.SelectionToolStripMenuItem.PerformClick(), two)
         Assert.Equal({c1 + 2, c2 + 2}, {Count(t, one), Count(t, two)})
 
         fx.Ui(Sub() ed.SyntaxEditorMain.Caret.Offset = 31)
-        t = RunAndWait(Click(ed, "FromHereToolStripMenuItem_Click"), two)
-        Assert.Equal({c1 + 2, c2 + 3}, {Count(t, one), Count(t, two)})
+        t = RunAndWait(Sub() ed.UpToHereToolStripMenuItem.PerformClick(), one)
+        Assert.Equal({c1 + 3, c2 + 2}, {Count(t, one), Count(t, two)})
+
+        fx.Ui(Sub() ed.SyntaxEditorMain.Caret.Offset = 31)
+        t = RunAndWait(Sub() ed.FromHereToolStripMenuItem.PerformClick(), two)
+        Assert.Equal({c1 + 3, c2 + 3}, {Count(t, one), Count(t, two)})
+        Assert.True(Ready(ed))
+    End Sub
+
+    ' A line typed in the console leaves every open editor ready to run.
+    <Fact>
+    Public Sub AConsoleCommandLeavesTheEditorsReady()
+        Dim ed = Open("idle.ps1", "1" & vbCrLf)
+        Dim other = Open("idle2.ps1", "2" & vbCrLf)
+        Assert.Contains("typed-line", fx.TypeLine("'typed' + '-line'"))
+        Assert.True(Ready(ed))
+        Assert.True(Ready(other))
+    End Sub
+
+    ' Stop ends a running script at once; the editor is ready again (Stop no longer offered) and
+    ' the program goes on.
+    <Fact>
+    Public Sub StopEndsARunningScriptAndTheProgramGoesOn()
+        Dim ed = Open("sleep.ps1", "Write-Output ('sleep' + '-start'); Start-Sleep 20; Write-Output ('sleep' + '-end')" & vbCrLf)
+        Dim c = Count(fx.ConsoleText, "sleep-start")
+        fx.Ui(Key(ed, Keys.F5))
+        Assert.True(WaitUntil(Function() Count(fx.ConsoleText, "sleep-start") > c))
+        Assert.True(fx.Ui(Function() ed.ButtonItem6.Enabled))
+        fx.Click(ed.ButtonItem6)
+        Assert.True(WaitUntil(Function() Ready(ed), 12))
+        Assert.DoesNotContain("sleep-end", fx.ConsoleText)
+        Assert.StartsWith("7" & vbCrLf, fx.TypeLine("3 + 4"))
+    End Sub
+
+    ' Run to here stops the script on the caret's line (not yet run); a line typed at the stop runs
+    ' in the stopped script, which goes on with Continue; the breakpoint goes once it has served.
+    <Fact>
+    Public Sub RunToHereStopsOnTheCaretLine()
+        Dim ed = Open("here.ps1", "$psedHere = 1" & vbCrLf & "$psedHere = 2" & vbCrLf & "Write-Output ('here' + '-end')" & vbCrLf)
+        fx.Ui(Sub() ed.SyntaxEditorMain.Caret.Offset = 16)
+        fx.Click(ed.ButtonItem25)
+        Dim current = Function() ed.SyntaxEditorMain.Document.SpanIndicatorLayers("Current statement")
+        Assert.True(WaitUntil(Function() fx.Ui(Function() current() IsNot Nothing AndAlso current().Count > 0)))
+        Assert.Equal(1, fx.Ui(Function() ed.SyntaxEditorMain.Document.OffsetToPosition(current()(0).TextRange.StartOffset).Line))
+        Assert.StartsWith("1" & vbCrLf, fx.TypeLine("$psedHere"))
+        Assert.True(fx.Ui(Function() ed.ButtonItemContinue.Enabled AndAlso Not ed.ButtonItemRun.Enabled))
+        Assert.Contains("here-end", RunAndWait(Sub() fx.Click(ed.ButtonItemContinue), "here-end"))
+        Assert.StartsWith("0" & vbCrLf, fx.TypeLine("@(Get-PSBreakpoint).Count"))
     End Sub
 
     ' "Global" runs dot-source the script so its variables stay; "isolated" runs do not. Modules are imported.
@@ -295,26 +358,29 @@ Public Class PSEditorRunTests
         Assert.False(fx.Ui(Function() ed.SyntaxEditorMain.Document.Lines(1).SpanIndicators.Contains("Breakpoint")))
     End Sub
 
-    ' Typing "." after a variable lists the members of its value.
+    ' Typing "." after a variable lists the members of its value, none of them selected yet; Enter
+    ' then closes the list unused and breaks the line.
     <Fact>
-    Public Sub TypingADotListsTheMembers()
-        Dim ed = Open("complete.ps1", "$host" & vbCrLf)
+    Public Sub TypingADotListsTheMembersAndEnterWithoutASelectionClosesThem()
+        Dim ed = Open("complete.ps1", "$host")
         fx.Ui(Sub()
                   ed.SyntaxEditorMain.Caret.Offset = 5
                   GetType(Control).GetMethod("OnKeyPress", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(ed.SyntaxEditorMain, {New KeyPressEventArgs("."c)})
               End Sub)
+        Dim ml = ed.SyntaxEditorMain.IntelliPrompt.MemberList
         Dim names = fx.Ui(Function()
-                              Dim ml = ed.SyntaxEditorMain.IntelliPrompt.MemberList
                               Dim l As New List(Of String)
                               For i = 0 To ml.Count - 1
                                   l.Add(ml(i).Text)
                               Next
-                              ml.Abort()
                               Return l
                           End Function)
+        Assert.Contains("Version", names)
+        Assert.True(fx.Ui(Function() ml.Visible AndAlso ml.SelectedItem Is Nothing))
+        fx.Ui(Key(ed, Keys.Enter))
         ' Going back to the console hands the engine back to it.
         fx.Ui(Sub() GetType(PSPlusApp).GetMethod("ConsoleControl1_onEnter", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(app, Nothing))
-        Assert.Contains("Version", names)
+        Assert.False(fx.Ui(Function() ml.Visible))
         Assert.Equal("$host." & vbLf, fx.Ui(Function() ed.SyntaxEditorMain.Document.Text))
     End Sub
 End Class

@@ -1,216 +1,275 @@
+Imports System.Drawing
+Imports System.Linq
 Imports System.Reflection
 Imports ActiproSoftware.SyntaxEditor
 
-' The PowerShell editor's jobs that work on an editor of its own, without the main window.
+' The PowerShell editor's editing jobs, on scripts opened in the main window: its ribbon items,
+' its context menu, keys and mouse clicks in the editor.
+<Collection("App")>
 Public Class PSEditorTests
     Implements IDisposable
 
-    Private ReadOnly forms As New List(Of Form)
+    Private ReadOnly fx As AppFixture
+    Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
 
-    Public Sub New()
-        ' No debugger session is running while these editors stand alone.
-        PSP.Components.PlusHost.main.debugState = PSP.Components.PlusHost.main.Enumdebugstate.inactive
+    Public Sub New(ByVal fixture As AppFixture)
+        fx = fixture
+        Directory.CreateDirectory(dir)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each f In forms
-            f.Dispose()
-        Next
+        fx.CloseScripts(dir)
+        Directory.Delete(dir, True)
     End Sub
 
-    Private Function NewEditor(text As String, Optional filename As String = "") As PSEditorControl
-        Dim f As New Form()
-        forms.Add(f)
-        Dim ed As New PSEditorControl(Nothing, filename = "")
-        ed.Dock = DockStyle.Fill
-        f.Controls.Add(ed)
-        f.Show()
-        ed.SyntaxEditorMain.Document.Filename = filename
-        ed.SyntaxEditorMain.Document.Text = text
-        ed.SyntaxEditorMain.Caret.Offset = 0
-        Return ed
+    Private Function Open(ByVal name As String, ByVal text As String) As PSEditorControl
+        Return fx.OpenScript(Path.Combine(dir, name), text)
     End Function
 
-    ' Runs a private event handler of the editor as its menu item or button would.
-    Private Shared Sub Handler(o As Object, name As String, Optional e As EventArgs = Nothing)
-        o.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(o, New Object() {Nothing, If(e, EventArgs.Empty)})
-    End Sub
-
-    ' Runs act and answers every message box it shows; returns their captions.
-    Private Shared Function Answering(answer As DialogResult, act As Action) As List(Of String)
-        Dim captions As New List(Of String)
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
-                                   captions.Add(f.Text)
-                                   f.DialogResult = answer
-                               Next
-                           End Sub
-        t.Start()
-        act()
-        t.Stop()
-        Return captions
+    Private Function Text(ByVal ed As PSEditorControl) As String
+        Return fx.Ui(Function() ed.SyntaxEditorMain.Document.Text)
     End Function
 
-    Private Shared Sub SelectRange(ed As PSEditorControl, first As Integer, last As Integer)
-        ed.SyntaxEditorMain.SelectedView.Selection.SelectRange(first, last - first)
+    Private Sub SelectRange(ByVal ed As PSEditorControl, ByVal first As Integer, ByVal last As Integer)
+        fx.Ui(Sub() ed.SyntaxEditorMain.SelectedView.Selection.SelectRange(first, last - first))
     End Sub
+
+    ' Runs act on the UI thread and answers the message boxes it shows; returns their captions.
+    Private Function Answering(ByVal answer As DialogResult, ByVal act As Action) As List(Of String)
+        Return fx.Ui(Function()
+                         Dim captions As New List(Of String)
+                         Dim t As New Timer With {.Interval = 50}
+                         AddHandler t.Tick, Sub()
+                                                For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
+                                                    captions.Add(f.Text)
+                                                    f.DialogResult = answer
+                                                Next
+                                            End Sub
+                         t.Start()
+                         act()
+                         t.Stop()
+                         Return captions
+                     End Function)
+    End Function
+
+    ' The line shown on a row of the editor (rows count from 0 at the top).
+    Private Function LineOnRow(ByVal ed As PSEditorControl, ByVal row As Integer) As Integer
+        Return fx.Ui(Function()
+                         Dim h As Integer = ed.SyntaxEditorMain.SelectedView.GetCharacterBounds(0).Height
+                         Return ed.SyntaxEditorMain.HitTest(New Point(ed.SyntaxEditorMain.Width \ 2, row * h + h \ 2)).DocumentLine.Index
+                     End Function)
+    End Function
 
     ' Comment: one line gets "# ", a multi-line selection a <# #> block; uncomment undoes both.
     <Fact>
     Public Sub CommentAndUncommentLinesAndBlocks()
-        Dim ed = NewEditor("a" & vbLf & "b" & vbLf & "c" & vbLf)
-        Handler(ed, "ButtonItem14_Click_1")
-        Assert.Equal("# a" & vbLf & "b" & vbLf & "c" & vbLf, ed.SyntaxEditorMain.Document.Text)
-        Handler(ed, "ButtonItem20_Click_4")
-        Assert.Equal("a" & vbLf & "b" & vbLf & "c" & vbLf, ed.SyntaxEditorMain.Document.Text)
+        Dim ed = Open("comment.ps1", "a" & vbLf & "b" & vbLf & "c" & vbLf)
+        fx.Click(ed.ButtonItem14)
+        Assert.Equal("# a" & vbLf & "b" & vbLf & "c" & vbLf, Text(ed))
+        fx.Click(ed.ButtonItem20)
+        Assert.Equal("a" & vbLf & "b" & vbLf & "c" & vbLf, Text(ed))
 
         SelectRange(ed, 0, 3)
-        Handler(ed, "ButtonItem14_Click_1")
+        fx.Click(ed.ButtonItem14)
         Dim block = "<#" & vbLf & "a" & vbLf & "b" & vbLf & "#>" & vbLf
-        Assert.StartsWith(block, ed.SyntaxEditorMain.Document.Text)
+        Assert.StartsWith(block, Text(ed))
         SelectRange(ed, 0, block.Length)
-        Handler(ed, "UncommentToolStripMenuItem_Click")
-        Assert.StartsWith("a" & vbLf & "b" & vbLf, ed.SyntaxEditorMain.Document.Text)
-        Assert.DoesNotContain("#", ed.SyntaxEditorMain.Document.Text)
+        fx.Ui(Sub() ed.UncommentToolStripMenuItem.PerformClick())
+        Assert.StartsWith("a" & vbLf & "b" & vbLf, Text(ed))
+        Assert.DoesNotContain("#", Text(ed))
     End Sub
 
     ' Indent and outdent shift each selected line by one tab.
     <Fact>
     Public Sub IndentAndOutdentSelectedLines()
-        Dim ed = NewEditor("a" & vbLf & "b" & vbLf & "c")
+        Dim ed = Open("indent.ps1", "a" & vbLf & "b" & vbLf & "c")
         SelectRange(ed, 0, 3)
-        Handler(ed, "IncreaseLineIndentToolStripMenuItem_Click")
-        Assert.Equal(vbTab & "a" & vbLf & vbTab & "b" & vbLf & "c", ed.SyntaxEditorMain.Document.Text)
-        Handler(ed, "ButtonItem23_Click_1")
-        Assert.Equal("a" & vbLf & "b" & vbLf & "c", ed.SyntaxEditorMain.Document.Text)
+        fx.Ui(Sub() ed.IncreaseLineIndentToolStripMenuItem.PerformClick())
+        Assert.Equal(vbTab & "a" & vbLf & vbTab & "b" & vbLf & "c", Text(ed))
+        fx.Click(ed.ButtonItem23)
+        Assert.Equal("a" & vbLf & "b" & vbLf & "c", Text(ed))
     End Sub
 
-    ' Collapse/expand all regions touches only #region nodes; collapse/expand all outlining every node.
+    ' A function shows a fold marker; a click on it hides the function's body, another shows it.
     <Fact>
-    Public Sub CollapseAndExpandRegionsAndOutlining()
-        Dim ed = NewEditor("#region Setup" & vbLf & "$a = 1" & vbLf & "#endregion" & vbLf & "function F {" & vbLf & "  1" & vbLf & "}" & vbLf)
-        Dim root = ed.SyntaxEditorMain.Document.Outlining.RootNode
-        Assert.Equal(2, root.Count)
-        Handler(ed, "CollapseAllRegionToolStripMenuItem_Click")
-        Assert.False(root(0).Expanded)
-        Assert.True(root(1).Expanded)
-        Assert.True(ed.ExpandAllRegionToolStripMenuItem.Enabled)
-        Handler(ed, "ExpandAllRegionToolStripMenuItem_Click")
-        Assert.True(root(0).Expanded)
-        Handler(ed, "CollapseAllOutliningToolStripMenuItem_Click")
-        Assert.False(root(0).Expanded Or root(1).Expanded)
-        Handler(ed, "ExpandAllOutliningToolStripMenuItem_Click")
-        Assert.True(root(0).Expanded And root(1).Expanded)
+    Public Sub AFunctionFoldsAndUnfoldsAtItsMarker()
+        Dim ed = Open("fold.ps1", "function Get-Fold {" & vbLf & "    1" & vbLf & "    2" & vbLf & "}" & vbLf & "Get-Fold" & vbLf)
+        Dim marker = fx.Ui(Function()
+                               Dim h As Integer = ed.SyntaxEditorMain.SelectedView.GetCharacterBounds(0).Height
+                               Return Enumerable.Range(0, 120).Select(Function(x) New Point(x, h \ 2)).Where(Function(p) ed.SyntaxEditorMain.HitTest(p).Target = SyntaxEditorHitTestTarget.OutliningIndicator).ToList()
+                           End Function)
+        Assert.NotEmpty(marker)
+        Dim node = fx.Ui(Function() ed.SyntaxEditorMain.Document.Outlining.RootNode(0))
+        Assert.Equal(1, LineOnRow(ed, 1))
+
+        fx.ClickAt(ed, MouseButtons.Left, marker(0))
+        Assert.False(fx.Ui(Function() node.Expanded))
+        Assert.Equal(4, LineOnRow(ed, 1))
+        fx.ClickAt(ed, MouseButtons.Left, marker(0))
+        Assert.True(fx.Ui(Function() node.Expanded))
+        Assert.Equal(1, LineOnRow(ed, 1))
+    End Sub
+
+    ' The outlining menu collapses and expands the #region nodes only, or every node.
+    <Fact>
+    Public Sub OutliningMenuCollapsesRegionsOrEveryNode()
+        Dim ed = Open("regions.ps1", "#region Setup" & vbLf & "$a = 1" & vbLf & "#endregion" & vbLf & "function F {" & vbLf & "  1" & vbLf & "}" & vbLf)
+        Dim root = fx.Ui(Function() ed.SyntaxEditorMain.Document.Outlining.RootNode)
+        Assert.Equal(2, fx.Ui(Function() root.Count))
+        fx.Ui(Sub() ed.CollapseAllRegionToolStripMenuItem.PerformClick())
+        Assert.Equal({False, True}, fx.Ui(Function() {root(0).Expanded, root(1).Expanded}))
+        Assert.True(fx.Ui(Function() ed.ExpandAllRegionToolStripMenuItem.Enabled))
+        fx.Ui(Sub() ed.ExpandAllRegionToolStripMenuItem.PerformClick())
+        Assert.True(fx.Ui(Function() root(0).Expanded))
+        fx.Ui(Sub() ed.CollapseAllOutliningToolStripMenuItem.PerformClick())
+        Assert.Equal({False, False}, fx.Ui(Function() {root(0).Expanded, root(1).Expanded}))
+        fx.Ui(Sub() ed.ExpandAllOutliningToolStripMenuItem.PerformClick())
+        Assert.Equal({True, True}, fx.Ui(Function() {root(0).Expanded, root(1).Expanded}))
     End Sub
 
     ' The function drop-down lists functions with their nesting path and line; picking one moves the caret.
     <Fact>
     Public Sub FunctionDropDownListsAndJumpsToFunctions()
-        Dim ed = NewEditor("$x = 1" & vbLf & "function Outer {" & vbLf & "  function Inner {" & vbLf & "  }" & vbLf & "}" & vbLf & "function Last { }" & vbLf)
-        Handler(ed, "ComboBoxEx1_Click")
-        ed.ComboBoxEx1.DroppedDown = False
-        Dim names As New List(Of String)
-        For Each it In ed.ComboBoxEx1.Items
-            names.Add(it.Text)
-        Next
-        names.Sort(StringComparer.Ordinal)
+        Dim ed = Open("functions.ps1", "$x = 1" & vbLf & "function Outer {" & vbLf & "  function Inner {" & vbLf & "  }" & vbLf & "}" & vbLf & "function Last { }" & vbLf)
+        Dim names = fx.Ui(Function()
+                              GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(ed.ComboBoxEx1, {EventArgs.Empty})
+                              ed.ComboBoxEx1.DroppedDown = False
+                              Dim l As New List(Of String)
+                              For Each it In ed.ComboBoxEx1.Items
+                                  l.Add(it.Text)
+                              Next
+                              l.Sort(StringComparer.Ordinal)
+                              Return l
+                          End Function)
         Assert.Equal(New String() {"Last [Line:6]", "Outer -> Inner [Line:3]", "Outer [Line:2]"}, names.ToArray())
-        ed.ComboBoxEx1.Focus()
-        ed.ComboBoxEx1.SelectedIndex = ed.ComboBoxEx1.FindStringExact("Outer -> Inner [Line:3]")
-        Assert.Equal(2, ed.SyntaxEditorMain.Caret.DocumentPosition.Line)
+        fx.Ui(Sub()
+                  ed.ComboBoxEx1.Focus()
+                  ed.ComboBoxEx1.SelectedIndex = ed.ComboBoxEx1.FindStringExact("Outer -> Inner [Line:3]")
+              End Sub)
+        Assert.Equal(2, fx.Ui(Function() ed.SyntaxEditorMain.Caret.DocumentPosition.Line))
     End Sub
 
-    ' Syntax check lists the parser's errors and marks them; fixing the script clears both.
+    ' A script with a missing } gets its error mark where the block opens and a row in the shown
+    ' error list, also after a line was run in the console; closing the block clears both.
     <Fact>
-    Public Sub SyntaxCheckListsAndMarksErrors()
-        If UserSettingValues._settings Is Nothing Then UserSettingValues.LoadUserSettings("Default", Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString()))
-        Dim ed = NewEditor("$a = 1" & vbLf & "if ($a { 1 }" & vbLf)
-        ed.SyntaxCheckToolStripMenuItem.Checked = True
-        Assert.True(UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.SyntaxCheckOnOff))
-        ed.DoSyntaxCheck()
-        Application.DoEvents()
-        Dim items = ed.UserControlErrorList1.errorsListViewEX.Items
-        Assert.True(items.Count > 0)
-        Assert.Equal("2", items(0).Text)
-        Assert.True(ed.ErrorLayer.Count > 0)
-        Assert.True(ed.ErrorLayer(0).TextRange.StartOffset >= 7)
+    Public Sub AMissingBraceIsMarkedAndListed()
+        fx.TypeLine("1 + 1")
+        Dim ed = Open("brace.ps1", "function Get-Brace {" & vbLf & "    1" & vbLf)
+        Assert.True(AppFixture.Within(20, Function() fx.Ui(Function() ed.ErrorLayer.Count > 0)))
+        Assert.Equal(0, fx.Ui(Function() ed.SyntaxEditorMain.Document.OffsetToPosition(ed.ErrorLayer(0).TextRange.StartOffset).Line))
+        Assert.Equal({"1", "Missing closing '}'"}, fx.Ui(Function() New String() {ed.UserControlErrorList1.errorsListViewEX.Items(0).Text, ed.UserControlErrorList1.errorsListViewEX.Items(0).SubItems(2).Text.Substring(0, 19)}))
+        Assert.True(fx.Ui(Function() ed.BarStatus.Visible AndAlso ed.UserControlErrorList1.errorsListViewEX.Visible))
+        ' The mark is drawn: red in the character cell it covers.
+        Assert.True(fx.Ui(Function()
+                              Dim cell = ed.SyntaxEditorMain.SelectedView.GetCharacterBounds(ed.ErrorLayer(0).TextRange.StartOffset)
+                              Using bmp As New Bitmap(ed.SyntaxEditorMain.Width, ed.SyntaxEditorMain.Height)
+                                  ed.SyntaxEditorMain.DrawToBitmap(bmp, New Rectangle(0, 0, bmp.Width, bmp.Height))
+                                  For x = cell.Left To cell.Right - 1
+                                      For y = cell.Top To cell.Bottom - 1
+                                          Dim c = bmp.GetPixel(x, y)
+                                          If c.R > 200 AndAlso c.G < 60 AndAlso c.B < 60 Then Return True
+                                      Next
+                                  Next
+                              End Using
+                              Return False
+                          End Function))
 
-        ed.SyntaxEditorMain.Document.Text = "$a = 1" & vbLf & "if ($a) { 1 }" & vbLf
-        ed.DoSyntaxCheck()
-        Application.DoEvents()
-        Assert.Equal(0, items.Count)
-        Assert.Equal(0, ed.ErrorLayer.Count)
+        fx.Ui(Sub()
+                  ed.SyntaxEditorMain.Caret.Offset = ed.SyntaxEditorMain.Document.Length
+                  ed.SyntaxEditorMain.SelectedView.InsertText("}")
+                  ed.SyntaxEditorMain.Caret.Offset = 0
+              End Sub)
+        Assert.True(AppFixture.Within(20, Function() fx.Ui(Function() ed.ErrorLayer.Count = 0 AndAlso ed.UserControlErrorList1.errorsListViewEX.Items.Count = 0)))
     End Sub
 
-    ' Bookmarks and collapsed regions are kept per file in the editor database and come back on open.
+    ' A right click on selected text opens the editor's menu with Copy, Cut and Run Selection
+    ' offered, and the selection kept for them.
     <Fact>
-    Public Sub DocumentSettingsAreSavedAndRestored()
-        Dim db = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".bin")
-        PSP.Components.CodeExpansion.Database.LoadEditorDatabase(db)
-        Dim script = Path.Combine(Path.GetTempPath(), "psed-settings.ps1")
-        Dim text = "$a = 1" & vbLf & "function F {" & vbLf & "  1" & vbLf & "}" & vbLf
-        Dim ed = NewEditor(text, script)
-        ed.SyntaxEditorMain.Document.LineIndicators.Add(New BookmarkLineIndicator(), 2)
-        ed.SyntaxEditorMain.Document.Outlining.RootNode(0).Expanded = False
-        ed.SaveDocuemntSetting()
+    Public Sub RightClickOnASelectionOffersCopyAndRunSelection()
+        Dim ed = Open("menu.ps1", "Write-Output 'menu'" & vbLf)
+        SelectRange(ed, 0, 12)
+        Dim pt = fx.Ui(Function() ed.SyntaxEditorMain.SelectedView.GetCharacterBounds(4).Location + New Size(2, 2))
+        fx.ClickAt(ed, MouseButtons.Right, pt)
+        Try
+            Assert.True(fx.Ui(Function() ed.ContextMenuStrip1.Visible))
+            Assert.True(fx.Ui(Function() ed.CopyToolStripMenuItem.Enabled AndAlso ed.CutToolStripMenuItem.Enabled AndAlso ed.CopyAsHTMLSourceToolStripMenuItem.Enabled AndAlso ed.RunSelectionToolStripMenuItem.Enabled))
+            Assert.Equal("Write-Output", fx.Ui(Function() ed.SyntaxEditorMain.SelectedView.SelectedText))
+        Finally
+            fx.Ui(Sub() ed.ContextMenuStrip1.Close())
+        End Try
+    End Sub
 
-        Dim ed2 = NewEditor(text, script)
-        ed2.LoadDocumentSetting()
-        Assert.True(ed2.SyntaxEditorMain.Document.Lines(2).LineIndicators.Contains(BookmarkLineIndicator.DefaultName))
-        Assert.False(ed2.SyntaxEditorMain.Document.Outlining.RootNode(0).Expanded)
-        PSP.Components.CodeExpansion.Database.SaveEditorDatabase(db)
-        Assert.True(New FileInfo(db).Length > 0)
-        File.Delete(db)
+    ' Bookmarks and collapsed nodes are kept per file when its tab closes and come back on open.
+    <Fact>
+    Public Sub ClosingATabKeepsItsBookmarksAndFolds()
+        Dim f = Path.Combine(dir, "settings.ps1")
+        Dim ed = fx.OpenScript(f, "$a = 1" & vbLf & "function F {" & vbLf & "  1" & vbLf & "}" & vbLf)
+        fx.Ui(Sub()
+                  ed.SyntaxEditorMain.Caret.Offset = 2
+                  ed.ToolStripMenuItemToggleBookmark.PerformClick()
+                  ed.CollapseAllOutliningToolStripMenuItem.PerformClick()
+              End Sub)
+        fx.CloseScripts(dir)
+        fx.Ui(Sub() fx.App.OpenFile(f))
+        ed = fx.Ui(Function() fx.App.GetEditorForPath(f))
+        Assert.True(fx.Ui(Function() ed.SyntaxEditorMain.Document.Lines(0).LineIndicators.Contains(BookmarkLineIndicator.DefaultName)))
+        Assert.False(fx.Ui(Function() ed.SyntaxEditorMain.Document.Outlining.RootNode(0).Expanded))
     End Sub
 
     ' Copy as HTML puts the selection (or the whole script) on the clipboard as coloured HTML.
     <Fact>
     Public Sub CopyAsHtmlPutsColouredHtmlOnTheClipboard()
-        Dim ed = NewEditor("$name = 1" & vbLf & "# note" & vbLf)
+        Dim ed = Open("html.ps1", "$name = 1" & vbLf & "# note" & vbLf)
         SelectRange(ed, 0, 5)
-        Handler(ed, "CopyAsHTMLSourceToolStripMenuItem_Click")
-        Dim html = Clipboard.GetText()
+        Dim html = fx.Ui(Function()
+                             ed.CopyAsHTMLSourceToolStripMenuItem.PerformClick()
+                             Return Clipboard.GetText()
+                         End Function)
         Assert.StartsWith("<pre>", html)
         Assert.Contains("$name", html)
         Assert.DoesNotContain("note", html)
         SelectRange(ed, 0, 0)
-        Handler(ed, "CopyAsHTMLSourceToolStripMenuItem_Click")
-        Assert.Contains("note", Clipboard.GetText())
+        Assert.Contains("note", fx.Ui(Function()
+                                          ed.CopyAsHTMLSourceToolStripMenuItem.PerformClick()
+                                          Return Clipboard.GetText()
+                                      End Function))
     End Sub
 
     ' Dropping files that the editor does not open inserts their paths, quoted when one has a space.
     <Fact>
     Public Sub DroppedFilesInsertTheirPaths()
-        Dim ed = NewEditor("")
+        Dim ed = Open("drop.ps1", "")
         Dim data As New DataObject(DataFormats.FileDrop, New String() {"/tmp/a b.bin", "/tmp/c.dat"})
         Dim drop As New DragEventArgs(data, 0, 0, 0, DragDropEffects.All, DragDropEffects.Copy)
-        GetType(Control).GetMethod("OnDragDrop", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(ed.SyntaxEditorMain, New Object() {drop})
-        Assert.Equal("'/tmp/a b.bin" & vbLf & "/tmp/c.dat'", ed.SyntaxEditorMain.Document.Text)
+        fx.Ui(Sub() GetType(Control).GetMethod("OnDragDrop", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(ed.SyntaxEditorMain, New Object() {drop}))
+        Assert.Equal("'/tmp/a b.bin" & vbLf & "/tmp/c.dat'", Text(ed))
     End Sub
 
     ' A snippet file from the library is inserted at the caret.
     <Fact>
     Public Sub InsertSnippetFileAtCaret()
-        Dim snip = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".snippet")
+        Dim snip = Path.Combine(dir, "d.snippet")
         IO.File.WriteAllText(snip, "<?xml version=""1.0""?><CodeSnippets xmlns=""http://schemas.microsoft.com/VisualStudio/2005/CodeSnippet""><CodeSnippet Format=""1.0.0""><Header><Title>t</Title></Header><Snippet><Code Language=""PowerShell""><![CDATA[Get-Date]]></Code></Snippet></CodeSnippet></CodeSnippets>")
-        Dim ed = NewEditor("$d = " & vbLf)
-        ed.SyntaxEditorMain.Caret.Offset = 5
-        ed.InsertSnippetFile(snip)
-        File.Delete(snip)
-        Assert.Equal("$d = Get-Date" & vbLf, ed.SyntaxEditorMain.Document.Text)
+        Dim ed = Open("snippet.ps1", "$d = " & vbLf)
+        fx.Ui(Sub()
+                  ed.SyntaxEditorMain.Caret.Offset = 5
+                  ed.InsertSnippetFile(snip)
+              End Sub)
+        Assert.Equal("$d = Get-Date" & vbLf, Text(ed))
     End Sub
 
     ' Signing refuses scripts it cannot sign before any certificate is looked up.
     <Fact>
     Public Sub SigningRefusesTooShortOrBigEndianScripts()
         GlobalVars.certSignature = ""
-        Dim ed = NewEditor("ls")
-        Assert.Equal(New String() {"Code Signing"}, Answering(DialogResult.OK, Sub() Handler(ed, "ButtonItem14_Click")).ToArray())
-        ed.SyntaxEditorMain.Document.Text = "Get-ChildItem"
-        ed.Encoding = Text.Encoding.BigEndianUnicode
-        Assert.Equal(New String() {"Code Signing"}, Answering(DialogResult.OK, Sub() Handler(ed, "ButtonItem14_Click")).ToArray())
+        Dim ed = Open("short.ps1", "ls")
+        Assert.Equal(New String() {"Code Signing"}, Answering(DialogResult.OK, Sub() fx.Click(ed.ButtonItemSignScript)).ToArray())
+        fx.Ui(Sub()
+                  ed.SyntaxEditorMain.Document.Text = "Get-ChildItem"
+                  ed.Encoding = System.Text.Encoding.BigEndianUnicode
+              End Sub)
+        Assert.Equal(New String() {"Code Signing"}, Answering(DialogResult.OK, Sub() fx.Click(ed.ButtonItemSignScript)).ToArray())
         Assert.Equal("", GlobalVars.certSignature)
-        Assert.Equal("Get-ChildItem", ed.SyntaxEditorMain.Document.Text)
+        Assert.Equal("Get-ChildItem", Text(ed))
     End Sub
 End Class

@@ -347,8 +347,10 @@ Namespace Components.PlusHost.ConsoleHost
             main.EngineState = main.EngineStateMode.Busy
             main._isExecuting = True
             main._lastInput = line
+            ' A line typed at a breakpoint's prompt runs inside the stopped run: no run starts or ends.
+            Dim atBreak As Boolean = (main.debugState = main.Enumdebugstate.suspended)
             If main._hostControl IsNot Nothing Then
-                main._hostControl.ExecutionStart()
+                If Not atBreak Then main._hostControl.ExecutionStart()
                 main._hostControl.ExecutionStart2(exec, line)
                 main._hostControl.LogCmd(line)
             End If
@@ -356,9 +358,11 @@ Namespace Components.PlusHost.ConsoleHost
             ' The history panel reads the session's history from this cache.
             If addToHistory Then GlobalVars._historyList = Invoke(exec, "Get-History", PSPlusExec.ExecutionOptions.None, Nothing)
             main._isExecuting = False
+            ' The run is over: no debugger is active any more.
+            If main.debugState = main.Enumdebugstate.active Then main.debugState = main.Enumdebugstate.inactive
             If TypeOf ex Is IncompleteParseException AndAlso Not final Then Return False
             If ex IsNot Nothing AndAlso Not TypeOf ex Is PipelineStoppedException Then ReportException(ex)
-            If main._hostControl IsNot Nothing Then main._hostControl.ExecutionEnd(exec)
+            If main._hostControl IsNot Nothing AndAlso Not atBreak Then main._hostControl.ExecutionEnd(exec)
             Return True
         End Function
 
@@ -383,6 +387,11 @@ Namespace Components.PlusHost.ConsoleHost
             main.debugState = main.Enumdebugstate.suspended
             If e.InvocationInfo IsNot Nothing Then uiP.WriteLine(ConsoleColor.Yellow, uiP.RawUI.BackgroundColor, e.InvocationInfo.PositionMessage)
             Dim exec As New PSPlusExec(Me, True, False)
+            ' The temporary breakpoint of the editor's "Run to here" has served once it is reached.
+            If GlobalVars._cursorid > -1 AndAlso e.Breakpoints.Any(Function(b) b.Id = GlobalVars._cursorid) Then
+                Invoke(exec, "Remove-PSBreakpoint -Id " & GlobalVars._cursorid, PSPlusExec.ExecutionOptions.None, Nothing)
+                GlobalVars._cursorid = -1
+            End If
             ShowStop(e.InvocationInfo, Invoke(exec, "Get-PSCallStack", PSPlusExec.ExecutionOptions.None, Nothing))
             e.ResumeAction = DebuggerResumeAction.Continue
             main.nestLevel += 1
