@@ -230,6 +230,8 @@ Public Class PSEditorRunTests
     <Fact>
     Public Sub F1ShowsHelpForTheWordAtTheCaret()
         Dim ed = Open("help.ps1", "Get-ChildItem -Path ." & vbCrLf)
+        ' The help pages are written from the cache the program builds after its start.
+        Assert.True(WaitUntil(Function() PSP.Components.PlusHost.main.isIsenseInitialized, 180))
         fx.Ui(Sub()
                   ed.SyntaxEditorMain.Caret.Offset = 3
                   ed.InvokeHelp()
