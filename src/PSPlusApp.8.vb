@@ -422,10 +422,10 @@ Partial Friend Class PSPlusApp
                         ' Left and Top are limited to the primary screen's working area. Maximized
                         ' is applied after the size, so the normal bounds are kept for when the
                         ' window is restored.
-                        GetUserSettingNumeric(settingprops.Height, Me.Height, 100, 100000)
-                        GetUserSettingNumeric(settingprops.Left, Me.Left, 0, System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Width)
-                        GetUserSettingNumeric(settingprops.Top, Me.Top, 0, System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height)
-                        GetUserSettingNumeric(settingprops.Width, Me.Width, 200, 100000)
+                        GetUserSettingNumeric(settingprops.FormHeight, Me.Height, 100, 100000)
+                        GetUserSettingNumeric(settingprops.FormLeft, Me.Left, 0, System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Width)
+                        GetUserSettingNumeric(settingprops.FormTop, Me.Top, 0, System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Height)
+                        GetUserSettingNumeric(settingprops.FormWidth, Me.Width, 200, 100000)
                         If (GetUserSettingBoolean(settingprops.Maximized)) Then
                             CLog.WriteLog("restoring window state")
                             Me.WindowState = FormWindowState.Maximized

@@ -144,10 +144,6 @@ Friend Module UserSettingValues
         GetLastAccessed
         tempdotsource
         EditorSpaces
-        Left
-        Top
-        Width
-        Height
         UIColorTintR
         UIColorTintG
         UIColorTintB

@@ -374,7 +374,6 @@ Partial Class WizardForm
         Me.WizardPageRemote.Controls.Add(Me.ButtonXAdd)
         Me.WizardPageRemote.Controls.Add(Me.UserControlRemote1)
         Me.WizardPageRemote.Name = "WizardPageRemote"
-        Me.WizardPageRemote.NextButtonEnabled = DevComponents.DotNetBar.eWizardButtonState.False
         Me.WizardPageRemote.Style.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.WizardPageRemote.StyleMouseDown.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.WizardPageRemote.StyleMouseOver.CornerType = DevComponents.DotNetBar.eCornerType.Square
@@ -483,7 +482,6 @@ Partial Class WizardForm
         Me.WizardPageWarning.Controls.Add(Me.CheckBox3)
         Me.WizardPageWarning.Controls.Add(Me.PictureBox1)
         Me.WizardPageWarning.Name = "WizardPageWarning"
-        Me.WizardPageWarning.NextButtonEnabled = DevComponents.DotNetBar.eWizardButtonState.False
         Me.WizardPageWarning.Style.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.WizardPageWarning.StyleMouseDown.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.WizardPageWarning.StyleMouseOver.CornerType = DevComponents.DotNetBar.eCornerType.Square

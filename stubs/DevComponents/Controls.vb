@@ -292,12 +292,41 @@ Namespace DevComponents.DotNetBar.Controls
     End Class
 
     ''' <summary>A panel with a caption (its Text) drawn at the top.</summary>
+    ''' <summary>
+    ''' A panel with a caption in its frame. As in DotNetBar, the controls put on it lie in the area
+    ''' below the caption: they are held by an inner panel that fills the frame.
+    ''' </summary>
     Public Class GroupPanel
         Inherits Panel
 
+        Private ReadOnly _inner As New Panel
+
         Public Sub New()
             Padding = New Padding(3, 20, 3, 3)
+            _inner.Dock = DockStyle.Fill
+            _inner.BackColor = Color.Transparent
+            Controls.Add(_inner)
         End Sub
+
+        Protected Overrides Function CreateControlsInstance() As ControlCollection
+            Return New InnerControls(Me)
+        End Function
+
+        ''' <summary>Puts every control but the inner panel into the inner panel.</summary>
+        Private Class InnerControls
+            Inherits ControlCollection
+
+            Private ReadOnly _panel As GroupPanel
+
+            Public Sub New(owner As GroupPanel)
+                MyBase.New(owner)
+                _panel = owner
+            End Sub
+
+            Public Overrides Sub Add(value As Control)
+                If _panel._inner Is Nothing OrElse value Is _panel._inner Then MyBase.Add(value) Else _panel._inner.Controls.Add(value)
+            End Sub
+        End Class
 
         Public Property CanvasColor As Color
         Public Property ColorSchemeStyle As eDotNetBarStyle

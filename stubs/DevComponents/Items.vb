@@ -481,8 +481,10 @@ Namespace DevComponents.DotNetBar
             Set(value As Boolean)
                 If value = _checked Then Return
                 _checked = value
-                If value AndAlso OptionGroup <> "" AndAlso Parent IsNot Nothing Then
-                    For Each i In Parent.SubItems
+                ' The group is the parent's sub items, or the items of the panel that holds the button.
+                Dim group As IEnumerable(Of BaseItem) = If(Parent IsNot Nothing, Parent.SubItems, If(TypeOf _host Is ItemPanel, DirectCast(_host, ItemPanel).Items, Nothing))
+                If value AndAlso OptionGroup <> "" AndAlso group IsNot Nothing Then
+                    For Each i In group
                         Dim b = TryCast(i, ButtonItem)
                         If b IsNot Nothing AndAlso b IsNot Me AndAlso b.OptionGroup = OptionGroup Then b.Checked = False
                     Next
@@ -841,6 +843,7 @@ Namespace DevComponents.DotNetBar
         End Sub
 
         Public Property AlwaysShowCaption As Boolean
+        Public Property Caption As String = ""
         Public Property WatermarkBehavior As eWatermarkBehavior
         Public Property WatermarkColor As Color
         Public Property WatermarkFont As Font

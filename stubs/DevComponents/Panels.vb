@@ -387,30 +387,32 @@ Namespace DevComponents.DotNetBar
         End Sub
     End Class
 
-    ''' <summary>A panel that lists items (buttons, labels, check boxes) as a strip.</summary>
+    ''' <summary>
+    ''' A panel that lists its items in rows, as DotNetBar's item panel does: in the vertical layout
+    ''' each item, and each item of a vertical container, takes a row of its own; the items of a
+    ''' horizontal container share a row. Controls placed on the panel itself lie above the rows.
+    ''' </summary>
     <ToolboxItem(False)> _
     Public Class ItemPanel
         Inherits Control
         Implements IItemHost
 
         Private ReadOnly _items As SubItemsCollection
-        Private ReadOnly _strip As New ToolStrip
-
-        ''' <summary>The strip shows its items in the control's font.</summary>
-        Protected Overrides Sub OnFontChanged(e As EventArgs)
-            MyBase.OnFontChanged(e)
-            _strip.Font = Font
-        End Sub
+        Private ReadOnly _body As New Panel
+        Private ReadOnly _tips As New ToolTip
+        Private ReadOnly _rows As New List(Of List(Of KeyValuePair(Of BaseItem, Control)))
+        Private ReadOnly _views As New Dictionary(Of ToolStripItem, ItemView)
+        Private ReadOnly _captions As New Dictionary(Of BaseItem, Label)
+        Private ReadOnly _sizes As New Dictionary(Of Control, Size)
 
         Public Sub New()
             SetStyle(ControlStyles.SupportsTransparentBackColor, True)
             _items = New SubItemsCollection(Me)
-            _strip.GripStyle = ToolStripGripStyle.Hidden
-            _strip.Font = Font
-            _strip.Dock = DockStyle.Fill
-            _strip.LayoutStyle = ToolStripLayoutStyle.VerticalStackWithOverflow
-            AddHandler _strip.MouseClick, Sub(s, e) OnMouseClick(e)
-            Controls.Add(_strip)
+            _body.Dock = DockStyle.Fill
+            _body.AutoScroll = True
+            AddHandler _body.MouseClick, Sub(s, e) OnMouseClick(e)
+            AddHandler _body.Resize, Sub(s, e) ArrangeRows()
+            Controls.Add(_body)
         End Sub
 
         Public ReadOnly Property Items As SubItemsCollection
@@ -419,17 +421,12 @@ Namespace DevComponents.DotNetBar
             End Get
         End Property
 
-        Private _orientation As eOrientation = eOrientation.Vertical
-        Public Property LayoutOrientation As eOrientation
-            Get
-                Return _orientation
-            End Get
-            Set(value As eOrientation)
-                _orientation = value
-                _strip.LayoutStyle = If(value = eOrientation.Vertical, ToolStripLayoutStyle.VerticalStackWithOverflow, ToolStripLayoutStyle.Flow)
-            End Set
-        End Property
+        Protected Overrides Sub OnControlAdded(e As ControlEventArgs)
+            MyBase.OnControlAdded(e)
+            If e.Control IsNot _body Then _body.SendToBack()
+        End Sub
 
+        Public Property LayoutOrientation As eOrientation = eOrientation.Vertical
         Public Property AutoScroll As Boolean
         Public Property LicenseKey As String = ""
         Public Property ContainerControlProcessDialogKey As Boolean
@@ -437,16 +434,11 @@ Namespace DevComponents.DotNetBar
 
         ''' <summary>The item at a point of the panel, or Nothing.</summary>
         Public Function HitTest(x As Integer, y As Integer) As BaseItem
-            Dim t = _strip.GetItemAt(x, y)
-            If t Is Nothing Then Return Nothing
-            Return FindItem(_items, t)
-        End Function
-
-        Private Function FindItem(items As IEnumerable(Of BaseItem), t As ToolStripItem) As BaseItem
-            For Each i In items
-                If i._tool Is t Then Return i
-                Dim f = FindItem(i.SubItems, t)
-                If f IsNot Nothing Then Return f
+            Dim p = _body.PointToClient(PointToScreen(New Point(x, y)))
+            For Each row In _rows
+                For Each c In row
+                    If c.Value.Visible AndAlso c.Value.Bounds.Contains(p) Then Return c.Key
+                Next
             Next
             Return Nothing
         End Function
@@ -461,11 +453,298 @@ Namespace DevComponents.DotNetBar
         End Sub
 
         Friend Sub RebuildItems() Implements IItemHost.RebuildItems
-            _strip.Items.Clear()
-            For Each t In BaseItem.BuildToolItems(_items, False)
-                _strip.Items.Add(t)
+            If Not BackgroundStyle.BackColor.IsEmpty Then _body.BackColor = BackgroundStyle.BackColor
+            Dim rows As New List(Of List(Of BaseItem))
+            If LayoutOrientation = eOrientation.Vertical Then
+                AddRows(_items, rows)
+            Else
+                Dim row As New List(Of BaseItem)
+                AddLeaves(_items, row)
+                rows.Add(row)
+            End If
+            Dim used As New HashSet(Of Control)
+            _rows.Clear()
+            For Each r In rows
+                Dim cells As New List(Of KeyValuePair(Of BaseItem, Control))
+                For Each i In r
+                    Dim t = i.GetToolItem(False)
+                    If t Is Nothing Then Continue For
+                    Dim tb = TryCast(i, TextBoxItem)
+                    If tb IsNot Nothing AndAlso tb.AlwaysShowCaption AndAlso tb.Caption <> "" Then
+                        Dim cap As Label = Nothing
+                        If Not _captions.TryGetValue(i, cap) Then
+                            cap = New Label With {.AutoSize = True, .BackColor = Color.Transparent}
+                            _captions(i) = cap
+                        End If
+                        cap.Text = tb.Caption
+                        cells.Add(New KeyValuePair(Of BaseItem, Control)(i, cap))
+                    End If
+                    Dim ctl As Control
+                    Dim h = TryCast(t, ToolStripControlHost)
+                    If h IsNot Nothing Then
+                        ctl = h.Control
+                        If Not ctl.Visible AndAlso i.Visible Then ctl.Visible = True
+                        ' Out of a tool strip a text box or list draws its own frame.
+                        If TypeOf ctl Is TextBoxBase Then DirectCast(ctl, TextBoxBase).BorderStyle = BorderStyle.FixedSingle
+                        If TypeOf ctl Is ComboBox Then DirectCast(ctl, ComboBox).FlatStyle = FlatStyle.Standard
+                        If Not _sizes.ContainsKey(ctl) Then _sizes(ctl) = ctl.Size
+                    Else
+                        Dim v As ItemView = Nothing
+                        If Not _views.TryGetValue(t, v) Then
+                            v = New ItemView(Me, i, t)
+                            _views(t) = v
+                        End If
+                        ctl = v
+                    End If
+                    cells.Add(New KeyValuePair(Of BaseItem, Control)(i, ctl))
+                Next
+                If cells.Count > 0 Then _rows.Add(cells)
+            Next
+            For Each row In _rows
+                For Each c In row
+                    used.Add(c.Value)
+                    If c.Value.Parent IsNot _body Then _body.Controls.Add(c.Value)
+                    Dim tip = c.Key.Tooltip
+                    If tip = "" AndAlso TypeOf c.Value Is ItemView Then tip = DirectCast(c.Value, ItemView).Tool.ToolTipText
+                    _tips.SetToolTip(c.Value, tip)
+                Next
+            Next
+            For Each c In _body.Controls.Cast(Of Control).ToArray()
+                If Not used.Contains(c) Then _body.Controls.Remove(c)
+            Next
+            ArrangeRows()
+        End Sub
+
+        ''' <summary>The rows of a vertical list: a vertical container gives a row per item, any other item one row.</summary>
+        Private Shared Sub AddRows(items As IEnumerable(Of BaseItem), rows As List(Of List(Of BaseItem)))
+            For Each i In items
+                If i Is Nothing Then Continue For
+                Dim c = TryCast(i, ItemContainer)
+                If c IsNot Nothing AndAlso c.LayoutOrientation = eOrientation.Vertical Then
+                    If c.Visible Then AddRows(c.SubItems, rows)
+                Else
+                    Dim row As New List(Of BaseItem)
+                    AddLeaves({i}, row)
+                    If row.Count > 0 Then rows.Add(row)
+                End If
             Next
         End Sub
+
+        Private Shared Sub AddLeaves(items As IEnumerable(Of BaseItem), row As List(Of BaseItem))
+            For Each i In items
+                If i Is Nothing Then Continue For
+                Dim c = TryCast(i, ItemContainer)
+                If c Is Nothing Then
+                    row.Add(i)
+                ElseIf c.Visible Then
+                    AddLeaves(c.SubItems, row)
+                End If
+            Next
+        End Sub
+
+        Protected Overrides Sub OnLayout(e As LayoutEventArgs)
+            MyBase.OnLayout(e)
+            ArrangeRows()
+        End Sub
+
+        ''' <summary>Shown, the panel takes up what its items got after they were added (captions, texts).</summary>
+        Protected Overrides Sub OnVisibleChanged(e As EventArgs)
+            MyBase.OnVisibleChanged(e)
+            If Visible Then RebuildItems()
+        End Sub
+
+        ''' <summary>Places the rows top down; a row wider than the panel goes on in the next line.</summary>
+        Friend Sub ArrangeRows()
+            ' The width leaves room for a vertical scroll bar, so that none is needed across.
+            Dim w = _body.Width - SystemInformation.VerticalScrollBarWidth
+            Dim y = 3 + _body.AutoScrollPosition.Y
+            Dim x0 = 4 + _body.AutoScrollPosition.X
+            For Each row In _rows
+                Dim cells = row.Where(Function(c) c.Key.Visible).ToList()
+                For Each c In row
+                    c.Value.Visible = c.Key.Visible
+                Next
+                Dim line As New List(Of KeyValuePair(Of Control, Size))
+                Dim x = x0
+                For Each c In cells
+                    Dim sz = CellSize(c.Key, c.Value, w, cells.Count = 1)
+                    If line.Count > 0 AndAlso x + sz.Width > w - 4 Then
+                        y = PlaceLine(line, x0, y)
+                        x = x0
+                    End If
+                    line.Add(New KeyValuePair(Of Control, Size)(c.Value, sz))
+                    x += sz.Width + 6
+                Next
+                If line.Count > 0 Then y = PlaceLine(line, x0, y)
+            Next
+        End Sub
+
+        Private Shared Function PlaceLine(line As List(Of KeyValuePair(Of Control, Size)), x As Integer, y As Integer) As Integer
+            Dim h = line.Max(Function(c) c.Value.Height)
+            For Each c In line
+                c.Key.SetBounds(x, y + (h - c.Value.Height) \ 2, c.Value.Width, c.Value.Height)
+                x += c.Value.Width + 6
+            Next
+            line.Clear()
+            Return y + h + 3
+        End Function
+
+        Private Function CellSize(i As BaseItem, c As Control, width As Integer, alone As Boolean) As Size
+            Dim full = Math.Max(20, width - 8)
+            Dim v = TryCast(c, ItemView)
+            If v IsNot Nothing Then
+                Dim p = v.GetPreferredSize(Size.Empty)
+                If alone AndAlso v.Stretches Then Return New Size(full, p.Height)
+                Return New Size(Math.Min(p.Width, full), p.Height)
+            End If
+            If TypeOf c Is CheckBox OrElse TypeOf c Is RadioButton OrElse TypeOf c Is Label Then Return c.GetPreferredSize(Size.Empty)
+            If TypeOf c Is TextBoxBase OrElse TypeOf c Is ComboBox Then
+                Dim t = i._tool
+                Return New Size(If(t IsNot Nothing AndAlso t.Width > 20, t.Width, 120), c.PreferredSize.Height)
+            End If
+            Dim natural As Size = c.Size
+            _sizes.TryGetValue(c, natural)
+            Return New Size(Math.Min(natural.Width, full), natural.Height)
+        End Function
+
+        ''' <summary>Shows a label or button item of the panel.</summary>
+        Private Class ItemView
+            Inherits Control
+
+            Private ReadOnly _panel As ItemPanel
+            Friend ReadOnly Item As BaseItem
+            Friend ReadOnly Tool As ToolStripItem
+            Private _hot As Boolean
+
+            Friend Sub New(panel As ItemPanel, item As BaseItem, tool As ToolStripItem)
+                SetStyle(ControlStyles.UserPaint Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.ResizeRedraw Or ControlStyles.SupportsTransparentBackColor, True)
+                _panel = panel
+                Me.Item = item
+                Me.Tool = tool
+                BackColor = Color.Transparent
+                Dim redraw As EventHandler = Sub(s, e) Invalidate()
+                AddHandler tool.TextChanged, Sub(s, e) _panel.ArrangeRows()
+                AddHandler tool.EnabledChanged, redraw
+                AddHandler tool.VisibleChanged, Sub(s, e) _panel.ArrangeRows()
+                Dim b = TryCast(tool, ToolStripButton)
+                If b IsNot Nothing Then AddHandler b.CheckedChanged, redraw
+                If IsButton Then Cursor = Cursors.Hand
+            End Sub
+
+            Private ReadOnly Property IsButton As Boolean
+                Get
+                    Return TypeOf Tool Is ToolStripButton OrElse TypeOf Tool Is ToolStripDropDownItem
+                End Get
+            End Property
+
+            ''' <summary>Section labels with a back color or centred text, and buttons alone in a row, span the row.</summary>
+            Friend ReadOnly Property Stretches As Boolean
+                Get
+                    Dim l = TryCast(Item, LabelItem)
+                    If l IsNot Nothing Then Return Not l.BackColor.IsEmpty OrElse l.TextAlignment = StringAlignment.Center
+                    Return IsButton
+                End Get
+            End Property
+
+            Private ReadOnly Property ShownText As String
+                Get
+                    If Tool.DisplayStyle = ToolStripItemDisplayStyle.Image AndAlso Tool.Image IsNot Nothing Then Return ""
+                    Return If(Tool.Text, "")
+                End Get
+            End Property
+
+            Private ReadOnly Property ShownImage As Image
+                Get
+                    If Tool.DisplayStyle = ToolStripItemDisplayStyle.Text Then Return Nothing
+                    Return Tool.Image
+                End Get
+            End Property
+
+            Private _bold As Font
+
+            ''' <summary>A label's own font, else the panel's font (bold for a bold button).</summary>
+            Private Function TextFont() As Font
+                Dim l = TryCast(Item, LabelItem)
+                If l IsNot Nothing AndAlso l.Font IsNot Nothing Then Return l.Font
+                Dim bi = TryCast(Item, ButtonItem)
+                If bi Is Nothing OrElse Not bi.FontBold Then Return _panel.Font
+                If _bold Is Nothing OrElse Not _bold.FontFamily.Equals(_panel.Font.FontFamily) Then _bold = New Font(_panel.Font, FontStyle.Bold)
+                Return _bold
+            End Function
+
+            Public Overrides Function GetPreferredSize(proposedSize As Size) As Size
+                Dim l = TryCast(Item, LabelItem)
+                Dim pad = If(l IsNot Nothing, New Padding(l.PaddingLeft + 2, l.PaddingTop + 2, l.PaddingRight + 2, l.PaddingBottom + 2), New Padding(8, 4, 8, 4))
+                Dim f = TextFont()
+                Dim sz = TextRenderer.MeasureText(ShownText.Replace("&&", "&"), f)
+                If ShownText = "" Then sz = New Size(0, f.Height)
+                Dim img = ShownImage
+                If img IsNot Nothing Then sz = New Size(sz.Width + Math.Min(img.Width, 32) + If(ShownText = "", 0, 4), Math.Max(sz.Height, Math.Min(img.Height, 32)))
+                Return New Size(sz.Width + pad.Horizontal, sz.Height + pad.Vertical)
+            End Function
+
+            Protected Overrides Sub OnPaint(e As PaintEventArgs)
+                Dim g = e.Graphics
+                Dim r = ClientRectangle
+                Dim l = TryCast(Item, LabelItem)
+                Dim b = TryCast(Tool, ToolStripButton)
+                If l IsNot Nothing AndAlso Not l.BackColor.IsEmpty Then
+                    Using br As New SolidBrush(l.BackColor)
+                        g.FillRectangle(br, r)
+                    End Using
+                End If
+                If IsButton AndAlso Tool.Enabled AndAlso (_hot OrElse (b IsNot Nothing AndAlso b.Checked)) Then
+                    Using br As New SolidBrush(If(b IsNot Nothing AndAlso b.Checked, Color.FromArgb(255, 213, 141), Color.FromArgb(255, 231, 162)))
+                        g.FillRectangle(br, r)
+                    End Using
+                    g.DrawRectangle(Pens.DarkGoldenrod, r.X, r.Y, r.Width - 1, r.Height - 1)
+                End If
+                If l IsNot Nothing AndAlso l.BorderType <> eBorderType.None AndAlso (l.BorderSide And eBorderSide.Bottom) = eBorderSide.Bottom Then
+                    Using p As New Pen(If(l.SingleLineColor.IsEmpty, SystemColors.ControlDark, l.SingleLineColor))
+                        g.DrawLine(p, 0, r.Bottom - 1, r.Right, r.Bottom - 1)
+                    End Using
+                End If
+                Dim x = If(l IsNot Nothing, l.PaddingLeft + 2, 8)
+                Dim img = ShownImage
+                If img IsNot Nothing Then
+                    Dim iw = Math.Min(img.Width, 32), ih = Math.Min(img.Height, 32)
+                    g.DrawImage(img, New Rectangle(x, (r.Height - ih) \ 2, iw, ih))
+                    x += iw + 4
+                End If
+                Dim flags = TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis Or TextFormatFlags.SingleLine
+                If l IsNot Nothing AndAlso l.TextAlignment = StringAlignment.Center Then flags = flags Or TextFormatFlags.HorizontalCenter
+                Dim col = If(Tool.Enabled, Tool.ForeColor, SystemColors.GrayText)
+                TextRenderer.DrawText(g, ShownText, TextFont(), New Rectangle(x, 0, Math.Max(0, r.Width - x - 2), r.Height), col, flags)
+            End Sub
+
+            Protected Overrides Sub OnMouseEnter(e As EventArgs)
+                MyBase.OnMouseEnter(e)
+                _hot = True
+                Invalidate()
+            End Sub
+
+            Protected Overrides Sub OnMouseLeave(e As EventArgs)
+                MyBase.OnMouseLeave(e)
+                _hot = False
+                Invalidate()
+            End Sub
+
+            Protected Overrides Sub OnMouseClick(e As MouseEventArgs)
+                MyBase.OnMouseClick(e)
+                If IsButton AndAlso Tool.Enabled AndAlso e.Button = MouseButtons.Left Then
+                    Dim d = TryCast(Tool, ToolStripDropDownItem)
+                    If d IsNot Nothing AndAlso d.HasDropDownItems AndAlso TypeOf Tool IsNot ToolStripSplitButton Then
+                        d.DropDown.Show(Me, New Point(0, Height))
+                    Else
+                        Dim bi = TryCast(Item, ButtonItem)
+                        If bi IsNot Nothing AndAlso bi.OptionGroup <> "" Then bi.Checked = True
+                        Item.RaiseClick()
+                    End If
+                End If
+                Dim p = _panel.PointToClient(PointToScreen(e.Location))
+                _panel.OnMouseClick(New MouseEventArgs(e.Button, e.Clicks, p.X, p.Y, e.Delta))
+            End Sub
+        End Class
     End Class
 
     ''' <summary>The holder of the navigation buttons of a navigation pane.</summary>
@@ -878,12 +1157,14 @@ Namespace DevComponents.DotNetBar
         Public ReadOnly Property HeaderStyle As New ElementStyle
         Public ReadOnly Property FooterStyle As New ElementStyle
 
+        Private _headerHeight As Integer = 60
+
         Public Property HeaderHeight As Integer
             Get
-                Return _header.Height
+                Return _headerHeight
             End Get
             Set(value As Integer)
-                _header.Height = value
+                _headerHeight = value
                 PerformLayout()
             End Set
         End Property
@@ -1001,7 +1282,7 @@ Namespace DevComponents.DotNetBar
         Protected Overrides Sub OnLayout(e As LayoutEventArgs)
             MyBase.OnLayout(e)
             Dim w = ClientSize.Width, h = ClientSize.Height
-            Dim hh = If(_header.Visible, If(_header.Height > 0, _header.Height, 60), 0)
+            Dim hh = If(_selected IsNot Nothing AndAlso _selected.InteriorPage, _headerHeight, 0)
             _header.SetBounds(0, 0, w, hh)
             _image.SetBounds(w - hh, 4, hh - 8, hh - 8)
             _caption.SetBounds(10, 6, Math.Max(0, w - hh - 20), 18)

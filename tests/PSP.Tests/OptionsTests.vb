@@ -78,6 +78,50 @@ Public Class OptionsTests
         End Try
     End Sub
 
+    ' The check box the page shows for an item, or Nothing.
+    Private Shared Function ShownCheckBox(root As Control, text As String) As CheckBox
+        For Each c As Control In root.Controls
+            If TypeOf c Is CheckBox AndAlso c.Text = text AndAlso c.Visible Then Return DirectCast(c, CheckBox)
+            Dim found As CheckBox = ShownCheckBox(c, text)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    ' Options, as the program opens them: a check box of the User Settings page is shown inside the
+    ' page and takes a click; OK keeps the value, and after the next start the page shows it again.
+    <Fact>
+    Public Sub OptionClickedOnItsPageIsShownAgainAfterTheNextStart()
+        Dim before As Boolean = GetUserSettingBoolean(settingprops.SaveAlias)
+        Dim shown As New List(Of Boolean)
+        Dim page As Action(Of PSP.dlgGeneralOptions, Boolean) =
+            Sub(d, click)
+                Dim box As CheckBox = ShownCheckBox(d.ItemPanelUserSettings, d.optSaveAlias.Text)
+                Assert.NotNull(box)
+                Dim r As System.Drawing.Rectangle = d.ItemPanelUserSettings.RectangleToClient(box.RectangleToScreen(box.ClientRectangle))
+                Assert.True(d.ItemPanelUserSettings.ClientRectangle.Contains(r), "the check box lies outside its page: " & r.ToString())
+                shown.Add(box.Checked)
+                If click Then GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, New Object() {EventArgs.Empty})
+                d.OK_Button.PerformClick()
+            End Sub
+        Try
+            WithDialog(Sub() _app.App.ShowPSSettings(4), Sub() page(PSP.My.MyProject.Forms.dlgGeneralOptions, True))
+            Assert.Equal(Not before, GetUserSettingBoolean(settingprops.SaveAlias))
+            ' The next start: the settings store is chosen and loaded afresh.
+            _app.Ui(Sub()
+                        PSP.PermissionCheck.PermissionChecker._storeInGlobalPath = -1
+                        GetType(PSP.PermissionCheck.PermissionChecker).GetMethod("storeInGlobalPath", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
+                    End Sub)
+            WithDialog(Sub() _app.App.ShowPSSettings(4), Sub() page(PSP.My.MyProject.Forms.dlgGeneralOptions, False))
+            Assert.Equal(New Boolean() {before, Not before}, shown.ToArray())
+        Finally
+            _app.Ui(Sub()
+                        SetUserSettingBoolean(settingprops.SaveAlias, before)
+                        _app.App.SettingsChanged()
+                    End Sub)
+        End Try
+    End Sub
+
     ' E-mail options and the proxy password are stored encrypted, and the dialog shows them again.
     <Fact>
     Public Sub MailSettingsAndProxyPasswordAreStoredEncrypted()

@@ -17,4 +17,69 @@ Public Class StartTests
         Assert.StartsWith("42" & vbCrLf, _app.TypeLine("$x * 2"))
         Assert.Contains("not recognized", _app.TypeLine("Get-Dat"))
     End Sub
+
+    Private Shared Function FindButton(root As Control, text As String) As Button
+        For Each c As Control In root.Controls
+            If TypeOf c Is Button AndAlso c.Text = text AndAlso c.Visible Then Return DirectCast(c, Button)
+            Dim b As Button = FindButton(c, text)
+            If b IsNot Nothing Then Return b
+        Next
+        Return Nothing
+    End Function
+
+    ' The welcome wizard of the first start, opened as the program opens it (File > Welcome
+    ' Wizard), is passed page by page with its own Next button, and Finish stores what was set.
+    <Fact>
+    Public Sub WelcomeWizardIsPassedWithNextAndFinishStoresItsSettings()
+        Dim warning As Boolean = _app.Ui(Function() UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.ShowExecuteWarning))
+        Dim server As String = GlobalVars.SMTPProvider.ServerName
+        Dim pages As New List(Of String)
+        Dim summary As String = ""
+        Dim finished As Boolean
+        Dim err As Exception = Nothing
+        Try
+            _app.Ui(Sub()
+                        _app.App.BeginInvoke(Sub()
+                                                 Try
+                                                     Dim wiz As WizardForm = Nothing
+                                                     Dim until As Date = Date.Now.AddSeconds(60)
+                                                     While wiz Is Nothing AndAlso Date.Now < until
+                                                         Application.DoEvents()
+                                                         wiz = Application.OpenForms.OfType(Of WizardForm)().FirstOrDefault(Function(f) f.Visible)
+                                                     End While
+                                                     For i As Integer = 1 To 7
+                                                         Dim page = wiz.Wizard1.WizardPages.Cast(Of DevComponents.DotNetBar.WizardPage)().Single(Function(p) p.Visible)
+                                                         pages.Add(page.Name)
+                                                         If page Is wiz.WizardPageEmail Then wiz.ControlSMTPEmailConfig1.TextBoxXServer.Text = "smtp.wizard.invalid"
+                                                         If page Is wiz.WizardPageWarning Then wiz.CheckBox3.Checked = Not warning
+                                                         If page Is wiz.WizardPageFinish Then Exit For
+                                                         FindButton(wiz, "Next >").PerformClick()
+                                                     Next
+                                                     summary = wiz.SummaryItem1.Text & " " & wiz.SummaryItem2.Text & " " & wiz.SummaryItem3.Text
+                                                     FindButton(wiz, "Finish").PerformClick()
+                                                     finished = wiz.DialogResult = DialogResult.OK
+                                                     If Not finished Then wiz.Close()
+                                                 Catch ex As Exception
+                                                     err = ex
+                                                     For Each f As WizardForm In Application.OpenForms.OfType(Of WizardForm)().ToList()
+                                                         f.Close()
+                                                     Next
+                                                 End Try
+                                             End Sub)
+                        _app.Click(_app.App.ButtonItemWelcomeWizard)
+                    End Sub)
+            If err IsNot Nothing Then Throw New Exception("in the wizard: " & err.Message, err)
+            Assert.Equal(New String() {"WizardPageStart", "WizardPageExecutionPolicy", "WizardPageRemote", "WizardPageSQL", "WizardPageEmail", "WizardPageWarning", "WizardPageFinish"}, pages.ToArray())
+            Assert.Contains("execution policy has been reviewed", summary)
+            Assert.Contains("SQL Server connections have been added", summary)
+            Assert.True(finished, "Finish did not end the wizard")
+            Assert.Equal(Not warning, _app.Ui(Function() UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.ShowExecuteWarning)))
+            Assert.Equal("smtp.wizard.invalid", GlobalVars.SMTPProvider.ServerName)
+        Finally
+            _app.Ui(Sub()
+                        UserSettingValues.SetUserSettingBoolean(UserSettingValues.settingprops.ShowExecuteWarning, warning)
+                        GlobalVars.SMTPProvider.ServerName = server
+                    End Sub)
+        End Try
+    End Sub
 End Class
