@@ -80,7 +80,7 @@ Namespace DevComponents.DotNetBar
                     Case "b", "strong" : bold += If(closing, -1, 1)
                     Case "i", "em" : ital += If(closing, -1, 1)
                     Case "u" : und += If(closing, -1, 1)
-                    Case "br" : runs.Add(New Run With {.Break = True})
+                    Case "br" : If Not closing Then runs.Add(New Run With {.Break = True})
                     Case "p", "div"
                         If runs.Count > 0 AndAlso Not runs(runs.Count - 1).Break Then runs.Add(New Run With {.Break = True})
                     Case "a"
