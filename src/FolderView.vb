@@ -49,10 +49,12 @@ Friend Class FolderView
 
     Private _meAllowDrop As Boolean = True
 
-    Private Declare Function ShowWindow Lib "user32" (ByVal hwnd As Integer, ByVal nCmdShow As Integer) As Integer
+    Private Shared Function ShowWindow(ByVal hwnd As Integer, ByVal nCmdShow As Integer) As Integer
+        Return CInt(NativeAPI.Native.ShowWindow(New IntPtr(hwnd), nCmdShow))
+    End Function
 
-    <System.Runtime.InteropServices.DllImport("user32.dll", EntryPoint:="SetWindowPos", CharSet:=CharSet.Auto, CallingConvention:=CallingConvention.StdCall)> _
     Friend Shared Function SetWindowPos(ByVal hWnd As IntPtr, ByVal hWndInsertAfter As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal uFlags As Int32) As Boolean
+        Return NativeAPI.Native.SetWindowPos(hWnd, hWndInsertAfter, X, Y, cx, cy, uFlags)
     End Function
 
     Public Sub New()
@@ -101,12 +103,12 @@ Friend Class FolderView
                         Try
                             If tentry.Type = TreeEntry.EntryType.Folder Then
                                 Directory.Delete(deletefilename, True)
-                                ' TreeNodeCollection.Remove detaches the node from whichever
+                                ' TreeNode.Remove detaches the node from whichever
                                 ' parent holds it, so this also works for nested nodes.
-                                Me.TreeView1.Nodes.Remove(Me.TreeView1.SelectedNode)
+                                Me.TreeView1.SelectedNode.Remove()
                             Else
                                 File.Delete(deletefilename)
-                                Me.TreeView1.Nodes.Remove(Me.TreeView1.SelectedNode)
+                                Me.TreeView1.SelectedNode.Remove()
                             End If
                         Catch ex As System.Exception
                             CLog.WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)

@@ -197,8 +197,10 @@ Public Class FormNewTask
     Private Sub ButtonOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
         If TextBoxTaskname.Text.Trim = "" Then
             MessageBoxEx.Show("Name field can't be blank.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            ' Cancels the OK DialogResult so the dialog stays open.
+            ' The result stays None so the dialog stays open.
             Me.DialogResult = DialogResult.None
+        Else
+            Me.DialogResult = DialogResult.OK
         End If
     End Sub
     Private Sub DataGridViewXParameter_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles DataGridViewXParameter.EditingControlShowing

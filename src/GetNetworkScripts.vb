@@ -10,11 +10,13 @@ Imports System.Security.Principal
 Public Class GetNetworkScripts
     Friend Event eInsertScript(ByVal _scriptname As String, ByVal ShareEntry As TreeEntry)
     Public bSetHandler As Boolean = False
-    Private Declare Function ShowWindow Lib "user32" Alias "ShowWindow" (ByVal hwnd As Int32, ByVal nCmdShow As Int32) As Int32
+    Private Shared Function ShowWindow(ByVal hwnd As Int32, ByVal nCmdShow As Int32) As Int32
+        Return CInt(NativeAPI.Native.ShowWindow(New IntPtr(hwnd), nCmdShow))
+    End Function
     Private Const SW_SHOWNA As Integer = 8
 
-    <DllImport("user32.dll", CharSet:=CharSet.Auto, CallingConvention:=CallingConvention.StdCall)> _
     Friend Shared Function SetWindowPos(ByVal hWnd As IntPtr, ByVal hWndInsertAfter As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal uFlags As Integer) As Boolean
+        Return NativeAPI.Native.SetWindowPos(hWnd, hWndInsertAfter, X, Y, cx, cy, uFlags)
     End Function
 
     Const SWP_NOACTIVATE As Integer = &H10
@@ -191,10 +193,8 @@ Public Class GetNetworkScripts
         Dim finfo As System.IO.FileInfo
         ToolStripStatusLabelStatus.Text = file
 
-        Dim oOwner As IdentityReference
-        oOwner = System.IO.File.GetAccessControl(file).GetOwner(GetType(SecurityIdentifier))
         ' Both the owner and the owner filter are lowercased, so the comparison ignores case.
-        Dim fowner As String = (oOwner.Translate(GetType(NTAccount))).ToString.ToLower
+        Dim fowner As String = New Mono.Unix.UnixFileInfo(file).OwnerUser.UserName.ToLower
 
         If Me.TextBoxXOwner.Text.Trim <> "" Then
             Dim ownerkey As String = Me.TextBoxXOwner.Text.Trim.ToLower
@@ -296,7 +296,7 @@ Public Class GetNetworkScripts
 
     Sub addnode(ByVal nodedef As String, ByVal parentnode As TreeNode, ByVal tentry As TreeEntry)
         Try
-            Dim sep() As String = {"\"}
+            Dim sep() As String = {"\", "/"}
             ' A limit of 2 splits off only the first folder name and passes the rest down. Empty
             ' entries drop the leading "\", so "\a\b.ps1" yields "a" and "b.ps1".
             Dim s() As String = nodedef.Split(sep, 2, System.StringSplitOptions.RemoveEmptyEntries)

@@ -619,8 +619,8 @@ Partial Public Class UserControlSystemExplorer
         Dim f2 As String = path.Substring(0, path.LastIndexOf(".")) & ".bin"
         ' The task file is copied before the tree file, and both current paths then point at the
         ' new copies.
-        My.Computer.FileSystem.CopyFile(Me._curtaskfile, f2, FileIO.UIOption.OnlyErrorDialogs, FileIO.UICancelOption.DoNothing)
-        My.Computer.FileSystem.CopyFile(Me._curPath, path, FileIO.UIOption.OnlyErrorDialogs, FileIO.UICancelOption.DoNothing)
+        FileIO.FileSystem.CopyFile(Me._curtaskfile, f2, FileIO.UIOption.OnlyErrorDialogs, FileIO.UICancelOption.DoNothing)
+        FileIO.FileSystem.CopyFile(Me._curPath, path, FileIO.UIOption.OnlyErrorDialogs, FileIO.UICancelOption.DoNothing)
         _curtaskfile = f2
         _curPath = path
     End Sub

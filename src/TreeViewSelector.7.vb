@@ -82,7 +82,7 @@ Partial Friend Class TreeViewSelector
                         ElseIf TreeView1.SelectedNode.ToolTipText = "" Then
                             Dim r = MessageBoxEx.Show("File """ & CType(Me.TreeView1.SelectedNode.Tag, TreeEntry).Content & """ not found." & vbNewLine & "Would you like to remove the entry?", "Information", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
                             If r = DialogResult.Yes Then
-                                Me.TreeView1.Nodes.Remove(TreeView1.SelectedNode)
+                                TreeView1.SelectedNode.Remove()
                                 remove = True
                             End If
                         Else
@@ -142,7 +142,7 @@ Partial Friend Class TreeViewSelector
                             Else
                                 Dim r2 = MessageBoxEx.Show("Would you like to remove " & Me.TreeView1.SelectedNode.Text & " from the Solution Set?", "Information", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
                                 If r2 = DialogResult.Yes Then
-                                    Me.TreeView1.Nodes.Remove(TreeView1.SelectedNode)
+                                    TreeView1.SelectedNode.Remove()
                                     remove = True
                                 End If
                             End If

@@ -59,7 +59,9 @@ Partial Friend Class TreeViewSelector
     ' Validate Test
     '''''''''''''''''''''''
 
-    Private Declare Function ShowWindow Lib "user32" (ByVal hwnd As Integer, ByVal nCmdShow As Integer) As Integer
+    Private Shared Function ShowWindow(ByVal hwnd As Integer, ByVal nCmdShow As Integer) As Integer
+        Return CInt(NativeAPI.Native.ShowWindow(New IntPtr(hwnd), nCmdShow))
+    End Function
     ''' <summary>
     ''' SW_SHOWNA shows the window in its current state without activating it, so keyboard focus
     ''' stays where it is.
@@ -70,8 +72,8 @@ Partial Friend Class TreeViewSelector
     ''' SetWindowPos returns False when the call fails; the reason is then available from the last
     ''' Win32 error.
     ''' </summary>
-    <DllImport("user32.dll", EntryPoint:="SetWindowPos", CharSet:=CharSet.Auto, CallingConvention:=CallingConvention.StdCall)> _
     Friend Shared Function SetWindowPos(ByVal hWnd As IntPtr, ByVal hWndInsertAfter As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal uFlags As Integer) As Boolean
+        Return NativeAPI.Native.SetWindowPos(hWnd, hWndInsertAfter, X, Y, cx, cy, uFlags)
     End Function
     ''' <summary>
     ''' SWP_NOACTIVATE (0x0010) makes SetWindowPos move or size a window without activating it.

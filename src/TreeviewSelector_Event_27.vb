@@ -142,7 +142,7 @@ Partial Class TreeViewSelector
                     ' The node is removed before inserting so the anchor's Index reflects the
                     ' collection without it. Example: moving index 1 after index 3 leaves the
                     ' anchor at 2, and the node goes in at 3.
-                    Me.TreeView1.Nodes.Remove(_nodeToChange)
+                    _nodeToChange.Remove()
                     If _nodeInsertAfter.Parent Is Nothing Then
                         Me.TreeView1.Nodes.Insert(_nodeInsertAfter.Index + 1, _nodeToChange)
                         Save()
@@ -165,7 +165,7 @@ Partial Class TreeViewSelector
                             Exit Sub
                         End If
                     End If
-                    Me.TreeView1.Nodes.Remove(_nodeToChange)
+                    _nodeToChange.Remove()
                     If _nodeInsertBefore.Parent Is Nothing Then
                         Me.TreeView1.Nodes.Insert(_nodeInsertBefore.Index, _nodeToChange)
                         Save()
@@ -192,7 +192,7 @@ Partial Class TreeViewSelector
                     Dim n As TreeNode = CType(e.Data.GetData("System.Windows.Forms.TreeNode"), TreeNode)
                     selPath = n.FullPath
                     Try
-                        TreeView1.Nodes.Remove(n)
+                        n.Remove()
                         _target.Nodes.Add(n)
                         n.EnsureVisible()
                         targetpath = n.FullPath

@@ -202,8 +202,8 @@ Partial Public Class UserControlSQLExplorer
             ' Save As copies the .bin and .xml files already on disk. It does not write the
             ' in-memory tree, so only what was saved before is carried over.
             Dim curbinfilename As String = savefilename.Substring(0, savefilename.LastIndexOf(".")) & ".bin"
-            My.Computer.FileSystem.CopyFile(_curtaskfile, curbinfilename, FileIO.UIOption.OnlyErrorDialogs, FileIO.UICancelOption.DoNothing)
-            My.Computer.FileSystem.CopyFile(_curPath, savefilename, FileIO.UIOption.OnlyErrorDialogs, FileIO.UICancelOption.DoNothing)
+            FileIO.FileSystem.CopyFile(_curtaskfile, curbinfilename, FileIO.UIOption.OnlyErrorDialogs, FileIO.UICancelOption.DoNothing)
+            FileIO.FileSystem.CopyFile(_curPath, savefilename, FileIO.UIOption.OnlyErrorDialogs, FileIO.UICancelOption.DoNothing)
 
             ' The current paths switch only after both copies succeed. An exception leaves them
             ' unchanged, and the function returns False.

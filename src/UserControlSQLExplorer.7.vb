@@ -631,8 +631,8 @@ Partial Public Class UserControlSQLExplorer
         newpath = path.Substring(0, path.LastIndexOf(".")) & ".bin"
         ' The task file is copied before the main file. Only error dialogs are shown, and a user
         ' cancel is ignored instead of raising an exception.
-        My.Computer.FileSystem.CopyFile(_curtaskfile, newpath, FileIO.UIOption.OnlyErrorDialogs, FileIO.UICancelOption.DoNothing)
-        My.Computer.FileSystem.CopyFile(_curPath, path, FileIO.UIOption.OnlyErrorDialogs, FileIO.UICancelOption.DoNothing)
+        FileIO.FileSystem.CopyFile(_curtaskfile, newpath, FileIO.UIOption.OnlyErrorDialogs, FileIO.UICancelOption.DoNothing)
+        FileIO.FileSystem.CopyFile(_curPath, path, FileIO.UIOption.OnlyErrorDialogs, FileIO.UICancelOption.DoNothing)
 
         ' The paths change only after both copies have run, so later saves go to the new location.
         _curtaskfile = newpath

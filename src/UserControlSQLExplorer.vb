@@ -19,10 +19,12 @@ Partial Public Class UserControlSQLExplorer
     ''' Win32 ShowWindow. Passing SW_SHOWNA shows the window at its current size and position
     ''' without activating it, so keyboard focus stays where it was.
     ''' </summary>
-    Private Declare Function ShowWindow Lib "user32" Alias "ShowWindow" (ByVal hwnd As Integer, ByVal nCmdShow As Integer) As Integer
+    Private Shared Function ShowWindow(ByVal hwnd As Integer, ByVal nCmdShow As Integer) As Integer
+        Return CInt(NativeAPI.Native.ShowWindow(New IntPtr(hwnd), nCmdShow))
+    End Function
     Private Const SW_SHOWNA As Integer = 8
     Private Const SW_HIDE As Integer = 0
-    Friend Declare Auto Function SetWindowPos Lib "user32.dll" ( _
+    Friend Shared Function SetWindowPos( _
    ByVal hWnd As IntPtr, _
    ByVal hWndInsertAfter As IntPtr, _
    ByVal X As Int32, _
@@ -30,6 +32,8 @@ Partial Public Class UserControlSQLExplorer
    ByVal cx As Int32, _
    ByVal cy As Int32, _
    ByVal uFlags As Int32) As Boolean
+        Return NativeAPI.Native.SetWindowPos(hWnd, hWndInsertAfter, X, Y, cx, cy, uFlags)
+    End Function
 
     ''' <summary>
     ''' With SWP_NOACTIVATE, SetWindowPos moves or resizes a window without activating it, so the

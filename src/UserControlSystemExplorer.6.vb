@@ -218,12 +218,12 @@ Partial Public Class UserControlSystemExplorer
             ' The .xml file is copied and _curPath updated before the .bin copy. If the second
             ' copy fails, _curPath already names the new file while _curtaskfile still names the
             ' old one.
-            My.Computer.FileSystem.CopyFile(_curPath, path, FileIO.UIOption.OnlyErrorDialogs, FileIO.UICancelOption.DoNothing)
+            FileIO.FileSystem.CopyFile(_curPath, path, FileIO.UIOption.OnlyErrorDialogs, FileIO.UICancelOption.DoNothing)
             _curPath = path
             ' The task store takes the new name with its extension swapped, e.g. "D:\new\a.xml"
             ' gives "D:\new\a.bin".
             Dim tmppath = path.Substring(0, path.LastIndexOf(".")) & ".bin"
-            My.Computer.FileSystem.CopyFile(_curtaskfile, tmppath, FileIO.UIOption.OnlyErrorDialogs, FileIO.UICancelOption.DoNothing)
+            FileIO.FileSystem.CopyFile(_curtaskfile, tmppath, FileIO.UIOption.OnlyErrorDialogs, FileIO.UICancelOption.DoNothing)
             _curtaskfile = tmppath
 
             Return True

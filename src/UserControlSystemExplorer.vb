@@ -59,9 +59,11 @@ Partial Public Class UserControlSystemExplorer
     ''' <summary>
     ''' The window handle is passed as Integer here, while SetWindowPos below takes an IntPtr.
     ''' </summary>
-    Private Declare Function ShowWindow Lib "user32" Alias "ShowWindow" (ByVal hwnd As Integer, ByVal nCmdShow As Integer) As Integer
-    <DllImport("user32.dll", EntryPoint:="SetWindowPos", CharSet:=CharSet.Auto, CallingConvention:=CallingConvention.StdCall)> _
+    Private Shared Function ShowWindow(ByVal hwnd As Integer, ByVal nCmdShow As Integer) As Integer
+        Return CInt(NativeAPI.Native.ShowWindow(New IntPtr(hwnd), nCmdShow))
+    End Function
     Friend Shared Function SetWindowPos(ByVal hWnd As IntPtr, ByVal hWndInsertAfter As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal uFlags As Integer) As Boolean
+        Return NativeAPI.Native.SetWindowPos(hWnd, hWndInsertAfter, X, Y, cx, cy, uFlags)
     End Function
     ''' <summary>
     ''' SW_SHOWNA shows a window in its current state without activating it, so whichever window has

@@ -181,8 +181,8 @@ Public Class dlgRemoteSetup
     End Sub
 
     ''' <summary>
-    ''' OK_Button has DialogResult OK, so the form would close after this handler. Each failed check
-    ''' resets DialogResult to None to keep the dialog open.
+    ''' The form closes with OK only when every check passes; each failed check keeps DialogResult
+    ''' at None, so the dialog stays open.
     ''' </summary>
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         Dim msg As String = ""
@@ -216,7 +216,7 @@ Public Class dlgRemoteSetup
     End Sub
     Private Sub DisplayValidationMessage(ByVal msg As String)
         DevComponents.DotNetBar.MessageBoxEx.Show(msg, "Remoting Configuration Invalid", MessageBoxButtons.OK, MessageBoxIcon.Error)
-        ' Undoes the OK result set by the button so the user can correct the input.
+        ' The result stays None so the user can correct the input.
         Me.DialogResult = System.Windows.Forms.DialogResult.None
     End Sub
     Private Sub TextBoxXPort_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBoxXPort.KeyPress

@@ -209,7 +209,11 @@ Namespace NativeAPI
         Function ShowWindow(ByVal hWnd As IntPtr, ByVal nCmdShow As Integer) As Boolean
             Dim c As Control = Control.FromHandle(hWnd)
             If c Is Nothing Then Return False
+            ' SW_SHOWNA (8) shows the window without activating it: shown while disabled, it takes
+            ' no focus, so the keyboard focus stays where it was.
+            If nCmdShow = 8 Then c.Enabled = False
             c.Visible = (nCmdShow <> 0)
+            If nCmdShow = 8 Then c.Enabled = True
             Return True
         End Function
 

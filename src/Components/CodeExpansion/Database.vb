@@ -893,10 +893,11 @@ Namespace Components.CodeExpansion
         End Sub
         ''' <summary>
         ''' Visits every known namespace so each one is scanned and marked in the Update table.
+        ''' Without a namespace list (Nothing, as when WMI cannot be queried) none is visited.
         ''' Afterwards the WMI cache is saved with force, whatever the editor state is.
         ''' </summary>
         Friend Shared Sub UpdateWMI()
-            For Each namespace_ As String In GetWMINamespaceAsString()
+            For Each namespace_ As String In If(GetWMINamespaceAsString(), New String() {})
                 Try
                     If _isExiting Then Exit Sub
                     CLog.WriteLog("wmi " + namespace_ + " " + Now.ToString + " RunspaceHelp State : " + runspaceHelp.RunspaceStateInfo.ToString)
