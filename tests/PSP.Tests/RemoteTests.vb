@@ -37,8 +37,9 @@ Public Class RemoteTests
             t.Stop()
             t.Dispose()
             ' Disposed here, not by the finalizer, which fails on Mono for a form that had an owner.
+            ' A file dialog's form is kept: the program shows the same dialog again.
             For Each f In forms
-                f.Dispose()
+                If f.GetType.DeclaringType IsNot GetType(CommonDialog) Then f.Dispose()
             Next
         End Try
         Return seen

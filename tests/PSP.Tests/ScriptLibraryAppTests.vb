@@ -50,6 +50,167 @@ Public Class ScriptLibraryAppTests
         Assert.Contains("qc42", _app.ConsoleText)
     End Sub
 
+    ' Job: run a library entry with Enter after hovering over it: its tooltip shows without taking
+    ' the keyboard, and Enter runs the entry in the console.
+    <Fact>
+    Public Sub EnterRunsTheHoveredEntry()
+        Dim tvs = OpenSet("'tip' + (6 * 7)", "1")
+        Dim restore = _app.ShowToolWindow(_app.App.QuickClickLibrary)
+        Try
+            _app.Ui(Sub()
+                        tvs.TreeView1.Focus()
+                        tvs.TreeView1.SelectedNode = tvs.TreeView1.Nodes(0)
+                    End Sub)
+            ' The mouse rests on the entry: the tree's hover shows its tooltip.
+            _app.PointAt(tvs.TreeView1, _app.Ui(Function() tvs.TreeView1.Nodes(0).Bounds))
+            _app.Ui(Sub() tvs.refreshTooltip(tvs.TreeView1.Nodes(0)))
+            WaitFor(Function() _app.TreeTooltipShown)
+            Assert.True(_app.TreeTooltipShown)
+            _app.Press(tvs.TreeView1, Keys.Enter, ChrW(13))
+            WaitFor(Function() _app.ConsoleText.Contains("tip42"))
+            Assert.Contains("tip42", _app.ConsoleText)
+            Assert.False(_app.TreeTooltipShown)
+        Finally
+            restore()
+        End Try
+    End Sub
+
+    ' Job: arrange the library by drag and drop: an entry dropped onto another folder moves there
+    ' (one copy) and the set is saved so.
+    <Fact>
+    Public Sub DroppedEntryMovesIntoTheFolder()
+        Dim setfile As String = Path.Combine(folder, "Drag.xml")
+        File.WriteAllText(setfile, "<?xml version=""1.0"" encoding=""utf-8""?><TreeView Name=""Drag""><Folder Name=""A""><One-Liner Name=""Line"" GUID=""" & Guid.NewGuid().ToString() & """><Content><![CDATA[1]]></Content></One-Liner></Folder><Folder Name=""B"" /></TreeView>")
+        Dim restore = _app.ShowToolWindow(_app.App.QuickClickLibrary)
+        Try
+            Dim tree = _app.Ui(Function()
+                                   _app.App.QuickClickLibrary.LoadNewPane(setfile, "Drag", "Drag")
+                                   Dim tvs = _app.App.QuickClickLibrary.NavSelectedPanel()
+                                   Dim t = tvs.TreeView1
+                                   t.ExpandAll()
+                                   Dim data As New DataObject
+                                   data.SetData(t.Nodes(0).Nodes(0))
+                                   ' The mouse rests on the middle of folder B, then the button is released.
+                                   _app.PointAt(t, t.Nodes(1).Bounds)
+                                   For Each name In {"OnDragEnter", "OnDragOver", "OnDragDrop"}
+                                       GetType(Control).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(t, {New DragEventArgs(data, 0, Cursor.Position.X, Cursor.Position.Y, DragDropEffects.Move, DragDropEffects.Move)})
+                                   Next
+                                   Return t
+                               End Function)
+            Dim paths = _app.Ui(Function()
+                                    Dim all As New List(Of String)
+                                    Dim walk As Action(Of TreeNodeCollection) = Sub(nodes)
+                                                                                    For Each n As TreeNode In nodes
+                                                                                        all.Add(n.FullPath)
+                                                                                        walk(n.Nodes)
+                                                                                    Next
+                                                                                End Sub
+                                    walk(tree.Nodes)
+                                    Return all.ToArray
+                                End Function)
+            Assert.Equal({"A", "B", "B\Line"}, paths)
+            Dim saved As String = File.ReadAllText(setfile)
+            Assert.Equal(1, saved.Split({"Name=""Line"""}, StringSplitOptions.None).Length - 1)
+            Assert.True(saved.IndexOf("Name=""Line""") > saved.IndexOf("Name=""B"""))
+        Finally
+            restore()
+        End Try
+    End Sub
+
+    ' Job: browse the snippet library after hovering over it: the folder's tooltip shows, the
+    ' folder still expands to its subfolders, and Refresh lists the folders again.
+    <Fact>
+    Public Sub HoveredSnippetFolderExpandsAndRefreshes()
+        Dim fv = _app.App.UserControlSnippets.FolderView1
+        Dim editorFolders As String() = Directory.GetDirectories(Path.Combine(PSP.FolderFactory.GetFolder(PSP.FolderFactory.FolderType.SnippetUser), "EditorSnippets")).Select(Function(d) Path.GetFileName(d)).OrderBy(Function(n) n).ToArray
+        Dim restore = _app.ShowToolWindow(_app.App.UserControlSnippets)
+        Try
+            _app.Ui(Sub() _app.App.UserControlSnippets.LoadSnippet())
+            ' The mouse rests on the folder: the tree's hover shows its tooltip.
+            _app.PointAt(fv.TreeView1, _app.Ui(Function() fv.TreeView1.Nodes(0).Nodes("EditorSnippets").Bounds))
+            _app.Ui(Sub() fv.refreshTooltip(fv.TreeView1.Nodes(0).Nodes("EditorSnippets")))
+            WaitFor(Function() _app.TreeTooltipShown)
+            Assert.True(_app.TreeTooltipShown)
+            Dim children = Function() _app.Ui(Function() fv.TreeView1.Nodes(0).Nodes("EditorSnippets").Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).OrderBy(Function(n) n).ToArray)
+            _app.Ui(Sub() fv.TreeView1.Nodes(0).Nodes("EditorSnippets").Expand())
+            Assert.False(_app.TreeTooltipShown)
+            Assert.True(_app.Ui(Function() fv.TreeView1.Nodes(0).Nodes("EditorSnippets").IsExpanded))
+            Assert.Equal(editorFolders, children())
+            _app.Ui(Sub() fv.RefreshToolStripMenuItem.PerformClick())
+            Assert.Equal(editorFolders, children())
+        Finally
+            restore()
+        End Try
+    End Sub
+
+    ' Job: delete a snippet with the Delete key: once the user confirms, its file is gone and so is
+    ' its node.
+    <Fact>
+    Public Sub DeleteKeyRemovesTheSnippet()
+        Dim mine As String = Path.Combine(PSP.FolderFactory.GetFolder(PSP.FolderFactory.FolderType.SnippetUser), "EditorSnippets", "AppTestsDelete")
+        Directory.CreateDirectory(mine)
+        Dim file1 As String = Path.Combine(mine, "gone.snippet")
+        File.WriteAllText(file1, "<?xml version=""1.0"" encoding=""utf-8""?><CodeSnippets xmlns=""http://schemas.microsoft.com/VisualStudio/2005/CodeSnippet""><CodeSnippet Format=""1.0.0""><Header><Title>Gone</Title></Header><Snippet><Code Language=""PowerShell""><![CDATA[1]]></Code></Snippet></CodeSnippet></CodeSnippets>")
+        Dim fv = _app.App.UserControlSnippets.FolderView1
+        Dim restore = _app.ShowToolWindow(_app.App.UserControlSnippets)
+        Try
+            Dim folderNode = _app.Ui(Function()
+                                         _app.App.UserControlSnippets.LoadSnippet()
+                                         Dim f = fv.TreeView1.Nodes(0).Nodes("EditorSnippets").Nodes("AppTestsDelete")
+                                         fv.TreeView1.Focus()
+                                         fv.TreeView1.SelectedNode = f.Nodes("Gone")
+                                         Return f
+                                     End Function)
+            Dim seen = _app.Ui(Function() RemoteTests.Answer(Sub() _app.Press(fv.TreeView1, Keys.Delete), Sub(f) f.DialogResult = DialogResult.Yes))
+            Assert.Equal({"Delete?"}, seen.ToArray)
+            Assert.False(File.Exists(file1))
+            Assert.Equal(0, _app.Ui(Function() folderNode.Nodes.Count))
+        Finally
+            Directory.Delete(mine, True)
+            _app.Ui(Sub() _app.App.UserControlSnippets.LoadSnippet())
+            restore()
+        End Try
+    End Sub
+
+    ' Job: get scripts from a share (ribbon Get Scripts): the search lists the .ps1 and .psm1 files
+    ' below the start path that the given owner (any case) owns, by folder, and Get opens the
+    ' checked one in an editor.
+    <Fact>
+    Public Sub GetScriptsListsTheFolderAndOpensTheCheckedScript()
+        Dim share As String = Path.Combine(folder, "share")
+        Directory.CreateDirectory(Path.Combine(share, "sub"))
+        File.WriteAllText(Path.Combine(share, "one.ps1"), "Get-Date")
+        File.WriteAllText(Path.Combine(share, "sub", "two.ps1"), "Get-Process -Id $PID")
+        File.WriteAllText(Path.Combine(share, "sub", "m.psm1"), "function m {}")
+        File.WriteAllText(Path.Combine(share, "sub", "notes.txt"), "")
+        Dim found As String = ""
+        Dim paths As New List(Of String)
+        Dim text = _app.Ui(Function()
+                               RemoteTests.Answer(Sub() _app.Click(_app.App.ButtonItemGetScripts),
+                                                  Sub(f)
+                                                      Dim g = CType(f, PSP.GetNetworkScripts)
+                                                      g.TextBoxXNetworkShareDir.Text = share
+                                                      g.TextBoxXOwner.Text = Environment.UserName.ToUpper
+                                                      g.btnSearch.PerformClick()
+                                                      found = g.ToolStripStatusLabelCount.Text
+                                                      Dim walk As Action(Of TreeNodeCollection) = Sub(nodes)
+                                                                                                      For Each n As TreeNode In nodes
+                                                                                                          paths.Add(n.FullPath.Substring(share.Length))
+                                                                                                          walk(n.Nodes)
+                                                                                                      Next
+                                                                                                  End Sub
+                                                      walk(g.TreeViewScript.Nodes)
+                                                      g.TreeViewScript.Nodes(share).Nodes("sub").Nodes("two.ps1").Checked = True
+                                                      g.btnDownload.PerformClick()
+                                                  End Sub)
+                               Return Unmodified(_app.App._ActiveEditor)
+                           End Function)
+        _app.Ui(Sub() _app.App.BarMainApp.CloseDockTab(_app.App.BarMainApp.SelectedDockContainerItem))
+        Assert.Equal("Found: 3", found)
+        Assert.Equal({"", "\one.ps1", "\sub", "\sub\two.ps1", "\sub\m.psm1"}, paths.ToArray)
+        Assert.Equal("Get-Process -Id $PID", text)
+    End Sub
+
     ' Job: put a library entry into an editor tab (Copy to Editor) to edit it there.
     <Fact>
     Public Sub LibraryScriptOpensInAnEditorTab()

@@ -48,6 +48,54 @@ Public Class SystemExplorerAppTests
         Return env
     End Function
 
+    ' Job: browse the System Explorer tree after hovering over it: the folder's tooltip shows
+    ' without taking the keyboard from the tree, and expanding the folder hides it and lists the
+    ' objects.
+    <Fact>
+    Public Sub HoveredFolderShowsItsTooltipAndStillExpands()
+        Dim tvs = MyComputer()
+        Dim env As Node = ExpandedEnvironment(tvs)
+        _app.Ui(Sub()
+                    env.Collapse()
+                    tvs.AdvTreeObject.Focus()
+                End Sub)
+        ' The mouse rests on the folder: the tree's hover shows its tooltip.
+        _app.PointAt(tvs.AdvTreeObject, _app.Ui(Function() env.Bounds))
+        _app.Ui(Sub() tvs.refreshTooltip(env))
+        Dim until As Date = Date.Now.AddSeconds(20)
+        While Not _app.TreeTooltipShown AndAlso Date.Now < until
+            Threading.Thread.Sleep(100)
+        End While
+        Assert.True(_app.TreeTooltipShown)
+        Assert.True(_app.Ui(Function() tvs.AdvTreeObject.ContainsFocus))
+        Assert.Empty(_app.Ui(Function() RemoteTests.Answer(Sub() env.Expand())))
+        Assert.False(_app.TreeTooltipShown)
+        Assert.Contains("HOME", Children(env))
+    End Sub
+
+    ' Job: save a plug-in under a new name (Save As on the pane's menu): the plug-in and its task
+    ' file are written there, and the pane works on the new file from then on.
+    <Fact>
+    Public Sub PluginSavedAsIsWrittenToTheNewFile()
+        Dim plugin As String = SystemExplorerTests.MyComputerCopy("Saved Computer")
+        Dim script As String = Path.Combine(Path.GetDirectoryName(plugin), "t.ps1")
+        File.WriteAllText(script, "Get-Date")
+        Dim target As String = Path.Combine(Path.GetDirectoryName(plugin), "copy.xml")
+        Dim se = _app.App.SystemExplorer
+        Dim fileName = _app.Ui(Function()
+                                   RemoteTests.Answer(Sub() se.LoadPanelToolStripMenuItem.PerformClick(), SystemExplorerTests.ChooseFile(plugin))
+                                   Dim tvs = se.NavSelectedPanel()
+                                   tvs.AddTaskFileAPI("T", "", script, "")
+                                   RemoteTests.Answer(Sub() se.SaveAsToolStripMenuItem.PerformClick(), SystemExplorerTests.ChooseFile(target))
+                                   Dim saved As String = tvs.FileName
+                                   se.RemovePanelByName("Saved Computer")
+                                   Return saved
+                               End Function)
+        Assert.Equal(target, fileName)
+        Assert.Equal(File.ReadAllText(plugin), File.ReadAllText(target))
+        Assert.Equal(File.ReadAllBytes(Path.ChangeExtension(plugin, ".bin")), File.ReadAllBytes(Path.ChangeExtension(target, ".bin")))
+    End Sub
+
     ' Job: run a System Explorer task on the checked objects. The task's parameter is bound to a
     ' property of each checked object; after the confirmation the script runs in the console
     ' once per checked object and its output goes to the task's log file.
@@ -158,8 +206,10 @@ Public Class SystemExplorerAppTests
     End Sub
 
     ' Job: create a task from the current editor, then edit its script in an editor and save it
-    ' back: the task keeps the editor's script and its parameters, and Save in the task's editor
-    ' writes the changed script into the plug-in's task file.
+    ' back: a blank task name is refused with a message and the dialog stays open for the name;
+    ' the task keeps the editor's script and its parameters, and Save in the task's editor writes
+    ' the changed script into the plug-in's task file (a new parameter opens the task dialog
+    ' first).
     <Fact>
     Public Sub TaskFromTheEditorIsEditedAndSavedBack()
         Dim tvs = MyComputer()
@@ -170,29 +220,33 @@ Public Class SystemExplorerAppTests
                            _app.App._activeEdit.Document.Modified = False
                            _app.App.BarMainApp.CloseDockTab(_app.App.BarMainApp.SelectedDockContainerItem)
                        End Sub
+        Dim named = Function(name As String) New Action(Of Form)(Sub(f)
+                                                                    CType(f, FormNewTask).Taskname = name
+                                                                    CType(f, FormNewTask).ButtonOK.PerformClick()
+                                                                End Sub)
+        Dim asked As List(Of String) = Nothing
         Dim task = _app.Ui(Function()
                                _app.App.CreateNewDocumentTab()
                                _app.App._activeEdit.Document.Text = "param($Who) ""Hi $Who"""
                                tvs.AdvTreeObject.SelectedNode = env
-                               RemoteTests.Answer(Sub() RemoteTests.Click(tvs, "CurrentScriptToolStripMenuItem_Click"),
-                                                  Sub(f)
-                                                      CType(f, FormNewTask).Taskname = taskName
-                                                      CType(f, FormNewTask).ButtonOK.PerformClick()
-                                                  End Sub)
+                               asked = RemoteTests.Answer(Sub() tvs.AddCurrentScriptToolStripMenuItemToolStripMenuItem.PerformClick(), named(""), Sub(f) f.Close(), named(taskName))
                                closeTab()
                                Return tvs.ListTask(key).Single(Function(t) t.Display = taskName)
                            End Function)
+        Assert.Equal({"System Explorer Folder Task", "Error", "System Explorer Folder Task"}, asked.ToArray)
         Assert.Equal({"param($Who) ""Hi $Who""", "Who|X||X||X||Z|"}, {task.Script, task.Parameter})
 
         Dim saved = _app.Ui(Function()
                                 tvs.selectSystemTaskItem(taskName)
                                 RemoteTests.Click(tvs, "EditInEditorToolStripMenuItem_Click")
                                 Dim opened As String = _app.App._activeEdit.Document.Text
-                                _app.App._activeEdit.Document.Text = "param($Who) ""Bye $Who"""
-                                _app.App.SaveCurrentDoc(False, "")
+                                _app.App._activeEdit.Document.Text = "param($Who, [int]$Times) ""Bye $Who"""
+                                asked = RemoteTests.Answer(Sub() _app.App.SaveCurrentDoc(False, ""), Sub(f) CType(f, FormNewTask).ButtonOK.PerformClick())
                                 closeTab()
-                                Return opened & "|" & tvs.ListTask(key).Single(Function(t) t.Display = taskName).Script
+                                Dim stored = tvs.ListTask(key).Single(Function(t) t.Display = taskName)
+                                Return {opened, stored.Script, stored.Parameter}
                             End Function)
-        Assert.Equal("param($Who) ""Hi $Who""|param($Who) ""Bye $Who""", saved)
+        Assert.Equal({"System Explorer Folder Task"}, asked.ToArray)
+        Assert.Equal({"param($Who) ""Hi $Who""", "param($Who, [int]$Times) ""Bye $Who""", "Who|X||X||X||Z|Times|X|int|X||X||Z|"}, saved)
     End Sub
 End Class
