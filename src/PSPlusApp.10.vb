@@ -413,7 +413,7 @@ Partial Friend Class PSPlusApp
     End Sub
 
     Private Sub ButtonItemMelretroAD_Click(sender As Object, e As EventArgs) Handles ButtonItemMelretroAD.Click
-        Process.Start("https://www.toolvendor.example/productssolutions/freetools?utm_source=psplus&utm_medium=inproduct&utm_campaign=ftcategory&utm_content=btn")
+        openWebPage("https://www.toolvendor.example/productssolutions/freetools?utm_source=psplus&utm_medium=inproduct&utm_campaign=ftcategory&utm_content=btn")
 
     End Sub
 

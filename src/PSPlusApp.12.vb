@@ -277,8 +277,13 @@ Partial Class PSPlusApp
     End Sub
 
     Private Sub ButtonItemDownloadScript_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonItemDownloadScript.Click
-        ' Community scripts are downloaded from the script gallery, opened in the browser.
-        openWebPage(CommunityScripts.MediaGalleryHelper.ServiceUrl)
+        ' The gallery's scripts are fetched into the cache and listed in the Get Scripts window;
+        ' those taken there open in editors.
+        Dim frmNetworkScripts As New GetNetworkScripts With {.Text = ButtonItemDownloadScript.Text}
+        AddHandler frmNetworkScripts.eInsertScript, Sub(name, entry) InsertScript(Path.GetFileName(name), entry.Content)
+        AddHandler frmNetworkScripts.Shown, Sub() frmNetworkScripts.btnSearch.PerformClick()
+        frmNetworkScripts.TextBoxXNetworkShareDir.Text = CommunityScripts.MediaGalleryHelper.FetchScripts(Path.Combine(GlobalVars._cachefolder, "Community"))
+        frmNetworkScripts.ShowDialog(Me)
     End Sub
 
     Private Sub ButtonItemSubmitScript_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonItemSubmitScript.Click

@@ -241,8 +241,14 @@ Partial Friend Class TreeViewSelector
 
 
     Private Sub ToolStripMenuItemDownloadCommunityScript_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemDownloadCommunityScript.Click, ToolStripButton1.Click
-        ' Community scripts are downloaded from the script gallery, opened in the browser.
-        GlobalVars._mainapp.openWebPage(CommunityScripts.MediaGalleryHelper.ServiceUrl)
+        ' The gallery's scripts are fetched into the cache and listed in the Get Scripts window;
+        ' those taken there are added to the library as downloaded scripts, blocked until trusted.
+        If Not UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.DoNotAskDownloadScript) AndAlso DevComponents.DotNetBar.MessageBoxEx.Show("Community scripts are written by other users and are not checked. Downloaded scripts are added to the library blocked: review a script and unblock it before you run it.", "Download Community Scripts", MessageBoxButtons.OKCancel, MessageBoxIcon.Information) <> DialogResult.OK Then Return
+        Dim frmGetFile As New GetNetworkScripts With {.Text = ToolStripMenuItemDownloadCommunityScript.Text.TrimEnd("."c)}
+        AddHandler frmGetFile.eInsertScript, Sub(name, entry) InsertScript(name, entry.Content)
+        AddHandler frmGetFile.Shown, Sub() frmGetFile.btnSearch.PerformClick()
+        frmGetFile.TextBoxXNetworkShareDir.Text = CommunityScripts.MediaGalleryHelper.FetchScripts(Path.Combine(GlobalVars._cachefolder, "Community"))
+        frmGetFile.ShowDialog()
     End Sub
 
     Private Sub PublishNetworkToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PublishNetworkToolStripMenuItem.Click, ToolStripButton5.Click

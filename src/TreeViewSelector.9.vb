@@ -451,6 +451,7 @@ Partial Friend Class TreeViewSelector
         Dim scriptEntry As TreeEntry = _selectednode.Tag
         scriptEntry.Content = _savecode
         _savecode = ""
+        Save()
 
     End Sub
 

@@ -164,8 +164,9 @@ Public Class WebHelp
     End Sub
 
     ''' <summary>
-    ''' Writes a missing reference page in the manpages folder (cmdlet or topic pages, WMI class
-    ''' pages named "wmiclass-..."). Returns the page to show, or Nothing when none can be made.
+    ''' Writes a missing reference page in the manpages folder (cmdlet or topic pages, provider
+    ''' pages named "provider-...", WMI class pages named "wmiclass-..."). Returns the page to
+    ''' show, or Nothing when none can be made.
     ''' </summary>
     Private Function EnsurePage(ByVal path As String) As String
         If File.Exists(path) Then Return path
@@ -175,6 +176,7 @@ Public Class WebHelp
         If name.StartsWith("wmiclass-", StringComparison.OrdinalIgnoreCase) Then
             Return HelpPageGenerator.CreateWMIHelpFile(name, path)
         End If
+        If name.StartsWith("provider-", StringComparison.OrdinalIgnoreCase) Then Return HelpPageGenerator.CreateProviderHelpFile(name.Substring(9), path)
         Return HelpPageGenerator.CreateHelpFile(name, path)
     End Function
 
@@ -219,10 +221,12 @@ Public Class WebHelp
             Dim hc As New DataTable("HelpContent")
             hc.Columns.Add("Name", GetType(String))
             hc.Columns.Add("Link", GetType(String))
-            For Each n As TreeNode In TreeViewTopics.Nodes
+            ' The groups (Cmdlets, About Topics, Providers) hold their topics one level down.
+            For Each n As TreeNode In TreeViewTopics.Nodes.Cast(Of TreeNode).SelectMany(Function(g) {g}.Concat(g.Nodes.Cast(Of TreeNode)))
                 Dim t As HelpTopic = TryCast(n.Tag, HelpTopic)
-                If t IsNot Nothing AndAlso t.Kind = HelpTopicKind.Page AndAlso n.Text.ToLower.Contains(phrase.ToLower) Then
-                    hc.Rows.Add(n.Text, "mk:@MSITStore:" & GlobalVars._mainapp.PSPhelpfilePath & "::/" & t.Name)
+                If t IsNot Nothing AndAlso n.Text.ToLower.Contains(phrase.ToLower) Then
+                    hc.Rows.Add(n.Text, If(t.Kind = HelpTopicKind.Page, "mk:@MSITStore:" & GlobalVars._mainapp.PSPhelpfilePath & "::/" & t.Name,
+                                           Path.Combine(GlobalVars._manpagesfolder, If(t.Kind = HelpTopicKind.Provider, "provider-", "") & t.Name & ".htm")))
                 End If
             Next
             Dim result As String = HelpPageGenerator.CreateSearchResult(hc, phrase)

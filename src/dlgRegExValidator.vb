@@ -90,8 +90,8 @@ Public Class dlgRegExValidator
             foundAt = FindMyText(text.Trim(), _start, RichTextBoxExValue.Text.Length)
 
             If foundAt >= 0 Then
-                RichTextBoxExValue.SelectionColor = Color.Red
                 RichTextBoxExValue.Select(foundAt, textLen)
+                RichTextBoxExValue.SelectionColor = Color.Red
                 ' Continue searching after this hit so repeated values land on later occurrences;
                 ' a hit at 10 of length 4 moves the next search to 14.
                 _start = foundAt + textLen

@@ -53,6 +53,22 @@ Namespace Global.CommunityScripts
             End Try
         End Function
 
+        ''' <summary>
+        ''' Writes the gallery's scripts into the folder (emptied first), one file per post of its
+        ''' feed, named after the post's title; returns the folder's full path (in the system's own
+        ''' notation).
+        ''' </summary>
+        Friend Shared Function FetchScripts(ByVal folder As String) As String
+            If Directory.Exists(folder) Then Directory.Delete(folder, True)
+            Directory.CreateDirectory(folder)
+            Dim fetched As Boolean
+            For Each post As msPost In New PSP.UserControlNews().GetRss(ServiceUrl & "rss", True, "", fetched, "", "")
+                Dim script As Stream = New MediaGalleryHelper().GetStreamForUri(post.Attachment.Endpoint, "", "", "")
+                If script IsNot Nothing Then File.WriteAllText(Path.Combine(folder, String.Join("_", post.Title.Split(Path.GetInvalidFileNameChars())) & ".ps1"), New StreamReader(script).ReadToEnd())
+            Next
+            Return Path.GetFullPath(folder)
+        End Function
+
     End Class
 
 End Namespace

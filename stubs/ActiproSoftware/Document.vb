@@ -519,9 +519,9 @@ Namespace ActiproSoftware.SyntaxEditor
         End Sub
 
         Public Sub SaveFile(ByVal path As String, ByVal encoding As Encoding, ByVal lineTerminator As LineTerminator)
-            ' Writing a copy (backup, temp script) leaves the document's own file name alone.
+            ' Writing a copy (backup, temp script) leaves the document's own file name and its
+            ' modified mark alone: the program's save paths clear the mark themselves.
             File.WriteAllText(path, GetText(lineTerminator), If(encoding, Encoding.Default))
-            Modified = False
         End Sub
 
         ''' <summary>Loads a language definition file and makes it this document's language.</summary>

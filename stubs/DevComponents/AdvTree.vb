@@ -627,7 +627,8 @@ Namespace DevComponents.AdvTree
                                               Dim a As New AdvTreeNodeCancelEventArgs(eTreeAction.Expand, n)
                                               RaiseEvent BeforeExpand(Me, a)
                                               e.Cancel = a.Cancel
-                                              If n IsNot Nothing AndAlso n.Nodes.Count > 0 Then n.RemovePlaceholder()
+                                              ' Expanded, the node shows its children only: without any, no empty row.
+                                              If n IsNot Nothing AndAlso Not a.Cancel Then n.RemovePlaceholder()
                                           End Sub
             AddHandler View.AfterExpand, Sub(s, e) RaiseEvent AfterExpand(Me, New AdvTreeNodeEventArgs(eTreeAction.Expand, NodeOf(e.Node)))
             AddHandler View.BeforeCollapse, Sub(s, e)

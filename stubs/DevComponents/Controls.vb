@@ -223,6 +223,19 @@ Namespace DevComponents.DotNetBar.Controls
             e.DrawFocusRectangle()
             MyBase.OnDrawItem(e)
         End Sub
+
+        ''' <summary>
+        ''' Items put in by a DropDown handler are shown: Mono sizes the list before it raises
+        ''' DropDown, so a list whose items the handler changed is opened once more.
+        ''' </summary>
+        Protected Overrides Sub OnDropDown(e As EventArgs)
+            Dim count As Integer = Items.Count
+            MyBase.OnDropDown(e)
+            If Items.Count <> count Then BeginInvoke(Sub()
+                                                         DroppedDown = False
+                                                         DroppedDown = True
+                                                     End Sub)
+        End Sub
     End Class
 
     ''' <summary>A check box or radio button.</summary>
