@@ -4,6 +4,8 @@
 set -uo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+# the VB compiler stand-in that Mono's VB CodeDOM provider starts as "vbnc"
+export PATH="$PWD/stubs/vbnc/bin/Debug/net48:$PATH"
 dotnet build tests/PSP.Tests/PSP.Tests.vbproj -nologo -v q -clp:ErrorsOnly || exit 1
 out=tests/PSP.Tests/bin/Debug/net48
 # the program finds its Internal folder beside the running exe: the runner runs from the tests' folder

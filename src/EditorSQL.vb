@@ -229,7 +229,7 @@ Partial Class EditorSQL
 
     End Sub
 
-    Private Sub PSEditorControl_Disposed(sender As Object, e As System.EventArgs)
+    Private Sub PSEditorControl_Disposed(sender As Object, e As System.EventArgs) Handles MyBase.Disposed
         _parent = Nothing
         languageHelper = Nothing
 
@@ -2048,6 +2048,13 @@ Partial Class EditorSQL
 
     End Sub
     Public Delegate Sub __ResetRunButtons()
+
+    ''' <summary>
+    ''' Raised by the host when a run in the console ends: Run is enabled again.
+    ''' </summary>
+    Private Sub _host_onExecutionEnd() Handles _parent.onExecutionEnd
+        _ResetRunButtons()
+    End Sub
 
     Friend Function isRunning() As Boolean
 

@@ -76,6 +76,8 @@ Class EditorSnippets
             ' One temp .snippet file per editor is the round-trip buffer between the XML tab and
             ' CodeSnippet; each write overwrites it rather than appending.
             _TempScriptName = GlobalData.GetTempScriptName(".TempScript", ".snippet")
+            ' The name is taken only once its file is on disk: the next editor gets its own.
+            IO.File.WriteAllText(_TempScriptName, "")
             Me.TabControlPanel1.ResumeLayout()
             Me.ResumeLayout()
 

@@ -822,6 +822,63 @@ Namespace ActiproSoftware.SyntaxEditor.Addons.Dynamic
             End If
         End Sub
 
+        ''' <summary>Formats by the blocks that GetTokenOutliningAction reports (see FormatTextRange).</summary>
+        Public Overrides ReadOnly Property FormattingSupported As Boolean = True
+
+        ''' <summary>
+        ''' Indents the lines of the range by one tab for each block (GetTokenOutliningAction) they
+        ''' lie in; a line that starts with a block's end stands at the level of its start. Empty
+        ''' lines and lines that begin inside a token (a string or comment over lines) keep their
+        ''' text, and so does all text when the language finds no block in the document.
+        ''' </summary>
+        Public Overrides Sub FormatTextRange(ByVal document As Document, ByVal textRange As TextRange)
+            Dim levels(document.Lines.Count - 1) As Integer
+            Dim depth As Integer = 0
+            Dim blocks As Integer = 0
+            Dim line As Integer = -1
+            Dim leading As Boolean = False
+            Dim stream As TokenStream = document.GetTokenStream(0)
+            For index As Integer = 0 To document.Tokens.Count - 1
+                stream.Position = index
+                Dim token As TokenBase = stream.Peek()
+                Dim l As Integer = document.OffsetToPosition(token.StartOffset).Line
+                If l <> line Then
+                    For i As Integer = line + 1 To Math.Min(l, levels.Length - 1)
+                        levels(i) = depth
+                    Next
+                    line = l
+                    leading = True
+                End If
+                Dim key As String = Nothing
+                Dim action As OutliningNodeAction = OutliningNodeAction.None
+                GetTokenOutliningAction(stream, key, action)
+                If action = OutliningNodeAction.Start Then
+                    depth += 1
+                    blocks += 1
+                    leading = False
+                ElseIf action = OutliningNodeAction.End Then
+                    depth = Math.Max(0, depth - 1)
+                    If leading AndAlso l < levels.Length Then levels(l) = depth
+                ElseIf Not token.IsWhitespace Then
+                    leading = False
+                End If
+            Next
+            If blocks = 0 Then Return
+            Dim first As Integer = document.OffsetToPosition(textRange.StartOffset).Line
+            Dim last As Integer = document.OffsetToPosition(textRange.EndOffset).Line
+            Dim sb As New System.Text.StringBuilder()
+            For i As Integer = first To last
+                Dim dl As DocumentLine = document.Lines(i)
+                Dim text As String = dl.Text
+                Dim t As TokenBase = document.Tokens.GetTokenAtOffset(dl.StartOffset)
+                If text.Trim().Length > 0 AndAlso Not (t IsNot Nothing AndAlso t.StartOffset < dl.StartOffset) Then text = New String(ControlChars.Tab, levels(i)) & text.TrimStart()
+                If i > first Then sb.Append(vbLf)
+                sb.Append(text)
+            Next
+            Dim range As New TextRange(document.Lines(first).StartOffset, document.Lines(last).EndOffset)
+            If document.GetSubstring(range) <> sb.ToString() Then document.ReplaceText(DocumentModificationType.Format, range, sb.ToString())
+        End Sub
+
         ''' <summary>Builds the outlining tree by asking GetTokenOutliningAction about every token.</summary>
         Public Overrides Function PerformAutomaticOutlining(ByVal document As Document, ByVal parseTextRange As TextRange) As TextRange
             Dim root As New OutliningNode(document, Nothing, 0, document.Length, Nothing)

@@ -382,6 +382,11 @@ Namespace ActiproSoftware.SyntaxEditor
             Dim delEnd As Integer = m.StartOffset + m.DeletedText.Length
             For Each i As SpanIndicator In _list.ToArray()
                 Dim s As Integer = i._range.StartOffset, e As Integer = i._range.EndOffset
+                ' Text set anew (Text, LoadFile) takes the indicators on the old text with it.
+                If m.IsProgrammaticTextReplacement AndAlso e > s AndAlso s >= m.StartOffset AndAlso e <= delEnd Then
+                    _list.Remove(i)
+                    Continue For
+                End If
                 s = Shift(s, m.StartOffset, delEnd, delta)
                 e = Shift(e, m.StartOffset, delEnd, delta)
                 i._range = New TextRange(s, Math.Max(s, e))

@@ -20,7 +20,7 @@ Namespace ActiproSoftware.SyntaxEditor
     Public Class CodeSnippetLiteral
         Inherits CodeSnippetDeclaration
 
-        Public Sub New(ByVal id As String, ByVal toolTip As String, ByVal [default] As String)
+        Public Sub New(ByVal id As String, ByVal [default] As String, ByVal toolTip As String)
             MyBase.New(id, toolTip, [default])
         End Sub
     End Class
@@ -123,7 +123,7 @@ Namespace ActiproSoftware.SyntaxEditor
                         If d.LocalName = "Object" Then
                             decl = New CodeSnippetObject(ChildText(d, "ID"), ChildText(d, "ToolTip"), ChildText(d, "Default"), ChildText(d, "Type"))
                         Else
-                            decl = New CodeSnippetLiteral(ChildText(d, "ID"), ChildText(d, "ToolTip"), ChildText(d, "Default"))
+                            decl = New CodeSnippetLiteral(ChildText(d, "ID"), ChildText(d, "Default"), ChildText(d, "ToolTip"))
                         End If
                         Dim ed As String = CType(d, XmlElement).GetAttribute("Editable")
                         If ed <> "" Then decl.Editable = String.Equals(ed, "true", StringComparison.OrdinalIgnoreCase)

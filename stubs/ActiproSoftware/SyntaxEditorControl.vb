@@ -356,6 +356,8 @@ Namespace ActiproSoftware.SyntaxEditor
                 Dim realOffset As Integer = offset
                 If location.X < OffsetToPoint(offset).X AndAlso offset > docLine.StartOffset Then realOffset = offset - 1
                 token = _document.Tokens.GetTokenAtOffset(realOffset)
+                ' Text marked by a span indicator named "Snippet" is a code snippet field.
+                If target <> SyntaxEditorHitTestTarget.WhitespaceAfterLineEnd AndAlso _document.SpanIndicatorLayers.AllIndicators().Any(Function(i) i.Name = "Snippet" AndAlso realOffset >= i.TextRange.StartOffset AndAlso realOffset < i.TextRange.EndOffset) Then target = SyntaxEditorHitTestTarget.CodeSnippetSpan
             End If
             Return New SyntaxEditorHitTestResult(target, offset, token, docLine)
         End Function

@@ -193,6 +193,14 @@ Namespace DevComponents.DotNetBar
                 If value = _autoHide Then Return
                 _autoHide = value
                 Dim site = DockedSite
+                ' A hidden bar that stops auto-hiding is docked and shown: the designer keeps an
+                ' auto-hidden bar hidden. It is shown once the pending messages are done, as a form
+                ' being made (Load) may still have child windows that are not in place (Mono then
+                ' reports an X error when the dock site's splitter is ordered among them).
+                If Not value AndAlso Not _shown AndAlso site IsNot Nothing AndAlso DockItems().Any(Function(d) d.Visible) Then
+                    Dim top = TopLevelControl
+                    If top IsNot Nothing AndAlso top.IsHandleCreated Then top.BeginInvoke(New MethodInvoker(Sub() If Not _autoHide Then Visible = True)) Else Visible = True
+                End If
                 If site IsNot Nothing Then site.UpdateCollapsed()
                 RaiseEvent AutoHideChanged(Me, EventArgs.Empty)
                 Dim m = Manager

@@ -17,51 +17,84 @@ Public Class SnippetEditorTests
         IO.File.Delete(file)
     End Sub
 
-    Private Function Open() As EditorSnippets
+    Private Sub Write()
+        Dim snippet As New CodeSnippet("Greet", "PowerShell", "Write-Host ""Hello $name$""")
+        snippet.Author = "me"
+        snippet.Declarations.Add(New CodeSnippetLiteral("name", "World", "Who to greet"))
+        snippet.SaveToXml(file)
+    End Sub
+
+    ' The fields of the code as "text|text" (the "Snippet" span indicators).
+    Private Function Fields(ByVal ed As EditorSnippets) As String
         Return fx.Ui(Function()
-                         fx.App.OpenFile(file)
-                         Return CType(fx.App.BarMainApp.SelectedDockContainerItem.Control.Controls(0), EditorSnippets)
+                         Dim layer = ed.SyntaxEditorMain.Document.SpanIndicatorLayers("Snippet")
+                         Return String.Join("|", Enumerable.Range(0, layer.Count).Select(Function(i) ed.SyntaxEditorMain.Document.GetSubstring(layer(i).TextRange)))
                      End Function)
     End Function
 
-    Private Sub Close(ByVal ed As EditorSnippets)
-        fx.Ui(Sub()
-                  ed.SyntaxEditorMain.Document.Modified = False
-                  fx.App.BarMainApp.CloseDockTab(fx.App.BarMainApp.SelectedDockContainerItem)
-              End Sub)
-    End Sub
+    ' Runs act on the UI thread; a message box it shows (a field that lost its text asks for a
+    ' selection) is closed and counted.
+    Private Function Boxes(ByVal act As Action) As Integer
+        Return fx.Answering(act, Sub(f) f.Close()).Count
+    End Function
 
-    ' A snippet with a field opens with its title and the field's default in the code; saving
-    ' writes the new title and the field back as a declaration.
+    ' A snippet with a field opens with its title and the field's default in the code; the field
+    ' keeps its text through the XML tab; saving writes the new title and the field back as a
+    ' declaration with that text, and reopening shows it again.
     <Fact>
     Public Sub SnippetOpensAndSavesWithItsFields()
-        Dim snippet As New CodeSnippet("Greet", "PowerShell", "Write-Host ""Hello $name$""")
-        snippet.Author = "me"
-        snippet.Declarations.Add(New CodeSnippetLiteral("name", "Who to greet", "World"))
-        snippet.SaveToXml(file)
+        Write()
+        Dim ed As EditorSnippets = Nothing
+        Dim shown = Boxes(Sub() ed = fx.OpenEditor(Of EditorSnippets)(file))
+        Assert.Equal("Greet", fx.Ui(Function() ed.txtTitle.Text))
+        Assert.Equal("Write-Host ""Hello World""", fx.Ui(Function() ed.SyntaxEditorMain.Document.Text))
+        Assert.Equal("World", Fields(ed))
 
-        Dim ed = Open()
-        Assert.Equal("Greet", ed.txtTitle.Text)
-        Assert.Equal("Write-Host ""Hello World""", ed.SyntaxEditorMain.Document.Text)
-        Dim field = ed.SyntaxEditorMain.Document.SpanIndicatorLayers("Snippet")(0)
-        Assert.Equal("World", ed.SyntaxEditorMain.Document.GetSubstring(field.TextRange))
+        shown += Boxes(Sub()
+                           ed.TabControl.SelectedTab = ed.TabItem2
+                           ed.TabControl.SelectedTab = ed.TabItem1
+                       End Sub)
+        Assert.Equal("Write-Host ""Hello World""", fx.Ui(Function() ed.SyntaxEditorMain.Document.Text))
+        Assert.Equal("World", Fields(ed))
 
-        fx.Ui(Sub() ed.txtTitle.Text = "Greet someone")
-        ' Save works on the tab the user is in: go to the console tab and back. (Under Mono the
-        ' fields' focus enters the editor before it has its tab, so it is not entered again.)
-        fx.Ui(Sub()
-                  Dim bar = fx.App.BarMainApp
-                  Dim tab = bar.SelectedDockContainerItem
-                  bar.SelectedDockContainerItem = fx.App.DockContainerItemConsole
-                  bar.SelectedDockContainerItem = tab
-                  fx.App.SaveFile()
-              End Sub)
-        Assert.False(ed.SyntaxEditorMain.Document.Modified)
-        Close(ed)
+        shown += Boxes(Sub()
+                           ed.txtTitle.Text = "Greet someone"
+                           fx.App.SaveFile()
+                       End Sub)
+        Assert.False(fx.Ui(Function() ed.SyntaxEditorMain.Document.Modified))
+        fx.CloseEditor(ed)
 
         Dim saved = CodeSnippet.LoadFromXml(file, False)(0)
         Assert.Equal({"Greet someone", "me"}, {saved.Title, saved.Author})
         Assert.Equal("Write-Host ""Hello $param1$""", saved.CodeText)
-        Assert.Equal("param1", saved.Declarations(0).ID)
+        Assert.Equal({"param1", "World"}, {saved.Declarations(0).ID, saved.Declarations(0).Default})
+        Assert.Single(saved.Declarations)
+
+        shown += Boxes(Sub() ed = fx.OpenEditor(Of EditorSnippets)(file))
+        Assert.Equal("World", Fields(ed))
+        fx.CloseEditor(ed)
+        Assert.Equal(0, shown)
+    End Sub
+
+    ' A right-click on a field enables its items; Edit Details opens the field dialog with the
+    ' field's value.
+    <Fact>
+    Public Sub FieldContextItemsOpenTheFieldDialog()
+        Write()
+        Dim ed = fx.OpenEditor(Of EditorSnippets)(file)
+        Try
+            Dim at = fx.Ui(Function() ed.SyntaxEditorMain.SelectedView.GetCharacterBounds("Write-Host ""Hello W".Length))
+            fx.MouseClickOn(ed.SyntaxEditorMain, MouseButtons.Right, New Drawing.Point(at.X + 2, at.Y + 2))
+            Assert.True(fx.Ui(Function() ed.ContextMenuSnippet.Visible))
+            Assert.True(fx.Ui(Function() ed.EditDetailsToolStripMenuItem.Enabled AndAlso ed.DeleteFieldDefinitionToolStripMenuItem.Enabled))
+            Dim shown = fx.Answering(Sub()
+                                         ed.ContextMenuSnippet.Close()
+                                         ed.EditDetailsToolStripMenuItem.PerformClick()
+                                     End Sub, Sub(f) f.DialogResult = DialogResult.Cancel)
+            Assert.Single(shown)
+            Assert.Contains("|World|", shown(0) & "|")
+        Finally
+            fx.CloseEditor(ed)
+        End Try
     End Sub
 End Class

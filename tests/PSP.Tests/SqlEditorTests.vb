@@ -14,17 +14,11 @@ Public Class SqlEditorTests
     Public Sub New(ByVal fixture As AppFixture)
         fx = fixture
         IO.File.WriteAllText(file, "SELECT 1" & vbCrLf)
-        ed = fx.Ui(Function()
-                       fx.App.OpenFile(file)
-                       Return CType(fx.App.BarMainApp.SelectedDockContainerItem.Control.Controls(0), EditorSQL)
-                   End Function)
+        ed = fx.OpenEditor(Of EditorSQL)(file)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        fx.Ui(Sub()
-                  ed.SyntaxEditorMain.Document.Modified = False
-                  fx.App.BarMainApp.CloseDockTab(fx.App.BarMainApp.SelectedDockContainerItem)
-              End Sub)
+        fx.CloseEditor(ed)
         IO.File.Delete(file)
     End Sub
 
@@ -72,13 +66,26 @@ Public Class SqlEditorTests
         fx.Ui(Sub() ed.SyntaxCheckToolStripMenuItem.Checked = True)
     End Sub
 
-    ' Run saves the script and types its path into the console.
+    ' Run (F5) is on once a run in the console has ended; it saves the script and types its path
+    ' into the console.
     <Fact>
-    Public Sub RunSavesAndHandsTheFileToTheConsole()
+    Public Sub F5SavesAndHandsTheFileToTheConsole()
+        fx.TypeLine("1")
+        Assert.True(fx.Ui(Function() ed.ButtonItemRun.Enabled))
         fx.Ui(Sub() ed.SyntaxEditorMain.Document.Text = "SELECT 2" & vbLf)
-        Handler("ButtonItemRun_Click")
+        fx.SendKeyTo(ed.SyntaxEditorMain, Keys.F5)
         Assert.Equal("SELECT 2" & vbCrLf, IO.File.ReadAllText(file))
         Assert.True(ConsoleShows("> " & file))
+    End Sub
+
+    ' A right-click on the text opens the editor's menu; over the text means the hit test's text
+    ' kind, which the editor asks for by its number.
+    <Fact>
+    Public Sub RightClickOnTextOpensTheMenu()
+        Dim at = fx.Ui(Function() ed.SyntaxEditorMain.SelectedView.GetCharacterBounds(2))
+        fx.MouseClickOn(ed.SyntaxEditorMain, MouseButtons.Right, New Drawing.Point(at.X + 2, at.Y + 2))
+        Assert.True(fx.Ui(Function() ed.ContextMenuStrip1.Visible))
+        fx.Ui(Sub() ed.ContextMenuStrip1.Close())
     End Sub
 
     ' Format indents the lines inside brackets by one tab per level.

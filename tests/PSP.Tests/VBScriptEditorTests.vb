@@ -14,17 +14,11 @@ Public Class VBScriptEditorTests
     ' Each test gets a new, unsaved .vbs document, as File > New > VBScript makes it.
     Public Sub New(ByVal fixture As AppFixture)
         fx = fixture
-        ed = fx.Ui(Function()
-                       fx.App.OpenFile("*.vbs")
-                       Return CType(fx.App.BarMainApp.SelectedDockContainerItem.Control.Controls(0), VBSEditorControl)
-                   End Function)
+        ed = fx.NewEditor(Of VBSEditorControl)(fx.App.ButtonItemNewVBSMain)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        fx.Ui(Sub()
-                  ed.SyntaxEditorMain.Document.Modified = False
-                  fx.App.BarMainApp.CloseDockTab(fx.App.BarMainApp.SelectedDockContainerItem)
-              End Sub)
+        fx.CloseEditor(ed)
     End Sub
 
     Private Sub Handler(ByVal name As String)
@@ -63,6 +57,18 @@ Public Class VBScriptEditorTests
         Assert.Equal("WScript.Echo ""hi""" & vbCrLf, File.ReadAllText(temp))
         Assert.True(ConsoleShows("cscript.exe '" & temp & "' /x 1"))
         Assert.True(ConsoleShows("'cscript.exe' is not recognized"))
+    End Sub
+
+    ' Format in the main window indents the lines of If blocks by one level per block; End If
+    ' stands at the level of its If.
+    <Fact>
+    Public Sub FormatIndentsIfBlocks()
+        fx.Ui(Sub() ed.SyntaxEditorMain.Document.Text = "If x > 1 Then" & vbLf & "y = 2" & vbLf & "  If y Then" & vbLf & "z = 1" & vbLf & "End If" & vbLf & "End If" & vbLf)
+        Assert.True(fx.Ui(Function() fx.App.ButtonItemFormat.Enabled))
+        fx.Click(fx.App.ButtonItemFormat)
+        Dim levels = fx.Ui(Function() Enumerable.Range(0, 6).Select(Function(i) ed.SyntaxEditorMain.Document.Lines(i).IndentAmount \ ed.SyntaxEditorMain.Document.TabSize).ToArray())
+        Assert.Equal({0, 1, 1, 2, 1, 0}, levels)
+        Assert.Equal("z = 1", fx.Ui(Function() ed.SyntaxEditorMain.Document.Lines(3).Text.Trim()))
     End Sub
 
     ' GetObject monikers are split into server, namespace, class and key (WMI), server and path

@@ -2,21 +2,27 @@ Imports System.Reflection
 Imports PSP.Components
 
 ' The XML and HTML editors: well-formedness and schema errors in the error list, the document
-' outline, and a double-click on an error marking its line. The editors stand alone; the class
-' runs in the App collection only because marking a line is skipped once the program exits.
+' outline, and a double-click on an error marking its line. Some editors stand alone, the others
+' are opened in the main window.
 <Collection("App")>
 Public Class XmlEditorTests
     Implements IDisposable
 
+    Private ReadOnly fx As AppFixture
     Private ReadOnly forms As New List(Of Form)
+    Private ReadOnly file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
 
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each f In forms
             f.Dispose()
         Next
+        For Each f In {".xml", ".htm"}
+            IO.File.Delete(file & f)
+        Next
     End Sub
 
-    Public Sub New()
+    Public Sub New(ByVal fixture As AppFixture)
+        fx = fixture
         ' The main window points the editors at the XML folder when it loads (PSPlusApp_Load).
         PlusHost.main._xmlpath = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Internal", "XML")
     End Sub
@@ -58,25 +64,26 @@ Public Class XmlEditorTests
         Assert.Equal("item", outline(0).Nodes(1).Nodes(0).Text)
     End Sub
 
-    ' The XML Schema choice validates the document against XMLSchema.xsd; "none" stops it.
+    ' Choosing the XML Schema validates the open document against XMLSchema.xsd at once, without
+    ' an edit; "none" takes the errors away at once.
     <Fact>
     Public Sub XmlValidatesAgainstTheChosenSchemaUntilNone()
-        Dim doc = "<xs:schema xmlns:xs=""http://www.w3.org/2001/XMLSchema"">" & vbLf & "  <xs:nothing/>" & vbLf & "</xs:schema>" & vbLf
-        Dim ed = Shown(New EditXML(Nothing), doc)
-        Assert.Empty(Rows(ed.UserControlErrorList1))
-        Handler(ed, "ButtonItem2_Click")
-        Assert.True(ed.ButtonItem2.Checked)
-        Assert.Contains("schema", ed.xsdEditor.Document.Text)
-        ed.SyntaxEditorMain.Document.Text = doc
-        Application.DoEvents()
-        Dim errors = Rows(ed.UserControlErrorList1)
-        Assert.Single(errors)
-        Assert.StartsWith("2:", errors(0))
+        IO.File.WriteAllText(file & ".xml", "<xs:schema xmlns:xs=""http://www.w3.org/2001/XMLSchema"">" & vbLf & "  <xs:nothing/>" & vbLf & "</xs:schema>" & vbLf)
+        Dim ed = fx.OpenEditor(Of EditXML)(file & ".xml")
+        Try
+            Assert.Empty(fx.Ui(Function() Rows(ed.UserControlErrorList1)))
+            fx.Click(ed.ButtonItem2)
+            Assert.True(fx.Ui(Function() ed.ButtonItem2.Checked))
+            Assert.Contains("schema", fx.Ui(Function() ed.xsdEditor.Document.Text))
+            Dim errors = fx.Ui(Function() Rows(ed.UserControlErrorList1))
+            Assert.Single(errors)
+            Assert.StartsWith("2:", errors(0))
 
-        Handler(ed, "ButtonItem4_Click")
-        ed.SyntaxEditorMain.Document.Text = doc
-        Application.DoEvents()
-        Assert.Empty(Rows(ed.UserControlErrorList1))
+            fx.Click(ed.ButtonItem4)
+            Assert.Empty(fx.Ui(Function() Rows(ed.UserControlErrorList1)))
+        Finally
+            fx.CloseEditor(ed)
+        End Try
     End Sub
 
     ' Double-clicking an error marks the line it names, also on the first lines.
@@ -90,6 +97,21 @@ Public Class XmlEditorTests
         Application.DoEvents()
         Dim layer = ed.SyntaxEditorMain.Document.SpanIndicatorLayers("Current statement")
         Assert.Equal(1, ed.SyntaxEditorMain.Document.OffsetToPosition(layer(0).TextRange.StartOffset).Line)
+    End Sub
+
+    ' A malformed page opened in the main window shows its error list with the error's line.
+    <Fact>
+    Public Sub MalformedPageListsItsErrors()
+        IO.File.WriteAllText(file & ".htm", "<html>" & vbLf & "<body>" & vbLf & "<p>x</p>" & vbLf & "</bodyy>" & vbLf & "</html>" & vbLf)
+        Dim ed = fx.OpenEditor(Of EditHTM)(file & ".htm")
+        Try
+            Assert.True(fx.Ui(Function() ed.BarStatus.Visible))
+            Dim errors = fx.Ui(Function() Rows(ed.UserControlErrorList1))
+            Assert.Single(errors)
+            Assert.StartsWith("4:", errors(0))
+        Finally
+            fx.CloseEditor(ed)
+        End Try
     End Sub
 
     ' The HTML editor validates against XHTML.xsd from the start and outlines the page.
