@@ -193,8 +193,15 @@ Namespace DevComponents.DotNetBar
                 If value = _autoHide Then Return
                 _autoHide = value
                 Dim site = DockedSite
-                ' Docked, or hidden away to its caption tab, the bar is shown either way.
-                If site IsNot Nothing Then Visible = True
+                ' A hidden bar whose auto-hide is switched is shown, docked or hidden away to its
+                ' caption tab: the designer keeps such a bar hidden. It is shown once the pending
+                ' messages are done, as a form being made (Load) may still have child windows that
+                ' are not in place (Mono then reports an X error when the dock site's splitter is
+                ' ordered among them).
+                If Not _shown AndAlso site IsNot Nothing AndAlso DockItems().Any(Function(d) d.Visible) Then
+                    Dim top = TopLevelControl
+                    If top IsNot Nothing AndAlso top.IsHandleCreated Then top.BeginInvoke(New MethodInvoker(Sub() Visible = True)) Else Visible = True
+                End If
                 If site IsNot Nothing Then site.UpdateCollapsed()
                 RaiseEvent AutoHideChanged(Me, EventArgs.Empty)
                 Dim m = Manager
