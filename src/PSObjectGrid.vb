@@ -74,9 +74,10 @@ Public Class PSObjectGrid
     End Sub
 
     Public Sub UpdateView()
-        ' Reassigning SelectedObject makes the grid query GetProperties again and rebuild its rows
-        ' from the collection as it is now.
+        ' Reassigning SelectedObject, and Refresh when it is the same object, makes the grid query
+        ' GetProperties again and rebuild its rows from the collection as it is now.
         PropertyGrid1.SelectedObject = _objColl
+        PropertyGrid1.Refresh()
     End Sub
 
     Public Function GetGrid() As PropertyGrid

@@ -34,6 +34,21 @@ Partial Class PSPlusApp
     End Sub
 
     ''' <summary>
+    ''' Handles PlusHost.onInputLoop, raised on the host's thread at each prompt the user reaches:
+    ''' the Variables window shows the session's variables, and the History window is rebuilt from
+    ''' the session's history.
+    ''' </summary>
+    Private Sub PlusHost1_onInputLoop(ByVal exec As PSP.RalleNix.PowerShell.PSPlusExec) Handles PlusHost1.onInputLoop
+        Try
+            Dim result As System.Collections.ObjectModel.Collection(Of System.Management.Automation.PSObject) = exec.ExecuteCommand("get-childitem variable:")
+            UserControlVar.BeginInvoke(New RefreshInfo(AddressOf UserControlVar.RefreshInfo), result)
+            UserControlCommandHistory.BeginInvoke(New MethodInvoker(AddressOf UserControlCommandHistory.UpdateList))
+        Catch ex As Exception
+            CLog.WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Shows a progress message in the status bar; an empty text clears it. With mode True the
     ''' status bar repaints at once, so the text shows while the caller keeps the thread busy.
     ''' Callable from any thread.

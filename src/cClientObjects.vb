@@ -167,6 +167,13 @@ Class HostController
 
         _mainapp.ShowPSSettings(index)
     End Sub
+    ''' <summary>
+    ''' Open a file in a PowerShellPlus editor.
+    ''' </summary>
+    <ComponentModel.Description("Open a file in a PowerShellPlus editor.")> _
+    Public Sub OpenFile(ByVal path As String)
+        _mainapp.Invoke(New _OpenFile(AddressOf _mainapp.OpenFile), path)
+    End Sub
 
     Public Delegate Sub _CreateNewFile(ByVal [extension] As String, ByVal Title As String, ByVal tooltip As String)
     Public Delegate Sub _CreateNewPSScript()

@@ -401,6 +401,8 @@ Partial Class contextmenuContainer
         Else
             ListView1.Width = maxWidth
         End If
+        ' The list's border is added, so that rows and column fit inside it without scroll bars.
+        ListView1.Size += ListView1.Size - ListView1.ClientSize
 
         listview1.resumelayout()
 

@@ -76,11 +76,9 @@ Public ReadOnly Property MiniMode() As Boolean
                 Return GlobalVars._mainapp.ct.QuickEditMode
             End Get
             Set(ByVal value As Boolean)
-                ' Switching off while QuickEdit is on goes through OneQuickEdit instead of a plain
-                ' assignment. When it is already off, False is simply assigned again.
                 If value = False Then
                     If GlobalVars._mainapp.ct.QuickEditMode Then
-                        GlobalVars._mainapp.ct.OneQuickEdit()
+                        GlobalVars._mainapp.ct.QuickEditMode = False
                     Else
                         GlobalVars._mainapp.ct.QuickEditMode = False
                     End If
@@ -127,10 +125,6 @@ Public Sub StartTranscript(ByVal filepath As String, ByVal append As Boolean)
                         ' The name is PowerShell_transcript followed by yyyyMMddhhmmss. Here hh is
                         ' the 12-hour clock, so a time of 15:04:05 ends the name in 030405.
                         filepath = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\PowerShell_transcript" & String.Format("{0:yyyy}{0:MM}{0:dd}{0:hh}{0:mm}{0:ss}", Now) & ".txt"
-                    Else
-                        ' In this branch filepath is treated as a folder, and the timestamped file
-                        ' name is appended after a backslash.
-                        filepath = filepath & "\PowerShell_transcript" & String.Format("{0:yyyy}{0:MM}{0:dd}{0:hh}{0:mm}{0:ss}", Now) & ".txt"
                     End If
                 Else
                     filepath = GlobalVars.TranscriptPath

@@ -24,6 +24,8 @@ Namespace System.Management.Automation
         Private ReadOnly _queues As New ConcurrentDictionary(Of Integer, BlockingCollection(Of XElement))()
         Private ReadOnly _handles As New Dictionary(Of Integer, Object)()
         Private _ended As Boolean
+        ' Native programs running (between the host's NotifyBeginApplication and NotifyEndApplication).
+        Private _native As Integer
 
         Friend Sub New(ByVal runspace As Runspace)
             _runspace = runspace
@@ -206,7 +208,11 @@ Namespace System.Management.Automation
                     Send(m)
                 End SyncLock
                 Do
-                    Dim msg As XElement = q.Take()
+                    Dim msg As XElement = Nothing
+                    If Not q.TryTake(msg, If(_native > 0 AndAlso addToHistory, 50, Timeout.Infinite)) Then
+                        PassTypedLine(p)
+                        Continue Do
+                    End If
                     If CStr(msg.Attribute("k")) = "done" Then
                         Finish(p, msg)
                         Exit Do
@@ -235,6 +241,26 @@ Namespace System.Management.Automation
                     If ex Is Nothing Then ex = New RuntimeException(If(CStr(msg.Attribute("err")), "The pipeline failed."))
                     p.SetState(PipelineState.Failed, ex)
             End Select
+        End Sub
+
+        ''' <summary>
+        ''' A native program runs for a command line typed at the host's prompt: a line typed in the
+        ''' console (read through the host, which shows it) is its standard input. Ctrl+C there
+        ''' stops the pipeline.
+        ''' </summary>
+        Private Sub PassTypedLine(ByVal p As Pipeline)
+            Dim ui As PSHostUserInterface = _runspace.Host.UI
+            If ui Is Nothing OrElse ui.RawUI Is Nothing OrElse Not ui.RawUI.KeyAvailable Then Return
+            Dim line As String
+            Try
+                line = ui.ReadLine()
+            Catch ex As PipelineStoppedException
+                p.StopAsync()
+                Return
+            End Try
+            Dim m As XElement = Wire.Msg("stdin", 0)
+            m.Value = line & vbLf
+            Send(m)
         End Sub
 
         Friend Sub StopRequest(ByVal p As Pipeline)

@@ -406,9 +406,27 @@ Namespace System.Management.Automation
                     CallByName(target, name, CallType.Let, args)
                     Return Nothing
                 Case Else
+                    ToArrayParameters(target, name, args)
                     Return ToNode(CallByName(target, name, CallType.Method, args), 1)
             End Select
         End Function
+
+        ''' <summary>
+        ''' As PowerShell's method binder does: a single value given for an array parameter of the
+        ''' method (the one with as many parameters as there are arguments) becomes a one-element array.
+        ''' </summary>
+        Private Shared Sub ToArrayParameters(ByVal target As Object, ByVal name As String, ByVal args As Object())
+            Dim m As MethodInfo = target.GetType().GetMethods(BindingFlags.Public Or BindingFlags.Instance).FirstOrDefault(Function(x) String.Equals(x.Name, name, StringComparison.OrdinalIgnoreCase) AndAlso x.GetParameters().Length = args.Length)
+            If m Is Nothing Then Return
+            Dim ps As ParameterInfo() = m.GetParameters()
+            For i As Integer = 0 To args.Length - 1
+                If ps(i).ParameterType.IsArray AndAlso args(i) IsNot Nothing AndAlso Not TypeOf args(i) Is Array Then
+                    Dim a As Array = Array.CreateInstance(ps(i).ParameterType.GetElementType(), 1)
+                    a.SetValue(args(i), 0)
+                    args(i) = a
+                End If
+            Next
+        End Sub
 
         Private Shared Function Unwrap(ByVal value As Object) As Object
             If TypeOf value Is PSObject AndAlso Not TypeOf CType(value, PSObject).BaseObject Is DeserializedObject Then Return CType(value, PSObject).BaseObject
@@ -448,8 +466,8 @@ Namespace System.Management.Automation
                 Case "SetShouldExit" : host.SetShouldExit(CInt(a(0))) : Return Nothing
                 Case "EnterNestedPrompt" : host.EnterNestedPrompt() : Return Nothing
                 Case "ExitNestedPrompt" : host.ExitNestedPrompt() : Return Nothing
-                Case "NotifyBeginApplication" : host.NotifyBeginApplication() : Return Nothing
-                Case "NotifyEndApplication" : host.NotifyEndApplication() : Return Nothing
+                Case "NotifyBeginApplication" : _native += 1 : host.NotifyBeginApplication() : Return Nothing
+                Case "NotifyEndApplication" : _native -= 1 : host.NotifyEndApplication() : Return Nothing
             End Select
             Dim ui As PSHostUserInterface = host.UI
             If ui Is Nothing Then Throw New HostException("The host has no user interface.")

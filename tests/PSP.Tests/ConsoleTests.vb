@@ -100,4 +100,171 @@ Public Class ConsoleTests
         _app.Click(_app.App.ButtonItemScreenshot)
         Assert.Contains("on the clipboard", _app.Ui(Function() Clipboard.GetText()))
     End Sub
+
+    <Fact>
+    Public Sub VariablesWindowListsTheSessionsVariablesAndFiltersThem()
+        Dim shown As Boolean = _app.App.ButtonItemVariablesView.Checked
+        If Not shown Then _app.Click(_app.App.ButtonItemVariablesView)
+        Try
+            _app.TypeLine("$alpha = 1; $beta = 'two'")
+            WaitFor(Function() ShownVariables().Contains("alpha") AndAlso ShownVariables().Contains("beta"), 20)
+            _app.Ui(Sub() _app.App.UserControlVar.inpRegEx.Text = "^al")
+            Assert.Contains("alpha", ShownVariables())
+            Assert.DoesNotContain("beta", ShownVariables())
+        Finally
+            _app.Ui(Sub() _app.App.UserControlVar.inpRegEx.Text = "")
+            If Not shown Then _app.Click(_app.App.ButtonItemVariablesView)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The variable names the Variables window's grid shows (under its categories, if shown).
+    ''' </summary>
+    Private Function ShownVariables() As List(Of String)
+        Return _app.Ui(Function()
+                           Dim names As New List(Of String)
+                           Dim item As GridItem = _app.App.UserControlVar.PsObjectGrid1.GetGrid().SelectedGridItem
+                           If item Is Nothing Then Return names
+                           While item.Parent IsNot Nothing
+                               item = item.Parent
+                           End While
+                           For Each i As GridItem In item.GridItems
+                               If i.GridItemType = GridItemType.Category Then
+                                   names.AddRange(i.GridItems.Cast(Of GridItem).Select(Function(c) c.Label))
+                               Else
+                                   names.Add(i.Label)
+                               End If
+                           Next
+                           Return names
+                       End Function)
+    End Function
+
+    ''' <summary>
+    ''' The entries the console's completion list shows: rows inside the list, not covered by a
+    ''' scroll bar.
+    ''' </summary>
+    Private Function ShownEntries(ByVal list As contextmenuContainer) As List(Of String)
+        Return _app.Ui(Function()
+                           Dim lv As ListView = list.ListView1
+                           Dim bars = lv.Controls.OfType(Of ScrollBar).Where(Function(b) b.Visible).ToList()
+                           Return lv.Items.Cast(Of ListViewItem).Where(Function(i) lv.ClientRectangle.Contains(i.Bounds) AndAlso Not bars.Any(Function(b) b.Bounds.IntersectsWith(i.Bounds))).Select(Function(i) i.Text).ToList()
+                       End Function)
+    End Function
+
+    <Fact>
+    Public Sub TabListsTheCompletionsOfAWord()
+        Dim list As contextmenuContainer = _app.TypeForCompletionList("Get-Dat" & vbTab)
+        Assert.Contains("Get-Date", ShownEntries(list))
+        _app.Ui(Sub() list.DialogResult = DialogResult.OK)
+        Assert.Contains(Date.Now.ToString("yyyy"), _app.TypeLine(""))
+        Assert.Contains("> Get-Date" & vbCrLf, _app.ConsoleText)
+    End Sub
+
+    <Fact>
+    Public Sub TabCompletionWorksAfterAConsoleFontChange()
+        Dim size As Integer = _app.App.ct.GetFontSize
+        _app.TypeLine("$psplus.Console.FontSize = 16")
+        Try
+            Dim list As contextmenuContainer = _app.TypeForCompletionList("$ErrorA" & vbTab)
+            Thread.Sleep(500)
+            Assert.Contains("$ErrorActionPreference", ShownEntries(list))
+            _app.Ui(Sub() list.DialogResult = DialogResult.OK)
+            Assert.Contains(vbCrLf & "Continue" & vbCrLf, _app.TypeLine(""))
+        Finally
+            _app.TypeLine("$psplus.Console.FontSize = " & size)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub FormattedTablesComeWithoutEscapeCodes()
+        Dim output As String = _app.TypeLine("Get-Process | Select-Object -First 2")
+        Assert.Contains("ProcessName", output)
+        Assert.DoesNotContain(ChrW(27).ToString, output)
+    End Sub
+
+    <Fact>
+    Public Sub ConsoleTakesInputAfterAnEditorHeldTheHost()
+        Assert.True(_app.Ui(Function() _app.App.AcquireHost()))
+        Assert.Equal(main.EngineStateMode.MultiLoop, main.EngineState)
+        Assert.StartsWith("typedafter", _app.TypeLine("'typed' + 'after'", 20))
+    End Sub
+
+    <Fact>
+    Public Sub NativeProgramsReadTheLinesTypedInTheConsole()
+        Assert.Contains("got a typed line", _app.TypeLine("sh -c 'read x; echo got $x'" & vbCr & "a typed line", 30))
+    End Sub
+
+    <Fact>
+    Public Sub EditFileAsksForANewFileAndOpensAnExistingOne()
+        Dim dir As String = Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString)
+        Directory.CreateDirectory(dir)
+        Dim existing As String = Path.Combine(dir, "EXISTING.ps1")
+        File.WriteAllText(existing, "'existing'")
+        Dim created As String = Path.Combine(dir, "NEW.ps1")
+        Try
+            _app.TypeLineAnswering("edit-file '" & created & "'", "Create New File", DialogResult.Yes)
+            Assert.True(File.Exists(created))
+            Assert.True(_app.Ui(Function() _app.App.CheckIfFileOpen(created) > -1))
+            _app.TypeLine("edit-file '" & existing & "'")
+            Assert.True(_app.Ui(Function() _app.App.CheckIfFileOpen(existing) > -1))
+        Finally
+            For Each p As String In {created, existing}
+                _app.Ui(Sub()
+                            Dim i As Integer = _app.App.CheckIfFileOpen(p)
+                            If i > -1 Then _app.App.BarMainApp.CloseDockTab(CType(_app.App.BarMainApp.Items(i), DevComponents.DotNetBar.DockContainerItem))
+                        End Sub)
+            Next
+            _app.Click(_app.App.ButtonItemShowConsole)
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PsplusTurnsQuickEditOffAndTranscribesToTheGivenFile()
+        Dim quickEdit As Boolean = _app.App.ct.QuickEditMode
+        _app.TypeLine("$psplus.Console.QuickEditMode = $true; $psplus.Console.QuickEditMode = $false")
+        Assert.False(_app.App.ct.QuickEditMode)
+        _app.TypeLine("$psplus.Console.QuickEditMode = $" & quickEdit.ToString)
+        Dim file As String = Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString & ".txt")
+        _app.TypeLine("Start-Transcript -Path '" & file & "'")
+        _app.TypeLine("'in the' + ' transcript'")
+        _app.TypeLine("Stop-Transcript")
+        Assert.Contains("in the transcript", IO.File.ReadAllText(file))
+        IO.File.Delete(file)
+    End Sub
+
+    Private Function HistoryListed(ByVal line As String) As Boolean
+        Return _app.Ui(Function() _app.App.UserControlCommandHistory.ListViewEx1.Items.Cast(Of ListViewItem).Any(Function(i) i.SubItems(1).Text = line))
+    End Function
+
+    <Fact>
+    Public Sub HistoryAndPersistedModulesComeBackAtTheHostsStart()
+        Const name As String = "Microsoft.PowerShell.Archive"
+        _app.TypeLine("'kept' + 'command'")
+        ' The Modules dialog as the ribbon opens it: the module and "persist" ticked, OK.
+        _app.Ui(Sub() _app.App.BeginInvoke(New MethodInvoker(Sub() _app.Click(_app.App.ButtonItemModules))))
+        WaitFor(Function() _app.Ui(Function() Application.OpenForms.OfType(Of dlgManageModules).Any(Function(f) f.Visible)), 60)
+        _app.Ui(Sub()
+                    Dim dlg As dlgManageModules = Application.OpenForms.OfType(Of dlgManageModules).First()
+                    dlg.ListView1.Items.Cast(Of ListViewItem).First(Function(i) i.Text = name).Checked = True
+                    dlg.CheckBoxPersist.Checked = True
+                    dlg.Button1.PerformClick()
+                End Sub)
+        WaitFor(Function() _app.Ui(Function() Not Application.OpenForms.Cast(Of Form).Any(Function(f) f.Modal AndAlso f.Visible)), 60)
+        Try
+            ' The next session starts without them; the host's start brings them back.
+            _app.TypeLine("Clear-History; Remove-Module " & name)
+            Assert.False(HistoryListed("'kept' + 'command'"))
+            Components.PlusHost.ConsoleHost.PSPlusHost.theConsoleHost.RestoreSession(main.pMainExec)
+            _app.TypeLine("")
+            Assert.True(HistoryListed("'kept' + 'command'"))
+            Assert.StartsWith(name, _app.TypeLine("(Get-Module " & name & ").Name"))
+        Finally
+            _app.TypeLine("Remove-Module " & name)
+            _app.Ui(Sub()
+                        UserSettingValues.SetUserSettingString(UserSettingValues.settingprops.ModuleList, "")
+                        UserSettingValues.SetUserSettingBoolean(UserSettingValues.settingprops.PersistedModules, False)
+                    End Sub)
+        End Try
+    End Sub
 End Class

@@ -1,15 +1,19 @@
 ' Part of the stand-in for the PowerShell engine: this small library is loaded into pwsh and runs
 ' there. It keeps one runspace for the whole pwsh process, runs the pipelines the stand-in sends,
-' sends back output, errors and every host call, and lets pwsh's debugger stop and resume.
+' sends back output, errors and every host call, and lets pwsh's debugger stop and resume. Native
+' programs read the lines typed in the program's console as their standard input.
 Option Strict On
 Imports System.Collections.Concurrent
 Imports System.Collections.ObjectModel
 Imports System.IO
+Imports System.IO.Pipes
 Imports System.Management.Automation
 Imports System.Management.Automation.Host
 Imports System.Management.Automation.Runspaces
 Imports System.Runtime.CompilerServices
+Imports System.Runtime.InteropServices
 Imports System.Text
+Imports System.Text.RegularExpressions
 Imports System.Threading
 Imports System.Xml.Linq
 Imports PspWire
@@ -28,10 +32,21 @@ Namespace PspPwshBridge
         Private Shared ReadOnly _proxies As New ConditionalWeakTable(Of Object, Object)()
         Private Shared _rs As Runspace
         Private Shared _nextCall As Integer
+        Private Shared _stdin As AnonymousPipeServerStream
+
+        <DllImport("libc", SetLastError:=True)>
+        Private Shared Function dup2(ByVal oldfd As Integer, ByVal newfd As Integer) As Integer
+        End Function
 
         ''' <summary>Entry point, called from pwsh: serves requests read from standard input until it closes.</summary>
         Public Shared Sub Run()
             Dim reader As New StreamReader(Console.OpenStandardInput(), New UTF8Encoding(False))
+            ' The wire is read from a duplicate of standard input. Descriptor 0 becomes a pipe of
+            ' its own: native programs inherit it, and the lines typed in the program's console
+            ' while they run ("stdin" messages) are written to it.
+            _stdin = New AnonymousPipeServerStream(PipeDirection.Out, HandleInheritability.Inheritable)
+            dup2(_stdin.ClientSafePipeHandle.DangerousGetHandle().ToInt32(), 0)
+            _stdin.DisposeLocalCopyOfClientHandle()
             _out = New StreamWriter(Console.OpenStandardOutput(), New UTF8Encoding(False))
             _out.AutoFlush = True
             ' Standard output is the wire: console writes of scripts must not reach it.
@@ -47,6 +62,12 @@ Namespace PspPwshBridge
                 If m Is Nothing Then Continue Do
                 Dim kind As String = CStr(m.Attribute("k"))
                 If kind = "close" Then Exit Do
+                If kind = "stdin" Then
+                    Dim bytes As Byte() = New UTF8Encoding(False).GetBytes(m.Value)
+                    _stdin.Write(bytes, 0, bytes.Length)
+                    _stdin.Flush()
+                    Continue Do
+                End If
                 If kind = "stop" Then
                     Dim ps As PowerShell = Nothing
                     If _running.TryGetValue(CInt(m.Attribute("id")), ps) Then ps.BeginStop(Nothing, Nothing)
@@ -273,7 +294,7 @@ Namespace PspPwshBridge
             If TypeOf obj Is ScriptBlock Then Return New XElement("sb", obj.ToString())
             If TypeOf obj Is PSCredential Then
                 Dim cred As PSCredential = CType(obj, PSCredential)
-                Return New XElement("c", New XAttribute("u", If(cred.UserName, "")), cred.GetNetworkCredential().Password)
+                Return New XElement("c", New XAttribute("u", If(cred.UserName, "")), If(cred.Password Is Nothing, "", cred.GetNetworkCredential().Password))
             End If
             If pso Is Nothing Then pso = PSObject.AsPSObject(value)
             Dim text As String
@@ -468,6 +489,14 @@ Namespace PspPwshBridge
             Return BridgeHost.Call(name, wantReply, args)
         End Function
 
+        ' The program's console shows text as it is: the terminal escape sequences pwsh's formatting
+        ' puts into host output (colours of table headers and errors) are taken out.
+        Private Shared ReadOnly _escapes As New Regex("\x1B(\[[0-?]*[ -/]*[@-~]|\][^\x07\x1B]*(\x07|\x1B\\)?)")
+        Private Shared Function Plain(ByVal text As String) As String
+            If text Is Nothing OrElse text.IndexOf(ChrW(27)) < 0 Then Return text
+            Return _escapes.Replace(text, "")
+        End Function
+
         Public Overrides ReadOnly Property RawUI() As PSHostRawUserInterface
             Get
                 Return _raw
@@ -480,31 +509,31 @@ Namespace PspPwshBridge
             Return TryCast(Bridge.FromNode([Call]("ReadLineAsSecureString", True)), Security.SecureString)
         End Function
         Public Overrides Sub Write(ByVal value As String)
-            [Call]("Write", False, value)
+            [Call]("Write", False, Plain(value))
         End Sub
         Public Overrides Sub Write(ByVal foregroundColor As ConsoleColor, ByVal backgroundColor As ConsoleColor, ByVal value As String)
-            [Call]("Write3", False, CInt(foregroundColor), CInt(backgroundColor), value)
+            [Call]("Write3", False, CInt(foregroundColor), CInt(backgroundColor), Plain(value))
         End Sub
         Public Overrides Sub WriteLine()
             [Call]("WriteLine0", False)
         End Sub
         Public Overrides Sub WriteLine(ByVal value As String)
-            [Call]("WriteLine", False, value)
+            [Call]("WriteLine", False, Plain(value))
         End Sub
         Public Overrides Sub WriteLine(ByVal foregroundColor As ConsoleColor, ByVal backgroundColor As ConsoleColor, ByVal value As String)
-            [Call]("WriteLine3", False, CInt(foregroundColor), CInt(backgroundColor), value)
+            [Call]("WriteLine3", False, CInt(foregroundColor), CInt(backgroundColor), Plain(value))
         End Sub
         Public Overrides Sub WriteErrorLine(ByVal value As String)
-            [Call]("WriteErrorLine", False, value)
+            [Call]("WriteErrorLine", False, Plain(value))
         End Sub
         Public Overrides Sub WriteDebugLine(ByVal message As String)
-            [Call]("WriteDebugLine", False, message)
+            [Call]("WriteDebugLine", False, Plain(message))
         End Sub
         Public Overrides Sub WriteVerboseLine(ByVal message As String)
-            [Call]("WriteVerboseLine", False, message)
+            [Call]("WriteVerboseLine", False, Plain(message))
         End Sub
         Public Overrides Sub WriteWarningLine(ByVal message As String)
-            [Call]("WriteWarningLine", False, message)
+            [Call]("WriteWarningLine", False, Plain(message))
         End Sub
         Public Overrides Sub WriteProgress(ByVal sourceId As Long, ByVal record As ProgressRecord)
             [Call]("WriteProgress", False, sourceId, record.ActivityId, record.ParentActivityId, record.Activity, record.StatusDescription,

@@ -255,6 +255,7 @@ Namespace Components.PlusHost.ConsoleHost
             main.currentexecutor = _exec
             If main._hostControl IsNot Nothing Then main._hostControl._onInit(_exec)
             GlobalVars._historyList = New Collection(Of PSObject)
+            RestoreSession(_exec)
             ' Command line: -noprofile skips the profiles, -command runs its script in the console.
             If Not GlobalVars._noProfile Then RunProfiles(_exec)
             If GlobalVars._cmdscript <> "" Then RunLine(_exec, GlobalVars._cmdscript, True)
@@ -268,6 +269,30 @@ Namespace Components.PlusHost.ConsoleHost
             Runspace.Close()
             Return _exitCode
         End Function
+
+        ''' <summary>
+        ''' Brings back what the last session kept: the history saved to history.csv (Export-Csv's
+        ''' HistoryInfo layout) when SaveHistory is on, and the snap-ins and modules the Snap-ins and
+        ''' Modules dialogs persisted (SnapinList, ModuleList: names between "|SIP|"). Runs before
+        ''' any line that rewrites history.csv; a failing import shows its error in the console.
+        ''' </summary>
+        Friend Sub RestoreSession(ByVal exec As PSPlusExec)
+            If UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.SaveHistory) AndAlso File.Exists(GlobalVars.historyfile) Then
+                Invoke(exec, "Import-Csv '" & GlobalVars.historyfile.Replace("'", "''") & "' | Add-History", PSPlusExec.ExecutionOptions.None, Nothing)
+                GlobalVars._historyList = Invoke(exec, "Get-History", PSPlusExec.ExecutionOptions.None, Nothing)
+            End If
+            Dim lists As UserSettingValues.settingprops() = {UserSettingValues.settingprops.SnapinList, UserSettingValues.settingprops.ModuleList}
+            Dim persisted As UserSettingValues.settingprops() = {UserSettingValues.settingprops.PersistedSnapins, UserSettingValues.settingprops.PersistedModules}
+            Dim commands As String() = {"Add-PSSnapin", "Import-Module"}
+            For i As Integer = 0 To 1
+                If Not UserSettingValues.GetUserSettingBoolean(persisted(i)) Then Continue For
+                For Each name As String In UserSettingValues.GetUserSettingString(lists(i)).Split(New String() {"|SIP|"}, StringSplitOptions.RemoveEmptyEntries)
+                    Dim ex As Exception = Nothing
+                    Invoke(exec, commands(i) & " '" & name.Replace("'", "''") & "'", PSPlusExec.ExecutionOptions.AddOutputter, ex)
+                    If ex IsNot Nothing Then ReportException(ex)
+                Next
+            Next
+        End Sub
 
         ''' <summary>
         ''' Reports the five profiles ($profile's four paths and the program's own profile.ps1 in
@@ -526,15 +551,20 @@ Namespace Components.PlusHost.ConsoleHost
 
         ''' <summary>
         ''' Holds the engine for a series of requests (PlusHost.AcquireHost): each
-        ''' ReleaseExecutor serves main.pipeCmd, until ReleaseHost clears main.pipeMulti.
+        ''' ReleaseExecutor serves main.pipeCmd, until ReleaseHost clears main.pipeMulti, or until
+        ''' a key is typed in the console: the user is back at the prompt, which takes it.
         ''' </summary>
         Private Sub MultiLoop(ByVal exec As PSPlusExec)
             main.EngineState = main.EngineStateMode.MultiLoop
             GlobalVars.manualEvent.Set()
             Do
-                GlobalVars.editorEvent.WaitOne()
+                Dim typed As Boolean = False
+                Do Until GlobalVars.editorEvent.WaitOne(100)
+                    typed = ConsoleView.Current.KeyAvailable
+                    If typed Then Exit Do
+                Loop
                 GlobalVars.editorEvent.Reset()
-                If Not main.pipeMulti OrElse main.pipeCmd = "" Then Exit Do
+                If typed OrElse Not main.pipeMulti OrElse main.pipeCmd = "" Then Exit Do
                 ServeRequest(exec, "", "")
                 SyncLock main.pulseobject
                     Monitor.PulseAll(main.pulseobject)
