@@ -11,7 +11,9 @@ cp ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/* "$out/"
 xvfb=(); [[ -z ${DISPLAY:-} ]] && xvfb=(xvfb-run -a -s "-screen 0 1400x1000x24")
 # the program keeps its settings and caches under the home folder: the tests get a fresh one.
 # Mono's native graphics library (libgdiplus) now and then crashes the whole process while it
-# frees a font; a run that ends without results is run again, at most three times.
+# frees a font; a run that ends without results is run again, at most three times. Mono's crash
+# report (MERP) can hang such a process instead of ending it: no-gdb-backtrace turns it off.
+export MONO_DEBUG=no-gdb-backtrace
 xml=$(mktemp --suffix=.xml)
 for attempt in 1 2 3; do
   rm -f "$xml"

@@ -1,4 +1,3 @@
-Imports PSP.Components.ConsoleControl
 Imports System.ComponentModel
 Imports DevComponents.Editors
 Imports System.Net

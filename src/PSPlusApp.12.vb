@@ -1,4 +1,3 @@
-Imports CommonTools = PSP.PermissionCheck.PermissionChecker
 Imports System.IO
 Imports DevComponents.DotNetBar
 Imports PowerShellPlus

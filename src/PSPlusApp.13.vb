@@ -1,4 +1,3 @@
-Imports CommonTools = PSP.PermissionCheck.PermissionChecker
 Imports System
 Imports System.IO
 Imports ActiproSoftware.SyntaxEditor

@@ -1,4 +1,3 @@
-Imports CommonTools = PSP.PermissionCheck.PermissionChecker
 Imports DevComponents.DotNetBar
 
 Public Class UserControlStartPage

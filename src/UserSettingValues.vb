@@ -148,10 +148,6 @@ Friend Module UserSettingValues
         Top
         Width
         Height
-        UIColorTintR
-        UIColorTintG
-        UIColorTintB
-        UIColorTintA
     End Enum
     Friend Function GetUserSettingBoolean([field] As settingprops) As Boolean
         Dim val As Boolean

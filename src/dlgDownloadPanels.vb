@@ -1,4 +1,3 @@
-Imports PSP.Components.ConsoleControl
 Imports System.IO
 Imports System.Net
 Imports System.Xml

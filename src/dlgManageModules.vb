@@ -1,4 +1,3 @@
-Imports PSP.Components.ConsoleControl
 Public Class dlgManageModules
 
 

@@ -1,4 +1,3 @@
-Imports PSP.Components.ConsoleControl
 Public Class dlgManageSnapins
     Public bSetup As Boolean = False
     Private lvwColumnSorter As ListViewColumnSorter

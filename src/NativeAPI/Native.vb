@@ -75,7 +75,7 @@ Namespace NativeAPI
         End Sub
 
         ''' <summary>
-        ''' Types the text; vbCr or vbLf is Enter, vbBack Backspace, vbTab Tab.
+        ''' Types the text; vbCr, vbLf or vbCrLf is one Enter, vbBack Backspace, vbTab Tab.
         ''' </summary>
         Sub SendText(ByVal text As String)
             Con.TypeText(text)

@@ -371,10 +371,6 @@ Namespace ActiproSoftware.SyntaxEditor
             Return ReplaceText(type, New TextRange(_text.Length, _text.Length), text, DocumentModificationOptions.Default)
         End Function
 
-        Public Function DeleteText(ByVal type As DocumentModificationType, ByVal offset As Integer, ByVal length As Integer) As Boolean
-            Return ReplaceText(type, New TextRange(offset, offset + length), "", DocumentModificationOptions.Default)
-        End Function
-
         Public Function ReplaceText(ByVal type As DocumentModificationType, ByVal range As TextRange, ByVal text As String) As Boolean
             Return ReplaceText(type, range, text, DocumentModificationOptions.Default)
         End Function
@@ -421,15 +417,6 @@ Namespace ActiproSoftware.SyntaxEditor
             Modified = True
             RaiseEvent TextChanged(Me, args)
             Reparse()
-        End Sub
-
-        Public Sub SuspendParsing()
-            _updating += 1
-        End Sub
-
-        Public Sub ResumeParsing()
-            _updating = Math.Max(0, _updating - 1)
-            If _updating = 0 Then Reparse()
         End Sub
 
 #End Region

@@ -105,10 +105,6 @@ Namespace ActiproSoftware.SyntaxEditor
             Return FindReplaceEngine.FindAll(_document, options, New TextRange(0, _document.Length))
         End Function
 
-        Public Function MarkAll(ByVal options As FindReplaceOptions) As FindReplaceResultSet
-            Return FindAll(options)
-        End Function
-
         Public Function ReplaceAll(ByVal options As FindReplaceOptions) As FindReplaceResultSet
             Return FindReplaceEngine.ReplaceAll(_document, options, New TextRange(0, _document.Length))
         End Function

@@ -361,11 +361,6 @@ Namespace ActiproSoftware.SyntaxEditor
             UnderlineColor = color
             UnderlineStyle = lineStyle
         End Sub
-
-        Public Sub SetFont(ByVal bold As Boolean, ByVal italic As Boolean)
-            Me.Bold = bold
-            Me.Italic = italic
-        End Sub
     End Class
 
 #End Region

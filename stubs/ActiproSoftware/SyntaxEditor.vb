@@ -217,10 +217,6 @@ Namespace ActiproSoftware.SyntaxEditor
         Public Sub MoveToDocumentStart()
             _editor.SetCaret(0, False)
         End Sub
-
-        Public Sub MoveToDocumentEnd()
-            _editor.SetCaret(_editor.Document.Length, False)
-        End Sub
     End Class
 
     ''' <summary>Find and replace within one view.</summary>
@@ -272,10 +268,6 @@ Namespace ActiproSoftware.SyntaxEditor
             Dim range As New TextRange(0, ed.Document.Length)
             If options.SearchInSelection AndAlso ed.SelectedView.Selection.Length > 0 Then range = New TextRange(ed.SelectedView.Selection.StartOffset, ed.SelectedView.Selection.EndOffset)
             Return FindReplaceEngine.ReplaceAll(ed.Document, options, range)
-        End Function
-
-        Public Function MarkAll(ByVal options As FindReplaceOptions) As FindReplaceResultSet
-            Return FindReplaceEngine.FindAll(_view.Editor.Document, options, New TextRange(0, _view.Editor.Document.Length))
         End Function
     End Class
 
@@ -360,10 +352,6 @@ Namespace ActiproSoftware.SyntaxEditor
 
         Public Function GetCurrentWordText() As String
             Return _editor.Document.GetWordText(_editor.CaretOffset)
-        End Function
-
-        Public Function GetCurrentWordTextRange() As TextRange
-            Return _editor.Document.GetWordTextRange(_editor.CaretOffset)
         End Function
 
         Public Function ReplaceSelectedText(ByVal type As DocumentModificationType, ByVal text As String) As Boolean

@@ -362,10 +362,6 @@ Namespace ActiproSoftware.SyntaxEditor
             Return _tokens(_position - 1)
         End Function
 
-        Public Sub Seek(ByVal offset As Integer)
-            Position = _tokens.IndexOf(offset)
-        End Sub
-
         ''' <summary>
         ''' Moves to the next (or previous) token with the key. When found, the position is on it
         ''' (Peek returns it) and True is returned; otherwise the position is unchanged.
@@ -394,7 +390,7 @@ Namespace ActiproSoftware.SyntaxEditor
         End Function
     End Class
 
-    ''' <summary>A character cursor over a document that also knows the current token.</summary>
+    ''' <summary>A cursor over a document that knows the token at its offset.</summary>
     Public Class TextStream
         Private _document As Document
         Private _offset As Integer
@@ -403,12 +399,6 @@ Namespace ActiproSoftware.SyntaxEditor
             _document = document
             Me.Offset = offset
         End Sub
-
-        Public ReadOnly Property Document() As Document
-            Get
-                Return _document
-            End Get
-        End Property
 
         Public Property Offset() As Integer
             Get
@@ -419,81 +409,11 @@ Namespace ActiproSoftware.SyntaxEditor
             End Set
         End Property
 
-        Public ReadOnly Property IsAtDocumentEnd() As Boolean
-            Get
-                Return _offset >= _document.Length
-            End Get
-        End Property
-
-        Public ReadOnly Property IsAtDocumentStart() As Boolean
-            Get
-                Return _offset <= 0
-            End Get
-        End Property
-
         Public ReadOnly Property Token() As TokenBase
             Get
                 Return _document.Tokens.GetTokenAtOffset(_offset)
             End Get
         End Property
-
-        Public ReadOnly Property TokenIndex() As Integer
-            Get
-                Return _document.Tokens.IndexOf(_offset)
-            End Get
-        End Property
-
-        Public ReadOnly Property DocumentLineIndex() As Integer
-            Get
-                Return _document.OffsetToPosition(_offset).Line
-            End Get
-        End Property
-
-        Public Function PeekChar() As Char
-            If _offset >= _document.Length Then Return ChrW(0)
-            Return _document.Chars(_offset)
-        End Function
-
-        Public Function ReadChar() As Char
-            Dim c As Char = PeekChar()
-            Offset = _offset + 1
-            Return c
-        End Function
-
-        Public Function ReadCharReverse() As Char
-            If _offset <= 0 Then Return ChrW(0)
-            Offset = _offset - 1
-            Return _document.Chars(_offset)
-        End Function
-
-        Public Function ReadToken() As TokenBase
-            Dim t As TokenBase = Token
-            If t IsNot Nothing Then Offset = t.EndOffset
-            Return t
-        End Function
-
-        Public Function ReadTokenReverse() As TokenBase
-            Dim i As Integer = _document.Tokens.IndexOf(_offset)
-            If i < 0 Then Return Nothing
-            Dim t As TokenBase = _document.Tokens(i)
-            If t.StartOffset = _offset AndAlso i > 0 Then t = _document.Tokens(i - 1)
-            Offset = t.StartOffset
-            Return t
-        End Function
-
-        Public Sub GoToNextToken()
-            Dim t As TokenBase = Token
-            If t IsNot Nothing Then Offset = t.EndOffset
-        End Sub
-
-        Public Sub GoToPreviousToken()
-            ReadTokenReverse()
-        End Sub
-
-        Public Sub GoToCurrentTokenStart()
-            Dim t As TokenBase = Token
-            If t IsNot Nothing Then Offset = t.StartOffset
-        End Sub
 
         ''' <summary>Moves to the start of the first token at or after the offset that is not whitespace.</summary>
         Public Sub GoToNextNonWhitespaceToken()
@@ -518,14 +438,6 @@ Namespace ActiproSoftware.SyntaxEditor
             Else
                 Offset = _document.Length
             End If
-        End Sub
-
-        Public Sub GoToCurrentDocumentLineStart()
-            Offset = _document.Lines(_document.OffsetToPosition(_offset).Line).StartOffset
-        End Sub
-
-        Public Sub GoToCurrentDocumentLineEnd()
-            Offset = _document.Lines(_document.OffsetToPosition(_offset).Line).EndOffset
         End Sub
     End Class
 

@@ -37,8 +37,6 @@ Namespace CommunityServer
                 If a.StartsWith("--key=") Then requiredKey = a.Substring(6)
             Next
             baseUrl = "http://127.0.0.1:" & port & "/"
-            AddScript("Get-DiskSpace", "Lists the free space of every fixed drive.", "community", "Get-DiskSpace.ps1",
-                      "Get-WmiObject Win32_LogicalDisk -Filter 'DriveType=3' | Select-Object DeviceID, FreeSpace, Size")
 
             Dim listener As New HttpListener
             listener.Prefixes.Add(baseUrl)

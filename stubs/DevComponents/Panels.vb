@@ -337,8 +337,6 @@ Namespace DevComponents.DotNetBar
         Private _expanded As Boolean = True
         Private _size As Integer
 
-        Public Event ExpandedChanged As EventHandler
-
         Public Sub New()
         End Sub
 
@@ -377,7 +375,6 @@ Namespace DevComponents.DotNetBar
                 If value = _expanded Then Return
                 _expanded = value
                 If ExpandableControl IsNot Nothing Then ExpandableControl.Visible = value
-                RaiseEvent ExpandedChanged(Me, EventArgs.Empty)
             End Set
         End Property
 
@@ -832,7 +829,6 @@ Namespace DevComponents.DotNetBar
 
         Public Event FinishButtonClick As CancelEventHandler
         Public Event CancelButtonClick As CancelEventHandler
-        Public Event BackButtonClick As CancelEventHandler
         Public Event NextButtonClick As CancelEventHandler
         Public Event WizardPageChanging As WizardCancelPageChangeEventHandler
 

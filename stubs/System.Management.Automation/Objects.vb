@@ -351,9 +351,6 @@ Namespace System.Management.Automation
                 Return _password
             End Get
         End Property
-        Public Function GetNetworkCredential() As Net.NetworkCredential
-            Return New Net.NetworkCredential(_user, _password)
-        End Function
     End Class
 
     <Flags()> Public Enum PSCredentialTypes

@@ -465,12 +465,6 @@ Namespace System.Management.Automation.Runspaces
             _addToHistory = addToHistory
         End Sub
 
-        Public ReadOnly Property Runspace() As Runspace
-            Get
-                Return _runspace
-            End Get
-        End Property
-
         Public ReadOnly Property Commands() As CommandCollection
             Get
                 Return _commands

@@ -377,7 +377,7 @@ Namespace System.Management.Automation
             Dim t As Type = value.GetType()
             Dim h As New XElement("h", New XAttribute("id", id), New XAttribute("type", t.FullName))
             For Each p As PropertyInfo In t.GetProperties(BindingFlags.Public Or BindingFlags.Instance)
-                If p.GetIndexParameters().Length = 0 AndAlso p.CanRead Then h.Add(New XElement("pn", p.Name))
+                If p.GetIndexParameters().Length = 0 Then h.Add(New XElement("pn", If(p.CanRead, Nothing, New XAttribute("writeonly", "1")), p.Name))
             Next
             For Each f As FieldInfo In t.GetFields(BindingFlags.Public Or BindingFlags.Instance)
                 h.Add(New XElement("pn", f.Name))

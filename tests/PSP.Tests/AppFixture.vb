@@ -3,8 +3,11 @@
 '   fixture.App                      the main window (PSPlusApp, its default instance)
 '   fixture.Ui(Function() ...)       runs code on the window's UI thread and returns its result
 '   fixture.Ui(Sub() ...)            the same without a result
-'   fixture.TypeLine("1+1")          types the line and Enter into the console, as the keyboard
-'                                    does, waits for the next prompt, returns what followed it
+'   fixture.TypeLine("1+1")          waits for the prompt, types the line and Enter into the
+'                                    console, as the keyboard does, waits for the next prompt,
+'                                    returns what followed it
+'   fixture.WaitForPrompt()          waits until what was sent to the console has run
+'   fixture.Prompts                  how many prompts the console has shown
 '   fixture.ConsoleText              all the console shows
 '   fixture.Click(App.ButtonItemX)   clicks a ribbon button (raises its Click on the UI thread)
 ' The program starts once for all these tests (the first run's welcome wizard is closed); at the
@@ -63,6 +66,15 @@ Partial Public Class AppFixture
         Ui(Sub() item.GetType.GetMethod("RaiseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(item, Nothing))
     End Sub
 
+    ''' <summary>
+    ''' How many prompts the console has shown since the fixture started.
+    ''' </summary>
+    Public ReadOnly Property Prompts() As Integer
+        Get
+            Return _prompts
+        End Get
+    End Property
+
     Public ReadOnly Property ConsoleText() As String
         Get
             Return App.ct.GetText()
@@ -74,6 +86,7 @@ Partial Public Class AppFixture
     ''' console rows below the one the line was typed on.
     ''' </summary>
     Public Function TypeLine(ByVal line As String, Optional ByVal seconds As Integer = 60) As String
+        WaitForPrompt(seconds)
         Dim n As Integer = _prompts
         Dim row As Integer = App.ct.CursorPosition.Y
         NativeAPI.Native.SendText(line & vbCr)
@@ -81,6 +94,22 @@ Partial Public Class AppFixture
         Dim rows As String() = ConsoleText.Split({vbCrLf}, StringSplitOptions.None)
         Return String.Join(vbCrLf, rows, Math.Min(row + 1, rows.Length), Math.Max(0, rows.Length - row - 1))
     End Function
+
+    ''' <summary>
+    ''' Waits until the console waits at its prompt with nothing typed ahead: what was sent before
+    ''' (by a button, a menu or typed keys) has run and its prompt is shown. The engine enters its
+    ''' input loop just before it reports the prompt, so that state must hold, with no new prompt,
+    ''' for a moment.
+    ''' </summary>
+    Public Sub WaitForPrompt(Optional ByVal seconds As Integer = 60)
+        Dim atPrompt As Func(Of Boolean) = Function() main.EngineState = main.EngineStateMode.InputLoop AndAlso Not App.ct.KeyAvailable
+        WaitFor(Function()
+                    If Not atPrompt() Then Return False
+                    Dim n As Integer = _prompts
+                    Thread.Sleep(100)
+                    Return atPrompt() AndAlso _prompts = n
+                End Function, "the console's prompt", seconds)
+    End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         NativeAPI.Native.SendText("exit" & vbCr)

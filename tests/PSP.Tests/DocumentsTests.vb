@@ -221,7 +221,11 @@ Public Class DocumentsTests
             Tuple.Create("ButtonItemNewSnippets_Click", GetType(EditorSnippets), "")}
         For Each k In kinds
             Dim before As Integer = Docs().Count
-            Handler(k.Item1)
+            ' A new .NET document is checked once it shows; a message the check gives is answered.
+            Answering(Reply(DialogResult.OK), Sub()
+                                                  Handler(k.Item1)
+                                                  Application.DoEvents()
+                                              End Sub)
             Assert.Equal(before + 1, Docs().Count)
             Dim ed = Editor(Selected())
             Assert.IsType(k.Item2, ed)
@@ -547,12 +551,16 @@ Public Class DocumentsTests
         Handler("ButtonItemNew_Click")
         fx.Ui(Sub() app.PrintCurrentDoc())
         Assert.StartsWith("Untitled - ", fx.Ui(Function() app._activeEdit.PrintSettings.DocumentTitle))
+        ' Without a printer Mono's preview reports so in a message box, and draws the preview again
+        ' (with a new message box) when that closes after the preview's own closing: the preview
+        ' is let go of its document first.
         Dim shown As New List(Of Type)
         Answering(Sub(f)
                       shown.Add(f.GetType())
+                      If TypeOf f Is PrintPreviewDialog Then CType(f, PrintPreviewDialog).Document = Nothing
                       f.DialogResult = DialogResult.Cancel
                   End Sub, Sub() Handler("Button_PrintMenu_PrintPreview_Click"))
-        Assert.Equal({GetType(PrintPreviewDialog)}, shown)
+        Assert.Equal(GetType(PrintPreviewDialog), shown(0))
     End Sub
 
     ' Undo/redo, cut, copy and paste act on the selected document.

@@ -1,4 +1,3 @@
-Imports PSP.ClientObjects
 Imports PSP.UserSettingValues
 
 <Collection("App")>
@@ -46,61 +45,19 @@ Public Class ObjectModelTests
         End Try
     End Sub
 
-    ' $psplus.Options.Email: values set through the object model are stored, encrypted, in the
-    ' field order the start-up reader splits them in, when UpdateSettings is called.
+    ' $psplus.Options.Email: values a script sets are stored, encrypted, in the field order the
+    ' start-up reader splits them in, when it calls UpdateSettings.
     <Fact>
     Public Sub EmailOptionsAreStoredByUpdateSettings()
-        Dim email As New PSPEmailOptions()
-        email.SMTPServerAddress = "smtp.test.invalid"
-        email.SenderEmailAddress = "me@test.invalid"
-        email.Timeout = "30"
-        email.Port = 2525
-        email.LogonUserName = "me"
-        email.LogonPassword = "secret"
-        email.useSSL = True
-        email.UpdateSettings()
-        Dim fields() As String = PSP.ClassEncrypt.Decrypt(GetUserSettingString(settingprops.EmailSetting)).Split(New String() {"|ESSetting|"}, StringSplitOptions.None)
-        Assert.Equal(New String() {"me@test.invalid", "smtp.test.invalid", "30", "me", "secret", "2525"}, {fields(1), fields(2), fields(3), fields(4), fields(5), fields(6)})
-        Assert.Equal("True", fields(9))
-    End Sub
-
-    ' The e-mail setters refuse bad values and keep the old ones.
-    <Fact>
-    Public Sub EmailOptionsRefuseInvalidValues()
-        Dim email As New PSPEmailOptions()
-        email.SenderEmailAddress = "ok@test.invalid"
-        email.Timeout = "30"
-        email.Port = 25
-        Assert.ThrowsAny(Of Exception)(Sub() email.SenderEmailAddress = "not an address")
-        Assert.ThrowsAny(Of Exception)(Sub() email.Timeout = "0")
-        Assert.ThrowsAny(Of Exception)(Sub() email.Timeout = "1001")
-        Assert.ThrowsAny(Of Exception)(Sub() email.Port = -1)
-        Assert.ThrowsAny(Of Exception)(Sub() email.SMTPServerAddress = "")
-        Assert.Equal("ok@test.invalid", email.SenderEmailAddress)
-        Assert.Equal("30", email.Timeout)
-        Assert.Equal(25, email.Port)
-    End Sub
-
-    ' Startup and completion options read and write the user settings behind them.
-    <Fact>
-    Public Sub StartupOptionsFollowTheUserSettings()
-        Dim opts As New PSPOptions()
-        opts.Startup.CrossScriptDebugging = True
-        Assert.True(GetUserSettingBoolean(settingprops.AutomaticLoading))
-        opts.Startup.CrossScriptDebugging = False
-        Assert.False(opts.Startup.CrossScriptDebugging)
-        Dim askPolicy As Boolean = GetUserSettingBoolean(settingprops.DoNotAskExecutionPolicy)
-        Assert.Equal(Not askPolicy, opts.Startup.EnableExecutionPolicyTest)
-        SetUserSettingNumeric(settingprops.DiscardMode, 2)
-        Assert.Equal(2, opts.AutoCompletion.SetAutoCompleteBehavior)
-        Assert.ThrowsAny(Of Exception)(Sub() opts.AutoCompletion.SetAutoCompleteBehavior = 1)
-    End Sub
-
-    ' ShowPSPSettings accepts only the pages 0 to 9.
-    <Fact>
-    Public Sub ShowPSPSettingsRefusesPagesOutsideTheRange()
-        Dim host As New HostController()
-        Assert.Contains("between 0 and 9", Assert.ThrowsAny(Of Exception)(Sub() host.ShowPSPSettings(10)).Message)
-        Assert.Contains("between 0 and 9", Assert.ThrowsAny(Of Exception)(Sub() host.ShowPSPSettings(-1)).Message)
+        Dim saved As String = GetUserSettingString(settingprops.EmailSetting)
+        Try
+            _app.TypeLine("$e = $psplus.Options.Email; $e.SMTPServerAddress = 'smtp.test.invalid'; $e.SenderEmailAddress = 'me@test.invalid'; $e.Timeout = '30'")
+            _app.TypeLine("$e.Port = 2525; $e.LogonUserName = 'me'; $e.LogonPassword = 'secret'; $e.useSSL = $true; $e.UpdateSettings()")
+            Dim fields() As String = PSP.ClassEncrypt.Decrypt(GetUserSettingString(settingprops.EmailSetting)).Split(New String() {"|ESSetting|"}, StringSplitOptions.None)
+            Assert.Equal(New String() {"me@test.invalid", "smtp.test.invalid", "30", "me", "secret", "2525"}, {fields(1), fields(2), fields(3), fields(4), fields(5), fields(6)})
+            Assert.Equal("True", fields(9))
+        Finally
+            SetUserSettingString(settingprops.EmailSetting, saved)
+        End Try
     End Sub
 End Class

@@ -12,21 +12,22 @@ Public Class RemoteAppTests
     ' engine's error and the session stays local.
     <Fact>
     Public Sub StartingASessionShowsTheRemotingErrorInTheConsole()
-        _app.Ui(Sub()
-                    Dim uc = _app.App.UserControlRemote
-                    uc.AddRemote(New ClassRemoteEntry With {.SetupName = "NoWinRM", .Computers = "nohost", .Username = "<CurrentUser>"})
-                    RemoteTests.Click(uc, "ToolStripButtonInteractive_Click")
-                    uc.RemoveRemote("NoWinRM")
-                End Sub)
-        Dim sent As String = "Enter-PSSession -ComputerName nohost  -Authentication Default"
-        Dim shown As String = ""
-        Dim until As Date = Date.Now.AddSeconds(30)
-        While Date.Now < until AndAlso Not shown.Contains(vbLf & "Enter-PSSession:")
-            Threading.Thread.Sleep(200)
-            Dim text As String = _app.ConsoleText
-            If text.Contains(sent) Then shown = text.Substring(text.LastIndexOf(sent))
-        End While
-        Assert.Contains(vbLf & "Enter-PSSession:", shown)
+        _app.WaitForPrompt()
+        Dim uc = _app.App.UserControlRemote
+        _app.Ui(Sub() uc.AddRemote(New ClassRemoteEntry With {.SetupName = "NoWinRM", .Computers = "nohost", .Username = "<CurrentUser>"}))
+        Dim prompts As Integer = _app.Prompts
+        Try
+            _app.Click(uc.ToolStripButtonInteractive)
+            _app.WaitForPrompt()
+        Finally
+            _app.Ui(Sub() uc.RemoveRemote("NoWinRM"))
+        End Try
+        ' The console wraps long lines: they are compared without line breaks and spaces.
+        Dim sent As String = "Enter-PSSession -ComputerName nohost  -Authentication Default".Replace(" ", "")
+        Dim shown As String = _app.ConsoleText.Replace(vbCrLf, "").Replace(" ", "")
+        Assert.Contains(sent & "Enter-PSSession:", shown.Substring(shown.LastIndexOf(sent)))
         Assert.False(_app.Ui(Function() _app.App.PlusHost1.PSPlusHost.IsRunspacePushed))
+        ' The line is sent once: one prompt follows it.
+        Assert.Equal(prompts + 1, _app.Prompts)
     End Sub
 End Class

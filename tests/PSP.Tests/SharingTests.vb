@@ -1,16 +1,19 @@
 Imports System.Net
 Imports System.Net.Sockets
 
+<Collection("App")>
 Public Class SharingTests
     Implements IDisposable
 
+    Private ReadOnly fx As AppFixture
     Private ReadOnly server As Process
     Private ReadOnly baseUrl As String
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
 
     ' The community stand-in (stubs/CommunityServer) runs beside the tests on a free local port; the
     ' client classes find it through PSP_COMMUNITY_URL.
-    Public Sub New()
+    Public Sub New(ByVal fixture As AppFixture)
+        fx = fixture
         Directory.CreateDirectory(folder)
         Dim port As Integer = FreePort()
         baseUrl = "http://127.0.0.1:" & port & "/"
@@ -99,47 +102,86 @@ Public Class SharingTests
         answering.Clear()
     End Sub
 
-    ' Job: submit a script to the online community (WizardUpload posts it to the gallery service).
+    ''' <summary>
+    ''' Opens the script in the main window and clicks Submit Script with the stored account
+    ''' user/key; the wizard that opens is given to wizard, what it opens to the further steps.
+    ''' Returns the captions of the windows seen. The account settings and the window are as
+    ''' before afterwards.
+    ''' </summary>
+    Private Function Submit(ByVal script As String, ByVal user As String, ByVal key As String, ByVal ParamArray steps() As Action(Of Form)) As List(Of String)
+        Dim app = fx.App
+        Dim old = fx.Ui(Function() {UserSettingValues.GetUserSettingString(UserSettingValues.settingprops.UploadUserName), UserSettingValues.GetUserSettingString(UserSettingValues.settingprops.UploadKey)})
+        Try
+            Return fx.Ui(Function()
+                             UserSettingValues.SetUserSettingString(UserSettingValues.settingprops.UploadUserName, user)
+                             UserSettingValues.SetUserSettingString(UserSettingValues.settingprops.UploadKey, key)
+                             app.OpenFile(script)
+                             Return RemoteTests.Answer(Sub() fx.Click(app.ButtonItemSubmitScript), steps)
+                         End Function)
+        Finally
+            fx.Ui(Sub()
+                      UserSettingValues.SetUserSettingString(UserSettingValues.settingprops.UploadUserName, old(0))
+                      UserSettingValues.SetUserSettingString(UserSettingValues.settingprops.UploadKey, old(1))
+                      app.BarMainApp.CloseDockTab(app.BarMainApp.SelectedDockContainerItem)
+                  End Sub)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Adds a feed on the main window's start page (its Add button and dialog) and clicks it;
+    ''' returns the items its news tab lists. The feed and its tab are removed again.
+    ''' </summary>
+    Private Function ReadFeed(ByVal url As String) As List(Of UserControlFeatureItem)
+        Dim page = fx.App.UserControlStartPage1
+        Return fx.Ui(Function()
+                         RemoteTests.Answer(Sub() fx.Click(page.ButtonItemAdd), Sub(f)
+                                                                                  Dim dlg = CType(f, FormNews)
+                                                                                  dlg.TextBoxTitle.Text = "Community"
+                                                                                  dlg.TextBoxLinks.Text = url
+                                                                                  dlg.OK_Button.PerformClick()
+                                                                              End Sub)
+                         Dim item = page.ItemPanelNews.Items.OfType(Of DevComponents.DotNetBar.CheckBoxItem).Single(Function(i) CStr(i.Tag) = url)
+                         fx.Click(item)
+                         Dim tab = page.TabControlStart.Tabs.Cast(Of DevComponents.DotNetBar.TabItem).Single(Function(t) CStr(t.Tag) = url)
+                         Dim items = CType(tab.AttachedControl.Controls(0), UserControlNews).PanelExNews.Controls.OfType(Of UserControlFeatureItem).ToList()
+                         page.TabControlStart.Tabs.Remove(tab)
+                         page.ItemPanelNews.Items.Remove(item)
+                         Return items
+                     End Function)
+    End Function
+
+    ' Job: submit a script to the online community: Submit Script sends the open script to the
+    ' gallery service (the stand-in reports each post it takes).
     <Fact>
     Public Sub SubmittedScriptIsPostedToTheCommunityGallery()
         Dim script As String = Path.Combine(folder, "Get-Uptime.ps1")
         File.WriteAllText(script, "(Get-Date) - (Get-CimInstance Win32_OperatingSystem).LastBootUpTime")
-        Using wizard As New CommunityScripts.WizardUpload
-            wizard.filepath = script
-            wizard.UploadUserName = "alice"
-            wizard.UploadKey = "letmein"
-            wizard.Show()
-            Dim dialogs = Answer(Nothing, DialogResult.OK)
-            wizard.Upload_Button.PerformClick()
-            Assert.Equal(1, dialogs.Count)
-            Assert.Equal(DialogResult.OK, wizard.DialogResult)
-        End Using
-        Using web As New WebClient
-            Dim feed As String = web.DownloadString(baseUrl & "rss?q=Get-Uptime")
-            Assert.Contains("<author>alice</author>", feed)
-            Assert.Contains("LastBootUpTime", web.DownloadString(baseUrl & "scripts/2"))
-        End Using
+        Dim seen = Submit(script, "alice", "letmein", Sub(f)
+                                                          Dim wizard = CType(f, CommunityScripts.WizardUpload)
+                                                          wizard.TextBoxTitle.Text = "Get-Uptime"
+                                                          wizard.Upload_Button.PerformClick()
+                                                      End Sub, Sub(f) f.Close())
+        Assert.Equal(2, seen.Count)
+        Dim posted = server.StandardOutput.ReadLineAsync()
+        Assert.True(posted.Wait(10000))
+        Assert.Equal("uploaded 1: Get-Uptime by alice", posted.Result)
     End Sub
 
-    ' Job: read the community news feed: one item per post, the newest on top.
+    ' Job: read the community news feed on the start page: one item per post, the newest on top.
     <Fact>
     Public Sub NewsFeedShowsThePostsNewestFirst()
         Using web As New WebClient
-            web.UploadValues(baseUrl & "upload", New Specialized.NameValueCollection From {{"username", "bob"}, {"key", "letmein"}, {"title", "Get-Newest"}, {"script", "1"}})
+            For Each title In {"Get-DiskSpace", "Get-Newest"}
+                web.UploadValues(baseUrl & "upload", New Specialized.NameValueCollection From {{"username", "bob"}, {"key", "letmein"}, {"title", title}, {"description", "About " & title}, {"script", "1"}})
+            Next
         End Using
-        Using f As New Form With {.Height = 600}, news As New UserControlNews With {.Dock = DockStyle.Fill}
-            f.Controls.Add(news)
-            f.Show()
-            news.Links = baseUrl & "rss"
-            news.RefreshNews()
-            Dim items = news.PanelExNews.Controls.OfType(Of UserControlFeatureItem).ToList()
-            Assert.Equal(2, items.Count)
-            Dim newest = items.Single(Function(i) i.Title.StartsWith("<b>Get-Newest</b>"))
-            Dim older = items.Single(Function(i) i.Title.StartsWith("<b>Get-DiskSpace</b>"))
-            Assert.True(newest.Top < older.Top)
-            Assert.Equal("Lists the free space of every fixed drive.", older.Description)
-            Assert.Equal(baseUrl & "posts/1", older.Links)
-        End Using
+        Dim items = ReadFeed(baseUrl & "rss")
+        Assert.Equal(2, items.Count)
+        Dim newest = items.Single(Function(i) i.Title.StartsWith("<b>Get-Newest</b>"))
+        Dim older = items.Single(Function(i) i.Title.StartsWith("<b>Get-DiskSpace</b>"))
+        Assert.True(newest.Top < older.Top)
+        Assert.Equal("About Get-DiskSpace", older.Description)
+        Assert.Equal(baseUrl & "posts/1", older.Links)
     End Sub
 
     ' A rejected upload key keeps the wizard open with a message; an unreachable feed shows one
@@ -148,23 +190,18 @@ Public Class SharingTests
     Public Sub FailedUploadAndUnreachableFeedAreReported()
         Dim script As String = Path.Combine(folder, "a.ps1")
         File.WriteAllText(script, "1")
-        Using wizard As New CommunityScripts.WizardUpload
-            wizard.filepath = script
-            wizard.UploadUserName = "alice"
-            wizard.UploadKey = "wrong"
-            wizard.Show()
-            wizard.Upload_Button.PerformClick()
-            Assert.Equal("The user name or upload key was not accepted.", wizard.LabelStatus.Text)
-            Assert.True(wizard.Visible)
-        End Using
-        Using f As New Form, news As New UserControlNews
-            f.Controls.Add(news)
-            f.Show()
-            news.Links = "http://127.0.0.1:" & FreePort() & "/rss"
-            news.RefreshNews()
-            Dim items = news.PanelExNews.Controls.OfType(Of UserControlFeatureItem).ToList()
-            Assert.Equal(1, items.Count)
-            Assert.Contains("Not able to retrieve the RSS feed", items(0).Title)
-        End Using
+        Dim status As String = "", open As Boolean = False
+        Submit(script, "alice", "wrong", Sub(f)
+                                             Dim wizard = CType(f, CommunityScripts.WizardUpload)
+                                             wizard.Upload_Button.PerformClick()
+                                             status = wizard.LabelStatus.Text
+                                             open = wizard.Visible
+                                             wizard.Close()
+                                         End Sub)
+        Assert.Equal("The user name or upload key was not accepted.", status)
+        Assert.True(open)
+        Dim items = ReadFeed("http://127.0.0.1:" & FreePort() & "/rss")
+        Assert.Equal(1, items.Count)
+        Assert.Contains("Not able to retrieve the RSS feed", items(0).Title)
     End Sub
 End Class

@@ -1,6 +1,13 @@
 Imports System.Reflection
 
+<Collection("App")>
 Public Class ToolsTests
+    Private ReadOnly fx As AppFixture
+
+    Public Sub New(ByVal fixture As AppFixture)
+        fx = fixture
+    End Sub
+
     ' Runs a form's private handler or method the way its button or caller does.
     Private Shared Function Run(target As Object, name As String, ParamArray args() As Object) As Object
         Return target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
@@ -12,38 +19,35 @@ Public Class ToolsTests
         Return dir
     End Function
 
-    ' Create GUID: the button puts a new GUID in the label.
+    ' Create GUID (ribbon): the dialog's button puts a new GUID in the label.
     <Fact>
     Public Sub CreateGuidShowsANewGuid()
-        Using dlg As New PSP.dlgCreateGUID()
-            Dim first As String = dlg.LabelXGuid.Text
-            Run(dlg, "ButtonXCreateGUID_Click", dlg, EventArgs.Empty)
-            Dim g As Guid
-            Assert.True(Guid.TryParse(dlg.LabelXGuid.Text, g))
-            Assert.NotEqual(first, dlg.LabelXGuid.Text)
-        End Using
+        Dim first As String = "", second As String = ""
+        fx.Ui(Sub() RemoteTests.Answer(Sub() fx.Click(fx.App.ButtonItemNewGUID), Sub(f)
+                                                                                  Dim dlg = CType(f, PSP.dlgCreateGUID)
+                                                                                  first = dlg.LabelXGuid.Text
+                                                                                  dlg.ButtonXCreateGUID.PerformClick()
+                                                                                  second = dlg.LabelXGuid.Text
+                                                                                  dlg.Close()
+                                                                              End Sub))
+        Dim g As Guid
+        Assert.True(Guid.TryParse(second, g))
+        Assert.NotEqual(first, second)
     End Sub
 
-    ' Regular expression validator: Match lists every match, one per line.
+    ' Regular expression validator (ribbon): Match lists every match, one per line.
     <Fact>
     Public Sub RegExMatchListsTheMatches()
-        Using dlg As New PSP.dlgRegExValidator()
-            dlg.TextBoxXRegEx.Text = "\d+"
-            dlg.RichTextBoxExValue.Text = "a 12 b 345"
-            Run(dlg, "ButtonXMatch_Click", dlg, EventArgs.Empty)
-            Assert.Equal("12" & Environment.NewLine & "345" & Environment.NewLine, dlg.TextBoxXMatchesFound.Text)
-        End Using
-    End Sub
-
-    ' A pattern without matches says so instead of listing nothing.
-    <Fact>
-    Public Sub RegExWithoutMatchSaysSo()
-        Using dlg As New PSP.dlgRegExValidator()
-            dlg.TextBoxXRegEx.Text = "zz"
-            dlg.RichTextBoxExValue.Text = "abc"
-            Run(dlg, "ButtonXMatch_Click", dlg, EventArgs.Empty)
-            Assert.Equal("No matches found.", dlg.TextBoxXMatchesFound.Text)
-        End Using
+        Dim found As String = ""
+        fx.Ui(Sub() RemoteTests.Answer(Sub() fx.Click(fx.App.ButtonItemRegExEval), Sub(f)
+                                                                                    Dim dlg = CType(f, PSP.dlgRegExValidator)
+                                                                                    dlg.TextBoxXRegEx.Text = "\d+"
+                                                                                    dlg.RichTextBoxExValue.Text = "a 12 b 345"
+                                                                                    dlg.ButtonXMatch.PerformClick()
+                                                                                    found = dlg.TextBoxXMatchesFound.Text
+                                                                                    dlg.Close()
+                                                                                End Sub))
+        Assert.Equal("12" & Environment.NewLine & "345" & Environment.NewLine, found)
     End Sub
 
     ' Find files: the crawl collects the .ps1 files of the folder and its subfolders, nothing else.

@@ -1378,40 +1378,7 @@ Namespace Components.CodeExpansion
             _busy = False
             Return __WMIClasses(ns.ToLower)
         End Function
-        ''' <summary>
-        ''' Adds one row per class of ns to a table shaped like Classes (name, namespace in lower
-        ''' case, description HTML). System ("__"), "ms_" and association classes are left out, as
-        ''' in GetWMIClassesAsString. A failed query is logged and keeps the rows added so far.
-        ''' </summary>
         Private Shared Sub GetWMIClasses(ByVal ns As String, ByRef _ds As DataTable)
-            Dim opt As New System.Management.EnumerationOptions
-            opt.EnumerateDeep = True
-            opt.UseAmendedQualifiers = True
-            Dim Searcher As New System.Management.ManagementObjectSearcher(New ManagementScope(ns), New System.Management.WqlObjectQuery("select * from meta_class"), opt)
-            Try
-                For Each mcl As System.Management.ManagementClass In Searcher.Get
-                    Dim name As String = mcl.ClassPath.ClassName
-                    If name.StartsWith("__") OrElse name.StartsWith("ms_") Then Continue For
-                    Dim isAssoziation As Boolean = False
-                    Dim _desc As String = ""
-                    For Each qd As System.Management.QualifierData In mcl.Qualifiers
-                        Select Case qd.Name.ToLower
-                            Case "association"
-                                isAssoziation = True
-                            Case "description"
-                                _desc = "<span style=""color: green;"">" & HttpUtility.HtmlEncode(qd.Value) & "</span>"
-                        End Select
-                    Next
-                    If isAssoziation Then Continue For
-                    Dim dr As DataRow = _ds.NewRow
-                    dr("Name") = name
-                    dr("Namespace") = ns.ToLower
-                    dr("Description") = _desc
-                    _ds.Rows.Add(dr)
-                Next
-            Catch ex As Exception
-                CLog.WriteLog("Error :" + ex.Message + vbCrLf + ex.Source + vbCrLf + ex.StackTrace)
-            End Try
         End Sub
         ''' <summary>
         ''' Returns the namespace list. It is built from WMI only when the Namespaces table is

@@ -423,12 +423,14 @@ Namespace ST.Components
         End Sub
 
         ''' <summary>
-        ''' Types text into the queue: Cr or Lf is Enter, Back Backspace, Tab Tab, Chr(27) Escape.
+        ''' Types text into the queue: Cr, Lf or CrLf is one Enter, Back Backspace, Tab Tab, Chr(27) Escape.
         ''' </summary>
         Friend Sub TypeText(ByVal text As String)
-            For Each ch As Char In text
+            For i As Integer = 0 To text.Length - 1
+                Dim ch As Char = text(i)
                 Select Case ch
-                    Case ControlChars.Cr, ControlChars.Lf : EnqueueKey(Keys.Enter, ControlChars.Cr)
+                    Case ControlChars.Lf : If i = 0 OrElse text(i - 1) <> ControlChars.Cr Then EnqueueKey(Keys.Enter, ControlChars.Cr)
+                    Case ControlChars.Cr : EnqueueKey(Keys.Enter, ControlChars.Cr)
                     Case ControlChars.Back : EnqueueKey(Keys.Back, ControlChars.Back)
                     Case ControlChars.Tab : EnqueueKey(Keys.Tab, ControlChars.Tab)
                     Case ChrW(27) : EnqueueKey(Keys.Escape, ChrW(27))

@@ -216,7 +216,7 @@ Namespace PspPwshBridge
             For Each p As XElement In node.Elements("pn")
                 Dim name As String = p.Value.Replace("'", "''")
                 pso.Properties.Add(New PSScriptProperty(p.Value,
-                    ScriptBlock.Create(String.Format("[PspPwshBridge.Bridge]::ProxyGet({0},'{1}')", h, name)),
+                    If(p.Attribute("writeonly") IsNot Nothing, Nothing, ScriptBlock.Create(String.Format("[PspPwshBridge.Bridge]::ProxyGet({0},'{1}')", h, name))),
                     ScriptBlock.Create(String.Format("param($value) [PspPwshBridge.Bridge]::ProxySet({0},'{1}',$value)", h, name))))
             Next
             For Each p As XElement In node.Elements("mn")
