@@ -87,7 +87,7 @@ Public Class DocumentsTests
     End Function
 
     ' Answers a file dialog: types the name and presses its Open or Save button.
-    Private Shared Function FileName(ByVal name As String, Optional ByVal suggested As List(Of String) = Nothing) As Action(Of Form)
+    Friend Shared Function FileName(ByVal name As String, Optional ByVal suggested As List(Of String) = Nothing) As Action(Of Form)
         Return Sub(f)
                    Dim all As New List(Of Control)
                    Dim walk As Action(Of Control) = Nothing

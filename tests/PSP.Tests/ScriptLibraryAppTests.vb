@@ -6,13 +6,21 @@ Public Class ScriptLibraryAppTests
     Private ReadOnly _app As AppFixture
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
 
+    Private ReadOnly _docs As List(Of DevComponents.DotNetBar.DockContainerItem)
+
     Public Sub New(ByVal app As AppFixture)
         _app = app
         Directory.CreateDirectory(folder)
+        _docs = _app.Ui(Function() _app.App.BarMainApp.Items.OfType(Of DevComponents.DotNetBar.DockContainerItem).ToList())
     End Sub
 
+    ' The documents the tests opened are closed.
     Public Sub Dispose() Implements IDisposable.Dispose
-        _app.Ui(Sub() SharingTests.StopAnswering())
+        _app.Ui(Sub()
+                    For Each d In _app.App.BarMainApp.Items.OfType(Of DevComponents.DotNetBar.DockContainerItem).Where(Function(i) i.Control IsNot Nothing AndAlso i.Control.Controls.Count > 0 AndAlso TypeOf i.Control.Controls(0) Is PSP.UserControlEditorBase AndAlso Not CType(i.Control.Controls(0), PSP.UserControlEditorBase).SyntaxEditorMain.Document.Modified).Except(_docs).ToList()
+                        _app.App.BarMainApp.CloseDockTab(d)
+                    Next
+                End Sub)
     End Sub
 
     Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
@@ -44,7 +52,7 @@ Public Class ScriptLibraryAppTests
         Dim tvs = OpenSet("'qc' + (6 * 7)", "1")
         _app.Ui(Sub()
                     tvs.TreeView1.SelectedNode = tvs.TreeView1.Nodes(0)
-                    ScriptLibraryTests.CallPrivate(tvs, "ToolStripButtonLocal_Click", Nothing, EventArgs.Empty)
+                    _app.Click(tvs.ToolStripButtonLocal)
                 End Sub)
         WaitFor(Function() _app.ConsoleText.Contains("qc42"))
         Assert.Contains("qc42", _app.ConsoleText)
@@ -56,8 +64,8 @@ Public Class ScriptLibraryAppTests
         Dim tvs = OpenSet("1", "Get-Date; Get-Location")
         Dim text As String = _app.Ui(Function()
                                          tvs.TreeView1.SelectedNode = tvs.TreeView1.Nodes(1)
-                                         ScriptLibraryTests.CallPrivate(tvs, "CopyToEditorToolStripMenuItem_Click", Nothing, EventArgs.Empty)
-                                         Return _app.App._ActiveEditor.SyntaxEditorMain.Document.Text
+                                         tvs.CopyToEditorToolStripMenuItem.PerformClick()
+                                         Return Unmodified(_app.App._ActiveEditor)
                                      End Function)
         Assert.Equal("Get-Date; Get-Location", text)
     End Sub
@@ -70,11 +78,13 @@ Public Class ScriptLibraryAppTests
         File.WriteAllText(Path.Combine(mine, "hello.snippet"), "<?xml version=""1.0"" encoding=""utf-8""?><CodeSnippets xmlns=""http://schemas.microsoft.com/VisualStudio/2005/CodeSnippet""><CodeSnippet Format=""1.0.0""><Header><Title>Hello</Title></Header><Snippet><Code Language=""PowerShell""><![CDATA[Write-Output 'hello snippet']]></Code></Snippet></CodeSnippet></CodeSnippets>")
         Dim text As String = _app.Ui(Function()
                                          Dim fv = _app.App.UserControlSnippets.FolderView1
-                                         _app.App.UserControlSnippets.LoadSnippet()
+                                         _app.Click(_app.App.ButtonItemNew)
+                                         _app.Click(_app.App.UserControlSnippets.ToolStripButtonRefresh)
                                          Dim node = fv.TreeView1.Nodes(0).Nodes("EditorSnippets").Nodes("AppTests").Nodes("Hello")
-                                         ScriptLibraryTests.CallPrivate(fv, "TreeView1_NodeMouseDoubleClick", fv.TreeView1, New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 2, 0, 0))
+                                         GetType(TreeView).GetMethod("OnNodeMouseDoubleClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(fv.TreeView1, {New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 2, 0, 0)})
                                          Return Unmodified(_app.App._ActiveEditor)
                                      End Function)
+        Directory.Delete(mine, True)
         Assert.Contains("Write-Output 'hello snippet'", text)
     End Sub
 
@@ -88,8 +98,10 @@ Public Class ScriptLibraryAppTests
         Try
             _app.Ui(Sub()
                         _app.App.LoadTextInEditor("Get-Service -Name 'mailme'")
-                        SharingTests.Answer(Sub(f) CType(f, PSP.FormInputBox).TextBoxInput.Text = "you@example.org", DialogResult.OK)
-                        ScriptLibraryTests.CallPrivate(_app.App, "ButtonItemEmailScript_Click", Nothing, EventArgs.Empty)
+                        RemoteTests.Answer(Sub() _app.Click(_app.App.ButtonItemEmailScript), Sub(f)
+                                                                                                  CType(f, PSP.FormInputBox).TextBoxInput.Text = "you@example.org"
+                                                                                                  f.DialogResult = DialogResult.OK
+                                                                                              End Sub)
                         Unmodified(_app.App._ActiveEditor)
                     End Sub)
             Assert.True(received.Wait(10000))

@@ -1,45 +1,61 @@
+Imports System.Xml.Linq
 Imports PSP.PermissionCheck
 
+' The script library of the main window: each test opens its own solution set as a pane and works
+' it through the pane's context menu, tool bar and the console, as the user does; what is saved is
+' read back from the set's file. The panes opened are closed again.
+<Collection("App")>
 Public Class ScriptLibraryTests
     Implements IDisposable
 
+    Private ReadOnly fx As AppFixture
+    Private ReadOnly library As PSP.QuickClickLibrary
     Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
-    Private ReadOnly host As New Form With {.Width = 400, .Height = 600}
     Private ReadOnly current As PSP.TreeViewSelector = PSP.GlobalVars._CurrentSolutionSet
     Private ReadOnly mailer As PSP.NotificationProvider = PSP.GlobalVars.SMTPProvider
     Private ReadOnly paneList As String = Path.Combine(CStr(PSP.cGetFolder.GetAppFolder(PermissionChecker.FolderType.Settings)), "quickclicklibrary.bin")
     Private ReadOnly savedPaneList As Byte() = If(File.Exists(paneList), File.ReadAllBytes(paneList), Nothing)
+    Private ReadOnly panes As List(Of Object)
+    Private ReadOnly paneControls As List(Of Control)
 
-    ' As at the program's start: the editor data set is loaded, and the shipped schema and solution
-    ' sets are found in Internal\SolutionSets beside the program (here: beside the tests).
-    Public Sub New()
+    Public Sub New(ByVal fixture As AppFixture)
+        fx = fixture
+        library = fx.App.QuickClickLibrary
         Directory.CreateDirectory(folder)
-        PSP.Components.CodeExpansion.Database.LoadEditorDatabase(Path.Combine(folder, "editor.bin"))
-        PermissionChecker.permissionCheck(PermissionChecker.FolderType.TreeSchema) = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Internal", "SolutionSets")
+        panes = fx.Ui(Function() library.NavigationPane1.Items.Cast(Of Object).ToList())
+        paneControls = fx.Ui(Function() library.NavigationPane1.Controls.Cast(Of Control).ToList())
         PSP.GlobalVars.SMTPProvider = New PSP.NotificationProvider With {.SenderEmailAddress = "me@example.org", .Timeout = 10}
-        host.Show()
     End Sub
 
     ' The library's panes, its saved pane list and the mail settings are the program's own again
     ' afterwards.
     Public Sub Dispose() Implements IDisposable.Dispose
-        SharingTests.StopAnswering()
+        fx.Ui(Sub()
+                  For Each c In library.NavigationPane1.Controls.Cast(Of Control).Except(paneControls).ToList()
+                      library.NavigationPane1.Controls.Remove(c)
+                      c.Dispose()
+                  Next
+                  For Each item In library.NavigationPane1.Items.Cast(Of Object).Except(panes).ToList()
+                      library.NavigationPane1.Items.Remove(item)
+                  Next
+                  library.NavigationPane1.RecalcLayout()
+              End Sub)
         If savedPaneList Is Nothing Then File.Delete(paneList) Else File.WriteAllBytes(paneList, savedPaneList)
         PSP.GlobalVars._CurrentSolutionSet = current
         PSP.GlobalVars.SMTPProvider = mailer
-        host.Dispose()
     End Sub
 
-    ''' <summary>Opens the set file (default: a copy of the shipped "Getting Started") in a new library.</summary>
-    Private Function OpenSet(ByRef library As PSP.QuickClickLibrary, Optional ByVal setfile As String = Nothing) As PSP.TreeViewSelector
+    ''' <summary>Opens the set file (default: a copy of the shipped "Getting Started") as a pane of the main window's library.</summary>
+    Private Function OpenSet(Optional ByVal setfile As String = Nothing) As PSP.TreeViewSelector
         If setfile Is Nothing Then
             setfile = Path.Combine(folder, "GS.xml")
             If Not File.Exists(setfile) Then File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Internal", "SolutionSets", "Getting Started.xml"), setfile)
         End If
-        library = New PSP.QuickClickLibrary With {.Dock = DockStyle.Fill, .firstInstance = True}
-        host.Controls.Add(library)
-        library.LoadNewPane(setfile, "GS", "GS")
-        Return library.NavSelectedPanel()
+        Dim name As String = Path.GetFileNameWithoutExtension(setfile)
+        Return fx.Ui(Function()
+                         library.LoadNewPane(setfile, name, name)
+                         Return library.NavSelectedPanel()
+                     End Function)
     End Function
 
     ''' <summary>Writes a solution set file holding the given entries.</summary>
@@ -53,114 +69,139 @@ Public Class ScriptLibraryTests
         Return "<" & kind & " Name=""" & name & """ GUID=""" & Guid.NewGuid().ToString() & """ " & attributes & "><Content><![CDATA[" & content & "]]></Content></" & kind & ">"
     End Function
 
-    Private Shared Function Node(ByVal tvs As PSP.TreeViewSelector, ByVal fullPath As String) As TreeNode
-        Dim found As TreeNode = Nothing
-        Dim walk As Action(Of TreeNodeCollection) = Sub(nodes)
-                                                        For Each n As TreeNode In nodes
-                                                            If n.FullPath = fullPath Then found = n
-                                                            walk(n.Nodes)
-                                                        Next
-                                                    End Sub
-        walk(tvs.TreeView1.Nodes)
-        Return found
+    ''' <summary>The entry the set file holds at the path of names (folder\...\entry), or Nothing.</summary>
+    Private Shared Function Saved(ByVal setfile As String, ByVal fullPath As String) As XElement
+        Dim el As XElement = XDocument.Load(setfile).Root
+        For Each name In fullPath.Split("\"c)
+            If el Is Nothing Then Return Nothing
+            el = el.Elements().FirstOrDefault(Function(x) CStr(x.Attribute("Name")) = name)
+        Next
+        Return el
     End Function
 
-    Friend Shared Function CallPrivate(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
-        Return target.GetType().GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, args)
+    Private Function Node(ByVal tvs As PSP.TreeViewSelector, ByVal fullPath As String) As TreeNode
+        Return fx.Ui(Function()
+                         Dim found As TreeNode = Nothing
+                         Dim walk As Action(Of TreeNodeCollection) = Sub(nodes)
+                                                                         For Each n As TreeNode In nodes
+                                                                             If n.FullPath = fullPath Then found = n
+                                                                             walk(n.Nodes)
+                                                                         Next
+                                                                     End Sub
+                         walk(tvs.TreeView1.Nodes)
+                         Return found
+                     End Function)
+    End Function
+
+    ''' <summary>Selects the node and chooses the context menu item, answering the windows it opens in order.</summary>
+    Private Function Choose(ByVal tvs As PSP.TreeViewSelector, ByVal fullPath As String, ByVal item As ToolStripMenuItem, ByVal ParamArray answers() As Action(Of Form)) As List(Of String)
+        Dim n = Node(tvs, fullPath)
+        Return fx.Ui(Function()
+                         tvs.TreeView1.SelectedNode = n
+                         Return RemoteTests.Answer(Sub() item.PerformClick(), answers)
+                     End Function)
+    End Function
+
+    ''' <summary>Types the text into the label edit box the tree shows and presses Enter.</summary>
+    Private Sub EditLabel(ByVal tvs As PSP.TreeViewSelector, ByVal text As String)
+        fx.Ui(Sub()
+                  Dim box = tvs.TreeView1.Controls.OfType(Of TextBox).Single()
+                  box.Text = text
+                  tvs.TreeView1.SelectedNode.EndEdit(False)
+              End Sub)
+    End Sub
+
+    Private Shared Function Reply(ByVal r As DialogResult) As Action(Of Form)
+        Return Sub(f) f.DialogResult = r
     End Function
 
     ' Job: add entries (folder, script file) to a solution set; each addition is saved to the set's
-    ' file, so the set opened again holds them.
+    ' file.
     <Fact>
     Public Sub AddedFolderAndScriptAreSavedInTheSolutionSet()
-        Dim library As PSP.QuickClickLibrary = Nothing
-        Dim tvs = OpenSet(library)
+        Dim tvs = OpenSet()
         Dim script As String = Path.Combine(folder, "Backup Logs.ps1")
         File.WriteAllText(script, "Get-ChildItem *.log")
-        tvs.TreeView1.SelectedNode = Node(tvs, "Getting Started")
-        tvs.AddFolder("Tools")
-        tvs.AddScript(script)
-
-        Dim again = OpenSet(library)
-        Dim entry = CType(Node(again, "Getting Started\Tools\Backup Logs").Tag, PSP.TreeEntry)
-        Assert.Equal(PSP.TreeEntry.EntryType.Script, entry.Type)
-        Assert.Equal(script, entry.Content)
+        Choose(tvs, "Getting Started", tvs.ContainerToolStripMenuItem)
+        EditLabel(tvs, "Tools")
+        Choose(tvs, "Getting Started\Tools", tvs.ScriptFromFileToolStripMenuItem, DocumentsTests.FileName(script))
+        Dim entry = Saved(Path.Combine(folder, "GS.xml"), "Getting Started\Tools\Backup Logs")
+        Assert.Equal("Script", entry.Name.LocalName)
+        Assert.Equal(script, entry.Element("Content").Value)
     End Sub
 
     ' Job: load the library at start. The first start copies the shipped sets into the library
     ' folder and opens them; later starts open the panes listed when the library was last saved.
     <Fact>
     Public Sub StartOpensShippedSetsFirstAndThenTheSavedPaneList()
-        File.Delete(paneList)
-        Dim first As New PSP.QuickClickLibrary With {.firstInstance = True}
-        host.Controls.Add(first)
-        first.LoadPreviousPanes()
-        Dim libdir As String = CStr(PSP.cGetFolder.GetAppFolder(PermissionChecker.FolderType.TreeDefinition))
-        Assert.True(File.Exists(Path.Combine(libdir, "Getting Started.xml")))
-        first.LoadNewPane(WriteSet("Admin.xml", Entry("One-Liner", "Disks", "Get-PSDrive")), "Admin", "Admin")
+        fx.Ui(Sub()
+                  Using host As New Form With {.Width = 400, .Height = 600}
+                      host.Show()
+                      File.Delete(paneList)
+                      Dim first As New PSP.QuickClickLibrary With {.firstInstance = True}
+                      host.Controls.Add(first)
+                      first.LoadPreviousPanes()
+                      Dim libdir As String = CStr(PSP.cGetFolder.GetAppFolder(PermissionChecker.FolderType.TreeDefinition))
+                      Assert.True(File.Exists(Path.Combine(libdir, "Getting Started.xml")))
+                      first.LoadNewPane(WriteSet("Admin.xml", Entry("One-Liner", "Disks", "Get-PSDrive")), "Admin", "Admin")
 
-        Dim second As New PSP.QuickClickLibrary With {.firstInstance = True}
-        host.Controls.Add(second)
-        second.LoadPreviousPanes()
-        Dim titles = second.NavigationPane1.Items.Cast(Of DevComponents.DotNetBar.BaseItem).Select(Function(b) b.Text).ToArray()
-        Assert.Equal(New String() {"Getting Started", "Admin"}, titles)
+                      Dim second As New PSP.QuickClickLibrary With {.firstInstance = True}
+                      host.Controls.Add(second)
+                      second.LoadPreviousPanes()
+                      Dim titles = second.NavigationPane1.Items.Cast(Of DevComponents.DotNetBar.BaseItem).Select(Function(b) b.Text).ToArray()
+                      Assert.Equal(New String() {"Getting Started", "Admin"}, titles)
+                  End Using
+              End Sub)
     End Sub
 
     ' Job: merge another solution set: its folders join the same-named folders, and the result is
     ' saved to the current set's file.
     <Fact>
     Public Sub MergedSetJoinsSameNamedFoldersAndIsSaved()
-        Dim library As PSP.QuickClickLibrary = Nothing
-        Dim tvs = OpenSet(library)
+        Dim tvs = OpenSet()
         Dim other As String = WriteSet("Other.xml", "<Folder Name=""Getting Started"">" & Entry("One-Liner", "Uptime", "Get-Uptime") & "</Folder><Folder Name=""Extra"">" & Entry("One-Liner", "Date", "Get-Date") & "</Folder>")
-        tvs.Merge(other)
-        Dim again = OpenSet(library)
-        Assert.NotNull(Node(again, "Getting Started\Uptime"))
-        Assert.NotNull(Node(again, "Getting Started\Processes"))
-        Assert.NotNull(Node(again, "Extra\Date"))
-        Assert.Equal(1, again.TreeView1.Nodes.Cast(Of TreeNode).Count(Function(n) n.Text = "Getting Started"))
+        Choose(tvs, "Getting Started", tvs.MergeToolStripMenuItem, DocumentsTests.FileName(other))
+        Dim setfile As String = Path.Combine(folder, "GS.xml")
+        Assert.NotNull(Saved(setfile, "Getting Started\Uptime"))
+        Assert.NotNull(Saved(setfile, "Getting Started\Processes"))
+        Assert.NotNull(Saved(setfile, "Extra\Date"))
+        Assert.Equal(1, XDocument.Load(setfile).Root.Elements().Count(Function(x) CStr(x.Attribute("Name")) = "Getting Started"))
     End Sub
 
-    ' Job: export (embed all scripts): linked script files are written into the set as embedded
-    ' scripts, so the single file can be shared.
+    ' Job: export (embed all scripts) from a script: linked script files are written into the set as
+    ' embedded scripts, so the single file can be shared.
     <Fact>
     Public Sub ExportEmbedsLinkedScriptsInTheSetFile()
         Dim script As String = Path.Combine(folder, "Report.ps1")
         File.WriteAllText(script, "Get-Service | Export-Csv services.csv")
-        Dim library As PSP.QuickClickLibrary = Nothing
         Dim setfile As String = WriteSet("Linked.xml", Entry("Script", "Report", script))
-        OpenSet(library, setfile).Export(False)
-        File.Delete(script)
-        Dim e = CType(Node(OpenSet(library, setfile), "Report").Tag, PSP.TreeEntry)
-        Assert.Equal(PSP.TreeEntry.EntryType.EmbeddedScript, e.Type)
-        Assert.Equal("Get-Service | Export-Csv services.csv", e.Content)
+        OpenSet(setfile)
+        fx.TypeLine("$psplus.SolutionSets.CurrentSolutionSet.EmbedAllScripts($false)")
+        Dim e = Saved(setfile, "Report")
+        Assert.Equal("EmbeddedScript", e.Name.LocalName)
+        Assert.Equal("Get-Service | Export-Csv services.csv", e.Element("Content").Value)
     End Sub
 
     ' Job: rename and delete entries; both are saved at once.
     <Fact>
     Public Sub RenamedAndDeletedEntriesAreSaved()
-        Dim library As PSP.QuickClickLibrary = Nothing
-        Dim tvs = OpenSet(library)
-        CallPrivate(tvs, "TreeView1_AfterLabelEdit", tvs.TreeView1, New NodeLabelEditEventArgs(Node(tvs, "Getting Started\Services"), "Running services"))
-        tvs.TreeView1.SelectedNode = Node(tvs, "Getting Started\Drives")
-        tvs.DeleteEntry(False)
-        Dim again = OpenSet(library)
-        Dim names = Node(again, "Getting Started").Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()
+        Dim tvs = OpenSet()
+        Choose(tvs, "Getting Started\Services", tvs.RenameToolStripMenuItem)
+        EditLabel(tvs, "Running services")
+        Choose(tvs, "Getting Started\Drives", tvs.DeleteToolStripMenuItem, Reply(DialogResult.Yes))
+        Dim names = Saved(Path.Combine(folder, "GS.xml"), "Getting Started").Elements().Select(Function(x) CStr(x.Attribute("Name"))).Where(Function(x) x IsNot Nothing).ToArray()
         Assert.Equal(New String() {"Processes", "Running services", "Hello World"}, names)
     End Sub
 
     ' Job: rearrange entries: an entry cut from one folder and pasted into another is saved there.
     <Fact>
     Public Sub CutEntryIsPastedIntoAnotherFolder()
-        Dim library As PSP.QuickClickLibrary = Nothing
-        Dim tvs = OpenSet(library, WriteSet("Move.xml", "<Folder Name=""A"">" & Entry("One-Liner", "Date", "Get-Date") & "</Folder><Folder Name=""B"" />"))
-        tvs.TreeView1.SelectedNode = Node(tvs, "A\Date")
-        CallPrivate(tvs, "CutToolStripMenuItem_Click", Nothing, EventArgs.Empty)
-        tvs.TreeView1.SelectedNode = Node(tvs, "B")
-        CallPrivate(tvs, "PasteToolStripMenuItem_Click", Nothing, EventArgs.Empty)
-        Dim again = OpenSet(library, Path.Combine(folder, "Move.xml"))
-        Assert.Null(Node(again, "A\Date"))
-        Assert.Equal("Get-Date", CType(Node(again, "B\Date").Tag, PSP.TreeEntry).Content)
+        Dim setfile As String = WriteSet("Move.xml", "<Folder Name=""A"">" & Entry("One-Liner", "Date", "Get-Date") & "</Folder><Folder Name=""B"" />")
+        Dim tvs = OpenSet(setfile)
+        Choose(tvs, "A\Date", tvs.CutToolStripMenuItem)
+        Choose(tvs, "B", tvs.PasteToolStripMenuItem)
+        Assert.Null(Saved(setfile, "A\Date"))
+        Assert.Equal("Get-Date", Saved(setfile, "B\Date").Element("Content").Value)
     End Sub
 
     ' Job: embed a linked script into the library, and save an embedded one out as a file again.
@@ -168,68 +209,67 @@ Public Class ScriptLibraryTests
     Public Sub EmbeddedScriptCanBeSavedOutAsAFileAgain()
         Dim script As String = Path.Combine(folder, "Clean.ps1")
         File.WriteAllText(script, "Remove-Item $env:TEMP -Recurse")
-        Dim library As PSP.QuickClickLibrary = Nothing
         Dim setfile As String = WriteSet("Embed.xml", Entry("Script", "Clean", script))
-        Dim tvs = OpenSet(library, setfile)
-        tvs.TreeView1.SelectedNode = Node(tvs, "Clean")
-        Assert.True(tvs.EmbedEntry())
+        Dim tvs = OpenSet(setfile)
+        Choose(tvs, "Clean", tvs.CheckInToolStripMenuItem)
         File.Delete(script)
-        Dim embedded = CType(Node(OpenSet(library, setfile), "Clean").Tag, PSP.TreeEntry)
-        Assert.Equal(PSP.TreeEntry.EntryType.EmbeddedScript, embedded.Type)
-        Assert.Equal("Remove-Item $env:TEMP -Recurse", embedded.Content)
+        Dim embedded = Saved(setfile, "Clean")
+        Assert.Equal("EmbeddedScript", embedded.Name.LocalName)
+        Assert.Equal("Remove-Item $env:TEMP -Recurse", embedded.Element("Content").Value)
 
-        Assert.True(tvs.ExbedEntry())
+        Choose(tvs, "Clean", tvs.EmbedScriptToolStripMenuItem)
         Assert.Equal("Remove-Item $env:TEMP -Recurse", File.ReadAllText(script))
-        Dim linked = CType(Node(OpenSet(library, setfile), "Clean").Tag, PSP.TreeEntry)
-        Assert.Equal(PSP.TreeEntry.EntryType.Script, linked.Type)
-        Assert.Equal(script, linked.Content)
+        Dim linked = Saved(setfile, "Clean")
+        Assert.Equal("Script", linked.Name.LocalName)
+        Assert.Equal(script, linked.Element("Content").Value)
     End Sub
 
     ' Job: expand a library shortcut: loading a set registers each entry's shortcut word, and the
-    ' library hands out the entry's code for it (a script file entry gives the file's text).
+    ' main window hands the editor the entry's code for it (a script file entry gives the file's
+    ' text).
     <Fact>
     Public Sub ShortcutWordGivesTheEntrysCode()
         Dim script As String = Path.Combine(folder, "Top.ps1")
         File.WriteAllText(script, "Get-Process | Select-Object -First 5")
-        Dim library As PSP.QuickClickLibrary = Nothing
-        OpenSet(library, WriteSet("Short.xml", Entry("One-Liner", "Date", "Get-Date -Format s", "Shortcut=""now""") & Entry("Script", "Top", script, "Shortcut=""Top5""")))
+        OpenSet(WriteSet("Short.xml", Entry("One-Liner", "Date", "Get-Date -Format s", "Shortcut=""now""") & Entry("Script", "Top", script, "Shortcut=""Top5""")))
         Dim code As String = ""
-        library.GetQuickClickCode(PSP.GlobalVars.QuickClickShortcutRef("now"), code)
+        fx.Ui(Sub() fx.App.GetQuickClickCode(PSP.GlobalVars.QuickClickShortcutRef("now"), code))
         Assert.Equal("Get-Date -Format s", code)
-        library.GetQuickClickCode(PSP.GlobalVars.QuickClickShortcutRef("top5"), code)
+        fx.Ui(Sub() fx.App.GetQuickClickCode(PSP.GlobalVars.QuickClickShortcutRef("top5"), code))
         Assert.Equal("Get-Process | Select-Object -First 5", code)
     End Sub
 
-    ' Job: e-mail a library entry: the entry's code goes as the body to the address typed in.
+    ' Job: e-mail a library entry (context menu): the entry's code goes as the body to the address
+    ' typed in.
     <Fact>
     Public Sub EmailedEntryReachesTheMailServer()
-        Dim library As PSP.QuickClickLibrary = Nothing
-        Dim tvs = OpenSet(library)
+        Dim tvs = OpenSet()
         Dim port As Integer
         Dim received = SharingTests.SmtpOnce(port)
         With PSP.GlobalVars.SMTPProvider
             .ServerName = "127.0.0.1" : .Port = port
         End With
-        tvs.TreeView1.SelectedNode = Node(tvs, "Getting Started\Drives")
-        Dim dialogs = SharingTests.Answer(Sub(f) CType(f, PSP.FormInputBox).TextBoxInput.Text = "you@example.org", DialogResult.OK)
-        tvs.EmailCurrentNode(PSP.TreeViewSelector.InsertMode.ConsoleExecute)
+        Choose(tvs, "Getting Started\Drives", tvs.ToolStripMenuItemEmail, Sub(f)
+                                                                               CType(f, PSP.FormInputBox).TextBoxInput.Text = "you@example.org"
+                                                                               f.DialogResult = DialogResult.OK
+                                                                           End Sub)
         Assert.True(received.Wait(10000))
         Assert.Contains("RCPT TO:<you@example.org>", received.Result)
         Assert.Contains("Get-PSDrive -PSProvider FileSystem", received.Result)
     End Sub
 
     ' A missing set, a set already loaded and a file that does not follow solutionsetschema.xsd
-    ' are refused (the script API gets the reason).
+    ' are refused when a script adds them ($psplus.SolutionSets.AddExisting gives the reason).
     <Fact>
     Public Sub SetsThatCannotBeLoadedAreRefused()
-        Dim library As PSP.QuickClickLibrary = Nothing
-        OpenSet(library)
-        Dim refused = Function(p As String) Assert.ThrowsAny(Of Exception)(Sub() library.LoadNewPaneAPI(p, "x", "x")).Message
+        OpenSet()
+        Dim refused = Function(p As String) fx.TypeLine("$psplus.SolutionSets.AddExisting('" & p & "')").Replace(vbCrLf, "")
         Assert.Contains("does not exist", refused(Path.Combine(folder, "none.xml")))
         Assert.Contains("already loaded", refused(Path.Combine(folder, "GS.xml")))
         Assert.Contains("invalid", refused(WriteSet("Bad.xml", "<Folder><Bogus/></Folder>")))
-        library.LoadNewPaneAPI(WriteSet("Good.xml", Entry("One-Liner", "Date", "Get-Date")), "Good", "Good")
-        Assert.Equal(3, library.NavigationPane1.Items.Count)
+        Dim count As Integer = fx.Ui(Function() library.NavigationPane1.Items.Count)
+        fx.TypeLine("$psplus.SolutionSets.AddExisting('" & WriteSet("Good.xml", Entry("One-Liner", "Date", "Get-Date")) & "')")
+        Assert.Equal(count + 1, fx.Ui(Function() library.NavigationPane1.Items.Count))
     End Sub
 
     ' The file's nesting is kept: an empty folder holds nothing, and an entry listed twice under
@@ -237,49 +277,46 @@ Public Class ScriptLibraryTests
     <Fact>
     Public Sub LoadedTreeFollowsTheNestingOfTheFile()
         Dim twice As String = Entry("One-Liner", "Date", "Get-Date")
-        Dim library As PSP.QuickClickLibrary = Nothing
-        Dim tvs = OpenSet(library, WriteSet("Nest.xml", "<Folder Name=""Empty"" /><Folder Name=""Full"">" & twice & twice & "</Folder>" & Entry("One-Liner", "Top", "1")))
-        Assert.Equal(New String() {"Empty", "Full", "Top"}, tvs.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+        Dim tvs = OpenSet(WriteSet("Nest.xml", "<Folder Name=""Empty"" /><Folder Name=""Full"">" & twice & twice & "</Folder>" & Entry("One-Liner", "Top", "1")))
+        Assert.Equal(New String() {"Empty", "Full", "Top"}, fx.Ui(Function() tvs.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()))
         Assert.Equal(0, Node(tvs, "Empty").Nodes.Count)
         Assert.Equal(1, Node(tvs, "Full").Nodes.Count)
     End Sub
 
-    ' Find selects each match and asks whether to go on; No ends the search there. Nothing found
-    ' is reported.
+    ' Find (the pane's tool bar) selects each match and asks whether to go on; No ends the search
+    ' there. Nothing found is reported.
     <Fact>
     Public Sub FindStopsAtTheMatchWhereTheUserSaysNo()
-        Dim library As PSP.QuickClickLibrary = Nothing
-        Dim tvs = OpenSet(library, WriteSet("Find.xml", "<Folder Name=""Tools"">" & Entry("One-Liner", "Clean tools", "1") & "</Folder>" & Entry("One-Liner", "Other", "Get-Tools")))
-        tvs.ToolStripTextBox1.Text = "TOOLS"
-        Dim asked = SharingTests.Answer(Nothing, DialogResult.No)
-        CallPrivate(tvs, "ToolStripButton9_Click", Nothing, EventArgs.Empty)
-        Assert.Equal(New String() {"Search"}, asked.ToArray())
-        Assert.Equal("Tools", tvs.TreeView1.SelectedNode.Text)
-
-        tvs.ToolStripTextBox1.Text = "nowhere"
-        asked = SharingTests.Answer(Nothing, DialogResult.OK)
-        CallPrivate(tvs, "ToolStripButton9_Click", Nothing, EventArgs.Empty)
-        Assert.Equal(New String() {"QuickClick Library Find"}, asked.ToArray())
+        Dim tvs = OpenSet(WriteSet("Find.xml", "<Folder Name=""Tools"">" & Entry("One-Liner", "Clean tools", "1") & "</Folder>" & Entry("One-Liner", "Other", "Get-Tools")))
+        Dim find = Function(text As String, answer As DialogResult) fx.Ui(Function()
+                                                                             tvs.ToolStripTextBox1.Text = text
+                                                                             Return RemoteTests.Answer(Sub() fx.Click(tvs.ToolStripButton9), Reply(answer))
+                                                                         End Function)
+        Assert.Equal(New String() {"Search"}, find("TOOLS", DialogResult.No).ToArray())
+        Assert.Equal("Tools", fx.Ui(Function() tvs.TreeView1.SelectedNode.Text))
+        Assert.Equal(New String() {"QuickClick Library Find"}, find("nowhere", DialogResult.OK).ToArray())
     End Sub
 
-    ' Without a mail server, or when sending fails, the e-mail settings are asked for.
+    ' Without a mail server, or when sending fails, the e-mail options page is opened.
     <Fact>
     Public Sub EmailFailuresAskForTheEmailSettings()
-        Dim library As PSP.QuickClickLibrary = Nothing
-        Dim tvs = OpenSet(library)
-        Dim asked As Integer = 0
-        AddHandler tvs.eEmailSetting, Sub() asked += 1
-        tvs.TreeView1.SelectedNode = Node(tvs, "Getting Started\Drives")
-        Dim dialogs = SharingTests.Answer(Nothing, DialogResult.OK)
-        tvs.EmailCurrentNode(PSP.TreeViewSelector.InsertMode.ConsoleExecute)
-        Assert.Equal(New String() {"Email Configuration"}, dialogs.ToArray())
-        Assert.Equal(1, asked)
+        Dim tvs = OpenSet()
+        Dim options As Integer = 0
+        Dim count As Action(Of Form) = Sub(f)
+                                           If TypeOf f Is PSP.dlgGeneralOptions Then options += 1
+                                           f.DialogResult = DialogResult.Cancel
+                                       End Sub
+        Dim seen = Choose(tvs, "Getting Started\Drives", tvs.ToolStripMenuItemEmail, Reply(DialogResult.OK), count)
+        Assert.Equal("Email Configuration", seen(0))
+        Assert.Equal(1, options)
 
         With PSP.GlobalVars.SMTPProvider
             .ServerName = "127.0.0.1" : .Port = SharingTests.FreePort()
         End With
-        SharingTests.Answer(Sub(f) CType(f, PSP.FormInputBox).TextBoxInput.Text = "you@example.org", DialogResult.OK)
-        tvs.EmailCurrentNode(PSP.TreeViewSelector.InsertMode.ConsoleExecute)
-        Assert.Equal(2, asked)
+        Choose(tvs, "Getting Started\Drives", tvs.ToolStripMenuItemEmail, Sub(f)
+                                                                               CType(f, PSP.FormInputBox).TextBoxInput.Text = "you@example.org"
+                                                                               f.DialogResult = DialogResult.OK
+                                                                           End Sub, count, count)
+        Assert.Equal(2, options)
     End Sub
 End Class

@@ -1,27 +1,31 @@
+Imports System.Reflection
+
+' The snippet window of the main window (its Refresh button, its tree's context menu).
+<Collection("App")>
 Public Class SnippetLibraryTests
     Implements IDisposable
 
-    Private ReadOnly host As New Form With {.Width = 300, .Height = 500}
-    Private ReadOnly window As New PSP.UserControlSnippets With {.Dock = DockStyle.Fill}
+    Private ReadOnly fx As AppFixture
+    Private ReadOnly window As PSP.UserControlSnippets
     Private ReadOnly root As String = PSP.FolderFactory.GetFolder(PSP.FolderFactory.FolderType.SnippetUser)
     Private ReadOnly flow As String = Path.Combine(root, "EditorSnippets", "Tests")
-    Private ReadOnly made As String() = {flow, Path.Combine(root, "EditorSnippets", "Taken"), Path.Combine(root, "EditorSnippets", "New Folder")}
+    Private ReadOnly made As String() = {flow, Path.Combine(root, "EditorSnippets", "Taken"), Path.Combine(root, "EditorSnippets", "New Folder"), Path.Combine(root, "EditorSnippets", "Loops")}
 
     ' The user's snippet folder holds EditorSnippets\Tests\loop.snippet (title "For each") when the
-    ' snippet window opens.
-    Public Sub New()
+    ' snippet window is refreshed.
+    Public Sub New(ByVal fixture As AppFixture)
+        fx = fixture
+        window = fx.App.UserControlSnippets
         RemoveMade()
         Directory.CreateDirectory(flow)
         File.WriteAllText(Path.Combine(flow, "loop.snippet"), "<?xml version=""1.0"" encoding=""utf-8""?><CodeSnippets xmlns=""http://schemas.microsoft.com/VisualStudio/2005/CodeSnippet""><CodeSnippet Format=""1.0.0""><Header><Title>For each</Title><Shortcut>fe</Shortcut><Description>A loop.</Description><Author>me</Author></Header><Snippet><Code Language=""PowerShell""><![CDATA[foreach ($item in $items) { }]]></Code></Snippet></CodeSnippet></CodeSnippets>")
-        host.Controls.Add(window)
-        host.Show()
-        window.LoadSnippet()
+        fx.Click(window.ToolStripButtonRefresh)
     End Sub
 
+    ' The window shows the user's snippets as they were before.
     Public Sub Dispose() Implements IDisposable.Dispose
-        SharingTests.StopAnswering()
-        host.Dispose()
         RemoveMade()
+        fx.Click(window.ToolStripButtonRefresh)
     End Sub
 
     Private Sub RemoveMade()
@@ -31,22 +35,42 @@ Public Class SnippetLibraryTests
     End Sub
 
     Private Function Node(ByVal fullPath As String) As TreeNode
-        Dim found As TreeNode = Nothing
-        Dim walk As Action(Of TreeNodeCollection) = Sub(nodes)
-                                                        For Each n As TreeNode In nodes
-                                                            If n.FullPath = fullPath Then found = n
-                                                            walk(n.Nodes)
-                                                        Next
-                                                    End Sub
-        walk(window.FolderView1.TreeView1.Nodes)
-        Return found
+        Return fx.Ui(Function()
+                         Dim found As TreeNode = Nothing
+                         Dim walk As Action(Of TreeNodeCollection) = Sub(nodes)
+                                                                         For Each n As TreeNode In nodes
+                                                                             If n.FullPath = fullPath Then found = n
+                                                                             walk(n.Nodes)
+                                                                         Next
+                                                                     End Sub
+                         walk(window.FolderView1.TreeView1.Nodes)
+                         Return found
+                     End Function)
     End Function
 
-    ''' <summary>Right-clicks the node, as the user does before choosing from the context menu.</summary>
+    ''' <summary>Right-clicks the node, as the user does before choosing from its context menu.</summary>
     Private Sub RightClick(ByVal n As TreeNode)
-        ScriptLibraryTests.CallPrivate(window.FolderView1, "TreeView1_NodeMouseClick", Nothing, New TreeNodeMouseClickEventArgs(n, MouseButtons.Right, 1, 0, 0))
-        window.FolderView1.ContextMenuFolder.Close()
+        fx.Ui(Sub()
+                  Raise(window.FolderView1.TreeView1, "OnNodeMouseClick", New TreeNodeMouseClickEventArgs(n, MouseButtons.Right, 1, 0, 0))
+                  window.FolderView1.ContextMenuFolder.Close()
+              End Sub)
     End Sub
+
+    ''' <summary>Ends the label edit of the node with the text typed, as the tree does.</summary>
+    Private Function EditLabel(ByVal n As TreeNode, ByVal text As String) As NodeLabelEditEventArgs
+        Dim e As New NodeLabelEditEventArgs(n, text)
+        fx.Ui(Sub() Raise(window.FolderView1.TreeView1, "OnAfterLabelEdit", e))
+        Return e
+    End Function
+
+    Private Shared Sub Raise(ByVal tree As TreeView, ByVal onEvent As String, ByVal e As EventArgs)
+        GetType(TreeView).GetMethod(onEvent, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(tree, {e})
+    End Sub
+
+    ''' <summary>Chooses the menu item, answering the windows it opens in order.</summary>
+    Private Function Choose(ByVal item As ToolStripMenuItem, ByVal ParamArray answers() As DialogResult) As List(Of String)
+        Return fx.Ui(Function() RemoteTests.Answer(Sub() item.PerformClick(), answers.Select(Function(r) New Action(Of Form)(Sub(f) f.DialogResult = r)).ToArray()))
+    End Function
 
     ' Job: browse the snippet library: folders by name, snippets by their title, each node
     ' knowing its file.
@@ -64,19 +88,17 @@ Public Class SnippetLibraryTests
     Public Sub NewFolderIsCreatedRenamedAndDeletedOnDisk()
         Dim fv = window.FolderView1
         RightClick(Node("Snippets\EditorSnippets"))
-        ScriptLibraryTests.CallPrivate(fv, "NewFolderToolStripMenuItem_Click", Nothing, EventArgs.Empty)
-        Dim created As TreeNode = fv.TreeView1.SelectedNode
+        Choose(fv.NewFolderToolStripMenuItem)
+        Dim created As TreeNode = fx.Ui(Function() fv.TreeView1.SelectedNode)
         Assert.Equal("New Folder", created.Text)
         Assert.True(Directory.Exists(CType(created.Tag, PSP.TreeEntry).Origin))
-        ScriptLibraryTests.CallPrivate(fv, "TreeView1_AfterLabelEdit", Nothing, New NodeLabelEditEventArgs(created, "Loops"))
+        EditLabel(created, "Loops")
         Dim loops As String = Path.Combine(root, "EditorSnippets", "Loops")
         Assert.True(Directory.Exists(loops))
 
         File.WriteAllText(Path.Combine(loops, "x.snippet"), "")
         RightClick(created)
-        Dim asked = SharingTests.Answer(Nothing, DialogResult.Yes)
-        ScriptLibraryTests.CallPrivate(fv, "DeleteFolderToolStripMenuItem_Click", Nothing, EventArgs.Empty)
-        Assert.Equal(New String() {"Delete?"}, asked.ToArray())
+        Assert.Equal(New String() {"Delete?"}, Choose(fv.DeleteFolderToolStripMenuItem, DialogResult.Yes).ToArray())
         Assert.False(Directory.Exists(loops))
         Assert.Null(created.TreeView)
     End Sub
@@ -88,7 +110,7 @@ Public Class SnippetLibraryTests
         Dim fv = window.FolderView1
         Dim offered = Function(fullPath As String)
                           RightClick(Node(fullPath))
-                          Return String.Join(",", {fv.NewFolderToolStripMenuItem, fv.NewSnippetsToolStripMenuItem, fv.menuRename, fv.DeleteFolderToolStripMenuItem, fv.InsertSnippetToolStripMenuItem, fv.EditSnippetsToolStripMenuItem, fv.DeleteSnippetsToolStripMenuItem}.Where(Function(m) m.Available).Select(Function(m) m.Name))
+                          Return fx.Ui(Function() String.Join(",", {fv.NewFolderToolStripMenuItem, fv.NewSnippetsToolStripMenuItem, fv.menuRename, fv.DeleteFolderToolStripMenuItem, fv.InsertSnippetToolStripMenuItem, fv.EditSnippetsToolStripMenuItem, fv.DeleteSnippetsToolStripMenuItem}.Where(Function(m) m.Available).Select(Function(m) m.Name)))
                       End Function
         Assert.Equal("NewFolderToolStripMenuItem,NewSnippetsToolStripMenuItem", offered("Snippets"))
         Assert.Equal("NewFolderToolStripMenuItem,NewSnippetsToolStripMenuItem", offered("Snippets\EditorSnippets"))
@@ -103,23 +125,21 @@ Public Class SnippetLibraryTests
         Dim fv = window.FolderView1
         Directory.CreateDirectory(Path.Combine(root, "EditorSnippets", "Taken"))
         RightClick(Node("Snippets\EditorSnippets\Tests"))
-        ScriptLibraryTests.CallPrivate(fv, "menuRename_Click", Nothing, EventArgs.Empty)
-        Dim asked = SharingTests.Answer(Nothing, DialogResult.OK)
-        Dim refused As New NodeLabelEditEventArgs(Node("Snippets\EditorSnippets\Tests"), "Taken")
-        ScriptLibraryTests.CallPrivate(fv, "TreeView1_AfterLabelEdit", Nothing, refused)
+        Choose(fv.menuRename)
+        Dim refused As NodeLabelEditEventArgs = Nothing
+        Dim asked = fx.Ui(Function() RemoteTests.Answer(Sub() refused = EditLabel(Node("Snippets\EditorSnippets\Tests"), "Taken"), Sub(f) f.DialogResult = DialogResult.OK))
         Assert.True(refused.CancelEdit)
         Assert.Equal(1, asked.Count)
         Assert.True(Directory.Exists(flow))
 
         Dim snippet = Node("Snippets\EditorSnippets\Tests\For each")
-        ScriptLibraryTests.CallPrivate(fv, "TreeView1_AfterLabelEdit", Nothing, New NodeLabelEditEventArgs(snippet, "Each"))
+        EditLabel(snippet, "Each")
         Dim renamed As String = Path.Combine(flow, "Each.snippet")
         Assert.True(File.Exists(renamed))
         Assert.Equal(renamed, CType(snippet.Tag, PSP.TreeEntry).Origin)
 
         RightClick(snippet)
-        SharingTests.Answer(Nothing, DialogResult.Yes)
-        ScriptLibraryTests.CallPrivate(fv, "DeleteSnippetsToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+        Choose(fv.DeleteSnippetsToolStripMenuItem, DialogResult.Yes)
         Assert.False(File.Exists(renamed))
         Assert.Null(snippet.TreeView)
     End Sub
