@@ -169,7 +169,7 @@ Public Class ConsoleTests
             Thread.Sleep(500)
             Assert.Contains("$ErrorActionPreference", ShownEntries(list))
             _app.Ui(Sub() list.DialogResult = DialogResult.OK)
-            Assert.Contains(vbCrLf & "Continue" & vbCrLf, _app.TypeLine(""))
+            Assert.Contains("Continue", _app.TypeLine("").Split({vbCrLf}, StringSplitOptions.None))
         Finally
             _app.TypeLine("$psplus.Console.FontSize = " & size)
         End Try
@@ -186,7 +186,11 @@ Public Class ConsoleTests
     Public Sub ConsoleTakesInputAfterAnEditorHeldTheHost()
         Assert.True(_app.Ui(Function() _app.App.AcquireHost()))
         Assert.Equal(main.EngineStateMode.MultiLoop, main.EngineState)
-        Assert.StartsWith("typedafter", _app.TypeLine("'typed' + 'after'", 20))
+        ' (Not TypeLine: that waits for the input loop, which the held host is not in.)
+        Dim n As Integer = _app.Prompts
+        NativeAPI.Native.SendText("'typed' + 'after'" & vbCr)
+        WaitFor(Function() _app.Prompts > n, 20)
+        Assert.Contains(vbCrLf & "typedafter" & vbCrLf, _app.ConsoleText)
     End Sub
 
     <Fact>
