@@ -107,7 +107,7 @@ Partial Class FormSQLExplorerConfiguration
         '
         'UserControlSQLExplorerSetup1
         '
-        Me.UserControlSQLExplorerSetup1.Dock = System.Windows.Forms.DockStyle.Top
+        Me.UserControlSQLExplorerSetup1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.UserControlSQLExplorerSetup1.Location = New System.Drawing.Point(0, 0)
         Me.UserControlSQLExplorerSetup1.Name = "UserControlSQLExplorerSetup1"
         Me.UserControlSQLExplorerSetup1.Size = New System.Drawing.Size(680, 407)

@@ -187,7 +187,7 @@ Module GlobalTreeViewSQL
             End While
         Finally
             treeView.EndUpdate()
-            reader.Close()
+            If reader IsNot Nothing Then reader.Close()
         End Try
     End Sub
 #End Region

@@ -26,6 +26,9 @@ Partial Public Class UserControlSQLExplorer
 
         Try
 
+            ' A pane the welcome wizard did not set up (closed before Finish) has no file yet: it is
+            ' set up on the explorer file first.
+            If _curPath = "" Then setupsqlrs()
             Dim fsqle As New FormSQLExplorerConfiguration
             fsqle.UserControlSQLExplorerSetup1.xmlfilename = _curPath
             fsqle.UserControlSQLExplorerSetup1.loadXML()
@@ -121,7 +124,7 @@ Partial Public Class UserControlSQLExplorer
 
     ''' <summary>
     ''' Reads every entry of a PropertyGrid through its non-public "gridView" field and
-    ''' GetAllGridEntries method. It returns Nothing when these members are not found or the call
+    ''' GetAllGridEntries method (on Mono, from its root item). It returns Nothing when the call
     ''' fails, so callers must check for Nothing.
     ''' </summary>
     Public Function GetAllGridEntries(ByVal grid As System.Windows.Forms.PropertyGrid) As System.Windows.Forms.GridItemCollection
@@ -129,6 +132,21 @@ Partial Public Class UserControlSQLExplorer
 
         Try
 
+            ' Mono's grid has no gridView: there the entries are its root's categories and their
+            ' properties, gathered into a collection of the same kind.
+            If grid.[GetType]().GetField("gridView", BindingFlags.Instance Or BindingFlags.NonPublic) Is Nothing Then
+                collection = CType(Activator.CreateInstance(GetType(GridItemCollection), True), GridItemCollection)
+                Dim add As MethodInfo = GetType(GridItemCollection).GetMethod("Add", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
+                For Each entry As GridItem In CType(grid.[GetType]().GetProperty("RootGridItem", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(grid, Nothing), GridItem).GridItems
+                    add.Invoke(collection, New Object() {entry})
+                    If entry.GridItemType = GridItemType.Category Then
+                        For Each item As GridItem In entry.GridItems
+                            add.Invoke(collection, New Object() {item})
+                        Next
+                    End If
+                Next
+                Return collection
+            End If
             ' GetField returns Nothing when the field does not exist, and GetValue then throws
             ' into the Catch below.
             Dim view As Object = grid.[GetType]().GetField("gridView", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(grid)

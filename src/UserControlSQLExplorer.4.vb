@@ -454,11 +454,10 @@ Partial Public Class UserControlSQLExplorer
     Public Function ListTask(ByVal _Folderguid As String) As SQLTaskItem()
         Dim ti() As SQLTaskItem = Nothing
         Try
-            ' Called from another thread, the lookup is only posted to the UI thread, and this
-            ' call always returns Nothing.
+            ' Called from another thread (a script's pipeline), the lookup runs on the UI thread
+            ' and its result is returned.
             If Me.InvokeRequired Then
-                Me.BeginInvoke(New _ListTask(AddressOf ListTask), _Folderguid)
-                Return Nothing
+                Return CType(Me.Invoke(New _ListTask(AddressOf ListTask), _Folderguid), SQLTaskItem())
             End If
             Dim sdr() As System.Data.DataRow = Nothing
             ' An empty folder GUID returns every task. Otherwise quotes are doubled for the

@@ -78,6 +78,9 @@ Namespace System.Management.Automation
             psi.StandardErrorEncoding = New UTF8Encoding(False)
             psi.EnvironmentVariables("POWERSHELL_TELEMETRY_OPTOUT") = "1"
             psi.EnvironmentVariables("POWERSHELL_UPDATECHECK") = "Off"
+            ' Modules beside this library (the stand-in for SQL Server's sqlps, stubs/sqlps) are found by name.
+            Dim modules As String = Path.Combine(Path.GetDirectoryName(GetType(PwshSession).Assembly.Location), "Modules")
+            psi.EnvironmentVariables("PSModulePath") = modules & If(String.IsNullOrEmpty(psi.EnvironmentVariables("PSModulePath")), "", Path.PathSeparator & psi.EnvironmentVariables("PSModulePath"))
             _process = Process.Start(psi)
             _input = New StreamWriter(_process.StandardInput.BaseStream, New UTF8Encoding(False))
             _input.AutoFlush = True

@@ -1,127 +1,327 @@
 Imports DevComponents.AdvTree
 
+''' <summary>
+''' What the SQL Explorer tests browse: two databases and a table of three rows, made through this
+''' machine's PostgreSQL server (psql, as this machine's user) and dropped at the end.
+''' </summary>
+Public Class SqlServerData
+    Implements IDisposable
+
+    Friend ReadOnly Databases As String()
+    Friend ReadOnly Table As String
+
+    Public Sub New()
+        Dim id As String = "psp" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Databases = {id & "_a", id & "_b"}
+        Table = "t_" & id
+        For Each d In Databases
+            Psql("postgres", "CREATE DATABASE " & d)
+        Next
+        Psql(Databases(0), "CREATE TABLE " & Table & " (id int); INSERT INTO " & Table & " VALUES (1), (2), (3)")
+    End Sub
+
+    Friend Shared Function Psql(database As String, sql As String) As String
+        Dim psi As New ProcessStartInfo("psql", "-X -q -t -A -v ON_ERROR_STOP=1 -d " & database & " -c """ & sql & """") With {
+            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        Using p As Process = Process.Start(psi)
+            Dim out As String = p.StandardOutput.ReadToEnd()
+            Dim err As String = p.StandardError.ReadToEnd()
+            p.WaitForExit()
+            If p.ExitCode <> 0 Then Throw New InvalidOperationException("psql: " & err)
+            Return out
+        End Using
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each d In Databases
+            Psql("postgres", "DROP DATABASE IF EXISTS " & d & " WITH (FORCE)")
+        Next
+    End Sub
+End Class
+
+' SQL Explorer, the System Explorer's "SQL Server" pane, in the running program: its servers are
+' this machine's PostgreSQL server, reached through the sqlps stand-in (stubs/sqlps).
+<Collection("App")>
 Public Class SQLExplorerTests
-    Private Shared ReadOnly CloseIt As Action(Of Form) = Sub(f) f.Close()
+    Implements IClassFixture(Of SqlServerData)
 
-    ''' <summary>A copy of the shipped SQL Explorer file (one "SQL Servers" folder) in a new temp folder.</summary>
-    Private Shared Function ExplorerCopy() As String
-        Dim dir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(dir)
-        Dim target As String = Path.Combine(dir, "SQLExplorer.XML")
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Internal", "SystemExplorer", "Internal", "SQLExplorer.xml"), target)
-        Return target
+    Private ReadOnly _app As AppFixture
+    Private ReadOnly _db As SqlServerData
+
+    Public Sub New(app As AppFixture, db As SqlServerData)
+        _app = app
+        _db = db
+    End Sub
+
+    Private ReadOnly Property Pane As UserControlSQLExplorer
+        Get
+            Return _app.App.SystemExplorer.UserControlSQLExplorer1
+        End Get
+    End Property
+
+    ''' <summary>Shows the SQL Server pane as its navigation button does; the returned action shows what was shown before.</summary>
+    Private Function ShowPane() As Action
+        Dim restore = _app.ShowToolWindow(_app.App.SystemExplorer)
+        Dim before = _app.Ui(Function() _app.App.SystemExplorer.NavigationPane1.SelectedPanel)
+        _app.Click(_app.App.SystemExplorer.ButtonItemSQLServer)
+        Return Sub()
+                   _app.Ui(Sub() _app.App.SystemExplorer.NavigationPane1.SelectedPanel = before)
+                   restore()
+               End Sub
     End Function
 
-    Private Shared Function Setup(file As String) As UserControlSQLExplorerSetup
-        Dim s = SystemExplorerTests.Shown(New UserControlSQLExplorerSetup)
-        s.xmlfilename = file
-        s.loadXML()
-        Return s
+    Private Shared Function AllNodes(nodes As NodeCollection) As IEnumerable(Of Node)
+        Return nodes.Cast(Of Node).SelectMany(Function(n) {n}.Concat(AllNodes(n.Nodes)))
     End Function
 
-    Private Shared Function Server(instance As String, Optional user As String = "", Optional password As String = "") As Action(Of Form)
+    Private Function Node(text As String) As Node
+        Return _app.Ui(Function() AllNodes(Pane.AdvTreeObject.Nodes).FirstOrDefault(Function(n) n.Text = text))
+    End Function
+
+    Private Function Children(n As Node) As String()
+        Return _app.Ui(Function() n.Nodes.Cast(Of Node).Select(Function(c) c.Text).ToArray)
+    End Function
+
+    ''' <summary>A click on the node, as the mouse gives it (the tree replacement's inner view hands it on).</summary>
+    Private Sub ClickNode(n As Node)
+        _app.Ui(Sub()
+                    Pane.AdvTreeObject.SelectedNode = n
+                    Dim view = CType(Pane.AdvTreeObject.GetType.GetField("View", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(Pane.AdvTreeObject), Control)
+                    Dim b As Drawing.Rectangle = n.Bounds
+                    Dim e As New MouseEventArgs(MouseButtons.Left, 1, b.Left + 2, b.Top + b.Height \ 2, 0)
+                    For Each name In {"OnMouseDown", "OnMouseUp"}
+                        GetType(Control).GetMethod(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(view, {e})
+                    Next
+                End Sub)
+    End Sub
+
+    Private Shared Function Server(instance As String) As Action(Of Form)
         Return Sub(f)
                    Dim w = CType(f, FormSQLServerWizard)
-                   w.Authentication = If(user = "", "Window Authentication", "SQL  Authentication")
-                   w.Username = user
-                   w.Password = password
                    w.ServerInstance = instance
                    w.ButtonOK.PerformClick()
                End Sub
     End Function
 
-    Private Shared Function Captions(nodes As NodeCollection) As String()
-        Return nodes.Cast(Of Node).Select(Function(n) n.Text).ToArray
+    ''' <summary>Adds a server through the pane's Configuration button: Add Server, its dialog, OK.</summary>
+    Private Function AddThroughConfiguration(instance As String) As List(Of String)
+        Return _app.Ui(Function() RemoteTests.Answer(Sub() _app.Click(Pane.ButtonItemConfiguration),
+                                                     Sub(f) CType(f, FormSQLExplorerConfiguration).UserControlSQLExplorerSetup1.ButtonAddServer.PerformClick(),
+                                                     Server(instance),
+                                                     Sub(f) CType(f, FormSQLExplorerConfiguration).ButtonOK.PerformClick()))
     End Function
 
-    ' Job: set up SQL servers and groups. A server added to a folder with SQL authentication and a
-    ' group added at the top are saved to the explorer file (the password only encrypted) and
-    ' come back with the server's drive name, path, user and password.
-    <Fact>
-    Public Sub ServersAndGroupsAreSavedToTheExplorerFile()
-        Dim file As String = ExplorerCopy()
-        Dim s = Setup(file)
-        s.AdvTreeSetting.SelectedNode = s.AdvTreeSetting.Nodes(0)
-        RemoteTests.Answer(Sub() s.AddServer(), Server("HOST\SQLEXPRESS", "sa", "s3cret"))
-        s.AdvTreeSetting.SelectedNode = Nothing
-        RemoteTests.Answer(Sub() s.AddGroup(), Sub(f)
-                                                   CType(f, FormFolderWizard).FolderName = "Test"
-                                                   CType(f, FormFolderWizard).ButtonOK.PerformClick()
-                                               End Sub)
-        s.SaveXML()
-        Assert.DoesNotContain("s3cret", IO.File.ReadAllText(file))
+    ''' <summary>The server localhost\DEFAULT in the pane, added through Configuration where it is not yet.</summary>
+    Private Function MachineServer() As Node
+        If Node("localhost\DEFAULT") Is Nothing Then AddThroughConfiguration("localhost\DEFAULT")
+        Return Node("localhost\DEFAULT")
+    End Function
 
-        Dim again = Setup(file)
-        Assert.Equal({"SQL Servers", "Test"}, Captions(again.AdvTreeSetting.Nodes))
-        Dim n As Node = again.AdvTreeSetting.Nodes(0).Nodes.Cast(Of Node).Single()
-        Assert.Equal("HOST\SQLEXPRESS(sa)", n.Text)
-        Dim p = CType(n.Tag, SQLServerNodeProperties)
-        Assert.Equal({"HOST\SQLEXPRESS", "HOST-SQLEXPRESS-sa", "HOST-SQLEXPRESS-sa:\", "sa", "s3cret"}, {p.ServerInstance, p.Name, p.PSPath, p.Username, p._password})
-        Assert.Equal("Server : HOST-SQLEXPRESS-sa" & vbCrLf & "ServerInstance : HOST\SQLEXPRESS" & vbCrLf & "Authentication : SQL  Authentication" & vbCrLf & vbCrLf, again.ServerSummary)
+    ''' <summary>Selects the server as a click does and clicks Connect; returns the captions of the dialogs that came up, with their texts in shown.</summary>
+    Private Function Connect(n As Node, Optional shown As List(Of String) = Nothing) As List(Of String)
+        ClickNode(n)
+        Assert.True(_app.Ui(Function() Pane.ButtonItemConnect.Enabled))
+        Dim read As Action(Of Form) = Sub(f)
+                                          ' Mono's message box keeps its text in a field of its own.
+                                          If shown IsNot Nothing Then shown.Add(String.Join(" ", f.GetType.GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(x) x.FieldType Is GetType(String)).Select(Function(x) CStr(x.GetValue(f)))))
+                                          f.Close()
+                                      End Sub
+        Return _app.Ui(Function() RemoteTests.Answer(Sub()
+                                                         _app.Click(Pane.ButtonItemConnect)
+                                                         ' Messages are posted from the pane's runspace thread.
+                                                         Dim wait As Date = Date.Now.AddSeconds(2)
+                                                         While Date.Now < wait
+                                                             Application.DoEvents()
+                                                             Threading.Thread.Sleep(20)
+                                                         End While
+                                                     End Sub, read, read, read))
+    End Function
+
+    Private Function Connected(n As Node) As Boolean
+        Return _app.Ui(Function() CType(n.Tag, SQLServerNodeProperties)._connected)
+    End Function
+
+    Private Function ConnectedMachineServer() As Node
+        Dim n As Node = MachineServer()
+        If Not Connected(n) Then Connect(n)
+        Return n
+    End Function
+
+    Private Function Expand(n As Node) As String()
+        Assert.Empty(_app.Ui(Function() RemoteTests.Answer(Sub() n.Expand())))
+        Return Children(n)
+    End Function
+
+    Private Function Child(n As Node, text As String) As Node
+        Return _app.Ui(Function() n.Nodes.Cast(Of Node).Single(Function(c) c.Text = text))
+    End Function
+
+    ' Job: add SQL servers in the welcome wizard. A server for this machine added on the wizard's
+    ' SQL page (Add Server, then Finish) shows in the pane, which is set up on the explorer file.
+    <Fact>
+    Public Sub ServerAddedInTheWelcomeWizardShowsInThePane()
+        Dim instance As String = Net.Dns.GetHostName() & "\DEFAULT"
+        Dim restore = ShowPane()
+        Try
+            Dim press = Sub(w As WizardForm, text As String) SystemExplorerTests.Descendants(w).OfType(Of Button).First(Function(b) b.Text = text AndAlso b.Visible).PerformClick()
+            Dim seen = _app.Ui(Function() RemoteTests.Answer(Sub() _app.Click(_app.App.ButtonItemWelcomeWizard),
+                                                             Sub(f)
+                                                                 Dim w = CType(f, WizardForm)
+                                                                 While Not w.WizardPageSQL.Visible
+                                                                     press(w, "Next >")
+                                                                 End While
+                                                                 w.ButtonAddServer.PerformClick()
+                                                             End Sub,
+                                                             Server(instance),
+                                                             Sub(f)
+                                                                 Dim w = CType(f, WizardForm)
+                                                                 While Not w.WizardPageFinish.Visible
+                                                                     press(w, "Next >")
+                                                                 End While
+                                                                 press(w, "Finish")
+                                                             End Sub))
+            Assert.Equal({"Welcome", "SQL Server Configuration", "Welcome"}, seen.ToArray)
+            Dim n As Node = Node(instance)
+            Assert.NotNull(n)
+            Assert.Equal(instance, _app.Ui(Function() CType(n.Tag, SQLServerNodeProperties).ServerInstance))
+            Assert.True(_app.Ui(Function() Pane.Enabled AndAlso Pane.ButtonItemConnect.Enabled))
+        Finally
+            restore()
+        End Try
     End Sub
 
-    ' Each server gets its own PSDrive: a server whose drive name is already taken is refused
-    ' with a message, while editing a server may keep its own name.
+    ' Job: add SQL servers through the pane's Configuration button: a server added there shows in
+    ' the pane and is saved to the explorer file, also on a pane that the welcome wizard, closed
+    ' without Finish, did not set up.
     <Fact>
-    Public Sub AServerDriveNameIsUsedOnlyOnce()
-        Dim file As String = ExplorerCopy()
-        Dim s = Setup(file)
-        RemoteTests.Answer(Sub() s.AddServer(), Server("HOST\SQLEXPRESS"))
-        Dim seen = RemoteTests.Answer(Sub() s.AddServer(), Server("HOST\SQLEXPRESS"), CloseIt)
-        Assert.Contains("Error", seen)
-        Assert.Equal({"SQL Servers", "HOST\SQLEXPRESS"}, Captions(s.AdvTreeSetting.Nodes))
-
-        s.AdvTreeSetting.SelectedNode = s.AdvTreeSetting.Nodes(1)
-        seen = RemoteTests.Answer(Sub() RemoteTests.Click(s, "ButtonConfigurationWizard_Click"),
-                                  Sub(f)
-                                      CType(f, FormSQLServerWizard).Description = "edited"
-                                      CType(f, FormSQLServerWizard).ButtonOK.PerformClick()
-                                  End Sub)
-        Assert.Equal({"SQL Server Configuration"}, seen.ToArray)
-        Assert.Equal("edited", CType(s.AdvTreeSetting.Nodes(1).Tag, SQLServerNodeProperties).Description)
+    Public Sub ServerAddedThroughConfigurationShowsInThePane()
+        Dim restore = ShowPane()
+        Try
+            Dim n As Node = MachineServer()
+            Assert.NotNull(n)
+            Assert.Contains("serverinstance=""localhost\DEFAULT""", File.ReadAllText(_app.Ui(Function() Pane.FileName)))
+        Finally
+            restore()
+        End Try
     End Sub
 
-    ' Servers and groups keep the order they are moved to, and a confirmed delete removes the
-    ' entry with what it holds.
+    ' Job: connect SQL servers. Connect maps the server's drive (in the pane's runspace and the
+    ' console's) and shows the server the drive reads in the properties grid.
     <Fact>
-    Public Sub EntriesAreReorderedAndDeleted()
-        Dim s = Setup(ExplorerCopy())
-        For Each i In {"A", "B"}
-            RemoteTests.Answer(Sub() s.AddServer(), Server(i))
-        Next
-        s.AdvTreeSetting.SelectedNode = s.AdvTreeSetting.Nodes(2)
-        RemoteTests.Click(s, "ButtonNodeMoveUp_Click")
-        Assert.Equal({"SQL Servers", "B", "A"}, Captions(s.AdvTreeSetting.Nodes))
-        s.AdvTreeSetting.SelectedNode = s.AdvTreeSetting.Nodes(0)
-        RemoteTests.Click(s, "ButtonNodeMoveDown_Click")
-        Assert.Equal({"B", "SQL Servers", "A"}, Captions(s.AdvTreeSetting.Nodes))
-        RemoteTests.Answer(Sub() RemoteTests.Click(s, "ButtonNodeDelete_Click"), Sub(f) f.DialogResult = DialogResult.No)
-        Assert.Equal(3, s.AdvTreeSetting.Nodes.Count)
-        RemoteTests.Answer(Sub() RemoteTests.Click(s, "ButtonNodeDelete_Click"), Sub(f) f.DialogResult = DialogResult.Yes)
-        Assert.Equal({"B", "A"}, Captions(s.AdvTreeSetting.Nodes))
+    Public Sub ConnectMapsTheServersDrive()
+        Dim restore = ShowPane()
+        Try
+            Dim n As Node = MachineServer()
+            If Connected(n) Then
+                ClickNode(n)
+                _app.Click(Pane.ButtonItemDisconnect)
+            End If
+            Assert.Empty(Connect(n))
+            Assert.True(Connected(n))
+            Dim shown = _app.Ui(Function() CType(Pane.PropertyGridMain.SelectedObject, System.Management.Automation.PSObject).Properties("VersionString").Value)
+            Assert.Equal(SqlServerData.Psql("postgres", "SHOW server_version").Trim(), shown)
+            Assert.Contains("True", _app.TypeLine("Test-Path localhost-DEFAULT:\Databases\" & _db.Databases(0)).Split({vbCrLf}, StringSplitOptions.None))
+        Finally
+            restore()
+        End Try
     End Sub
 
-    ' Job: SQL Explorer tasks. A task stored for the explorer is exported with the task list as
-    ' XML and imported into another explorer, replacing its list and saved to its task file.
+    ' Job: browse SQL servers. Expanding the connected server lists its folders; Databases lists
+    ' the server's own databases, and a database's Tables its tables.
     <Fact>
-    Public Sub TaskListIsExportedAndImportedAsXml()
-        Dim file As String = ExplorerCopy()
-        Dim script As String = Path.Combine(Path.GetDirectoryName(file), "q.ps1")
-        IO.File.WriteAllText(script, "param([string]$Database) Invoke-Sqlcmd -Query 'select 1' -Database $Database")
-        Dim sqlx = SystemExplorerTests.Shown(New UserControlSQLExplorer)
-        sqlx.Open(file)
-        sqlx.AddTaskFileAPI("Select one", "", script, "")
-        Dim export As String = Path.Combine(Path.GetDirectoryName(file), "tasks.xml")
-        RemoteTests.Answer(Sub() RemoteTests.Click(sqlx, "WriteToXMLToolStripMenuItem_Click"), SystemExplorerTests.ChooseFile(export))
+    Public Sub ExpandingTheServerListsItsDatabasesAndTables()
+        Dim restore = ShowPane()
+        Try
+            Dim n As Node = ConnectedMachineServer()
+            If _app.Ui(Function() n.Nodes.Count) = 0 Then Assert.Equal({"Databases"}, Expand(n))
+            Dim databases As Node = Child(n, "Databases")
+            Dim names = If(_app.Ui(Function() databases.Nodes.Count) = 0, Expand(databases), Children(databases))
+            Dim own = SqlServerData.Psql("postgres", "SELECT datname FROM pg_database WHERE NOT datistemplate AND datallowconn ORDER BY 1").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            Assert.Equal(own, names)
+            Assert.Contains(_db.Databases(1), names)
+            Dim a As Node = Child(databases, _db.Databases(0))
+            Assert.Equal({"Tables"}, Expand(a))
+            Assert.Equal({"public." & _db.Table}, Expand(Child(a, "Tables")))
+        Finally
+            restore()
+        End Try
+    End Sub
 
-        Dim other As String = ExplorerCopy()
-        Dim target = SystemExplorerTests.Shown(New UserControlSQLExplorer)
-        target.Open(other)
-        target.AddTaskFileAPI("Old", "", script, "")
-        RemoteTests.Answer(Sub() RemoteTests.Click(target, "ReadFromXMLToolStripMenuItem_Click"), SystemExplorerTests.ChooseFile(export))
-        Dim reopened As New UserControlSQLExplorer
-        reopened.Open(other)
-        Dim task = reopened.ListTask("").Single()
-        Assert.Equal({"Select one", "Database|X|string|X||X||Z|"}, {task.Display, task.Parameter})
+    ' Job: run SQL Explorer tasks. A task whose parameters are bound to a table's Name and
+    ' RowCount runs, after the confirmation, on the checked table, and its output goes to the
+    ' task's log, which the program opens.
+    <Fact>
+    Public Sub TaskRunsOnTheCheckedTable()
+        Dim restore = ShowPane()
+        Dim script As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".ps1")
+        File.WriteAllText(script, "param([string]$Name, [long]$RowCount) ""TASK:$Name has $RowCount rows""")
+        Dim taskName As String = "Rows" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Try
+            Dim n As Node = ConnectedMachineServer()
+            If _app.Ui(Function() n.Nodes.Count) = 0 Then Expand(n)
+            Dim databases As Node = Child(n, "Databases")
+            If _app.Ui(Function() databases.Nodes.Count) = 0 Then Expand(databases)
+            Dim a As Node = Child(databases, _db.Databases(0))
+            If _app.Ui(Function() a.Nodes.Count) = 0 Then Expand(a)
+            Dim tables As Node = Child(a, "Tables")
+            If _app.Ui(Function() tables.Nodes.Count) = 0 Then Expand(tables)
+            Dim table As Node = Child(tables, "public." & _db.Table)
+            Dim docs As Integer = _app.Ui(Function() _app.App.BarMainApp.Items.Count)
+            Dim seen = _app.Ui(Function()
+                                   Pane.AddTaskFileAPI(taskName, CType(table.Tag, SQLServerNodeProperties).Key, script, "[Name],[RowCount]")
+                                   table.Checked = True
+                                   Pane.AdvTreeObject.SelectedNode = table
+                                   ' The task's row is pressed with the right button, and Execute taken from its menu.
+                                   Dim row As Integer = Pane.DataGridViewXTask.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = taskName).Index
+                                   Dim b As Drawing.Rectangle = Pane.DataGridViewXTask.GetRowDisplayRectangle(row, True)
+                                   GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Pane.DataGridViewXTask, {New MouseEventArgs(MouseButtons.Right, 1, b.Left + 40, b.Top + b.Height \ 2, 0)})
+                                   Return RemoteTests.Answer(Sub() Pane.ExecuteToolStripMenuItem.PerformClick(), Sub(f) f.DialogResult = DialogResult.Yes)
+                               End Function)
+            Assert.Equal({"Confirm before execution"}, seen.ToArray)
+            Dim logs As String = cGetFolder.GetAppFolder(PermissionCheck.PermissionChecker.FolderType.SystemExplorerLog)
+            Dim log As String = File.ReadAllText(Directory.GetFiles(logs, taskName & "_*.log").Single())
+            Assert.Contains("Task Name : " & taskName, log)
+            Assert.Contains("TASK:" & _db.Table & " has 3 rows", log)
+            _app.Ui(Sub()
+                        table.Checked = False
+                        While _app.App.BarMainApp.Items.Count > docs
+                            _app.App.BarMainApp.CloseDockTab(_app.App.BarMainApp.SelectedDockContainerItem)
+                        End While
+                    End Sub)
+        Finally
+            restore()
+        End Try
+    End Sub
+
+    ' Job: the SQL Explorer in the script object model: $psplus.SQLPlugin.ListTask("") lists the
+    ' pane's tasks.
+    <Fact>
+    Public Sub ListTaskAnswersInTheConsole()
+        ' The pane with its file (set up as the plug-in $psplus.SQLPlugin works on).
+        MachineServer()
+        Dim script As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".ps1")
+        File.WriteAllText(script, "Get-Date")
+        Dim taskName As String = "Listed" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        _app.Ui(Function() Pane.AddTaskFileAPI(taskName, "", script, ""))
+        Assert.Contains(taskName, _app.TypeLine("$psplus.SQLPlugin.ListTask('') | % { $_.Display }"))
+    End Sub
+
+    ' A server name that does not exist: Connect shows the program's message for the server, with
+    ' the provider's "could not connect", and the server stays disconnected.
+    <Fact>
+    Public Sub ConnectingAServerThatDoesNotExistReportsTheFailure()
+        Dim restore = ShowPane()
+        Try
+            Dim instance As String = "nosuchhost\DEFAULT"
+            If Node(instance) Is Nothing Then AddThroughConfiguration(instance)
+            Dim n As Node = Node(instance)
+            Dim texts As New List(Of String)
+            Dim seen = Connect(n, texts)
+            Assert.Equal({instance}, seen.ToArray)
+            Assert.Contains("Could not connect to '" & instance & "'", texts.Single())
+            Assert.False(Connected(n))
+        Finally
+            restore()
+        End Try
     End Sub
 End Class

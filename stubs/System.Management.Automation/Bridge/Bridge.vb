@@ -273,7 +273,7 @@ Namespace PspPwshBridge
             If TypeOf obj Is ScriptBlock Then Return New XElement("sb", obj.ToString())
             If TypeOf obj Is PSCredential Then
                 Dim cred As PSCredential = CType(obj, PSCredential)
-                Return New XElement("c", New XAttribute("u", If(cred.UserName, "")), cred.GetNetworkCredential().Password)
+                Return New XElement("c", New XAttribute("u", If(cred.UserName, "")), If(cred.GetNetworkCredential()?.Password, ""))
             End If
             If pso Is Nothing Then pso = PSObject.AsPSObject(value)
             Dim text As String
