@@ -228,7 +228,9 @@ Public Class FormADComputer
                         ldap = New System.DirectoryServices.DirectoryEntry("LDAP://" + TextBoxXFQD.Text)
 
                         ldaproot = ldap.Properties("distinguishedName").Value.ToString
-                        currntDomain = New DirectoryEntry("LDAP://" + tmp + ldap.Properties("distinguishedName").Value.ToString)
+                        ' The search goes to the server typed in; a path of the DN alone is bound only
+                        ' where Windows locates a domain controller for it.
+                        currntDomain = New DirectoryEntry("LDAP://" + TextBoxXFQD.Text + "/" + tmp + ldap.Properties("distinguishedName").Value.ToString)
                         ' Credentials go only on the search root. The Exists check and the
                         ' distinguishedName read use the current user. A password without a user
                         ' name is ignored.
@@ -333,7 +335,12 @@ Done:
                         If m_stopAD = True Then
                             Exit For
                         End If
-                        Dim ou As String = result.GetDirectoryEntry.Path.ToString.Replace("," + ldaproot, "").Replace("LDAP://", "")
+                        ' The DN below the domain as Active Directory writes it ("CN=PC1,OU=Sales"): a path
+                        ' with a server names it first ("LDAP://server/CN=PC1,..."), and an LDAP server may
+                        ' write the prefix and the attribute names in lower case ("ldap://", "cn=").
+                        Dim dn As String = result.GetDirectoryEntry.Path.ToString.Substring("LDAP://".Length)
+                        If dn.IndexOf("/") >= 0 AndAlso dn.IndexOf("/") < dn.IndexOf("=") Then dn = dn.Substring(dn.IndexOf("/") + 1)
+                        Dim ou As String = System.Text.RegularExpressions.Regex.Replace(dn.Substring(0, dn.Length - ldaproot.Length - 1), "(^|,)\w+=", Function(m) m.Value.ToUpper)
                         ' The search runs on the UI thread. Pumping messages here lets the loading
                         ' circle animate and the Stop button be clicked.
                         Application.DoEvents()

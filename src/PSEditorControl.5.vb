@@ -156,7 +156,9 @@ Partial Class PSEditorControl
                 End If
             End If
 
-            selCode = ""
+            ' In a pushed remote runspace the text runs as a script block: the whole document,
+            ' unless a part is run (below).
+            selCode = SyntaxEditorMain.Document.Text
 
             ' A whole-file run executes the file on disk, so unsaved edits are written first. A
             ' just-saved copy keeps its Modified state.

@@ -242,7 +242,7 @@ Namespace System.Management.Automation.Runspaces
         End Sub
 
         Public Sub Close()
-            If _session IsNot Nothing Then
+            If _session IsNot Nothing AndAlso _remoteId = 0 Then
                 _state = New RunspaceStateInfo(RunspaceState.Closing, Nothing)
                 _session.Close()
                 _session = Nothing

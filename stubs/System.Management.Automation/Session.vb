@@ -184,6 +184,7 @@ Namespace System.Management.Automation
             Try
                 Dim m As XElement = Wire.Msg("run", id)
                 If addToHistory Then m.Add(New XAttribute("hist", "1"))
+                If p.Runspace.RemoteId <> 0 Then m.Add(New XAttribute("rs", p.Runspace.RemoteId))
                 For Each c As Command In commands
                     Dim cmd As New XElement("cmd", New XAttribute("script", If(c.IsScript, "1", "0")), New XAttribute("local", If(c.UseLocalScope, "1", "0")),
                                             New XAttribute("merge", If(c._mergeError, "1", "0")), New XElement("text", c.CommandText))

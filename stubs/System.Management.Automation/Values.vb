@@ -450,6 +450,8 @@ Namespace System.Management.Automation
                 Case "ExitNestedPrompt" : host.ExitNestedPrompt() : Return Nothing
                 Case "NotifyBeginApplication" : host.NotifyBeginApplication() : Return Nothing
                 Case "NotifyEndApplication" : host.NotifyEndApplication() : Return Nothing
+                Case "PushRunspace" : PushRunspace(host, args) : Return Nothing
+                Case "PopRunspace" : PopRunspace(host) : Return Nothing
             End Select
             Dim ui As PSHostUserInterface = host.UI
             If ui Is Nothing Then Throw New HostException("The host has no user interface.")

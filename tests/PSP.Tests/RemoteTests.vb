@@ -1,6 +1,19 @@
+' Remote execution in the running program: remoting configurations in the Remoting window, the
+' interactive session, remote runs of library entries and the computer picker. The remote
+' endpoint of this machine is the engine stand-in's (localhost runs in a separate pwsh); the
+' directory is the local one stubs/ldap/start-ldap.sh starts (domain psp.local on localhost).
+Imports System.Text.RegularExpressions
 Imports PSP.Components.CodeExpansion
+Imports PSP.Components.PlusHost
 
+<Collection("App")>
 Public Class RemoteTests
+    Private ReadOnly _app As AppFixture
+
+    Public Sub New(ByVal app As AppFixture)
+        _app = app
+    End Sub
+
     ''' <summary>
     ''' Runs code that opens modal windows and answers them in order: on each timer tick the newest
     ''' open modal form (message boxes are forms too; their Text is the caption), if no step has
@@ -51,200 +64,274 @@ Public Class RemoteTests
 
     Private Shared ReadOnly CloseIt As Action(Of Form) = Sub(f) f.Close()
 
-    Private Shared Function NewRemoteBin() As String
-        Dim bin As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"), "remote.bin")
-        Directory.CreateDirectory(Path.GetDirectoryName(bin))
-        Database.LoadRemoteDatabase(bin)
-        Database.GetRemoteDatabase().Clear()
-        Return bin
+    Private ReadOnly Property Remoting() As UserControlRemote
+        Get
+            Return _app.App.UserControlRemote
+        End Get
+    End Property
+
+    ''' <summary>Clicks a button of the program and answers the windows it opens, in order.</summary>
+    Private Function Press(ByVal button As Object, ParamArray steps() As Action(Of Form)) As List(Of String)
+        Return _app.Ui(Function() Answer(Sub() _app.Click(button), steps))
     End Function
 
-    Private Shared Function Entry(name As String, computers As String, user As String, password As String) As ClassRemoteEntry
-        Return New ClassRemoteEntry With {.SetupName = name, .Computers = computers, .Username = user, .Password = password}
-    End Function
-
-    ' Job: keep remoting configurations. A configuration added through the Add button and its
-    ' dialog is saved to remote.bin on exit and comes back in a new panel after a restart.
-    <Fact>
-    Public Sub AddedConfigurationIsSavedToRemoteBinAndLoadedBack()
-        Dim bin As String = NewRemoteBin()
-        Dim uc As New UserControlRemote
-        uc.LoadRemoteSetting()
-        Answer(Sub() uc.ToolStripButtonAdd_Click(Nothing, EventArgs.Empty),
-               Sub(f)
-                   Dim d = CType(f, dlgRemoteSetup)
-                   d.TextBoxXSetupName.Text = "Lab"
-                   d.TextBoxXComputers.Text = "srv1, srv2" & vbCrLf & "srv3"
-                   d.ComboBoxExCredentials.SelectedIndex = 2
-                   d.TextBoxXUsername.Text = "CORP\admin"
-                   d.CheckBoxSavePassword.Checked = True
-                   d.TextBoxXPassword.Text = "s3cret"
-                   d.TextBoxXPort.Text = "5986"
-                   d.CheckBoxUseSSL.Checked = True
-                   d.ComboBoxExAuthentication.SelectedIndex = 4
-                   d.OK_Button.PerformClick()
-               End Sub)
-        uc.SaveRemoteSetting(True)
-        Database.SaveRemoteDatabase(bin)
-
-        Database.GetRemoteDatabase().Clear()
-        Database.LoadRemoteDatabase(bin)
-        Dim uc2 As New UserControlRemote
-        uc2.LoadRemoteSetting()
-        Assert.Equal(1, uc2.DataGridViewXRemote.Rows.Count)
-        Dim row = uc2.DataGridViewXRemote.Rows(0)
-        Assert.Equal("Lab", row.Cells(0).Value)
-        Assert.Equal(New Object() {"srv1", "srv2", "srv3"}, CType(row.Cells(1), DataGridViewComboBoxCell).Items.Cast(Of Object).ToArray)
-        Dim re = CType(row.Tag, ClassRemoteEntry)
-        Assert.Equal({"CORP\admin", "s3cret", "5986", "True", "4"}, {re.Username, re.Password, re.Port, re.UseSSL.ToString, re.Authentication.ToString})
+    ''' <summary>Selects the configuration of that name in the Remoting window, as a click on its row does.</summary>
+    Private Sub Pick(ByVal name As String)
+        _app.Ui(Sub()
+                    Remoting.DataGridViewXRemote.ClearSelection()
+                    Remoting.DataGridViewXRemote.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = name).Selected = True
+                End Sub)
     End Sub
 
-    ' The session command follows the stored configuration: chosen computer, port, SSL,
-    ' authentication and the credential rule (current user: none; no user: prompt; user without
-    ' saved password: name only; saved password: $psplus.PSCredential, a bare name gets "\").
+    Private Function Names() As String()
+        Return _app.Ui(Function() Remoting.DataGridViewXRemote.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)).ToArray)
+    End Function
+
+    ''' <summary>Fills the set-up dialog and presses OK.</summary>
+    Private Shared Function Setup(ByVal name As String, ByVal computers As String, ByVal credentials As Integer) As Action(Of Form)
+        Return Sub(f)
+                   Dim d = CType(f, dlgRemoteSetup)
+                   d.TextBoxXSetupName.Text = name
+                   d.TextBoxXComputers.Text = computers
+                   d.ComboBoxExCredentials.SelectedIndex = credentials
+                   d.OK_Button.PerformClick()
+               End Sub
+    End Function
+
+    ''' <summary>The first line of what a console line gave.</summary>
+    Private Shared Function FirstLine(ByVal output As String) As String
+        Return output.Split({vbCrLf}, StringSplitOptions.None)(0).Trim
+    End Function
+
+    ''' <summary>Waits until the console is back at a prompt whose line starts so; returns all it shows.</summary>
+    Private Function AtPrompt(ByVal start As String) As String
+        Dim text As String = ""
+        AppFixture.Within(60, Function()
+                                  text = _app.ConsoleText
+                                  Dim last As String = text.Split({vbCrLf}, StringSplitOptions.None).LastOrDefault(Function(l) l.Trim <> "")
+                                  Return main.EngineState = main.EngineStateMode.InputLoop AndAlso last IsNot Nothing AndAlso last.StartsWith(start)
+                              End Function)
+        Return text
+    End Function
+
+    ' Job: keep remoting configurations. Configurations added with the Add button and its dialog
+    ' are listed and kept in the order the move buttons give; the exit's save writes them to
+    ' remote.bin and a start reads them back; Delete removes one only when answered Yes.
     <Fact>
-    Public Sub SessionCommandFollowsTheStoredConfiguration()
-        NewRemoteBin()
-        Dim t As DataTable = Database.GetRemoteDatabase().Tables("Remote")
-        For Each r In {New Object() {"A", "srv1,srv2", "admin", "pw", "4", "5986", "", "True", "False", "1"},
-                       New Object() {"B", "b1", "<CurrentUser>", "", "0", "", "", "False", "False", "7"},
-                       New Object() {"C", "c1", "", "", "0", "", "", "False", "False", "-1"},
-                       New Object() {"D", "d1", "CORP\u", "", "5", "", "", "False", "False", "0"}}
-            Dim dr = t.NewRow()
-            For i As Integer = 0 To 9
-                dr({"Name", "Computers", "Username", "Password", "Authentication", "Port", "ThrottleLimit", "UseSSL", "HideComputerName", "SelectedIndex"}(i)) = r(i)
-            Next
-            t.Rows.Add(dr)
-        Next
-        Dim uc As New UserControlRemote
-        uc.LoadRemoteSetting()
-        Dim sent As New List(Of String)
-        AddHandler uc.eExecuteStatementAndReturn, Sub(code) sent.Add(code)
-        For Each row As DataGridViewRow In uc.DataGridViewXRemote.Rows
-            uc.DataGridViewXRemote.ClearSelection()
-            row.Selected = True
-            Click(uc, "ToolStripButtonInteractive_Click")
-            If row.Index = 0 Then Assert.Equal("\admin", GlobalVars.storeCredential.UserName)
-        Next
-        Click(uc, "ToolStripButtonDisconnect_Click")
-        Assert.Equal({"Enter-PSSession -ComputerName srv2  -Port 5986  -Credential $psplus.PSCredential  -UseSSL  -Authentication Kerberos ",
-                      "Enter-PSSession -ComputerName b1  -Authentication Default ",
-                      "Enter-PSSession -ComputerName c1  -Credential(Get-Credential)  -Authentication Default ",
-                      "Enter-PSSession -ComputerName d1  -Credential CORP\u  -Authentication Negotiate ",
-                      "Exit-PSSession"}, sent.ToArray)
+    Public Sub ConfigurationsAreAddedOrderedSavedAndDeleted()
+        Press(Remoting.ToolStripButtonAdd, Sub(f)
+                                                  Dim d = CType(f, dlgRemoteSetup)
+                                                  d.TextBoxXSetupName.Text = "Lab A"
+                                                  d.TextBoxXComputers.Text = "srv1, srv2" & vbCrLf & "srv3"
+                                                  d.ComboBoxExCredentials.SelectedIndex = 2
+                                                  d.TextBoxXUsername.Text = "CORP\admin"
+                                                  d.CheckBoxSavePassword.Checked = True
+                                                  d.TextBoxXPassword.Text = "s3cret"
+                                                  d.TextBoxXPort.Text = "5986"
+                                                  d.CheckBoxUseSSL.Checked = True
+                                                  d.ComboBoxExAuthentication.SelectedIndex = 4
+                                                  d.OK_Button.PerformClick()
+                                              End Sub)
+        Press(Remoting.ToolStripButtonAdd, Setup("Lab B", "b1", 1))
+        Pick("Lab B")
+        Press(Remoting.ToolStripButtonMoveUp)
+        Dim mine = Function() Names().Where(Function(n) n.StartsWith("Lab ")).ToArray
+        Assert.Equal({"Lab B", "Lab A"}, mine())
+
+        ' Exit saves; the next start loads remote.bin into the window.
+        _app.Ui(Sub()
+                    _app.App.SaveRemote()
+                    Database.GetRemoteDatabase().Clear()
+                    Database.LoadRemoteDatabase(_app.App._remotedatabasepath)
+                    Remoting.LoadRemoteSetting()
+                End Sub)
+        Assert.Equal({"Lab B", "Lab A"}, mine())
+        Dim re = _app.Ui(Function() CType(Remoting.DataGridViewXRemote.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = "Lab A").Tag, ClassRemoteEntry))
+        Assert.Equal({"srv1,srv2,srv3", "CORP\admin", "s3cret", "5986", "True", "4"}, {re.Computers, re.Username, re.Password, re.Port, re.UseSSL.ToString, re.Authentication.ToString})
+
+        Pick("Lab A")
+        Press(Remoting.ToolStripButtonDelete, Sub(f) f.DialogResult = DialogResult.No)
+        Assert.Equal({"Lab B", "Lab A"}, mine())
+        Press(Remoting.ToolStripButtonDelete, Sub(f) f.DialogResult = DialogResult.Yes)
+        Pick("Lab B")
+        Press(Remoting.ToolStripButtonDelete, Sub(f) f.DialogResult = DialogResult.Yes)
+        Assert.Empty(mine())
+        _app.Ui(Sub() _app.App.SaveRemote())
     End Sub
 
     ' The set-up dialog refuses a blank or taken name, no computers, a trailing comma and a
-    ' specified user without a name, each with a message, and adds nothing. Editing may keep the
+    ' specified user without a name, each with a message, and adds nothing; Edit keeps the
     ' entry's own name, and the 16-character padding of a saved password is trimmed again.
     <Fact>
     Public Sub SetupDialogChecksItsInputAndEditKeepsTheEntry()
-        For Each c In {({" ", "a", "1"}), ({"Lab", "a", "1"}), ({"New", " ", "1"}), ({"New", "a,b,", "1"}), ({"New", "a", "2"})}
-            Dim added As ClassRemoteEntry = New ClassRemoteEntry
-            Dim seen = Answer(Sub() added = New dlgRemoteSetup(1).AddRemoteSetting(New List(Of String) From {"Lab"}),
-                              Sub(f)
-                                  Dim d = CType(f, dlgRemoteSetup)
-                                  d.TextBoxXSetupName.Text = c(0)
-                                  d.TextBoxXComputers.Text = c(1)
-                                  d.ComboBoxExCredentials.SelectedIndex = CInt(c(2))
-                                  d.OK_Button.PerformClick()
-                              End Sub, CloseIt)
-            Assert.Null(added)
+        Press(Remoting.ToolStripButtonAdd, Sub(f)
+                                                  Dim d = CType(f, dlgRemoteSetup)
+                                                  d.TextBoxXSetupName.Text = "Taken"
+                                                  d.TextBoxXComputers.Text = "x y"
+                                                  d.ComboBoxExCredentials.SelectedIndex = 2
+                                                  d.TextBoxXUsername.Text = "CORP\u"
+                                                  d.CheckBoxSavePassword.Checked = True
+                                                  d.TextBoxXPassword.Text = "pw"
+                                                  d.OK_Button.PerformClick()
+                                              End Sub)
+        Dim before = Names()
+        For Each c In {({" ", "a", "1"}), ({"Taken", "a", "1"}), ({"New", " ", "1"}), ({"New", "a,b,", "1"}), ({"New", "a", "2"})}
+            Dim seen = Press(Remoting.ToolStripButtonAdd, Setup(c(0), c(1), CInt(c(2))), CloseIt)
             Assert.Equal({"Add Remoting Configuration", "Remoting Configuration Invalid"}, seen.Take(2).ToArray)
         Next
+        Assert.Equal(before, Names())
 
-        Dim re = Entry("Lab", "x y", "CORP\u", "pw")
-        Dim d2 As New dlgRemoteSetup(2)
-        Answer(Sub() d2.EditRemoteSetting(re, New List(Of String) From {"Lab", "Other"}), Sub(f) CType(f, dlgRemoteSetup).OK_Button.PerformClick())
-        Assert.Equal({"Lab", "x,y", "CORP\u", "pw"}, {re.SetupName, re.Computers, re.Username, re.Password})
+        Pick("Taken")
+        Press(Remoting.ToolStripButtonEdit, Sub(f) CType(f, dlgRemoteSetup).OK_Button.PerformClick())
+        Dim re = _app.Ui(Function() CType(Remoting.DataGridViewXRemote.SelectedRows(0).Tag, ClassRemoteEntry))
+        Assert.Equal({"Taken", "x,y", "CORP\u", "pw"}, {re.SetupName, re.Computers, re.Username, re.Password})
+        Press(Remoting.ToolStripButtonDelete, Sub(f) f.DialogResult = DialogResult.Yes)
     End Sub
 
-    ' Job: set remote-run options. A stored configuration picked in the run dialog fills the
-    ' fields and Execute builds the Invoke-Command prefix; the ad hoc entry prompts for
-    ' credentials, or passes a given user through $psplus.PSCredential, and can be saved as a new
-    ' configuration. Without WinRM the built command fails in the engine at the remote call (an
-    ' error record), not as a parse error.
+    ' Job: start and end an interactive remote session from the Remoting window. Start sends
+    ' Enter-PSSession with the configuration's saved credential to the console: the prompt names
+    ' the computer, lines run in another pwsh there, and End (Exit-PSSession) comes back.
     <Fact>
-    Public Sub RunDialogBuildsTheInvokeCommandPrefix()
-        NewRemoteBin()
-        Dim t As DataTable = Database.GetRemoteDatabase().Tables("Remote")
-        Dim dr = t.NewRow()
-        dr("Name") = "Lab" : dr("Computers") = "srv1,srv2" : dr("Username") = "<CurrentUser>" : dr("Password") = ""
-        dr("Authentication") = "4" : dr("Port") = "5986" : dr("ThrottleLimit") = "8" : dr("UseSSL") = "True" : dr("HideComputerName") = "False"
-        t.Rows.Add(dr)
-        Dim d As New dlgExecute
-        d.LoadRemoteSetting()
-        Assert.Equal(2, d.ComboBoxExSetup.Items.Count)
-        d.ComboBoxExSetup.SelectedIndex = 1
-        d.TextBoxXArgumentList.Text = "1,2"
-        Click(d, "OK_Button_Click")
-        Assert.Equal("Invoke-Command  -ComputerName srv1,srv2  -ArgumentList 1,2  -Port 5986  -ThrottleLimit 8  -UseSSL  -Authentication Kerberos ", d.InvokeCommandOption)
-
-        Dim d2 As New dlgExecute
-        d2.LoadRemoteSetting()
-        d2.ComboBoxExSetup.SelectedIndex = 0
-        d2.TextBoxXComputers.Text = "h1"
-        d2.ComboBoxExCredentials.SelectedIndex = 0
-        Click(d2, "OK_Button_Click")
-        Assert.Equal("Invoke-Command  -ComputerName h1  -Authentication Default  -Credential(Get-Credential) ", d2.InvokeCommandOption)
-        d2.ComboBoxExCredentials.SelectedIndex = 2
-        d2.TextBoxXUsername.Text = "CORP\u"
-        d2.TextBoxXPassword.Text = "pw"
-        Click(d2, "OK_Button_Click")
-        Assert.EndsWith(" -Credential $psplus.PSCredential ", d2.InvokeCommandOption)
-        Assert.Equal("CORP\u", GlobalVars.storeCredential.UserName)
-        Dim updated As Boolean = False
-        AddHandler d2.updateRemote, Sub() updated = True
-        Answer(Sub() Click(d2, "ButtonXSaveConfig_Click"),
-               Sub(f)
-                   f.Controls.OfType(Of TextBox).First().Text = "Saved"
-                   f.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
-               End Sub)
-        Assert.True(updated)
-        Assert.Equal({"Lab", "Saved"}, t.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Name"))).ToArray)
-        Assert.Equal({"h1", "CORP\u"}, {CStr(t.Rows(1)("Computers")), CStr(t.Rows(1)("Username"))})
-        Assert.Equal(3, d2.ComboBoxExSetup.Items.Count)
-
-        Dim rs = System.Management.Automation.Runspaces.RunspaceFactory.CreateRunspace()
-        rs.Open()
+    Public Sub InteractiveSessionOnThisComputerStartsRunsAndEnds()
+        Dim here As String = FirstLine(_app.TypeLine("$PID"))
+        _app.Ui(Sub() Remoting.AddRemote(New ClassRemoteEntry With {.SetupName = "Here", .Computers = "localhost", .Username = "admin", .Password = "pw", .Authentication = 0}))
         Try
-            Dim p = rs.CreatePipeline(d.InvokeCommandOption & "-ScriptBlock {Get-Date} ")
-            p.Invoke()
-            Assert.NotEmpty(p.Error.NonBlockingRead())
+            Pick("Here")
+            Press(Remoting.ToolStripButtonInteractive)
+            AtPrompt("[localhost]: PS ")
+            Assert.True(_app.Ui(Function() _app.App.PlusHost1.PSPlusHost.IsRunspacePushed))
+            Dim there As String = FirstLine(_app.TypeLine("$PID"))
+            Assert.NotEqual(here, there)
+            Assert.Equal("42", FirstLine(_app.TypeLine("6 * 7")))
+
+            Press(Remoting.ToolStripButtonDisconnect)
+            AtPrompt("PS ")
+            Assert.False(_app.Ui(Function() _app.App.PlusHost1.PSPlusHost.IsRunspacePushed))
+            Assert.Equal(here, FirstLine(_app.TypeLine("$PID")))
         Finally
-            rs.Close()
+            If _app.Ui(Function() _app.App.PlusHost1.PSPlusHost.IsRunspacePushed) Then
+                Press(Remoting.ToolStripButtonDisconnect)
+                AtPrompt("PS ")
+            End If
+            _app.Ui(Sub()
+                        Remoting.RemoveRemote("Here")
+                        _app.App.SaveRemote()
+                    End Sub)
         End Try
     End Sub
 
-    ' Move up/down and delete change the grid and the stored list in the same order; a delete is
-    ' only done when the question is answered Yes.
+    ' A saved, unchanged script run from its editor while the console is in a remote session runs
+    ' there, as a script block of the editor's text (the file is on this side).
     <Fact>
-    Public Sub ConfigurationsAreReorderedAndDeletedInTheStoredList()
-        NewRemoteBin()
-        Dim uc As New UserControlRemote
-        For Each n In {"A", "B", "C"}
-            uc.AddRemote(Entry(n, n & "1," & n & "2", "<CurrentUser>", ""))
-        Next
-        Dim stored = Function() Database.GetRemoteDatabase().Tables("Remote").Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Name"))).ToArray
-        Dim shown = Function() uc.DataGridViewXRemote.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value) & "/" & CType(r.Tag, ClassRemoteEntry).SetupName).ToArray
-        Dim pick = Sub(i As Integer)
-                       uc.DataGridViewXRemote.ClearSelection()
-                       uc.DataGridViewXRemote.Rows(i).Selected = True
-                   End Sub
-        pick(2)
-        Click(uc, "ToolStripButtonMoveUp_Click")
-        Assert.Equal({"A/A", "C/C", "B/B"}, shown())
-        Assert.Equal({"A", "C", "B"}, stored())
-        pick(0)
-        Click(uc, "ToolStripButtonMoveDown_Click")
-        Assert.Equal({"C/C", "A/A", "B/B"}, shown())
-        Assert.Equal({"C", "A", "B"}, stored())
-        Assert.Equal(1, uc.DataGridViewXRemote.SelectedRows(0).Index)
+    Public Sub EditorScriptRunsInTheRemoteSession()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        _app.TypeLine("Enter-PSSession -ComputerName localhost")
+        Try
+            Dim there As String = FirstLine(_app.TypeLine("$PID"))
+            Dim ed = _app.OpenScript(Path.Combine(folder, "where.ps1"), "'editor run in pid ' + $PID")
+            _app.PressKey(ed, Keys.F5)
+            Assert.True(AppFixture.Within(60, Function() _app.ConsoleText.Contains("editor run in pid " & there)))
+            AtPrompt("[localhost]: PS ")
+        Finally
+            _app.CloseScripts(folder)
+            If _app.Ui(Function() _app.App.PlusHost1.PSPlusHost.IsRunspacePushed) Then _app.TypeLine("Exit-PSSession")
+        End Try
+    End Sub
 
-        Answer(Sub() Click(uc, "ToolStripButtonDelete_Click"), Sub(f) f.DialogResult = DialogResult.No)
-        Assert.Equal({"C", "A", "B"}, stored())
-        Answer(Sub() Click(uc, "ToolStripButtonDelete_Click"), Sub(f) f.DialogResult = DialogResult.Yes)
-        Assert.Equal({"C/C", "B/B"}, shown())
-        Assert.Equal({"C", "B"}, stored())
+    ' Job: run a library entry on remote computers through the run dialog (the pane's Remote
+    ' button), with its options saved as a configuration and picked again: localhost runs it in
+    ' another pwsh and tags the output with the computer; an unknown computer gives the
+    ' connection error.
+    <Fact>
+    Public Sub LibraryEntryRunsOnTheComputersOfTheRunDialog()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Dim setfile As String = Path.Combine(folder, "Remote.xml")
+        File.WriteAllText(setfile, "<?xml version=""1.0"" encoding=""utf-8""?><TreeView Name=""Remote""><One-Liner Name=""Answer""><Content><![CDATA[[pscustomobject]@{ Answer = 6 * 7 }]]></Content></One-Liner></TreeView>")
+        Dim tvs = _app.Ui(Function()
+                              _app.App.QuickClickLibrary.LoadNewPane(setfile, "Remote", "Remote")
+                              Dim pane = _app.App.QuickClickLibrary.NavSelectedPanel()
+                              pane.TreeView1.SelectedNode = pane.TreeView1.Nodes(0)
+                              Return pane
+                          End Function)
+        Dim command As String = Nothing
+        Try
+            Press(tvs.ToolStripButtonRemote,
+                  Sub(f)
+                      Dim d = CType(f, dlgExecute)
+                      d.ComboBoxExSetup.SelectedIndex = 0
+                      d.TextBoxXComputers.Text = "localhost, nohost"
+                      d.ComboBoxExCredentials.SelectedIndex = 1
+                      d.TextBoxXThrottleLimit.Text = "8"
+                      d.ComboBoxExAuthentication.SelectedIndex = 4
+                      d.CheckBoxRunSilent.Checked = True
+                      d.ButtonXSaveConfig.PerformClick()
+                      d.ComboBoxExSetup.SelectedIndex = d.ComboBoxExSetup.Items.Count - 1
+                      d.OK_Button.PerformClick()
+                      command = d.InvokeCommandOption
+                  End Sub,
+                  Sub(f)
+                      f.Controls.OfType(Of TextBox).First().Text = "RunHere"
+                      f.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+                  End Sub)
+            Assert.Equal("Invoke-Command  -ComputerName localhost, nohost  -ThrottleLimit 8  -Authentication Kerberos ", command)
+            Assert.Contains("RunHere", Names())
+            Dim shown As String = ""
+            AppFixture.Within(60, Function()
+                                      shown = _app.ConsoleText
+                                      Return shown.Contains("Connecting to remote server nohost failed") AndAlso Regex.IsMatch(shown, "42\s+localhost\s")
+                                  End Function)
+            Assert.Matches("42\s+localhost\s", shown)
+            Assert.Contains("[nohost] Connecting to remote server nohost failed", shown)
+        Finally
+            _app.Ui(Sub()
+                        Remoting.RemoveRemote("RunHere")
+                        _app.App.SaveRemote()
+                        UserSettingValues.SetUserSettingNumeric(UserSettingValues.settingprops.RemoteLastRunIndex, 0)
+                    End Sub)
+            AtPrompt("PS ")
+        End Try
+    End Sub
+
+    ' Job: pick computers from Active Directory (the set-up dialog's browse button): the domain
+    ' typed in (localhost, the local directory) is searched, its computers are listed by OU, and
+    ' the ones ticked come back into the dialog by their DNS names.
+    <Fact>
+    Public Sub ComputersArePickedFromTheDirectoryByOU()
+        Dim tree As New List(Of String)
+        Dim computers As String = Nothing
+        Press(Remoting.ToolStripButtonAdd,
+              Sub(f)
+                  Dim d = CType(f, dlgRemoteSetup)
+                  d.btnQueryComputers.PerformClick()
+                  computers = d.TextBoxXComputers.Text
+                  f.Close()
+              End Sub,
+              Sub(f)
+                  Dim ad = CType(f, FormADComputer)
+                  ad.TabControl1.SelectedIndex = 1
+                  ad.ComboBoxExSearchType.SelectedIndex = 1
+                  ad.TextBoxXFQD.Text = "localhost"
+                  ad.ButtonSearchAD.PerformClick()
+                  Dim walk As Action(Of TreeNode, String) = Nothing
+                  walk = Sub(n, p)
+                             tree.Add(p & n.Text)
+                             For Each c As TreeNode In n.Nodes
+                                 walk(c, p & n.Text & "\")
+                             Next
+                         End Sub
+                  For Each n As TreeNode In ad.TreeViewComputer.Nodes
+                      walk(n, "")
+                  Next
+                  Dim domain = ad.TreeViewComputer.Nodes(0)
+                  domain.Nodes("OU=Servers").Nodes("CN=SRV-WEB01").Checked = True
+                  domain.Nodes("OU=Workstations").Nodes("OU=Sales").Checked = True
+                  ad.ButtonOK.PerformClick()
+              End Sub)
+        Assert.Equal({"psp.local", "psp.local\Servers", "psp.local\Servers\SRV-SQL01", "psp.local\Servers\SRV-WEB01",
+                      "psp.local\Workstations", "psp.local\Workstations\PC-HELP01", "psp.local\Workstations\Sales",
+                      "psp.local\Workstations\Sales\PC-SALES01", "psp.local\Workstations\Sales\PC-SALES02"}, tree.ToArray)
+        Assert.Equal("SRV-WEB01.psp.local, PC-SALES01.psp.local, PC-SALES02.psp.local", computers)
     End Sub
 End Class

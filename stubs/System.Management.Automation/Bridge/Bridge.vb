@@ -27,6 +27,7 @@ Namespace PspPwshBridge
         Private Shared ReadOnly _current As New Stack(Of Integer)()
         Private Shared ReadOnly _proxies As New ConditionalWeakTable(Of Object, Object)()
         Private Shared _rs As Runspace
+        Private Shared _host As BridgeHost
         Private Shared _nextCall As Integer
 
         ''' <summary>Entry point, called from pwsh: serves requests read from standard input until it closes.</summary>
@@ -57,11 +58,13 @@ Namespace PspPwshBridge
 
         Private Shared Sub Execute(ByVal hello As XElement)
             Dim host As New BridgeHost(hello)
+            _host = host
             Dim iss As InitialSessionState = InitialSessionState.CreateDefault()
             ' Clear-Host as the Windows engine has it, through the host's RawUI (pwsh's own writes the
             ' clear program's output to the console).
             iss.Commands.Remove("Clear-Host", GetType(SessionStateFunctionEntry))
             iss.Commands.Add(New SessionStateFunctionEntry("Clear-Host", "$RawUI = $Host.UI.RawUI; $RawUI.CursorPosition = @{X=0;Y=0}; $RawUI.SetBufferContents(@{Top = -1; Bottom = -1; Right = -1; Left = -1}, @{Character = ' '; ForegroundColor = $RawUI.ForegroundColor; BackgroundColor = $RawUI.BackgroundColor})"))
+            Remoting.AddFunctions(iss)
             _rs = RunspaceFactory.CreateRunspace(host, iss)
             _rs.ThreadOptions = PSThreadOptions.UseCurrentThread
             _rs.Open()
@@ -95,13 +98,18 @@ Namespace PspPwshBridge
         Private Shared Sub RunPipeline(ByVal m As XElement, ByVal nested As Boolean)
             Dim id As Integer = CInt(m.Attribute("id"))
             Dim ps As PowerShell
-            If nested Then
+            Dim settings As New PSInvocationSettings()
+            If m.Attribute("rs") IsNot Nothing Then
+                ' A pipeline of a remote session the host entered: its host calls come to this host.
+                ps = PowerShell.Create()
+                ps.Runspace = Remoting.PushedRunspace(CInt(m.Attribute("rs")))
+                settings.Host = _host
+            ElseIf nested Then
                 ps = PowerShell.Create(RunspaceMode.CurrentRunspace)
             Else
                 ps = PowerShell.Create()
                 ps.Runspace = _rs
             End If
-            Dim settings As New PSInvocationSettings()
             settings.AddToHistory = CStr(m.Attribute("hist")) = "1"
             For Each c As XElement In m.Elements("cmd")
                 Dim cmd As New Command(CStr(c.Element("text")), CStr(c.Attribute("script")) = "1", CStr(c.Attribute("local")) = "1")
@@ -155,6 +163,7 @@ Namespace PspPwshBridge
                     _current.Pop()
                 End SyncLock
                 ps.Dispose()
+                If Not nested Then Remoting.CloseLeft()
             End Try
             Send(done)
         End Sub
@@ -378,6 +387,7 @@ Namespace PspPwshBridge
     ''' <summary>The host of the bridge's runspace: it hands every call to the program's own host.</summary>
     Friend Class BridgeHost
         Inherits PSHost
+        Implements IHostSupportsInteractiveSession
         Private _name As String
         Private _version As Version
         Private _id As Guid
@@ -454,6 +464,34 @@ Namespace PspPwshBridge
         Public Overrides Sub NotifyEndApplication()
             [Call]("NotifyEndApplication", False)
         End Sub
+
+        ''' <summary>Remote sessions entered (Enter-PSSession): the program's host pushes them too.</summary>
+        Private ReadOnly _pushed As New Stack(Of Runspace)
+
+        Public Sub PushRunspace(ByVal runspace As Runspace) Implements IHostSupportsInteractiveSession.PushRunspace
+            Dim computer As String = Nothing
+            Dim n As Integer = Remoting.Pushed(runspace, computer)
+            [Call]("PushRunspace", True, n, computer)
+            _pushed.Push(runspace)
+        End Sub
+
+        Public Sub PopRunspace() Implements IHostSupportsInteractiveSession.PopRunspace
+            If _pushed.Count = 0 Then Return
+            [Call]("PopRunspace", True)
+            Remoting.Popped(_pushed.Pop())
+        End Sub
+
+        Public ReadOnly Property IsRunspacePushed() As Boolean Implements IHostSupportsInteractiveSession.IsRunspacePushed
+            Get
+                Return _pushed.Count > 0
+            End Get
+        End Property
+
+        Public ReadOnly Property Runspace() As Runspace Implements IHostSupportsInteractiveSession.Runspace
+            Get
+                Return If(_pushed.Count > 0, _pushed.Peek(), Runspaces.Runspace.DefaultRunspace)
+            End Get
+        End Property
     End Class
 
     Friend Class BridgeUI

@@ -16,6 +16,7 @@ Namespace Components.PlusHost.ConsoleHost
     ''' </summary>
     Friend Class PSPlusHost
         Inherits PSHost
+        Implements IHostSupportsInteractiveSession
 
         Private Shared ReadOnly _instance As New PSPlusHost
 
@@ -53,11 +54,40 @@ Namespace Components.PlusHost.ConsoleHost
         Friend Property ShouldEndSession As Boolean
 
         ''' <summary>
-        ''' A remote runspace is never pushed onto this host.
+        ''' The runspaces the console left for remote sessions (Enter-PSSession), the last on top.
         ''' </summary>
-        Friend ReadOnly Property IsRunspacePushed() As Boolean
+        Private ReadOnly _pushed As New Stack(Of Runspace)
+
+        ''' <summary>
+        ''' True while the console is in a remote session.
+        ''' </summary>
+        Friend ReadOnly Property IsRunspacePushed() As Boolean Implements IHostSupportsInteractiveSession.IsRunspacePushed
             Get
-                Return False
+                Return _pushed.Count > 0
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' Enter-PSSession: the console's commands run in the remote runspace until it is popped.
+        ''' </summary>
+        Public Sub PushRunspace(ByVal remote As Runspace) Implements IHostSupportsInteractiveSession.PushRunspace
+            _pushed.Push(Runspace)
+            Runspace = remote
+            RaiseEvent ePushRunspace()
+        End Sub
+
+        ''' <summary>
+        ''' Exit-PSSession: back to the runspace the session was entered from.
+        ''' </summary>
+        Public Sub PopRunspace() Implements IHostSupportsInteractiveSession.PopRunspace
+            If _pushed.Count = 0 Then Return
+            Runspace = _pushed.Pop()
+            RaiseEvent ePopRunspace()
+        End Sub
+
+        Private ReadOnly Property CurrentRunspace() As Runspace Implements IHostSupportsInteractiveSession.Runspace
+            Get
+                Return Runspace
             End Get
         End Property
 
@@ -265,6 +295,7 @@ Namespace Components.PlusHost.ConsoleHost
             main.nestLevel = 1
             InputLoop(_exec)
             removeBreakHandler()
+            If _pushed.Count > 0 Then Runspace = _pushed.Last()
             Runspace.Close()
             Return _exitCode
         End Function
@@ -315,6 +346,8 @@ Namespace Components.PlusHost.ConsoleHost
         Private Function GetPrompt(ByVal exec As PSPlusExec) As String
             Dim p As String = InvokeAsString(exec, "prompt")
             If String.IsNullOrEmpty(p) Then p = "PS> "
+            ' In a remote session the prompt names the computer, as PowerShell's hosts show it.
+            If IsRunspacePushed Then p = "[" & Runspace.ConnectionInfo.ComputerName & "]: " & p
             Return p
         End Function
 
@@ -323,6 +356,8 @@ Namespace Components.PlusHost.ConsoleHost
         ''' main window, so the host also runs without one.
         ''' </summary>
         Friend Shared Function Invoke(ByVal exec As PSPlusExec, ByVal command As String, ByVal options As PSPlusExec.ExecutionOptions, ByRef ex As Exception) As Collection(Of PSObject)
+            ' In a remote session a bare "exit" leaves the session, as ExecuteCommand has it.
+            If _instance.IsRunspacePushed AndAlso command.ToLower() = "exit" Then command = "exit-pssession"
             Using p As Pipeline = exec.CreatePipeline(command, (options And PSPlusExec.ExecutionOptions.AddToHistory) <> 0)
                 Return exec.ExecuteCommandHelper(p, ex, options)
             End Using
