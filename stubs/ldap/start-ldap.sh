@@ -4,10 +4,11 @@
 # computer objects in OUs, for the computer picker (FormADComputer) to search. The computer
 # objects carry the attributes its search reads (objectCategory=Computer, cn); the root entry of
 # the server names the domain in distinguishedName, as a domain controller's domain object does
-# for "LDAP://<server>". Usage: start-ldap.sh [folder] (default $TMPDIR/psp-ldap); run again, it
-# starts afresh.
+# for "LDAP://<server>". Usage: start-ldap.sh [folder] (default /tmp/psp-ldap: the port is one
+# for the machine); run again with the same folder, it stops the directory it started and starts
+# afresh.
 set -euo pipefail
-dir=${1:-${TMPDIR:-/tmp}/psp-ldap}
+dir=${1:-/tmp/psp-ldap}
 mkdir -p "$dir"
 pid=$(cat "$dir/slapd.pid" 2>/dev/null || true)
 if [[ -n $pid ]] && kill "$pid" 2>/dev/null; then
