@@ -468,6 +468,8 @@ Namespace System.Management.Automation
                 Case "ExitNestedPrompt" : host.ExitNestedPrompt() : Return Nothing
                 Case "NotifyBeginApplication" : _native += 1 : host.NotifyBeginApplication() : Return Nothing
                 Case "NotifyEndApplication" : _native -= 1 : host.NotifyEndApplication() : Return Nothing
+                Case "PushRunspace" : PushRunspace(host, args) : Return Nothing
+                Case "PopRunspace" : PopRunspace(host) : Return Nothing
             End Select
             Dim ui As PSHostUserInterface = host.UI
             If ui Is Nothing Then Throw New HostException("The host has no user interface.")
