@@ -465,6 +465,12 @@ Namespace System.Management.Automation.Runspaces
             _addToHistory = addToHistory
         End Sub
 
+        Friend ReadOnly Property Runspace() As Runspace
+            Get
+                Return _runspace
+            End Get
+        End Property
+
         Public ReadOnly Property Commands() As CommandCollection
             Get
                 Return _commands
