@@ -4,6 +4,9 @@
 set -uo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+# the tests type keys through X (xdotool); Mono's input method context may then point at a closed
+# window and crash in Xutf8LookupString: the tests run without an input method
+export MONO_WINFORMS_XIM_STYLE=disabled
 dotnet build tests/PSP.Tests/PSP.Tests.vbproj -nologo -v q -clp:ErrorsOnly || exit 1
 out=tests/PSP.Tests/bin/Debug/net48
 # the program finds its Internal folder beside the running exe: the runner runs from the tests' folder

@@ -437,6 +437,12 @@ Namespace ActiproSoftware.SyntaxEditor
         Private _lineColors As New Dictionary(Of Integer, Color)
         Private _markColors As New Dictionary(Of Integer, Color)
         Public Event LineColorChanged As EventHandler
+        ''' <summary>Span indicators came or went: the editors showing the document paint again.</summary>
+        Friend Event IndicatorsChanged As EventHandler
+
+        Friend Sub OnIndicatorsChanged()
+            RaiseEvent IndicatorsChanged(Me, EventArgs.Empty)
+        End Sub
 
         Friend Function LineColor(ByVal line As Integer, ByVal mark As Boolean) As Color
             Dim c As Color = Color.Empty

@@ -349,14 +349,17 @@ Namespace ActiproSoftware.SyntaxEditor
             indicator._layer = Me
             _list.Add(indicator)
             _list.Sort(Function(a, b) a.TextRange.StartOffset.CompareTo(b.TextRange.StartOffset))
+            _document?.OnIndicatorsChanged()
         End Sub
 
         Public Sub Remove(ByVal indicator As SpanIndicator)
             _list.Remove(indicator)
+            _document?.OnIndicatorsChanged()
         End Sub
 
         Public Sub Clear()
             _list.Clear()
+            _document?.OnIndicatorsChanged()
         End Sub
 
         Public Function Contains(ByVal indicator As SpanIndicator) As Boolean

@@ -512,7 +512,7 @@ Namespace ActiproSoftware.SyntaxEditor
             Invalidate()
         End Sub
 
-        Private Sub Document_LineColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _document.LineColorChanged
+        Private Sub Document_LineColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _document.LineColorChanged, _document.IndicatorsChanged
             Invalidate()
         End Sub
 
@@ -825,6 +825,11 @@ Namespace ActiproSoftware.SyntaxEditor
                     Return True
             End Select
             Return MyBase.IsInputKey(keyData)
+        End Function
+
+        ''' <summary>Typed characters are the editor's, not mnemonics of the form's buttons.</summary>
+        Protected Overrides Function IsInputChar(ByVal charCode As Char) As Boolean
+            Return True
         End Function
 
         Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)

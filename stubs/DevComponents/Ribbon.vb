@@ -37,14 +37,28 @@ Namespace DevComponents.DotNetBar
         ''' <summary>Items count while shown, or while they sit in a ribbon (any tab).</summary>
         Private Function Active(c As Control) As Boolean
             Dim p = c
+            Dim shown = True
             While p IsNot Nothing
                 If TypeOf p Is RibbonControl Then Return p.Visible
-                If Not p.Visible AndAlso Not TypeOf p Is Form Then Return False
+                If Not p.Visible AndAlso Not TypeOf p Is Form Then shown = False
                 p = p.Parent
             End While
-            Return True
+            Return shown
         End Function
     End Module
+
+    ''' <summary>A strip of ribbon items: their mnemonic letters act only with Alt, as a ribbon's do.</summary>
+    Friend Class RibbonStrip
+        Inherits ToolStrip
+
+        Public Sub New()
+            MyBase.New(New ToolStripItem() {})
+        End Sub
+
+        Protected Overrides Function ProcessMnemonic(charCode As Char) As Boolean
+            Return (Control.ModifierKeys And Keys.Alt) = Keys.Alt AndAlso MyBase.ProcessMnemonic(charCode)
+        End Function
+    End Class
 
     ''' <summary>A form in the Office 2007 look; a plain form here.</summary>
     Public Class Office2007Form
@@ -158,7 +172,7 @@ Namespace DevComponents.DotNetBar
 
         Private ReadOnly _items As SubItemsCollection
         Private ReadOnly _qat As SubItemsCollection
-        Private ReadOnly _header As New ToolStrip
+        Private ReadOnly _header As New RibbonStrip
 
         ''' <summary>The strip shows its items in the control's font.</summary>
         Protected Overrides Sub OnFontChanged(e As EventArgs)
@@ -390,7 +404,7 @@ Namespace DevComponents.DotNetBar
         Implements IItemHost
 
         Private ReadOnly _items As SubItemsCollection
-        Private ReadOnly _strip As New ToolStrip
+        Private ReadOnly _strip As New RibbonStrip
 
         ''' <summary>The strip shows its items in the control's font.</summary>
         Protected Overrides Sub OnFontChanged(e As EventArgs)
@@ -467,7 +481,7 @@ Namespace DevComponents.DotNetBar
 
         ''' <summary>An item container is shown as a small strip of its own, stacked as its orientation says.</summary>
         Private Function ContainerStrip(c As ItemContainer) As ToolStripItem
-            Dim ts As New ToolStrip
+            Dim ts As New RibbonStrip
             ts.GripStyle = ToolStripGripStyle.Hidden
             ts.Font = Font
             ts.Dock = DockStyle.None

@@ -100,4 +100,28 @@ Public Class ConsoleTests
         _app.Click(_app.App.ButtonItemScreenshot)
         Assert.Contains("on the clipboard", _app.Ui(Function() Clipboard.GetText()))
     End Sub
+
+    ' Letters typed at the prompt are the console's, also those that are mnemonics of the ribbon
+    ' (h Home, v View, c Collaborate, f the File button).
+    <Fact>
+    Public Sub TypedLettersReachTheConsole()
+        _app.Click(_app.App.ButtonItemShowConsole)
+        Assert.Contains(vbCrLf & "chess vivid check" & vbCrLf, _app.TypeLineKeys("echo ""chess vivid check"""))
+    End Sub
+
+    ' Ctrl+V pastes what another program copied, also after the program itself put text on the
+    ' clipboard (here the Screenshot button).
+    <Fact>
+    Public Sub CtrlVPastesTextCopiedElsewhere()
+        _app.Click(_app.App.ButtonItemShowConsole)
+        _app.Click(_app.App.ButtonItemScreenshot)
+        Using xclip = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("xclip", "-selection clipboard") With {.UseShellExecute = False, .RedirectStandardInput = True})
+            xclip.StandardInput.Write("'pasted' + '-elsewhere'")
+            xclip.StandardInput.Close()
+            xclip.WaitForExit()
+        End Using
+        _app.Ui(Sub() _app.App.ct.SetFocus(_app.App.Handle))
+        _app.PressKeys("ctrl+v")
+        Assert.Contains(vbCrLf & "pasted-elsewhere" & vbCrLf, _app.TypeLineKeys(""))
+    End Sub
 End Class

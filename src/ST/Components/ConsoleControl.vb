@@ -79,7 +79,8 @@ Namespace ST.Components
         End Sub
 
         ''' <summary>
-        ''' The text surface: takes every key, so Tab and the arrows reach the console.
+        ''' The text surface: takes every key and character, so Tab, the arrows and letters that
+        ''' are some button's mnemonic reach the console.
         ''' </summary>
         Friend Class ConsolePanel
             Inherits Panel
@@ -89,6 +90,9 @@ Namespace ST.Components
                 TabStop = True
             End Sub
             Protected Overrides Function IsInputKey(ByVal keyData As Keys) As Boolean
+                Return True
+            End Function
+            Protected Overrides Function IsInputChar(ByVal charCode As Char) As Boolean
                 Return True
             End Function
             Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
@@ -477,7 +481,15 @@ Namespace ST.Components
         End Property
 
         Public Sub InsertClipboard()
-            If Clipboard.ContainsText Then TypeText(Clipboard.GetText.Replace(vbCrLf, vbCr))
+            ' Mono's Clipboard.GetText asks the owner for every format it knows and deserializes
+            ' what comes under a name the program itself once put serializable data under (any
+            ' Clipboard.SetText does); an owner that answers every name (xclip) makes it throw.
+            ' The console asks Mono's clipboard for the text format alone.
+            Dim xplat As Type = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI")
+            Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static
+            Dim clip As Object = xplat.GetMethod("ClipboardOpen", flags).Invoke(Nothing, {False})
+            Dim text = TryCast(xplat.GetMethod("ClipboardRetrieve", flags).Invoke(Nothing, {clip, DataFormats.GetFormat(DataFormats.UnicodeText).Id, Nothing}), String)
+            If text IsNot Nothing Then TypeText(text.Replace(vbCrLf, vbCr))
         End Sub
 
         Shared Function GetInputHandle() As SafeFileHandle
