@@ -1,6 +1,7 @@
 ' Keys as a keyboard gives them: xdotool sends X key events to the main window on the tests'
 ' display (test.sh runs the tests under Xvfb), so they pass through the program's own key
 ' handling (input characters, mnemonics, shortcuts) to the control that has the focus.
+'   fixture.FocusKeys(control)      gives the control the program's keyboard focus
 '   fixture.TypeKeys("text")        types the text (keys such as Enter: PressKeys("Return"))
 '   fixture.PressKeys("ctrl+s")     presses a combination: modifiers down, the key, modifiers up
 '   fixture.TypeLineKeys("1+1")     focuses the console, types the line and Enter, waits for the
@@ -11,6 +12,15 @@ Imports System.Linq
 Imports System.Threading
 
 Partial Public Class AppFixture
+
+    ''' <summary>
+    ''' Mono keeps one focus window for the process; a form that another test showed and closed
+    ''' can leave it on a window that is gone, while the control still counts as focused (so
+    ''' Focus does nothing). This sets Mono's focus window itself.
+    ''' </summary>
+    Public Sub FocusKeys(ByVal control As Control)
+        Ui(Sub() GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI").GetMethod("SetFocus", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {control.Handle}))
+    End Sub
 
     Public Sub TypeKeys(ByVal text As String)
         Xdotool("type", "--delay", "30", "--", text)
@@ -31,7 +41,7 @@ Partial Public Class AppFixture
 
     Public Function TypeLineKeys(ByVal line As String) As String
         Dim n As Integer = _prompts
-        Ui(Sub() App.ct.SetFocus(App.Handle))
+        FocusKeys(App.ct.p1)
         If line <> "" Then TypeKeys(line)
         PressKeys("Return")
         WaitFor(Function() _prompts > n, "the prompt after " & line, 60)
@@ -39,14 +49,22 @@ Partial Public Class AppFixture
     End Function
 
     ''' <summary>
-    ''' Runs xdotool with the arguments after putting the pointer on the main window's bottom right
-    ''' corner: with no window manager the keys go to the window under the pointer, and the
-    ''' program hands them to its focused control. Then lets the window handle the events.
+    ''' Runs xdotool with the arguments after giving the main window the X input focus, with the
+    ''' pointer in the screen's corner, off the window: X then hands the keys to the main window
+    ''' itself, not to a child window under the pointer (whose handle may have been made on
+    ''' another thread, whose queue nobody reads); the program passes them to its focused control.
+    ''' Then lets the window handle the events.
     ''' </summary>
     Private Sub Xdotool(ByVal ParamArray args As String())
-        Dim corner As String = Ui(Function() App.Handle.ToString() & " " & (App.ClientSize.Width - 3) & " " & (App.ClientSize.Height - 3))
+        ' A menu another test showed and closed keeps Mono's keyboard capture (Close does not give
+        ' it back), and the capture takes every key: a hidden one lets go here.
+        Ui(Sub()
+               Dim capture = TryCast(GetType(Application).GetProperty("KeyboardCapture", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), ToolStrip)
+               If capture IsNot Nothing AndAlso Not capture.Visible Then GetType(ToolStripManager).GetMethod("SetActiveToolStrip", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {Nothing, False})
+           End Sub)
+        Dim window As String = Ui(Function() App.Handle.ToString())
         Dim quoted As String = String.Join(" ", args.Select(Function(a) "'" & a.Replace("'", "'\''") & "'"))
-        Using p As Process = Process.Start(New ProcessStartInfo("xdotool", "mousemove --sync --window " & corner & " " & quoted) With {.UseShellExecute = False})
+        Using p As Process = Process.Start(New ProcessStartInfo("xdotool", "mousemove --sync 0 0 windowfocus --sync " & window & " " & quoted) With {.UseShellExecute = False})
             p.WaitForExit()
             If p.ExitCode <> 0 Then Throw New InvalidOperationException("xdotool failed: " & quoted)
         End Using

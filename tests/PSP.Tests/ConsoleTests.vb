@@ -120,7 +120,7 @@ Public Class ConsoleTests
             xclip.StandardInput.Close()
             xclip.WaitForExit()
         End Using
-        _app.Ui(Sub() _app.App.ct.SetFocus(_app.App.Handle))
+        _app.FocusKeys(_app.App.ct.p1)
         _app.PressKeys("ctrl+v")
         Assert.Contains(vbCrLf & "pasted-elsewhere" & vbCrLf, _app.TypeLineKeys(""))
     End Sub

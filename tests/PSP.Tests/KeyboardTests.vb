@@ -39,7 +39,7 @@ Public Class KeyboardTests
         File.WriteAllText(f, text)
         fx.Ui(Sub() app.OpenFile(f))
         Dim ed = fx.Ui(Function() app.GetEditorForPath(f))
-        fx.Ui(Sub() ed.SyntaxEditorMain.Focus())
+        fx.FocusKeys(ed.SyntaxEditorMain)
         Return ed
     End Function
 
@@ -83,10 +83,8 @@ Public Class KeyboardTests
     ' A letter that is a ribbon tab's mnemonic selects the tab only with Alt.
     <Fact>
     Public Sub RibbonLettersActOnlyWithAlt()
-        fx.Ui(Sub()
-                  app.RibbonControlPSP.SelectedRibbonTabItem = app.RibbonTabItemHome
-                  app.RibbonControlPSP.Focus()
-              End Sub)
+        fx.Ui(Sub() app.RibbonControlPSP.SelectedRibbonTabItem = app.RibbonTabItemHome)
+        fx.FocusKeys(app.RibbonControlPSP)
         Assert.True(fx.Ui(Function() app.RibbonControlPSP.Focused))
         fx.TypeKeys("v")
         Assert.Same(app.RibbonTabItemHome, fx.Ui(Function() app.RibbonControlPSP.SelectedRibbonTabItem))
