@@ -4,6 +4,11 @@
 set -uo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+# the VB compiler stand-in that Mono's VB CodeDOM provider starts as "vbnc"
+export PATH="$PWD/stubs/vbnc/bin/Debug/net48:$PATH"
+# the tests type keys through X (xdotool); Mono's input method context may then point at a closed
+# window and crash in Xutf8LookupString: the tests run without an input method
+export MONO_WINFORMS_XIM_STYLE=disabled
 dotnet build tests/PSP.Tests/PSP.Tests.vbproj -nologo -v q -clp:ErrorsOnly || exit 1
 out=tests/PSP.Tests/bin/Debug/net48
 # the program finds its Internal folder beside the running exe: the runner runs from the tests' folder
@@ -11,7 +16,9 @@ cp ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/* "$out/"
 xvfb=(); [[ -z ${DISPLAY:-} ]] && xvfb=(xvfb-run -a -s "-screen 0 1400x1000x24")
 # the program keeps its settings and caches under the home folder: the tests get a fresh one.
 # Mono's native graphics library (libgdiplus) now and then crashes the whole process while it
-# frees a font; a run that ends without results is run again, at most three times.
+# frees a font; a run that ends without results is run again, at most three times. Mono's crash
+# report (MERP) can hang such a process instead of ending it: no-gdb-backtrace turns it off.
+export MONO_DEBUG=no-gdb-backtrace
 xml=$(mktemp --suffix=.xml)
 for attempt in 1 2 3; do
   rm -f "$xml"

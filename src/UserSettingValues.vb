@@ -144,10 +144,6 @@ Friend Module UserSettingValues
         GetLastAccessed
         tempdotsource
         EditorSpaces
-        UIColorTintR
-        UIColorTintG
-        UIColorTintB
-        UIColorTintA
     End Enum
     Friend Function GetUserSettingBoolean([field] As settingprops) As Boolean
         Dim val As Boolean

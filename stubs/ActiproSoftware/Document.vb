@@ -372,10 +372,6 @@ Namespace ActiproSoftware.SyntaxEditor
             Return ReplaceText(type, New TextRange(_text.Length, _text.Length), text, DocumentModificationOptions.Default)
         End Function
 
-        Public Function DeleteText(ByVal type As DocumentModificationType, ByVal offset As Integer, ByVal length As Integer) As Boolean
-            Return ReplaceText(type, New TextRange(offset, offset + length), "", DocumentModificationOptions.Default)
-        End Function
-
         Public Function ReplaceText(ByVal type As DocumentModificationType, ByVal range As TextRange, ByVal text As String) As Boolean
             Return ReplaceText(type, range, text, DocumentModificationOptions.Default)
         End Function
@@ -424,20 +420,17 @@ Namespace ActiproSoftware.SyntaxEditor
             Reparse()
         End Sub
 
-        Public Sub SuspendParsing()
-            _updating += 1
-        End Sub
-
-        Public Sub ResumeParsing()
-            _updating = Math.Max(0, _updating - 1)
-            If _updating = 0 Then Reparse()
-        End Sub
-
 #End Region
 
         Private _lineColors As New Dictionary(Of Integer, Color)
         Private _markColors As New Dictionary(Of Integer, Color)
         Public Event LineColorChanged As EventHandler
+        ''' <summary>Span indicators came or went: the editors showing the document paint again.</summary>
+        Friend Event IndicatorsChanged As EventHandler
+
+        Friend Sub OnIndicatorsChanged()
+            RaiseEvent IndicatorsChanged(Me, EventArgs.Empty)
+        End Sub
 
         Friend Function LineColor(ByVal line As Integer, ByVal mark As Boolean) As Color
             Dim c As Color = Color.Empty

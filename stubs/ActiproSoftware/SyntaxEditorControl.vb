@@ -446,6 +446,8 @@ Namespace ActiproSoftware.SyntaxEditor
                 Dim realOffset As Integer = offset
                 If location.X < OffsetToPoint(offset).X AndAlso offset > docLine.StartOffset Then realOffset = offset - 1
                 token = _document.Tokens.GetTokenAtOffset(realOffset)
+                ' Text marked by a span indicator named "Snippet" is a code snippet field.
+                If target <> SyntaxEditorHitTestTarget.WhitespaceAfterLineEnd AndAlso _document.SpanIndicatorLayers.AllIndicators().Any(Function(i) i.Name = "Snippet" AndAlso realOffset >= i.TextRange.StartOffset AndAlso realOffset < i.TextRange.EndOffset) Then target = SyntaxEditorHitTestTarget.CodeSnippetSpan
             End If
             Return New SyntaxEditorHitTestResult(target, offset, token, docLine)
         End Function
@@ -606,7 +608,7 @@ Namespace ActiproSoftware.SyntaxEditor
             Invalidate()
         End Sub
 
-        Private Sub Document_LineColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _document.LineColorChanged
+        Private Sub Document_LineColorChanged(ByVal sender As Object, ByVal e As EventArgs) Handles _document.LineColorChanged, _document.IndicatorsChanged
             Invalidate()
         End Sub
 
@@ -938,6 +940,11 @@ Namespace ActiproSoftware.SyntaxEditor
                     Return True
             End Select
             Return MyBase.IsInputKey(keyData)
+        End Function
+
+        ''' <summary>Typed characters are the editor's, not mnemonics of the form's buttons.</summary>
+        Protected Overrides Function IsInputChar(ByVal charCode As Char) As Boolean
+            Return True
         End Function
 
         Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)

@@ -24,6 +24,8 @@ Namespace System.Management.Automation
         Private ReadOnly _queues As New ConcurrentDictionary(Of Integer, BlockingCollection(Of XElement))()
         Private ReadOnly _handles As New Dictionary(Of Integer, Object)()
         Private _ended As Boolean
+        ' Native programs running (between the host's NotifyBeginApplication and NotifyEndApplication).
+        Private _native As Integer
 
         Friend Sub New(ByVal runspace As Runspace)
             _runspace = runspace
@@ -78,6 +80,9 @@ Namespace System.Management.Automation
             psi.StandardErrorEncoding = New UTF8Encoding(False)
             psi.EnvironmentVariables("POWERSHELL_TELEMETRY_OPTOUT") = "1"
             psi.EnvironmentVariables("POWERSHELL_UPDATECHECK") = "Off"
+            ' Modules beside this library (the stand-in for SQL Server's sqlps, stubs/sqlps) are found by name.
+            Dim modules As String = Path.Combine(Path.GetDirectoryName(GetType(PwshSession).Assembly.Location), "Modules")
+            psi.EnvironmentVariables("PSModulePath") = modules & If(String.IsNullOrEmpty(psi.EnvironmentVariables("PSModulePath")), "", Path.PathSeparator & psi.EnvironmentVariables("PSModulePath"))
             _process = Process.Start(psi)
             _input = New StreamWriter(_process.StandardInput.BaseStream, New UTF8Encoding(False))
             _input.AutoFlush = True
@@ -184,6 +189,7 @@ Namespace System.Management.Automation
             Try
                 Dim m As XElement = Wire.Msg("run", id)
                 If addToHistory Then m.Add(New XAttribute("hist", "1"))
+                If p.Runspace.RemoteId <> 0 Then m.Add(New XAttribute("rs", p.Runspace.RemoteId))
                 For Each c As Command In commands
                     Dim cmd As New XElement("cmd", New XAttribute("script", If(c.IsScript, "1", "0")), New XAttribute("local", If(c.UseLocalScope, "1", "0")),
                                             New XAttribute("merge", If(c._mergeError, "1", "0")), New XElement("text", c.CommandText))
@@ -206,7 +212,11 @@ Namespace System.Management.Automation
                     Send(m)
                 End SyncLock
                 Do
-                    Dim msg As XElement = q.Take()
+                    Dim msg As XElement = Nothing
+                    If Not q.TryTake(msg, If(_native > 0 AndAlso addToHistory, 50, Timeout.Infinite)) Then
+                        PassTypedLine(p)
+                        Continue Do
+                    End If
                     If CStr(msg.Attribute("k")) = "done" Then
                         Finish(p, msg)
                         Exit Do
@@ -235,6 +245,26 @@ Namespace System.Management.Automation
                     If ex Is Nothing Then ex = New RuntimeException(If(CStr(msg.Attribute("err")), "The pipeline failed."))
                     p.SetState(PipelineState.Failed, ex)
             End Select
+        End Sub
+
+        ''' <summary>
+        ''' A native program runs for a command line typed at the host's prompt: a line typed in the
+        ''' console (read through the host, which shows it) is its standard input. Ctrl+C there
+        ''' stops the pipeline.
+        ''' </summary>
+        Private Sub PassTypedLine(ByVal p As Pipeline)
+            Dim ui As PSHostUserInterface = _runspace.Host.UI
+            If ui Is Nothing OrElse ui.RawUI Is Nothing OrElse Not ui.RawUI.KeyAvailable Then Return
+            Dim line As String
+            Try
+                line = ui.ReadLine()
+            Catch ex As PipelineStoppedException
+                p.StopAsync()
+                Return
+            End Try
+            Dim m As XElement = Wire.Msg("stdin", 0)
+            m.Value = line & vbLf
+            Send(m)
         End Sub
 
         Friend Sub StopRequest(ByVal p As Pipeline)

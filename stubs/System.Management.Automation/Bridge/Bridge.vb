@@ -1,15 +1,19 @@
 ' Part of the stand-in for the PowerShell engine: this small library is loaded into pwsh and runs
 ' there. It keeps one runspace for the whole pwsh process, runs the pipelines the stand-in sends,
-' sends back output, errors and every host call, and lets pwsh's debugger stop and resume.
+' sends back output, errors and every host call, and lets pwsh's debugger stop and resume. Native
+' programs read the lines typed in the program's console as their standard input.
 Option Strict On
 Imports System.Collections.Concurrent
 Imports System.Collections.ObjectModel
 Imports System.IO
+Imports System.IO.Pipes
 Imports System.Management.Automation
 Imports System.Management.Automation.Host
 Imports System.Management.Automation.Runspaces
 Imports System.Runtime.CompilerServices
+Imports System.Runtime.InteropServices
 Imports System.Text
+Imports System.Text.RegularExpressions
 Imports System.Threading
 Imports System.Xml.Linq
 Imports PspWire
@@ -27,11 +31,23 @@ Namespace PspPwshBridge
         Private Shared ReadOnly _current As New Stack(Of Integer)()
         Private Shared ReadOnly _proxies As New ConditionalWeakTable(Of Object, Object)()
         Private Shared _rs As Runspace
+        Private Shared _host As BridgeHost
         Private Shared _nextCall As Integer
+        Private Shared _stdin As AnonymousPipeServerStream
+
+        <DllImport("libc", SetLastError:=True)>
+        Private Shared Function dup2(ByVal oldfd As Integer, ByVal newfd As Integer) As Integer
+        End Function
 
         ''' <summary>Entry point, called from pwsh: serves requests read from standard input until it closes.</summary>
         Public Shared Sub Run()
             Dim reader As New StreamReader(Console.OpenStandardInput(), New UTF8Encoding(False))
+            ' The wire is read from a duplicate of standard input. Descriptor 0 becomes a pipe of
+            ' its own: native programs inherit it, and the lines typed in the program's console
+            ' while they run ("stdin" messages) are written to it.
+            _stdin = New AnonymousPipeServerStream(PipeDirection.Out, HandleInheritability.Inheritable)
+            dup2(_stdin.ClientSafePipeHandle.DangerousGetHandle().ToInt32(), 0)
+            _stdin.DisposeLocalCopyOfClientHandle()
             _out = New StreamWriter(Console.OpenStandardOutput(), New UTF8Encoding(False))
             _out.AutoFlush = True
             ' Standard output is the wire: console writes of scripts must not reach it.
@@ -47,6 +63,12 @@ Namespace PspPwshBridge
                 If m Is Nothing Then Continue Do
                 Dim kind As String = CStr(m.Attribute("k"))
                 If kind = "close" Then Exit Do
+                If kind = "stdin" Then
+                    Dim bytes As Byte() = New UTF8Encoding(False).GetBytes(m.Value)
+                    _stdin.Write(bytes, 0, bytes.Length)
+                    _stdin.Flush()
+                    Continue Do
+                End If
                 If kind = "stop" Then
                     Dim ps As PowerShell = Nothing
                     If _running.TryGetValue(CInt(m.Attribute("id")), ps) Then ps.BeginStop(Nothing, Nothing)
@@ -57,11 +79,13 @@ Namespace PspPwshBridge
 
         Private Shared Sub Execute(ByVal hello As XElement)
             Dim host As New BridgeHost(hello)
+            _host = host
             Dim iss As InitialSessionState = InitialSessionState.CreateDefault()
             ' Clear-Host as the Windows engine has it, through the host's RawUI (pwsh's own writes the
             ' clear program's output to the console).
             iss.Commands.Remove("Clear-Host", GetType(SessionStateFunctionEntry))
             iss.Commands.Add(New SessionStateFunctionEntry("Clear-Host", "$RawUI = $Host.UI.RawUI; $RawUI.CursorPosition = @{X=0;Y=0}; $RawUI.SetBufferContents(@{Top = -1; Bottom = -1; Right = -1; Left = -1}, @{Character = ' '; ForegroundColor = $RawUI.ForegroundColor; BackgroundColor = $RawUI.BackgroundColor})"))
+            Remoting.AddFunctions(iss)
             _rs = RunspaceFactory.CreateRunspace(host, iss)
             _rs.ThreadOptions = PSThreadOptions.UseCurrentThread
             _rs.Open()
@@ -95,13 +119,18 @@ Namespace PspPwshBridge
         Private Shared Sub RunPipeline(ByVal m As XElement, ByVal nested As Boolean)
             Dim id As Integer = CInt(m.Attribute("id"))
             Dim ps As PowerShell
-            If nested Then
+            Dim settings As New PSInvocationSettings()
+            If m.Attribute("rs") IsNot Nothing Then
+                ' A pipeline of a remote session the host entered: its host calls come to this host.
+                ps = PowerShell.Create()
+                ps.Runspace = Remoting.PushedRunspace(CInt(m.Attribute("rs")))
+                settings.Host = _host
+            ElseIf nested Then
                 ps = PowerShell.Create(RunspaceMode.CurrentRunspace)
             Else
                 ps = PowerShell.Create()
                 ps.Runspace = _rs
             End If
-            Dim settings As New PSInvocationSettings()
             settings.AddToHistory = CStr(m.Attribute("hist")) = "1"
             For Each c As XElement In m.Elements("cmd")
                 Dim cmd As New Command(CStr(c.Element("text")), CStr(c.Attribute("script")) = "1", CStr(c.Attribute("local")) = "1")
@@ -155,6 +184,7 @@ Namespace PspPwshBridge
                     _current.Pop()
                 End SyncLock
                 ps.Dispose()
+                If Not nested Then Remoting.CloseLeft()
             End Try
             Send(done)
         End Sub
@@ -216,7 +246,7 @@ Namespace PspPwshBridge
             For Each p As XElement In node.Elements("pn")
                 Dim name As String = p.Value.Replace("'", "''")
                 pso.Properties.Add(New PSScriptProperty(p.Value,
-                    ScriptBlock.Create(String.Format("[PspPwshBridge.Bridge]::ProxyGet({0},'{1}')", h, name)),
+                    If(p.Attribute("writeonly") IsNot Nothing, Nothing, ScriptBlock.Create(String.Format("[PspPwshBridge.Bridge]::ProxyGet({0},'{1}')", h, name))),
                     ScriptBlock.Create(String.Format("param($value) [PspPwshBridge.Bridge]::ProxySet({0},'{1}',$value)", h, name))))
             Next
             For Each p As XElement In node.Elements("mn")
@@ -273,8 +303,7 @@ Namespace PspPwshBridge
             If TypeOf obj Is ScriptBlock Then Return New XElement("sb", obj.ToString())
             If TypeOf obj Is PSCredential Then
                 Dim cred As PSCredential = CType(obj, PSCredential)
-                ' The empty credential (a drive's, for one) has no network credential.
-                Return New XElement("c", New XAttribute("u", If(cred.UserName, "")), If(cred.GetNetworkCredential()?.Password, ""))
+                Return New XElement("c", New XAttribute("u", If(cred.UserName, "")), If(cred.Password Is Nothing, "", cred.GetNetworkCredential().Password))
             End If
             If pso Is Nothing Then pso = PSObject.AsPSObject(value)
             Dim text As String
@@ -379,6 +408,7 @@ Namespace PspPwshBridge
     ''' <summary>The host of the bridge's runspace: it hands every call to the program's own host.</summary>
     Friend Class BridgeHost
         Inherits PSHost
+        Implements IHostSupportsInteractiveSession
         Private _name As String
         Private _version As Version
         Private _id As Guid
@@ -455,6 +485,34 @@ Namespace PspPwshBridge
         Public Overrides Sub NotifyEndApplication()
             [Call]("NotifyEndApplication", False)
         End Sub
+
+        ''' <summary>Remote sessions entered (Enter-PSSession): the program's host pushes them too.</summary>
+        Private ReadOnly _pushed As New Stack(Of Runspace)
+
+        Public Sub PushRunspace(ByVal runspace As Runspace) Implements IHostSupportsInteractiveSession.PushRunspace
+            Dim computer As String = Nothing
+            Dim n As Integer = Remoting.Pushed(runspace, computer)
+            [Call]("PushRunspace", True, n, computer)
+            _pushed.Push(runspace)
+        End Sub
+
+        Public Sub PopRunspace() Implements IHostSupportsInteractiveSession.PopRunspace
+            If _pushed.Count = 0 Then Return
+            [Call]("PopRunspace", True)
+            Remoting.Popped(_pushed.Pop())
+        End Sub
+
+        Public ReadOnly Property IsRunspacePushed() As Boolean Implements IHostSupportsInteractiveSession.IsRunspacePushed
+            Get
+                Return _pushed.Count > 0
+            End Get
+        End Property
+
+        Public ReadOnly Property Runspace() As Runspace Implements IHostSupportsInteractiveSession.Runspace
+            Get
+                Return If(_pushed.Count > 0, _pushed.Peek(), Runspaces.Runspace.DefaultRunspace)
+            End Get
+        End Property
     End Class
 
     Friend Class BridgeUI
@@ -469,6 +527,14 @@ Namespace PspPwshBridge
             Return BridgeHost.Call(name, wantReply, args)
         End Function
 
+        ' The program's console shows text as it is: the terminal escape sequences pwsh's formatting
+        ' puts into host output (colours of table headers and errors) are taken out.
+        Private Shared ReadOnly _escapes As New Regex("\x1B(\[[0-?]*[ -/]*[@-~]|\][^\x07\x1B]*(\x07|\x1B\\)?)")
+        Private Shared Function Plain(ByVal text As String) As String
+            If text Is Nothing OrElse text.IndexOf(ChrW(27)) < 0 Then Return text
+            Return _escapes.Replace(text, "")
+        End Function
+
         Public Overrides ReadOnly Property RawUI() As PSHostRawUserInterface
             Get
                 Return _raw
@@ -481,31 +547,31 @@ Namespace PspPwshBridge
             Return TryCast(Bridge.FromNode([Call]("ReadLineAsSecureString", True)), Security.SecureString)
         End Function
         Public Overrides Sub Write(ByVal value As String)
-            [Call]("Write", False, value)
+            [Call]("Write", False, Plain(value))
         End Sub
         Public Overrides Sub Write(ByVal foregroundColor As ConsoleColor, ByVal backgroundColor As ConsoleColor, ByVal value As String)
-            [Call]("Write3", False, CInt(foregroundColor), CInt(backgroundColor), value)
+            [Call]("Write3", False, CInt(foregroundColor), CInt(backgroundColor), Plain(value))
         End Sub
         Public Overrides Sub WriteLine()
             [Call]("WriteLine0", False)
         End Sub
         Public Overrides Sub WriteLine(ByVal value As String)
-            [Call]("WriteLine", False, value)
+            [Call]("WriteLine", False, Plain(value))
         End Sub
         Public Overrides Sub WriteLine(ByVal foregroundColor As ConsoleColor, ByVal backgroundColor As ConsoleColor, ByVal value As String)
-            [Call]("WriteLine3", False, CInt(foregroundColor), CInt(backgroundColor), value)
+            [Call]("WriteLine3", False, CInt(foregroundColor), CInt(backgroundColor), Plain(value))
         End Sub
         Public Overrides Sub WriteErrorLine(ByVal value As String)
-            [Call]("WriteErrorLine", False, value)
+            [Call]("WriteErrorLine", False, Plain(value))
         End Sub
         Public Overrides Sub WriteDebugLine(ByVal message As String)
-            [Call]("WriteDebugLine", False, message)
+            [Call]("WriteDebugLine", False, Plain(message))
         End Sub
         Public Overrides Sub WriteVerboseLine(ByVal message As String)
-            [Call]("WriteVerboseLine", False, message)
+            [Call]("WriteVerboseLine", False, Plain(message))
         End Sub
         Public Overrides Sub WriteWarningLine(ByVal message As String)
-            [Call]("WriteWarningLine", False, message)
+            [Call]("WriteWarningLine", False, Plain(message))
         End Sub
         Public Overrides Sub WriteProgress(ByVal sourceId As Long, ByVal record As ProgressRecord)
             [Call]("WriteProgress", False, sourceId, record.ActivityId, record.ParentActivityId, record.Activity, record.StatusDescription,

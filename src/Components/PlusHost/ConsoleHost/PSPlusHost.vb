@@ -16,6 +16,7 @@ Namespace Components.PlusHost.ConsoleHost
     ''' </summary>
     Friend Class PSPlusHost
         Inherits PSHost
+        Implements IHostSupportsInteractiveSession
 
         Private Shared ReadOnly _instance As New PSPlusHost
 
@@ -53,11 +54,40 @@ Namespace Components.PlusHost.ConsoleHost
         Friend Property ShouldEndSession As Boolean
 
         ''' <summary>
-        ''' A remote runspace is never pushed onto this host.
+        ''' The runspaces the console left for remote sessions (Enter-PSSession), the last on top.
         ''' </summary>
-        Friend ReadOnly Property IsRunspacePushed() As Boolean
+        Private ReadOnly _pushed As New Stack(Of Runspace)
+
+        ''' <summary>
+        ''' True while the console is in a remote session.
+        ''' </summary>
+        Friend ReadOnly Property IsRunspacePushed() As Boolean Implements IHostSupportsInteractiveSession.IsRunspacePushed
             Get
-                Return False
+                Return _pushed.Count > 0
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' Enter-PSSession: the console's commands run in the remote runspace until it is popped.
+        ''' </summary>
+        Public Sub PushRunspace(ByVal remote As Runspace) Implements IHostSupportsInteractiveSession.PushRunspace
+            _pushed.Push(Runspace)
+            Runspace = remote
+            RaiseEvent ePushRunspace()
+        End Sub
+
+        ''' <summary>
+        ''' Exit-PSSession: back to the runspace the session was entered from.
+        ''' </summary>
+        Public Sub PopRunspace() Implements IHostSupportsInteractiveSession.PopRunspace
+            If _pushed.Count = 0 Then Return
+            Runspace = _pushed.Pop()
+            RaiseEvent ePopRunspace()
+        End Sub
+
+        Private ReadOnly Property CurrentRunspace() As Runspace Implements IHostSupportsInteractiveSession.Runspace
+            Get
+                Return Runspace
             End Get
         End Property
 
@@ -255,6 +285,7 @@ Namespace Components.PlusHost.ConsoleHost
             main.currentexecutor = _exec
             If main._hostControl IsNot Nothing Then main._hostControl._onInit(_exec)
             GlobalVars._historyList = New Collection(Of PSObject)
+            RestoreSession(_exec)
             ' Command line: -noprofile skips the profiles, -command runs its script in the console.
             If Not GlobalVars._noProfile Then RunProfiles(_exec)
             If GlobalVars._cmdscript <> "" Then RunLine(_exec, GlobalVars._cmdscript, True)
@@ -265,9 +296,34 @@ Namespace Components.PlusHost.ConsoleHost
             main.nestLevel = 1
             InputLoop(_exec)
             removeBreakHandler()
+            If _pushed.Count > 0 Then Runspace = _pushed.Last()
             Runspace.Close()
             Return _exitCode
         End Function
+
+        ''' <summary>
+        ''' Brings back what the last session kept: the history saved to history.csv (Export-Csv's
+        ''' HistoryInfo layout) when SaveHistory is on, and the snap-ins and modules the Snap-ins and
+        ''' Modules dialogs persisted (SnapinList, ModuleList: names between "|SIP|"). Runs before
+        ''' any line that rewrites history.csv; a failing import shows its error in the console.
+        ''' </summary>
+        Friend Sub RestoreSession(ByVal exec As PSPlusExec)
+            If UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.SaveHistory) AndAlso File.Exists(GlobalVars.historyfile) Then
+                Invoke(exec, "Import-Csv '" & GlobalVars.historyfile.Replace("'", "''") & "' | Add-History", PSPlusExec.ExecutionOptions.None, Nothing)
+                GlobalVars._historyList = Invoke(exec, "Get-History", PSPlusExec.ExecutionOptions.None, Nothing)
+            End If
+            Dim lists As UserSettingValues.settingprops() = {UserSettingValues.settingprops.SnapinList, UserSettingValues.settingprops.ModuleList}
+            Dim persisted As UserSettingValues.settingprops() = {UserSettingValues.settingprops.PersistedSnapins, UserSettingValues.settingprops.PersistedModules}
+            Dim commands As String() = {"Add-PSSnapin", "Import-Module"}
+            For i As Integer = 0 To 1
+                If Not UserSettingValues.GetUserSettingBoolean(persisted(i)) Then Continue For
+                For Each name As String In UserSettingValues.GetUserSettingString(lists(i)).Split(New String() {"|SIP|"}, StringSplitOptions.RemoveEmptyEntries)
+                    Dim ex As Exception = Nothing
+                    Invoke(exec, commands(i) & " '" & name.Replace("'", "''") & "'", PSPlusExec.ExecutionOptions.AddOutputter, ex)
+                    If ex IsNot Nothing Then ReportException(ex)
+                Next
+            Next
+        End Sub
 
         ''' <summary>
         ''' Reports the five profiles ($profile's four paths and the program's own profile.ps1 in
@@ -315,6 +371,8 @@ Namespace Components.PlusHost.ConsoleHost
         Private Function GetPrompt(ByVal exec As PSPlusExec) As String
             Dim p As String = InvokeAsString(exec, "prompt")
             If String.IsNullOrEmpty(p) Then p = "PS> "
+            ' In a remote session the prompt names the computer, as PowerShell's hosts show it.
+            If IsRunspacePushed Then p = "[" & Runspace.ConnectionInfo.ComputerName & "]: " & p
             Return p
         End Function
 
@@ -323,6 +381,8 @@ Namespace Components.PlusHost.ConsoleHost
         ''' main window, so the host also runs without one.
         ''' </summary>
         Friend Shared Function Invoke(ByVal exec As PSPlusExec, ByVal command As String, ByVal options As PSPlusExec.ExecutionOptions, ByRef ex As Exception) As Collection(Of PSObject)
+            ' In a remote session a bare "exit" leaves the session, as ExecuteCommand has it.
+            If _instance.IsRunspacePushed AndAlso command.ToLower() = "exit" Then command = "exit-pssession"
             Using p As Pipeline = exec.CreatePipeline(command, (options And PSPlusExec.ExecutionOptions.AddToHistory) <> 0)
                 Return exec.ExecuteCommandHelper(p, ex, options)
             End Using
@@ -535,15 +595,20 @@ Namespace Components.PlusHost.ConsoleHost
 
         ''' <summary>
         ''' Holds the engine for a series of requests (PlusHost.AcquireHost): each
-        ''' ReleaseExecutor serves main.pipeCmd, until ReleaseHost clears main.pipeMulti.
+        ''' ReleaseExecutor serves main.pipeCmd, until ReleaseHost clears main.pipeMulti, or until
+        ''' a key is typed in the console: the user is back at the prompt, which takes it.
         ''' </summary>
         Private Sub MultiLoop(ByVal exec As PSPlusExec)
             main.EngineState = main.EngineStateMode.MultiLoop
             GlobalVars.manualEvent.Set()
             Do
-                GlobalVars.editorEvent.WaitOne()
+                Dim typed As Boolean = False
+                Do Until GlobalVars.editorEvent.WaitOne(100)
+                    typed = ConsoleView.Current.KeyAvailable
+                    If typed Then Exit Do
+                Loop
                 GlobalVars.editorEvent.Reset()
-                If Not main.pipeMulti OrElse main.pipeCmd = "" Then Exit Do
+                If typed OrElse Not main.pipeMulti OrElse main.pipeCmd = "" Then Exit Do
                 ServeRequest(exec, "", "")
                 SyncLock main.pulseobject
                     Monitor.PulseAll(main.pulseobject)
