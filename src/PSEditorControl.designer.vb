@@ -481,7 +481,7 @@ Partial Class PSEditorControl
         Me.RibbonBar2.BackgroundMouseOverStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.RibbonBar2.BackgroundStyle.CornerType = DevComponents.DotNetBar.eCornerType.Square
         Me.RibbonBar2.ContainerControlProcessDialogKey = True
-        Me.RibbonBar2.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.ButtonItem30, Me.ItemContainer3})
+        Me.RibbonBar2.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {Me.ButtonItemDebug, Me.ButtonItem30, Me.ItemContainer3})
         Me.RibbonBar2.LicenseKey = "F962CEC7-CD8F-4911-A9E9-CAB39962FC1F"
         resources.ApplyResources(Me.RibbonBar2, "RibbonBar2")
         Me.RibbonBar2.Name = "RibbonBar2"
@@ -492,6 +492,7 @@ Partial Class PSEditorControl
         '
         'ButtonItemDebug
         '
+        Me.ButtonItemDebug.AutoCheckOnClick = True
         Me.ButtonItemDebug.Checked = True
         Me.ButtonItemDebug.CanCustomize = False
         Me.ButtonItemDebug.Image = My.Resources.Resources.debug_singlestep

@@ -377,6 +377,7 @@ Namespace DevComponents.DotNetBar
                 For Each t In BaseItem.BuildToolItems(_items, False)
                     _strip.Items.Add(t)
                 Next
+                Rehost(_strip)
             End If
         End Sub
 

@@ -14,6 +14,16 @@ Namespace DevComponents.DotNetBar
             GC.SuppressFinalize(x)
             Return x
         End Function
+
+        ''' <summary>
+        ''' Mono takes the control of a host out of its strip when the strip's items are cleared,
+        ''' and does not give it back when the host is added to the same strip again.
+        ''' </summary>
+        Friend Sub Rehost(strip As ToolStrip)
+            For Each h In strip.Items.OfType(Of ToolStripControlHost)()
+                If h.Control.Parent Is Nothing AndAlso h.GetCurrentParent() Is strip Then strip.Controls.Add(h.Control)
+            Next
+        End Sub
     End Module
 
     ''' <summary>A small flat button that draws its image or text centred without padding.</summary>
@@ -555,6 +565,11 @@ Namespace DevComponents.DotNetBar
                 _tool.DisplayStyle = ToolStripItemDisplayStyle.Image
                 If String.IsNullOrEmpty(Tooltip) Then _tool.ToolTipText = Text
             End If
+            ' A blank placeholder image would leave the item unseen: it shows its tooltip or text.
+            If (_tool.DisplayStyle = ToolStripItemDisplayStyle.Image OrElse Text = "") AndAlso IsBlank(_image) Then
+                _tool.DisplayStyle = ToolStripItemDisplayStyle.Text
+                _tool.Text = If(Tooltip <> "", Tooltip, Text)
+            End If
             _tool.TextImageRelation = If(ImagePosition = eImagePosition.Top, TextImageRelation.ImageAboveText, TextImageRelation.ImageBeforeText)
             _tool.ImageScaling = If(ImagePosition = eImagePosition.Top, ToolStripItemImageScaling.None, ToolStripItemImageScaling.SizeToFit)
             Dim b = TryCast(_tool, ToolStripButton)
@@ -566,6 +581,25 @@ Namespace DevComponents.DotNetBar
             End If
         End Sub
     End Class
+
+    Friend Module BlankImages
+        Private ReadOnly _known As New Runtime.CompilerServices.ConditionalWeakTable(Of Image, Object)
+
+        ''' <summary>True for a bitmap of one colour only, such as the blank placeholders of the resources.</summary>
+        Friend Function IsBlank(img As Image) As Boolean
+            Dim b = TryCast(img, Bitmap)
+            If b Is Nothing Then Return False
+            Return CBool(_known.GetValue(b, Function(x)
+                                                   Dim first = b.GetPixel(0, 0)
+                                                   For y = 0 To b.Height - 1
+                                                       For x1 = 0 To b.Width - 1
+                                                           If b.GetPixel(x1, y) <> first Then Return False
+                                                       Next
+                                                   Next
+                                                   Return True
+                                               End Function))
+        End Function
+    End Module
 
     ''' <summary>The application button of a ribbon; its sub items form the application menu.</summary>
     Public Class Office2007StartButton
@@ -813,8 +847,17 @@ Namespace DevComponents.DotNetBar
     Public Class TextBoxItem
         Inherits BaseItem
 
-        Private ReadOnly _box As ToolStripTextBox = Keep(New ToolStripTextBox)
+        Private ReadOnly _box As ToolStripTextBox = Keep(New SizedTextBox)
         Private _updating As Boolean
+
+        ''' <summary>Mono measures a text box in a strip by its text box control, which has no width: it keeps its own.</summary>
+        Private Class SizedTextBox
+            Inherits ToolStripTextBox
+
+            Public Overrides Function GetPreferredSize(constrainingSize As Size) As Size
+                Return New Size(Width, MyBase.GetPreferredSize(constrainingSize).Height)
+            End Function
+        End Class
 
         Public Shadows Event TextChanged As EventHandler
         Public Event InputTextChanged As TextBoxItemChangeEventHandler

@@ -465,6 +465,7 @@ Namespace DevComponents.DotNetBar
             For Each t In BaseItem.BuildToolItems(_items, False)
                 _strip.Items.Add(t)
             Next
+            Rehost(_strip)
         End Sub
     End Class
 
@@ -1172,50 +1173,59 @@ Namespace DevComponents.DotNetBar
         End Sub
     End Class
 
-    ''' <summary>The message box; shows the system message box.</summary>
+    ''' <summary>The message box; shows the system message box with the text's markup as plain text.</summary>
     Public NotInheritable Class MessageBoxEx
         Private Sub New()
         End Sub
 
+        Private Shared ReadOnly MarkupTag As New Regex("<\s*/?\s*(b|i|u|br|p|a|font|div|span|strong|em)\b[^>]*>", RegexOptions.IgnoreCase)
+
+        ''' <summary>Markup as plain text: br breaks the line, other tags are dropped.</summary>
+        Private Shared Function Plain(text As String) As String
+            If text Is Nothing OrElse Not MarkupTag.IsMatch(text) Then Return text
+            text = MarkupTag.Replace(text, Function(m) If(m.Groups(1).Value.ToLowerInvariant = "br", vbCrLf, ""))
+            Return text.Replace("&lt;", "<").Replace("&gt;", ">").Replace("&nbsp;", " ").Replace("&quot;", """").Replace("&amp;", "&")
+        End Function
+
 
         Public Shared Function Show(text As String) As DialogResult
-            Return MessageBox.Show(text)
+            Return MessageBox.Show(Plain(text))
         End Function
 
         Public Shared Function Show(text As String, caption As String) As DialogResult
-            Return MessageBox.Show(text, caption)
+            Return MessageBox.Show(Plain(text), caption)
         End Function
 
         Public Shared Function Show(text As String, caption As String, buttons As MessageBoxButtons) As DialogResult
-            Return MessageBox.Show(text, caption, buttons)
+            Return MessageBox.Show(Plain(text), caption, buttons)
         End Function
 
         Public Shared Function Show(text As String, caption As String, buttons As MessageBoxButtons, icon As MessageBoxIcon) As DialogResult
-            Return MessageBox.Show(text, caption, buttons, icon)
+            Return MessageBox.Show(Plain(text), caption, buttons, icon)
         End Function
 
         Public Shared Function Show(text As String, caption As String, buttons As MessageBoxButtons, icon As MessageBoxIcon, defaultButton As MessageBoxDefaultButton) As DialogResult
-            Return MessageBox.Show(text, caption, buttons, icon, defaultButton)
+            Return MessageBox.Show(Plain(text), caption, buttons, icon, defaultButton)
         End Function
 
         Public Shared Function Show(owner As IWin32Window, text As String) As DialogResult
-            Return MessageBox.Show(owner, text)
+            Return MessageBox.Show(owner, Plain(text))
         End Function
 
         Public Shared Function Show(owner As IWin32Window, text As String, caption As String) As DialogResult
-            Return MessageBox.Show(owner, text, caption)
+            Return MessageBox.Show(owner, Plain(text), caption)
         End Function
 
         Public Shared Function Show(owner As IWin32Window, text As String, caption As String, buttons As MessageBoxButtons) As DialogResult
-            Return MessageBox.Show(owner, text, caption, buttons)
+            Return MessageBox.Show(owner, Plain(text), caption, buttons)
         End Function
 
         Public Shared Function Show(owner As IWin32Window, text As String, caption As String, buttons As MessageBoxButtons, icon As MessageBoxIcon) As DialogResult
-            Return MessageBox.Show(owner, text, caption, buttons, icon)
+            Return MessageBox.Show(owner, Plain(text), caption, buttons, icon)
         End Function
 
         Public Shared Function Show(owner As IWin32Window, text As String, caption As String, buttons As MessageBoxButtons, icon As MessageBoxIcon, defaultButton As MessageBoxDefaultButton) As DialogResult
-            Return MessageBox.Show(owner, text, caption, buttons, icon, defaultButton)
+            Return MessageBox.Show(owner, Plain(text), caption, buttons, icon, defaultButton)
         End Function
 
         ''' <summary>topMost keeps the box above other windows; with an owner the box is above it anyway.</summary>
@@ -1223,10 +1233,10 @@ Namespace DevComponents.DotNetBar
             If owner Is Nothing AndAlso topMost Then
                 Using top As New Form
                     top.TopMost = True
-                    Return MessageBox.Show(top, text, caption, buttons, icon, defaultButton)
+                    Return MessageBox.Show(top, Plain(text), caption, buttons, icon, defaultButton)
                 End Using
             End If
-            Return MessageBox.Show(owner, text, caption, buttons, icon, defaultButton)
+            Return MessageBox.Show(owner, Plain(text), caption, buttons, icon, defaultButton)
         End Function
     End Class
 

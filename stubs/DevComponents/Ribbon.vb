@@ -328,6 +328,24 @@ Namespace DevComponents.DotNetBar
         Public ReadOnly Property Style As New ElementStyle
         Public ReadOnly Property StyleMouseDown As New ElementStyle
         Public ReadOnly Property StyleMouseOver As New ElementStyle
+
+        ''' <summary>Groups that do not fit the panel's width collapse, the rightmost first.</summary>
+        Protected Overrides Sub OnLayout(e As LayoutEventArgs)
+            If Visible Then
+                Dim bars = Controls.OfType(Of RibbonBar)().Where(Function(b) b.Visible AndAlso b.Dock = DockStyle.Left).ToList()
+                Dim room = ClientSize.Width - bars.Sum(Function(b) b.FullWidth)
+                For Each b In bars
+                    b.Collapsed = room < 0 AndAlso b.AutoOverflowEnabled
+                    If b.Collapsed Then room += b.FullWidth - b.CollapsedWidth
+                Next
+            End If
+            MyBase.OnLayout(e)
+        End Sub
+
+        Protected Overrides Sub OnVisibleChanged(e As EventArgs)
+            MyBase.OnVisibleChanged(e)
+            If Visible Then PerformLayout()
+        End Sub
     End Class
 
     ''' <summary>
@@ -398,6 +416,10 @@ Namespace DevComponents.DotNetBar
             _strip.Font = Font
         End Sub
         Private ReadOnly _title As New Label
+        Private ReadOnly _more As New Button
+        Private _popup As ToolStripDropDown
+        Private _fullWidth As Integer
+        Private _collapsed As Boolean
 
         Public Event DialogLauncherMouseDown As MouseEventHandler
 
@@ -412,8 +434,12 @@ Namespace DevComponents.DotNetBar
             _title.AutoSize = False
             _title.TextAlign = ContentAlignment.MiddleCenter
             AddHandler _title.MouseDown, Sub(s, e) RaiseEvent DialogLauncherMouseDown(Me, e)
+            _more.Visible = False
+            AddHandler _more.Click, Sub(s, e) DropDownItems()
+            AddHandler _strip.ItemClicked, AddressOf CloseDropDown
             Controls.Add(_strip)
             Controls.Add(_title)
+            Controls.Add(_more)
         End Sub
 
         Public ReadOnly Property Items As SubItemsCollection
@@ -422,7 +448,7 @@ Namespace DevComponents.DotNetBar
             End Get
         End Property
 
-        Public Property AutoOverflowEnabled As Boolean
+        Public Property AutoOverflowEnabled As Boolean = True
         Public Property CanCustomize As Boolean = True
         Public Property ContainerControlProcessDialogKey As Boolean
         Public Property LicenseKey As String = ""
@@ -436,6 +462,60 @@ Namespace DevComponents.DotNetBar
         Protected Overrides Sub OnTextChanged(e As EventArgs)
             MyBase.OnTextChanged(e)
             _title.Text = Text
+            _more.Text = Text & " " & ChrW(&H25BE)
+        End Sub
+
+        ''' <summary>The width that shows all items.</summary>
+        Friend ReadOnly Property FullWidth As Integer
+            Get
+                Return _fullWidth
+            End Get
+        End Property
+
+        Friend ReadOnly Property CollapsedWidth As Integer
+            Get
+                Return Math.Max(TextRenderer.MeasureText(_more.Text, Font).Width + 16, 40)
+            End Get
+        End Property
+
+        ''' <summary>While the ribbon is too narrow the group is one button that drops its items down.</summary>
+        Friend Property Collapsed As Boolean
+            Get
+                Return _collapsed
+            End Get
+            Set(value As Boolean)
+                If value = _collapsed Then Return
+                _collapsed = value
+                If Not value AndAlso _popup IsNot Nothing AndAlso _popup.Visible Then _popup.Close()
+                Width = If(value, CollapsedWidth, _fullWidth)
+                PerformLayout()
+            End Set
+        End Property
+
+        ''' <summary>Shows the group's items in a drop-down under its button; they come back when it closes.</summary>
+        Private Sub DropDownItems()
+            Dim host As New ToolStripControlHost(New Panel) With {.AutoSize = False, .Margin = Padding.Empty, .Size = New Size(_fullWidth, _strip.Height)}
+            _popup = New ToolStripDropDown With {.Padding = Padding.Empty}
+            _popup.Items.Add(host)
+            host.Control.Controls.Add(_strip)
+            _strip.SetBounds(0, 0, _fullWidth, _strip.Height)
+            _strip.Visible = True
+            AddHandler _popup.Closed, Sub(s, e)
+                                          Controls.Add(_strip)
+                                          PerformLayout()
+                                          BeginInvoke(New Action(AddressOf DirectCast(s, ToolStripDropDown).Dispose))
+                                      End Sub
+            _popup.Show(_more, New Point(0, _more.Height))
+        End Sub
+
+        Protected Overrides Sub Dispose(disposing As Boolean)
+            If disposing AndAlso _popup IsNot Nothing AndAlso Not _popup.IsDisposed Then _popup.Dispose()
+            MyBase.Dispose(disposing)
+        End Sub
+
+        ''' <summary>A click on an item of the dropped-down group closes the drop-down.</summary>
+        Private Sub CloseDropDown(sender As Object, e As ToolStripItemClickedEventArgs)
+            If _popup IsNot Nothing AndAlso _popup.Visible AndAlso Not TypeOf e.ClickedItem Is ToolStripDropDownItem Then BeginInvoke(New Action(AddressOf _popup.Close))
         End Sub
 
         Public Sub RecalcLayout()
@@ -455,12 +535,14 @@ Namespace DevComponents.DotNetBar
                     If t IsNot Nothing Then _strip.Items.Add(t)
                 End If
             Next
+            Rehost(_strip)
             If Dock = DockStyle.Left OrElse Dock = DockStyle.Right Then
                 Dim w = 0
                 For Each t As ToolStripItem In _strip.Items
                     If t.Available Then w += t.GetPreferredSize(Size.Empty).Width + t.Margin.Horizontal
                 Next
-                Width = Math.Max(Math.Max(w + 8, TextRenderer.MeasureText(Text, Font).Width + 10), 40)
+                _fullWidth = Math.Max(Math.Max(w + 8, TextRenderer.MeasureText(Text, Font).Width + 10), 40)
+                Width = If(_collapsed, CollapsedWidth, _fullWidth)
             End If
             PerformLayout()
         End Sub
@@ -475,13 +557,24 @@ Namespace DevComponents.DotNetBar
             ts.RenderMode = ToolStripRenderMode.System
             ts.Padding = New Padding(0)
             ts.LayoutStyle = If(c.LayoutOrientation = eOrientation.Vertical, ToolStripLayoutStyle.VerticalStackWithOverflow, ToolStripLayoutStyle.HorizontalStackWithOverflow)
-            For Each t In BaseItem.BuildToolItems(c.SubItems, False)
-                ts.Items.Add(t)
+            AddHandler ts.ItemClicked, AddressOf CloseDropDown
+            For Each i In c.SubItems
+                Dim inner = TryCast(i, ItemContainer)
+                If inner Is Nothing Then ts.Items.AddRange(BaseItem.BuildToolItems({i}, False).ToArray()) Else ts.Items.Add(ContainerStrip(inner))
             Next
-            ts.AutoSize = True
+            ' Mono lays out a hosted strip before it is sized: its size is summed from the items'.
+            Dim vertical = c.LayoutOrientation = eOrientation.Vertical, w = 0, h = 0
+            For Each t As ToolStripItem In ts.Items
+                Dim sz = If(TypeOf t Is ToolStripControlHost, t.Size, t.GetPreferredSize(Size.Empty)) + t.Margin.Size
+                w = If(vertical, Math.Max(w, sz.Width), w + sz.Width)
+                h = If(vertical, h + sz.Height, Math.Max(h, sz.Height))
+            Next
+            ts.CanOverflow = False
+            ts.AutoSize = False
+            ts.Size = New Size(w + 2, h + 2)
             Dim host = Keep(New ToolStripControlHost(ts))
             host.AutoSize = False
-            host.Size = ts.PreferredSize
+            host.Size = ts.Size
             host.Visible = c.Visible
             Return host
         End Function
@@ -494,7 +587,10 @@ Namespace DevComponents.DotNetBar
         Protected Overrides Sub OnLayout(e As LayoutEventArgs)
             MyBase.OnLayout(e)
             Dim th = Font.Height + 4
-            _strip.SetBounds(0, 0, Width, Math.Max(0, Height - th))
+            _more.Visible = _collapsed
+            If _strip.Parent Is Me Then _strip.Visible = Not _collapsed
+            _more.SetBounds(0, 0, Width, Math.Max(0, Height - th))
+            _strip.SetBounds(0, 0, If(_strip.Parent Is Me, Width, _fullWidth), Math.Max(0, Height - th))
             _title.SetBounds(0, Math.Max(0, Height - th), Width, th)
         End Sub
     End Class

@@ -89,6 +89,9 @@ Namespace DevComponents.DotNetBar
         Protected Overrides Sub InsertItem(index As Integer, item As TabItem)
             MyBase.InsertItem(index, item)
             item._owner = _owner
+            ' A tab control shows the panel of a tab added to it.
+            Dim tc = TryCast(_owner.Parent, TabControl)
+            If tc IsNot Nothing AndAlso item.AttachedControl IsNot Nothing AndAlso item.AttachedControl.Parent IsNot tc Then tc.Controls.Add(item.AttachedControl)
             _owner.OnTabsChanged()
         End Sub
 
@@ -136,6 +139,9 @@ Namespace DevComponents.DotNetBar
         Private _hot As TabItem
         Private _pendingIndex As Integer = -1
         Private _rects As New List(Of KeyValuePair(Of TabItem, Rectangle))
+        Private _first As Integer
+        Private _bringSelected As Boolean
+        Private _more As Boolean
 
         Public Event SelectedTabChanged As SelectedTabChangedEventHandler
         Public Event SelectedTabChanging As SelectedTabChangingEventHandler
@@ -178,6 +184,7 @@ Namespace DevComponents.DotNetBar
                 If ce.Cancel Then Return
                 Dim old = _selected
                 _selected = value
+                _bringSelected = True
                 Invalidate()
                 RaiseEvent SelectedTabChanged(Me, New TabStripTabChangedEventArgs(old, value))
             End Set
@@ -205,6 +212,7 @@ Namespace DevComponents.DotNetBar
         ''' <summary>Selects a tab without raising the change events.</summary>
         Friend Sub SetSelectedSilently(tab As TabItem)
             _selected = tab
+            _bringSelected = True
             Invalidate()
         End Sub
 
@@ -233,19 +241,45 @@ Namespace DevComponents.DotNetBar
             Return CloseButtonOnTabsVisible AndAlso (CloseButtonOnTabsAlwaysDisplayed OrElse t Is _selected OrElse t Is _hot)
         End Function
 
+        ''' <summary>
+        ''' The tabs from the first shown one that fit; when not all fit, scroll buttons take the
+        ''' right end and a newly selected tab is scrolled into view.
+        ''' </summary>
         Private Sub CalcRects(g As Graphics)
             _rects.Clear()
-            Dim x = 2
-            For Each t In _tabs
-                If Not t.Visible Then Continue For
+            Dim shown = _tabs.Where(Function(t) t.Visible).ToList()
+            Dim widths As New List(Of Integer)
+            For Each t In shown
                 Dim f = If(t Is _selected AndAlso SelectedTabFont IsNot Nothing, SelectedTabFont, Font)
                 Dim w = TextRenderer.MeasureText(g, t.Text, f).Width + 12
                 If t.Image IsNot Nothing Then w += 20
                 If CloseButtonOnTabsVisible Then w += 16
-                _rects.Add(New KeyValuePair(Of TabItem, Rectangle)(t, New Rectangle(x, 2, w, Height - 4)))
-                x += w + 1
+                widths.Add(w + 1)
+            Next
+            Dim room = Width - 2 - If(CloseButtonVisible, 20, 0)
+            _more = widths.Sum() > room
+            If _more Then room = ScrollRect(False).Left - 2
+            Dim sel = shown.IndexOf(_selected)
+            If _bringSelected AndAlso sel >= 0 Then
+                _first = Math.Min(_first, sel)
+                While _first < sel AndAlso widths.GetRange(_first, sel - _first + 1).Sum() > room
+                    _first += 1
+                End While
+            End If
+            _bringSelected = False
+            _first = If(_more, Math.Max(0, Math.Min(_first, shown.Count - 1)), 0)
+            Dim x = 2
+            For i = _first To shown.Count - 1
+                If x + widths(i) > room + 1 AndAlso i > _first Then Exit For
+                _rects.Add(New KeyValuePair(Of TabItem, Rectangle)(shown(i), New Rectangle(x, 2, widths(i) - 1, Height - 4)))
+                x += widths(i)
             Next
         End Sub
+
+        ''' <summary>The button that scrolls the tabs left, or right.</summary>
+        Private Function ScrollRect(right As Boolean) As Rectangle
+            Return New Rectangle(Width - If(CloseButtonVisible, 20, 0) - If(right, 16, 32), (Height - 16) \ 2, 16, 16)
+        End Function
 
         Private Function StripCloseRect() As Rectangle
             Return New Rectangle(Width - 18, (Height - 14) \ 2, 14, 14)
@@ -286,6 +320,10 @@ Namespace DevComponents.DotNetBar
                     End If
                 End If
             Next
+            If _more Then
+                ControlPaint.DrawScrollButton(g, ScrollRect(False), ScrollButton.Left, If(_first > 0, ButtonState.Flat, ButtonState.Inactive Or ButtonState.Flat))
+                ControlPaint.DrawScrollButton(g, ScrollRect(True), ScrollButton.Right, If(_first + _rects.Count < _tabs.Where(Function(t) t.Visible).Count, ButtonState.Flat, ButtonState.Inactive Or ButtonState.Flat))
+            End If
             If CloseButtonVisible AndAlso _selected IsNot Nothing Then
                 Dim cr = StripCloseRect()
                 g.DrawLine(SystemPens.ControlDarkDark, cr.Left + 3, cr.Top + 3, cr.Right - 3, cr.Bottom - 3)
@@ -309,7 +347,14 @@ Namespace DevComponents.DotNetBar
         End Sub
 
         Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
-            If e.Button = MouseButtons.Left AndAlso CloseButtonVisible AndAlso _selected IsNot Nothing AndAlso StripCloseRect().Contains(e.Location) Then
+            If e.Button = MouseButtons.Left AndAlso _more AndAlso (ScrollRect(False).Contains(e.Location) OrElse ScrollRect(True).Contains(e.Location)) Then
+                If ScrollRect(False).Contains(e.Location) Then
+                    _first = Math.Max(0, _first - 1)
+                ElseIf _first + _rects.Count < _tabs.Where(Function(t) t.Visible).Count Then
+                    _first += 1
+                End If
+                Invalidate()
+            ElseIf e.Button = MouseButtons.Left AndAlso CloseButtonVisible AndAlso _selected IsNot Nothing AndAlso StripCloseRect().Contains(e.Location) Then
                 RaiseEvent TabItemClose(Me, New TabStripActionEventArgs(_selected))
             ElseIf e.Button = MouseButtons.Left Then
                 Dim t = HitTest(e.X, e.Y)

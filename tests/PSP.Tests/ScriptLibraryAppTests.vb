@@ -38,6 +38,19 @@ Public Class ScriptLibraryAppTests
         Return editor.SyntaxEditorMain.Document.Text
     End Function
 
+    ' Job: find a library entry. The Find strip's text box takes the words, and its Search
+    ' button selects the first entry that holds them.
+    <Fact>
+    Public Sub FindStripSelectsTheEntryThatHoldsTheWords()
+        Dim tvs = OpenSet("Get-Date", "Get-Location")
+        Dim box = tvs.ToolStripTextBox1.TextBox
+        Assert.True(_app.Ui(Function() box.Parent Is AppFixture.Tool(tvs.ToolStripTextBox1).Owner AndAlso box.Width > 0))
+        _app.Ui(Sub() box.Text = "location")
+        Dim asked = _app.Ui(Function() RemoteTests.Answer(Sub() AppFixture.Tool(tvs.ToolStripButton9).PerformClick(), Sub(f) f.DialogResult = DialogResult.No))
+        Assert.Equal({"Search"}, asked.ToArray())
+        Assert.Equal("Script", _app.Ui(Function() tvs.TreeView1.SelectedNode.Text))
+    End Sub
+
     ' Job: run a library entry in the console (the pane's Execute button).
     <Fact>
     Public Sub LibraryEntryRunsInTheConsole()
