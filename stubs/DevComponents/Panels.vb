@@ -525,7 +525,6 @@ Namespace DevComponents.DotNetBar
                     If row.Count > 0 Then rows.Add(row)
                 End If
             Next
-            Rehost(_strip)
         End Sub
 
         Private Shared Sub AddLeaves(items As IEnumerable(Of BaseItem), row As List(Of BaseItem))
