@@ -514,10 +514,10 @@ Namespace DevComponents.DotNetBar
             host.Control.Controls.Add(_strip)
             _strip.SetBounds(0, 0, _fullWidth, _strip.Height)
             _strip.Visible = True
+            ' A closed drop-down is not disposed: Mono may still hand it the keys it captured.
             AddHandler _popup.Closed, Sub(s, e)
                                           Controls.Add(_strip)
                                           PerformLayout()
-                                          BeginInvoke(New Action(AddressOf DirectCast(s, ToolStripDropDown).Dispose))
                                       End Sub
             _popup.Show(_more, New Point(0, _more.Height))
         End Sub
@@ -595,7 +595,9 @@ Namespace DevComponents.DotNetBar
 
         Protected Overrides Sub OnHandleCreated(e As EventArgs)
             MyBase.OnHandleCreated(e)
-            RebuildItems()
+            ' A handle made again (the form's taskbar setting changed) keeps the items built for the
+            ' first: new strips sized while the form's windows are remade give X errors.
+            If Not RecreatingHandle Then RebuildItems()
         End Sub
 
         Protected Overrides Sub OnLayout(e As LayoutEventArgs)

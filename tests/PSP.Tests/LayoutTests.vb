@@ -226,6 +226,8 @@ Public Class LayoutTests
         Assert.Equal(88, Setting(UserSettingValues.settingprops.MiniModeOpacity))
         Assert.Equal(before, Snapshot())
         Assert.Same(app.PanelDockContainerConsole, fx.Ui(Function() app.ct.Parent))
+        ' Mono prints the X errors of windows remade in a bad order into the console.
+        Assert.DoesNotContain("X11 Error", fx.ConsoleText)
     End Sub
 
     ' The opacity slider and the console's right-click menu (Opacity, Always on Top) set opacity
