@@ -144,40 +144,45 @@ Namespace System.Management.Automation
         ''' <summary>Hands each message to the call waiting for its request; plain text goes to the host.</summary>
         Private Sub ReadLoop()
             Dim reader As StreamReader = _process.StandardOutput
-            Do
-                Dim line As String = Nothing
-                Try
-                    line = reader.ReadLine()
-                Catch ex As Exception
-                End Try
-                If line Is Nothing Then Exit Do
-                Dim m As XElement = Nothing
-                Try
-                    m = Wire.Parse(line)
-                Catch ex As Exception
-                End Try
-                If m Is Nothing Then
-                    Dim ui As PSHostUserInterface = If(_runspace.Host Is Nothing, Nothing, _runspace.Host.UI)
-                    If ui IsNot Nothing Then ui.WriteLine(line)
-                    Continue Do
-                End If
-                Dim q As BlockingCollection(Of XElement) = Nothing
-                If _queues.TryGetValue(CInt(m.Attribute("id")), q) Then
-                    q.Add(m)
-                Else
+            ' The calls waiting for pwsh are told it ended however this thread ends (an abort too,
+            ' as when the program's application domain is unloaded), or they wait for ever.
+            Try
+                Do
+                    Dim line As String = Nothing
                     Try
-                        Handle(m, Nothing)
+                        line = reader.ReadLine()
                     Catch ex As Exception
                     End Try
-                End If
-            Loop
-            SyncLock _writeLock
-                _ended = True
-            End SyncLock
-            For Each id As Integer In _queues.Keys
-                Dim q As BlockingCollection(Of XElement) = Nothing
-                If _queues.TryGetValue(id, q) Then q.Add(New XElement("m", New XAttribute("k", "done"), New XAttribute("id", id), New XAttribute("st", "Failed"), New XAttribute("err", "pwsh (" & PwshPath() & ") ended.")))
-            Next
+                    If line Is Nothing Then Exit Do
+                    Dim m As XElement = Nothing
+                    Try
+                        m = Wire.Parse(line)
+                    Catch ex As Exception
+                    End Try
+                    If m Is Nothing Then
+                        Dim ui As PSHostUserInterface = If(_runspace.Host Is Nothing, Nothing, _runspace.Host.UI)
+                        If ui IsNot Nothing Then ui.WriteLine(line)
+                        Continue Do
+                    End If
+                    Dim q As BlockingCollection(Of XElement) = Nothing
+                    If _queues.TryGetValue(CInt(m.Attribute("id")), q) Then
+                        q.Add(m)
+                    Else
+                        Try
+                            Handle(m, Nothing)
+                        Catch ex As Exception
+                        End Try
+                    End If
+                Loop
+            Finally
+                SyncLock _writeLock
+                    _ended = True
+                End SyncLock
+                For Each id As Integer In _queues.Keys
+                    Dim q As BlockingCollection(Of XElement) = Nothing
+                    If _queues.TryGetValue(id, q) Then q.Add(New XElement("m", New XAttribute("k", "done"), New XAttribute("id", id), New XAttribute("st", "Failed"), New XAttribute("err", "pwsh (" & PwshPath() & ") ended.")))
+                Next
+            End Try
         End Sub
 #End Region
 
