@@ -75,9 +75,8 @@ Public Class TranscriptControl
         ' SelectedIndices loop would shift the indices still to be visited.
         Dim members As New Collection()
         For Each i As Integer In ListViewEx1.SelectedIndices
-            ' The key is the row position plus one, but Initialize compares hider keys with
-            ' history Ids, so the right row is hidden only while position plus one equals the Id.
-            If hider.ContainsKey(i + 1) = False Then hider.Add(i + 1, True)
+            ' The key is the row's history Id (its first column), which Initialize compares.
+            If hider.ContainsKey(CInt(ListViewEx1.Items(i).Text)) = False Then hider.Add(CInt(ListViewEx1.Items(i).Text), True)
             members.Add(ListViewEx1.Items(i))
         Next
 

@@ -362,7 +362,7 @@ Namespace ClientObjects
                 Return ticket.Description
             End Get
             Set(ByVal _value As String)
-                Dim ticket As TreeEntry = CType(GlobalVars._CurrentPluginNode.Tag, TreeEntry)
+                Dim ticket As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
                 ticket.Description = _value
                 GlobalVars._CurrentPluginNode.Tag = ticket
             End Set

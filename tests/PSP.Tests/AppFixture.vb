@@ -112,6 +112,9 @@ Partial Public Class AppFixture
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        ' A program a test has ended (File > Exit) gets no more input: a line it would still run
+        ' keeps its engine busy while the runner unloads the tests.
+        If Not _ui.IsAlive Then Return
         NativeAPI.Native.SendText("exit" & vbCr)
         ' Documents the tests left modified are not saved: the save prompt at exit is answered No.
         ' If the console does not end it (it may still be busy with what a test left), the window

@@ -1,6 +1,8 @@
 ' The console jobs of the main window (jobs.md section 3), through the ribbon buttons and the
 ' console as the user reaches them.
 Imports System.Linq
+Imports System.Reflection
+Imports System.Text.RegularExpressions
 Imports System.Threading
 Imports PSP.Components.PlusHost
 
@@ -58,16 +60,20 @@ Public Class ConsoleTests
         WaitFor(Function() Not _app.ConsoleText.Contains("kepttext"), 20)
     End Sub
 
+    ' Log Session asks for the file and logs the console to it; a second click turns it off.
     <Fact>
     Public Sub LoggedSessionGoesToTheFile()
         Dim log As String = Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString & ".txt")
-        _app.Ui(Sub() _app.App.LogSessionAPI(log))
+        _app.Answering(Sub() _app.Click(_app.App.ButtonItemLogSession), DocumentsTests.FileName(log))
         Try
             _app.TypeLine("'logged' + 'line'")
         Finally
-            GlobalData.logfilename = ""
+            _app.Answering(Sub() _app.Click(_app.App.ButtonItemLogSession), Sub(f) f.DialogResult = DialogResult.OK)
         End Try
+        _app.TypeLine("'not' + 'logged'")
         Assert.Contains("loggedline", File.ReadAllText(log))
+        Assert.DoesNotContain("notlogged", File.ReadAllText(log))
+        File.Delete(log)
     End Sub
 
     <Fact>
@@ -78,10 +84,91 @@ Public Class ConsoleTests
         WaitFor(Function() _app.TypeLine("$WarningPreference").StartsWith("Continue"), 20)
     End Sub
 
+    ' Typed lines are listed in the History window; from a row's menu Execute runs it again, Load
+    ' in Editor opens it in an editor, and Remove hides it for good.
     <Fact>
-    Public Sub TypedLinesGoToTheHistory()
-        _app.TypeLine("'history' + 'entry'")
-        Assert.True(_app.Ui(Function() _app.App.UserControlCommandHistory.ListViewEx1.Items.Cast(Of ListViewItem).Any(Function(i) i.SubItems(1).Text = "'history' + 'entry'")))
+    Public Sub TypedLinesGoToTheHistoryAndRunLoadOrGoFromThere()
+        Dim h As TranscriptControl = _app.App.UserControlCommandHistory
+        Dim restore = _app.ShowToolWindow(h)
+        Dim choose = Sub(line As String, item As ToolStripMenuItem) _app.Ui(Sub()
+                                                                                 h.ListViewEx1.Focus()
+                                                                                 h.ListViewEx1.SelectedItems.Clear()
+                                                                                 Dim row = h.ListViewEx1.Items.Cast(Of ListViewItem).Last(Function(i) i.SubItems(1).Text = line)
+                                                                                 row.Selected = True
+                                                                                 row.Focused = True
+                                                                                 item.PerformClick()
+                                                                             End Sub)
+        Try
+            ' History ids no longer start at the first row.
+            _app.TypeLine("'before' + 'clearing'")
+            _app.TypeLine("Clear-History")
+            _app.TypeLine("'history' + 'entry'")
+            _app.TypeLine("'removed' + 'entry'")
+            Assert.True(HistoryListed("'history' + 'entry'"))
+            Dim runs As Integer = Regex.Matches(_app.ConsoleText, "historyentry").Count
+            choose("'history' + 'entry'", h.ExecuteToolStripMenuItem)
+            _app.WaitForPrompt()
+            Assert.Equal(runs + 1, Regex.Matches(_app.ConsoleText, "historyentry").Count)
+
+            choose("'history' + 'entry'", h.LoadInEditorToolStripMenuItem)
+            Dim ed As UserControlEditorBase = _app.Ui(Function() _app.App._ActiveEditor)
+            Assert.Contains("'history' + 'entry'", _app.Ui(Function() ed.SyntaxEditorMain.Document.Text))
+            _app.CloseEditor(ed)
+
+            choose("'removed' + 'entry'", h.RemoveToolStripMenuItem)
+            _app.TypeLine("'next' + 'line'")
+            Assert.True(HistoryListed("'next' + 'line'"))
+            Assert.False(HistoryListed("'removed' + 'entry'"))
+        Finally
+            _app.Click(_app.App.ButtonItemShowConsole)
+            restore()
+        End Try
+    End Sub
+
+    ' F11 at the prompt opens the snippet menu; the snippet chosen there is typed at the prompt.
+    <Fact>
+    Public Sub F11InsertsTheChosenSnippetAtThePrompt()
+        _app.WaitForPrompt()
+        _app.SendKeyTo(_app.App.ct.p1, Keys.F11)
+        ' The menu is shown by the snippet selector, on a thread of its own.
+        Dim item As ToolStripMenuItem = Nothing
+        WaitFor(Function()
+                    For Each w As WeakReference In CType(GetType(ToolStripManager).GetField("toolstrips", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing), IEnumerable).Cast(Of WeakReference).ToArray()
+                        Dim menu = TryCast(w.Target, ContextMenuStrip)
+                        If menu IsNot Nothing AndAlso menu.Visible Then item = If(item, FindItem(menu.Items, "processes"))
+                    Next
+                    Return item IsNot Nothing
+                End Function, 20)
+        item.Owner.Invoke(New MethodInvoker(Sub() item.PerformClick()))
+        WaitFor(Function() _app.ConsoleText.Replace(vbCrLf, "").Contains("> Get-Process | Sort-Object WorkingSet -Descending | Select-Object -First 10"), 20)
+        Assert.Contains("ProcessName", _app.TypeLine(""))
+    End Sub
+
+    Private Shared Function FindItem(ByVal items As ToolStripItemCollection, ByVal text As String) As ToolStripMenuItem
+        For Each i As ToolStripMenuItem In items.OfType(Of ToolStripMenuItem)()
+            If i.Text = text Then Return i
+            Dim found = FindItem(i.DropDownItems, text)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
+
+    ' Console Settings opens the font dialog; the size chosen there is the console's.
+    <Fact>
+    Public Sub ConsoleSettingsSetTheChosenFontSize()
+        Dim size As Integer = _app.App.ct.GetFontSize
+        Dim chosen As String = If(size = 14, "12", "14")
+        Try
+            _app.Answering(Sub() _app.Click(_app.App.ButtonItemConsoleSetting),
+                           Sub(f)
+                               AppFixture.AllControls(f).OfType(Of ListBox).First(Function(l) l.Items.Contains(chosen)).SelectedItem = chosen
+                               AppFixture.AllControls(f).OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+                           End Sub)
+            Assert.Equal(CInt(chosen), _app.App.ct.GetFontSize)
+            Assert.True(_app.App.ButtonItemConsoleSetting.Enabled)
+        Finally
+            _app.TypeLine("$psplus.Console.FontSize = " & size)
+        End Try
     End Sub
 
     <Fact>

@@ -60,4 +60,52 @@ Public Class ObjectModelTests
             SetUserSettingString(settingprops.EmailSetting, saved)
         End Try
     End Sub
+
+    ' A script run from the editor works on its own tab through $psplus.Tabs.CurrentTab: it reads
+    ' the path and the line count and inserts a line.
+    <Fact>
+    Public Sub ScriptInTheEditorWritesIntoItsTab()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Dim file As String = Path.Combine(dir, "tab.ps1")
+        Try
+            Dim ed = _app.OpenScript(file, "$e = $psplus.Tabs.CurrentTab.Editor" & vbLf & "$e.InsertText(3, 1, ""# $($e.LineCount) lines in $($psplus.Tabs.CurrentTab.FullPath)"")" & vbLf)
+            _app.PressKey(ed, Keys.F5)
+            Assert.True(AppFixture.Within(30, Function() _app.Ui(Function() ed.SyntaxEditorMain.Document.Text).Contains("# 3 lines in " & file)))
+            _app.WaitForPrompt()
+        Finally
+            _app.CloseScripts(dir)
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ' $psplus.Plugins.CurrentPlugin is the System Explorer pane, its CurrentNode the node selected
+    ' there, whose description a script sets; $psplus.RemotingConfigurations works on the
+    ' configuration selected in the Remoting window.
+    <Fact>
+    Public Sub PluginNodeAndRemotingConfigurationAreReadAndSet()
+        Dim pane As UserControlSystemExplorer = _app.Ui(Function() PSP.GlobalVars._CurrentPlugin)
+        Dim env As DevComponents.AdvTree.Node = _app.Ui(Function() SystemExplorer.findnode(pane.AdvTreeObject.Nodes, "Environment"))
+        Dim before As String = CType(env.Tag, SystemNodeProperties).Description
+        _app.Ui(Sub() pane.AdvTreeObject.SelectedNode = env)
+        Try
+            _app.TypeLine("$p = $psplus.Plugins.CurrentPlugin")
+            Assert.StartsWith(CType(pane.AdvTreeObject.Tag, SystemExplorerProperties).GUID & vbCrLf, _app.TypeLine("$p.Id"))
+            Assert.StartsWith("Environment" & vbCrLf, _app.TypeLine("$p.CurrentNode.Name"))
+            _app.TypeLine("$p.CurrentNode.Description = 'set by psplus'")
+            Assert.Equal("set by psplus", CType(env.Tag, SystemNodeProperties).Description)
+        Finally
+            CType(env.Tag, SystemNodeProperties).Description = before
+        End Try
+
+        Dim name As String = "Api" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        _app.Ui(Sub() _app.App.UserControlRemote.AddRemote(New ClassRemoteEntry With {.SetupName = name, .Computers = "srv1"}))
+        Try
+            _app.TypeLine("$r = $psplus.RemotingConfigurations.CurrentRemotingConfiguration")
+            _app.TypeLine("$r.Computers = 'srv1,srv2'; $r.Authentication = 'Kerberos'")
+            Assert.Contains(name & "|srv1,srv2|kerberos", _app.TypeLine("$r.Name + '|' + $r.Computers + '|' + $r.Authentication").Replace(vbCrLf, ""))
+        Finally
+            _app.Ui(Sub() _app.App.UserControlRemote.RemoveRemote(name))
+        End Try
+    End Sub
 End Class

@@ -299,7 +299,7 @@ Public Class OptionsTests
     Public Sub ProfilesDialogStoresTheSkippedProfiles()
         Dim shown As Boolean = False
         Try
-            WithDialog(Sub() Run(_app.App, "ButtonItemProfiles_Click", Nothing, EventArgs.Empty),
+            WithDialog(Sub() _app.Click(_app.App.ButtonItemProfiles),
                        Sub()
                            Dim dlg As PSP.dlgManageProfiles = PSP.My.MyProject.Forms.dlgManageProfiles
                            shown = dlg.Visible

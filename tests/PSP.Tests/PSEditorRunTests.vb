@@ -234,8 +234,9 @@ Public Class PSEditorRunTests
         Assert.True(WaitUntil(Function() PSP.Components.PlusHost.main.isIsenseInitialized, 180))
         fx.Ui(Sub()
                   ed.SyntaxEditorMain.Caret.Offset = 3
-                  ed.InvokeHelp()
+                  ed.SyntaxEditorMain.Focus()
               End Sub)
+        fx.Press(ed.SyntaxEditorMain, Keys.F1)
         Assert.True(fx.Ui(Function() app.helpform.Visible))
         Assert.Contains("Get-ChildItem", fx.Ui(Function() app.helpform.WebHelp1.TextBoxPlain.Text))
     End Sub
@@ -323,7 +324,8 @@ Public Class PSEditorRunTests
     End Sub
 
     ' Toggle breakpoint sets a PowerShell breakpoint on the caret line and marks it; the run stops
-    ' there with the line highlighted, and Continue runs the script to its end.
+    ' there with the line highlighted and listed in the call stack window, and Continue runs the
+    ' script to its end.
     <Fact>
     Public Sub BreakpointStopsTheRunAndContinueFinishesIt()
         Dim ed = Open("bp.ps1", "$x = 1" & vbCrLf & "$y = 2" & vbCrLf & "Write-Output ('bp' + '-end')" & vbCrLf)
@@ -337,6 +339,10 @@ Public Class PSEditorRunTests
         Handler(ed, "AllToolStripMenuItem_Click")
         Assert.True(WaitUntil(Function() PSP.Components.PlusHost.main.debugState = PSP.Components.PlusHost.main.Enumdebugstate.suspended))
         Assert.True(WaitUntil(Function() fx.Ui(Function() ed.SyntaxEditorMain.Document.SpanIndicatorLayers("Current statement") IsNot Nothing AndAlso ed.SyntaxEditorMain.Document.SpanIndicatorLayers("Current statement").OverlapsWith(ed.SyntaxEditorMain.Document.Lines(1).TextRange))))
+        ' The call stack window shows the stopped script and line.
+        Dim frame As String = fx.Ui(Function() app.UserControlCallStack1.lstCallStackResults.Items(0).Text)
+        Assert.StartsWith(ed.SyntaxEditorMain.Document.Filename, frame)
+        Assert.EndsWith(" Line 2", frame)
         Dim t = RunAndWait(Click(ed, "ButtonItem11_Click"), "bp-end")
         Assert.Contains("bp-end", t)
         fx.TypeLine("Get-PSBreakpoint | Remove-PSBreakpoint")

@@ -12,6 +12,8 @@ Public Class StartTests
     Public Sub TypedLinesRunAndPrintInTheConsole()
         _app.Click(_app.App.ButtonItemShowConsole)
         Assert.True(_app.Ui(Function() _app.App.RibbonControlPSP.Visible AndAlso _app.App.ct.Visible AndAlso _app.App.SystemExplorer.Visible))
+        ' The splash screen of the start is gone once the host is ready.
+        Assert.False(_app.Ui(Function() GlobalVars.splash.Visible))
         Assert.Contains(Date.Now.ToString("yyyy"), _app.TypeLine("Get-Date"))
         _app.TypeLine("$x = 21")
         Assert.StartsWith("42" & vbCrLf, _app.TypeLine("$x * 2"))
@@ -95,5 +97,47 @@ Public Class StartTests
         Assert.True(PSP.Components.PlusHost.main.isIsenseInitialized)
         ' The flag is cleared right after the cache is saved (a later test may delete the caches).
         Assert.False(PSP.UserSettingValues.GetUserSettingBoolean(PSP.UserSettingValues.settingprops.DoBuildCache))
+    End Sub
+End Class
+
+' The command line: -noprofile skips the profiles, -command runs its script in the console at the
+' start, and -editor opens its file once the start is done. The program runs in a process of its
+' own, with a home and temp folder of its own.
+Public Class CommandLineTests
+
+    <Fact>
+    Public Sub NoProfileCommandAndEditorOptionsAreFollowed()
+        Dim home As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Dim profile As String = Path.Combine(home, "WindowsPowerShell", "profile.ps1")
+        Directory.CreateDirectory(Path.GetDirectoryName(profile))
+        Directory.CreateDirectory(Path.Combine(home, "tmp"))
+        File.WriteAllText(profile, "$profileRan = $true")
+        Dim script As String = Path.Combine(home, "start.ps1"), answer As String = Path.Combine(home, "answer.txt"), edited As String = Path.Combine(home, "edit.ps1")
+        File.WriteAllText(script, "'profile ' + [bool]$profileRan | Set-Content '" & answer & "'")
+        File.WriteAllText(edited, "'edited'")
+        Dim recents As String = Path.Combine(home, ".local", "share", "PowerShellPlus", "Settings", "recents.xml")
+        Dim psi As New Diagnostics.ProcessStartInfo("mono", String.Format("PSP.exe -noprofile -command ""{0}"" -editor ""{1}""", script, edited))
+        psi.WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory
+        psi.UseShellExecute = False
+        psi.RedirectStandardOutput = True
+        psi.RedirectStandardError = True
+        psi.EnvironmentVariables("HOME") = home
+        psi.EnvironmentVariables("XDG_DATA_HOME") = Path.Combine(home, ".local", "share")
+        psi.EnvironmentVariables("XDG_CONFIG_HOME") = Path.Combine(home, ".config")
+        psi.EnvironmentVariables("TMPDIR") = Path.Combine(home, "tmp")
+        Using p As Diagnostics.Process = Diagnostics.Process.Start(psi)
+            p.BeginOutputReadLine()
+            p.BeginErrorReadLine()
+            Try
+                Assert.True(AppFixture.Within(120, Function() File.Exists(answer) AndAlso File.ReadAllText(answer).Trim() <> ""))
+                Assert.Equal("profile False", File.ReadAllText(answer).Trim())
+                ' The file opens (and is listed as recent) after the completion cache is built.
+                Assert.True(AppFixture.Within(300, Function() File.Exists(recents) AndAlso File.ReadAllText(recents).Contains(edited)))
+            Finally
+                p.Kill()
+                p.WaitForExit()
+            End Try
+        End Using
+        Directory.Delete(home, True)
     End Sub
 End Class
