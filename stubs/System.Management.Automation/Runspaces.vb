@@ -242,7 +242,7 @@ Namespace System.Management.Automation.Runspaces
         End Sub
 
         Public Sub Close()
-            If _session IsNot Nothing Then
+            If _session IsNot Nothing AndAlso _remoteId = 0 Then
                 _state = New RunspaceStateInfo(RunspaceState.Closing, Nothing)
                 _session.Close()
                 _session = Nothing
@@ -464,6 +464,12 @@ Namespace System.Management.Automation.Runspaces
             _nested = nested
             _addToHistory = addToHistory
         End Sub
+
+        Friend ReadOnly Property Runspace() As Runspace
+            Get
+                Return _runspace
+            End Get
+        End Property
 
         Public ReadOnly Property Commands() As CommandCollection
             Get

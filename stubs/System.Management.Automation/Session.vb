@@ -80,6 +80,9 @@ Namespace System.Management.Automation
             psi.StandardErrorEncoding = New UTF8Encoding(False)
             psi.EnvironmentVariables("POWERSHELL_TELEMETRY_OPTOUT") = "1"
             psi.EnvironmentVariables("POWERSHELL_UPDATECHECK") = "Off"
+            ' Modules beside this library (the stand-in for SQL Server's sqlps, stubs/sqlps) are found by name.
+            Dim modules As String = Path.Combine(Path.GetDirectoryName(GetType(PwshSession).Assembly.Location), "Modules")
+            psi.EnvironmentVariables("PSModulePath") = modules & If(String.IsNullOrEmpty(psi.EnvironmentVariables("PSModulePath")), "", Path.PathSeparator & psi.EnvironmentVariables("PSModulePath"))
             _process = Process.Start(psi)
             _input = New StreamWriter(_process.StandardInput.BaseStream, New UTF8Encoding(False))
             _input.AutoFlush = True
@@ -186,6 +189,7 @@ Namespace System.Management.Automation
             Try
                 Dim m As XElement = Wire.Msg("run", id)
                 If addToHistory Then m.Add(New XAttribute("hist", "1"))
+                If p.Runspace.RemoteId <> 0 Then m.Add(New XAttribute("rs", p.Runspace.RemoteId))
                 For Each c As Command In commands
                     Dim cmd As New XElement("cmd", New XAttribute("script", If(c.IsScript, "1", "0")), New XAttribute("local", If(c.UseLocalScope, "1", "0")),
                                             New XAttribute("merge", If(c._mergeError, "1", "0")), New XElement("text", c.CommandText))
