@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Threading
 
 ' The batch editor in the main window: run in the console with arguments, the syntax check,
@@ -34,19 +33,15 @@ Public Class BatchEditorTests
                      End Function)
     End Function
 
-    Private Sub Handler(ByVal ed As Object, ByVal name As String)
-        fx.Ui(Sub() ed.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(ed, {Nothing, EventArgs.Empty}))
-    End Sub
-
     ' Clicks the button while its input box is answered with text and OK.
-    Private Sub Answer(ByVal ed As Object, ByVal name As String, ByVal text As String)
+    Private Sub Answer(ByVal button As DevComponents.DotNetBar.ButtonItem, ByVal text As String)
         Dim t As New Threading.Timer(Sub() fx.Ui(Sub()
                                                      For Each f In Application.OpenForms.OfType(Of FormInputBox).ToList()
                                                          f.TextBoxInput.Text = text
                                                          f.DialogResult = DialogResult.OK
                                                      Next
                                                  End Sub), Nothing, 300, 300)
-        Handler(ed, name)
+        fx.Click(button)
         t.Dispose()
     End Sub
 
@@ -70,8 +65,8 @@ Public Class BatchEditorTests
         IO.File.WriteAllText(file, "echo one" & vbCrLf)
         Dim ed = Open(file)
         fx.Ui(Sub() ed.SyntaxEditorMain.Document.Text = "@echo off" & vbCrLf & "echo one" & vbCrLf)
-        Answer(ed, "ButtonArgumentsNew_Click", "alpha beta")
-        Handler(ed, "ButtonItemRun_Click")
+        Answer(ed.ButtonArgumentsNew, "alpha beta")
+        fx.Click(ed.ButtonItemRun)
         Assert.StartsWith("@echo off", IO.File.ReadAllText(file))
         Assert.True(ConsoleShows(file & "  alpha beta"))
     End Sub
@@ -81,7 +76,7 @@ Public Class BatchEditorTests
     Public Sub UnsavedDocumentRunsFromItsTempFile()
         Dim ed = Open("*.bat")
         fx.Ui(Sub() ed.SyntaxEditorMain.Document.Text = "echo temp run" & vbCrLf)
-        Handler(ed, "ButtonItemRun_Click")
+        fx.Click(ed.ButtonItemRun)
         Dim temp As String = ed._mytempname
         Assert.EndsWith(".bat", temp)
         Assert.StartsWith("echo temp run", IO.File.ReadAllText(temp))
@@ -117,9 +112,9 @@ Public Class BatchEditorTests
                   ed.SyntaxEditorMain.Document.Text = "echo a" & vbCrLf & "echo b" & vbCrLf
                   ed.SyntaxEditorMain.Caret.Offset = 0
               End Sub)
-        Handler(ed, "ButtonItem14_Click_1")
+        fx.Click(ed.ButtonItemAddComment)
         Assert.Equal("REM echo a" & vbLf & "echo b" & vbLf, ed.SyntaxEditorMain.Document.Text)
-        Handler(ed, "ButtonItem20_Click_4")
+        fx.Click(ed.ButtonItemRemoveComment)
         Assert.Equal("echo a" & vbLf & "echo b" & vbLf, ed.SyntaxEditorMain.Document.Text)
     End Sub
 End Class

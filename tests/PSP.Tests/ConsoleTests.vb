@@ -22,18 +22,66 @@ Public Class ConsoleTests
         Assert.True(condition())
     End Sub
 
+    ' The stored completion mode is applied when the Options dialog (ribbon Options) closes: mode 0
+    ' turns the completion list off and Tab completes inline; mode 2 turns IntelliSense on again.
     <Fact>
     Public Sub TabCompletesInlineWhenTheCompletionMenuIsOff()
-        _app.Ui(Sub() _app.App.UseMenu1())
+        Dim applyMode = Sub(mode As Integer)
+                            UserSettingValues.SetUserSettingNumeric(UserSettingValues.settingprops.IntellisenseMode, mode)
+                            _app.Answering(Sub() _app.Click(_app.App.ButtonItemOptions), Sub(f) f.Close())
+                        End Sub
+        applyMode(0)
         Try
             Assert.False(_app.App.PlusHost1.UseIntellisense)
             Dim output As String = _app.TypeLine("Get-Dat" & vbTab)
             Assert.Contains("> Get-Date" & vbCrLf, _app.ConsoleText)
             Assert.Contains(Date.Now.ToString("yyyy"), output)
         Finally
-            _app.Ui(Sub() _app.App.UseMenu3())
+            applyMode(2)
         End Try
         Assert.True(_app.App.PlusHost1.UseIntellisense)
+    End Sub
+
+    ' Add Fonts lists the fixed-pitch fonts with the first chosen; Install adds it to the console's
+    ' fonts (HKLM ...\Console\TrueTypeFont, a key Windows has); opened again, its button (now
+    ' Uninstall) takes it off again.
+    <Fact>
+    Public Sub AddFontsInstallsAndUninstallsAConsoleFont()
+        Const fonts As String = "SOFTWARE\Microsoft\Windows NT\CurrentVersion\Console\TrueTypeFont"
+        Microsoft.Win32.Registry.LocalMachine.CreateSubKey(fonts).Close()
+        Dim font As String = Nothing
+        Dim install = Sub() _app.Answering(Sub() _app.Click(_app.App.ButtonItemAddfonts),
+                                           Sub(f)
+                                               Dim dlg = CType(f, dlgAddFonts)
+                                               font = dlg.ListView1.SelectedItems(0).Text
+                                               dlg.Button1.PerformClick()
+                                           End Sub)
+        ' The names of the console's fonts' values that name the font (the key is read anew: the
+        ' program's Close of its own handle drops Mono's handle of the key).
+        Dim listed = Function()
+                         Using key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(fonts, True)
+                             Return key.GetValueNames().Where(Function(n) CStr(key.GetValue(n)) = font).ToList()
+                         End Using
+                     End Function
+        Try
+            install()
+            Assert.Single(listed())
+            install()
+            Assert.Empty(listed())
+        Finally
+            Using key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(fonts, True)
+                For Each n In key.GetValueNames().Where(Function(v) CStr(key.GetValue(v)) = font).ToList()
+                    key.DeleteValue(n)
+                Next
+            End Using
+        End Try
+    End Sub
+
+    ' Snap-ins lists the registered snap-ins; pwsh registers none, and the program says so.
+    <Fact>
+    Public Sub SnapInsSaysWhenNoneAreRegistered()
+        Dim seen = _app.Answering(Sub() _app.Click(_app.App.ButtonItemSnapIns), Sub(f) f.DialogResult = DialogResult.OK)
+        Assert.Contains(seen, Function(t) t.StartsWith("No additional Snap-Ins found|"))
     End Sub
 
     <Fact>

@@ -42,15 +42,6 @@ Public Class PSEditorRunTests
         Return fx.Ui(Function() app.GetEditorForPath(f))
     End Function
 
-    ' A private event handler, run as its button or menu item does (call it on the UI thread).
-    Private Shared Function Click(o As Object, name As String) As Action
-        Return Sub() o.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(o, New Object() {Nothing, EventArgs.Empty})
-    End Function
-
-    Private Sub Handler(o As Object, name As String)
-        fx.Ui(Click(o, name))
-    End Sub
-
     ' Runs act on the UI thread and answers the dialogs it opens (setting them up first);
     ' returns their captions.
     Private Function Answering(answer As DialogResult, act As Action, Optional fill As Action(Of Form) = Nothing) As List(Of String)
@@ -189,16 +180,16 @@ Public Class PSEditorRunTests
     Public Sub GlobalRunsKeepVariablesIsolatedRunsDoNot()
         Dim ed = Open("scope.ps1", "$psedScope = 'kept'; Write-Output ('scope' + '-ran')" & vbCrLf)
         fx.TypeLine("$psedScope = $null")
-        Handler(ed, "ButtonItem19_Click")
-        RunAndWait(Sub() ed.Cmd_RunScript(UserControlEditorBase.run_options.normal), "scope-ran")
+        fx.Click(ed.ButtonItem19)
+        RunAndWait(Key(ed, Keys.F5), "scope-ran")
         Assert.Contains("[]", fx.TypeLine("""[$psedScope]"""))
-        Handler(ed, "ButtonItem10_Click")
+        fx.Click(ed.ButtonItem10)
         Assert.True(UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.ScriptDotSource))
-        RunAndWait(Sub() ed.Cmd_RunScript(UserControlEditorBase.run_options.normal), "scope-ran")
+        RunAndWait(Key(ed, Keys.F5), "scope-ran")
         Assert.Contains("[kept]", fx.TypeLine("""[$psedScope]"""))
 
         Dim m = Open("PsedMod.psm1", "function Get-PsedMod { 'mod' + '-ok' }" & vbCrLf)
-        RunAndWait(Sub() m.Cmd_RunScript(UserControlEditorBase.run_options.normal), "Import-Module")
+        RunAndWait(Key(m, Keys.F5), "Import-Module")
         Assert.Contains("mod-ok", fx.TypeLine("Get-PsedMod"))
     End Sub
 
@@ -206,13 +197,13 @@ Public Class PSEditorRunTests
     <Fact>
     Public Sub ArgumentsArePassedToTheScript()
         Dim ed = Open("args.ps1", "param($n) Write-Output ""psed-arg[$n]""" & vbCrLf)
-        Assert.Equal({"Arguments"}, Answering(DialogResult.OK, Click(ed, "ButtonArgumentsNew_Click"),
+        Assert.Equal({"Arguments"}, Answering(DialogResult.OK, Sub() fx.Click(ed.ButtonArgumentsNew),
                                               Sub(f) CType(f, FormInputBox).TextBoxInput.Text = "-n 42").ToArray())
         Assert.True(fx.Ui(Function() ed.ButtonArgumentsEdit.Enabled And ed.ButtonArgumentsDelete.Enabled And Not ed.ButtonArgumentsNew.Enabled))
-        Dim t = RunAndWait(Sub() ed.Cmd_RunScript(UserControlEditorBase.run_options.normal), "psed-arg[")
+        Dim t = RunAndWait(Key(ed, Keys.F5), "psed-arg[")
         Assert.EndsWith("psed-arg[42]", t.Substring(0, t.LastIndexOf("psed-arg[") + 12))
-        Handler(ed, "ButtonArgumentsDelete_Click")
-        t = RunAndWait(Sub() ed.Cmd_RunScript(UserControlEditorBase.run_options.normal), "psed-arg[")
+        fx.Click(ed.ButtonArgumentsDelete)
+        t = RunAndWait(Key(ed, Keys.F5), "psed-arg[")
         Assert.Contains("psed-arg[]", t.Substring(t.LastIndexOf("psed-arg[")))
     End Sub
 
@@ -220,7 +211,7 @@ Public Class PSEditorRunTests
     <Fact>
     Public Sub RunErrorMarksTheFailingLine()
         Dim ed = Open("fail.ps1", "Write-Output ('fail' + '-start')" & vbCrLf & "Get-Item -Path '/psed/no/such/file'" & vbCrLf)
-        RunAndWait(Sub() ed.Cmd_RunScript(UserControlEditorBase.run_options.normal), "fail-start")
+        RunAndWait(Key(ed, Keys.F5), "fail-start")
         Assert.True(WaitUntil(Function() fx.Ui(Function() ed.ErrorLayer.Count > 0)))
         Assert.Equal(1, fx.Ui(Function() ed.SyntaxEditorMain.Document.OffsetToPosition(ed.ErrorLayer(0).TextRange.StartOffset).Line))
         Assert.Equal("Runtime Error", fx.Ui(Function() ed.ToolTip1.ToolTipTitle))
@@ -247,23 +238,23 @@ Public Class PSEditorRunTests
         Dim ed = Open("bm.ps1", "$a = 1" & vbCrLf & "$b = 2" & vbCrLf & "$c = 3" & vbCrLf & "$d = 4" & vbCrLf)
         Dim lines = Function() fx.Ui(Function() ed.SyntaxEditorMain.Document.LineIndicators.Cast(Of LineIndicator).Where(Function(l) l.Name = "Bookmark").Select(Function(l) l.DocumentLineIndex).OrderBy(Function(i) i).ToArray())
         fx.Ui(Sub() ed.SyntaxEditorMain.Caret.Offset = 7)
-        Handler(ed, "ToolStripMenuItemToggleBookmark_Click")
+        fx.Ui(Sub() ed.ToolStripMenuItemToggleBookmark.PerformClick())
         fx.Ui(Sub() ed.SyntaxEditorMain.Caret.Offset = 21)
-        Handler(ed, "ToolStripMenuItemToggleBookmark_Click")
+        fx.Ui(Sub() ed.ToolStripMenuItemToggleBookmark.PerformClick())
         Assert.Equal({1, 3}, lines())
         Assert.Equal(2, fx.Ui(Function() app.UserControlBookmark1.DataGridViewXBookmark.Rows.Count))
 
-        Handler(ed, "ToolStripMenuItemMovePrevBookmark_Click")
+        fx.Ui(Sub() ed.ToolStripMenuItemMovePrevBookmark.PerformClick())
         Assert.Equal(1, fx.Ui(Function() ed.SyntaxEditorMain.Caret.DocumentPosition.Line))
-        Handler(ed, "ToolStripMenuItemMoveNextBookmark_Click")
+        fx.Ui(Sub() ed.ToolStripMenuItemMoveNextBookmark.PerformClick())
         Assert.Equal(3, fx.Ui(Function() ed.SyntaxEditorMain.Caret.DocumentPosition.Line))
 
-        Handler(ed, "ToolStripEnableBookmark_Click")
+        fx.Ui(Sub() ed.ToolStripMenuItemEnableBookmark.PerformClick())
         Assert.Equal("Disabled", fx.Ui(Function() app.UserControlBookmark1.DataGridViewXBookmark.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("Line").Value) = "4").Cells("EnabledState").ToolTipText))
 
-        Handler(ed, "ToolStripMenuItemToggleBookmark_Click")
+        fx.Ui(Sub() ed.ToolStripMenuItemToggleBookmark.PerformClick())
         Assert.Equal({1}, lines())
-        Handler(ed, "ToolStripMenuItemClearAllBookmarks_Click")
+        fx.Ui(Sub() ed.ToolStripMenuItemClearAllBookmarks.PerformClick())
         Assert.Empty(lines())
         Assert.Equal(0, fx.Ui(Function() app.UserControlBookmark1.DataGridViewXBookmark.Rows.Count))
     End Sub
@@ -274,7 +265,7 @@ Public Class PSEditorRunTests
         Dim ed = Open("bmw.ps1", "$a = 1" & vbCrLf & "$b = 2" & vbCrLf & "$c = 3" & vbCrLf)
         Dim grid = fx.Ui(Function() app.UserControlBookmark1.DataGridViewXBookmark)
         fx.Ui(Sub() ed.SyntaxEditorMain.Caret.Offset = 14)
-        Handler(app.UserControlBookmark1, "ButtonItemToogle_Click")
+        fx.Click(app.UserControlBookmark1.ButtonItemToogle)
         Assert.Equal(1, fx.Ui(Function() grid.Rows.Count))
         Assert.Equal({ed.SyntaxEditorMain.Document.Filename, "3"}, fx.Ui(Function() New String() {CStr(grid.Rows(0).Cells("Script").Value), CStr(grid.Rows(0).Cells("Line").Value)}))
 
@@ -282,15 +273,15 @@ Public Class PSEditorRunTests
                   ed.SyntaxEditorMain.Caret.Offset = 0
                   grid.Rows(0).Selected = True
               End Sub)
-        Handler(app.UserControlBookmark1, "DataGridViewXBookmark_DoubleClick")
+        fx.Ui(Sub() GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(grid, {EventArgs.Empty}))
         Assert.Equal(2, fx.Ui(Function() ed.SyntaxEditorMain.Caret.DocumentPosition.Line))
 
         fx.Ui(Sub() grid.Rows(0).Selected = True)
-        Handler(app.UserControlBookmark1, "ButtonItemEnable_Click")
+        fx.Click(app.UserControlBookmark1.ButtonItemEnable)
         Assert.False(fx.Ui(Function() CType(ed.SyntaxEditorMain.Document.Lines(2).LineIndicators(0), BookmarkLineIndicator).CanNavigateTo))
 
         fx.Ui(Sub() grid.Rows(0).Selected = True)
-        Handler(app.UserControlBookmark1, "ButtonItemDelete_Click")
+        fx.Click(app.UserControlBookmark1.ButtonItemDelete)
         Assert.False(fx.Ui(Function() ed.SyntaxEditorMain.Document.Lines(2).LineIndicators.Contains(BookmarkLineIndicator.DefaultName)))
         Assert.Equal(0, fx.Ui(Function() grid.Rows.Count))
     End Sub
@@ -315,7 +306,7 @@ Public Class PSEditorRunTests
         Dim f = ed.SyntaxEditorMain.Document.Filename
         GlobalVars.certSignature = "00FF00FF00FF00FF00FF00FF00FF00FF00FF00FF"
         Try
-            Assert.Equal({"Code Signing"}, Answering(DialogResult.OK, Click(ed, "ButtonItem14_Click")).ToArray())
+            Assert.Equal({"Code Signing"}, Answering(DialogResult.OK, Sub() fx.Click(ed.ButtonItemSignScript)).ToArray())
         Finally
             GlobalVars.certSignature = ""
         End Try
@@ -329,21 +320,20 @@ Public Class PSEditorRunTests
     <Fact>
     Public Sub BreakpointStopsTheRunAndContinueFinishesIt()
         Dim ed = Open("bp.ps1", "$x = 1" & vbCrLf & "$y = 2" & vbCrLf & "Write-Output ('bp' + '-end')" & vbCrLf)
-        fx.Ui(Sub() ed.ButtonItemDebug.Checked = True)
-        Handler(ed, "ButtonItemDebug_Click")
+        If Not fx.Ui(Function() ed.ButtonItemDebug.Checked) Then fx.Click(ed.ButtonItemDebug)
         fx.Ui(Sub() ed.SyntaxEditorMain.Caret.Offset = 8)
-        Handler(ed, "ButtonItem1_Click")
+        fx.Click(ed.ButtonItemNewBreakpoints)
         Assert.Contains("bpline=2", fx.TypeLine("Get-PSBreakpoint | ForEach-Object { 'bpline=' + $_.Line }"))
         Assert.True(WaitUntil(Function() fx.Ui(Function() ed.SyntaxEditorMain.Document.Lines(1).SpanIndicators.Contains("Breakpoint"))))
 
-        Handler(ed, "AllToolStripMenuItem_Click")
+        fx.Ui(Sub() ed.AllToolStripMenuItem.PerformClick())
         Assert.True(WaitUntil(Function() PSP.Components.PlusHost.main.debugState = PSP.Components.PlusHost.main.Enumdebugstate.suspended))
         Assert.True(WaitUntil(Function() fx.Ui(Function() ed.SyntaxEditorMain.Document.SpanIndicatorLayers("Current statement") IsNot Nothing AndAlso ed.SyntaxEditorMain.Document.SpanIndicatorLayers("Current statement").OverlapsWith(ed.SyntaxEditorMain.Document.Lines(1).TextRange))))
         ' The call stack window shows the stopped script and line.
         Dim frame As String = fx.Ui(Function() app.UserControlCallStack1.lstCallStackResults.Items(0).Text)
         Assert.StartsWith(ed.SyntaxEditorMain.Document.Filename, frame)
         Assert.EndsWith(" Line 2", frame)
-        Dim t = RunAndWait(Click(ed, "ButtonItem11_Click"), "bp-end")
+        Dim t = RunAndWait(Sub() fx.Click(ed.ButtonItemContinue), "bp-end")
         Assert.Contains("bp-end", t)
         fx.TypeLine("Get-PSBreakpoint | Remove-PSBreakpoint")
     End Sub
@@ -353,14 +343,13 @@ Public Class PSEditorRunTests
     Public Sub BreakpointsWindowListsAndRemovesBreakpoints()
         Dim ed = Open("bpw.ps1", "$x = 1" & vbCrLf & "$y = 2" & vbCrLf)
         Dim grid = fx.Ui(Function() app.UserControlBreakpoint1.DataGridViewXBreakpoint)
-        fx.Ui(Sub() ed.ButtonItemDebug.Checked = True)
-        Handler(ed, "ButtonItemDebug_Click")
+        If Not fx.Ui(Function() ed.ButtonItemDebug.Checked) Then fx.Click(ed.ButtonItemDebug)
         fx.Ui(Sub() ed.SyntaxEditorMain.Caret.Offset = 8)
-        Handler(ed, "ButtonItem1_Click")
+        fx.Click(ed.ButtonItemNewBreakpoints)
         Assert.True(WaitUntil(Function() fx.Ui(Function() grid.Rows.Count) = 1))
         Assert.Equal({ed.SyntaxEditorMain.Document.Filename, "2"}, fx.Ui(Function() New String() {CStr(grid.Rows(0).Cells("Script").Value), CStr(grid.Rows(0).Cells("Line").Value)}))
         fx.Ui(Sub() grid.Rows(0).Selected = True)
-        Handler(app.UserControlBreakpoint1, "ButtonItemRemoveSelected_Click")
+        fx.Click(app.UserControlBreakpoint1.ButtonItemRemoveSelected)
         Assert.True(WaitUntil(Function() fx.Ui(Function() grid.Rows.Count) = 0))
         Assert.DoesNotContain("bpline", fx.TypeLine("Get-PSBreakpoint | ForEach-Object { 'bpline=' + $_.Line }"))
         Assert.False(fx.Ui(Function() ed.SyntaxEditorMain.Document.Lines(1).SpanIndicators.Contains("Breakpoint")))

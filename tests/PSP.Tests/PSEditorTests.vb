@@ -245,19 +245,6 @@ Public Class PSEditorTests
         Assert.Equal("'/tmp/a b.bin" & vbLf & "/tmp/c.dat'", Text(ed))
     End Sub
 
-    ' A snippet file from the library is inserted at the caret.
-    <Fact>
-    Public Sub InsertSnippetFileAtCaret()
-        Dim snip = Path.Combine(dir, "d.snippet")
-        IO.File.WriteAllText(snip, "<?xml version=""1.0""?><CodeSnippets xmlns=""http://schemas.microsoft.com/VisualStudio/2005/CodeSnippet""><CodeSnippet Format=""1.0.0""><Header><Title>t</Title></Header><Snippet><Code Language=""PowerShell""><![CDATA[Get-Date]]></Code></Snippet></CodeSnippet></CodeSnippets>")
-        Dim ed = Open("snippet.ps1", "$d = " & vbLf)
-        fx.Ui(Sub()
-                  ed.SyntaxEditorMain.Caret.Offset = 5
-                  ed.InsertSnippetFile(snip)
-              End Sub)
-        Assert.Equal("$d = Get-Date" & vbLf, Text(ed))
-    End Sub
-
     ' Signing refuses scripts it cannot sign before any certificate is looked up.
     <Fact>
     Public Sub SigningRefusesTooShortOrBigEndianScripts()

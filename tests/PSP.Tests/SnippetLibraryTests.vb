@@ -82,6 +82,23 @@ Public Class SnippetLibraryTests
         Assert.Equal("foreach ($item in $items) { }", CType(snippet.Tag, PSP.TreeEntry).Content)
     End Sub
 
+    ' Insert on a snippet puts its code at the caret of the editor in front.
+    <Fact>
+    Public Sub InsertPutsTheSnippetAtTheEditorsCaret()
+        Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".ps1")
+        IO.File.WriteAllText(file, "$d = " & vbLf)
+        Dim ed = fx.OpenEditor(Of PSEditorControl)(file)
+        Try
+            fx.Ui(Sub() ed.SyntaxEditorMain.Caret.Offset = 5)
+            RightClick(Node("Snippets\EditorSnippets\Tests\For each"))
+            Choose(window.FolderView1.InsertSnippetToolStripMenuItem)
+            Assert.Equal("$d = foreach ($item in $items) { }" & vbLf, fx.Ui(Function() ed.SyntaxEditorMain.Document.Text))
+        Finally
+            fx.CloseEditor(ed)
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
     ' Job: manage snippet folders: a new folder is made on disk, named by editing its label, and
     ' deleted with its files after the user confirms.
     <Fact>

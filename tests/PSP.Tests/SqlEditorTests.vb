@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Threading
 
 ' The SQL editor in the main window: the T-SQL syntax check and its error list, format, and run,
@@ -20,10 +19,6 @@ Public Class SqlEditorTests
     Public Sub Dispose() Implements IDisposable.Dispose
         fx.CloseEditor(ed)
         IO.File.Delete(file)
-    End Sub
-
-    Private Sub Handler(ByVal name As String)
-        fx.Ui(Sub() ed.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(ed, {Nothing, EventArgs.Empty}))
     End Sub
 
     ' True once the console shows text and, after it, its prompt again (so the next test types
@@ -95,7 +90,7 @@ Public Class SqlEditorTests
                   ed.SyntaxEditorMain.Document.Text = "SELECT *" & vbLf & "FROM (" & vbLf & "SELECT 1 AS x" & vbLf & ") t" & vbLf
                   ed.SyntaxEditorMain.Caret.Offset = 0
               End Sub)
-        Handler("AutoformatToolStripMenuItem_Click")
+        fx.Ui(Sub() ed.AutoformatToolStripMenuItem.PerformClick())
         Assert.Equal("SELECT *" & vbLf & "FROM (" & vbLf & vbTab & "SELECT 1 AS x" & vbLf & ") t" & vbLf, ed.SyntaxEditorMain.Document.Text)
     End Sub
 End Class

@@ -21,10 +21,6 @@ Public Class VBScriptEditorTests
         fx.CloseEditor(ed)
     End Sub
 
-    Private Sub Handler(ByVal name As String)
-        fx.Ui(Sub() ed.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(ed, {Nothing, EventArgs.Empty}))
-    End Sub
-
     ' True once the console shows text and, after it, its prompt again (so the next test types
     ' into a console that is waiting for input).
     Private Function ConsoleShows(ByVal text As String) As Boolean
@@ -49,9 +45,9 @@ Public Class VBScriptEditorTests
                                                f.DialogResult = DialogResult.OK
                                            Next
                                        End Sub), Nothing, 300, 300)
-        Handler("ButtonArgumentsNew_Click")
+        fx.Click(ed.ButtonArgumentsNew)
         t.Dispose()
-        Handler("ButtonItem3_Click")
+        fx.Click(ed.ButtonItem3)
         Dim temp As String = ed._mytempname
         Assert.EndsWith(".vbs", temp)
         Assert.Equal("WScript.Echo ""hi""" & vbCrLf, File.ReadAllText(temp))
@@ -107,9 +103,9 @@ Public Class VBScriptEditorTests
                   ed.SyntaxEditorMain.Document.Text = "x = 1" & vbLf & vbLf & "y = 2" & vbLf
                   ed.SyntaxEditorMain.Caret.Offset = 0
               End Sub)
-        Handler("ButtonItem14_Click_1")
+        fx.Click(ed.ButtonItem14)
         Assert.Equal("' x = 1" & vbLf & vbLf & "y = 2" & vbLf, ed.SyntaxEditorMain.Document.Text)
-        Handler("ButtonItem20_Click_4")
+        fx.Click(ed.ButtonItem20)
         Assert.Equal("x = 1" & vbLf & vbLf & "y = 2" & vbLf, ed.SyntaxEditorMain.Document.Text)
 
         Dim marked = Function(line As Integer) fx.Ui(Function() ed.SyntaxEditorMain.Document.Lines(line).SpanIndicators.Contains("Breakpoint"))
