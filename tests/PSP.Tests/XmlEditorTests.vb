@@ -1,20 +1,19 @@
 Imports System.Reflection
 Imports PSP.Components
 
-' The XML and HTML editors: well-formedness and schema errors in the error list, the document
-' outline, and a double-click on an error marking its line. Some editors stand alone, the others
-' are opened in the main window.
+' The XML and HTML editors opened in the main window: well-formedness and schema errors in the
+' error list, the document outline, and a double-click on an error marking its line.
 <Collection("App")>
 Public Class XmlEditorTests
     Implements IDisposable
 
     Private ReadOnly fx As AppFixture
-    Private ReadOnly forms As New List(Of Form)
+    Private ReadOnly editors As New List(Of UserControlEditorBase)
     Private ReadOnly file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each f In forms
-            f.Dispose()
+        For Each ed In editors
+            fx.CloseEditor(ed)
         Next
         For Each f In {".xml", ".htm"}
             IO.File.Delete(file & f)
@@ -27,19 +26,20 @@ Public Class XmlEditorTests
         PlusHost.main._xmlpath = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Internal", "XML")
     End Sub
 
-    Private Function Shown(Of T As UserControlEditorBase)(ByVal ed As T, ByVal text As String) As T
-        Dim f As New Form With {.Width = 900, .Height = 700}
-        ed.Dock = DockStyle.Fill
-        f.Controls.Add(ed)
-        forms.Add(f)
-        f.Show()
-        ed.SyntaxEditorMain.Document.Text = text
-        Application.DoEvents()
+    ' Writes the text to the file with the extension and opens it in the main window.
+    Private Function Opened(Of T As UserControlEditorBase)(ByVal ext As String, ByVal text As String) As T
+        IO.File.WriteAllText(file & ext, text)
+        Dim ed = fx.OpenEditor(Of T)(file & ext)
+        editors.Add(ed)
         Return ed
     End Function
 
-    Private Shared Sub Handler(ByVal o As Object, ByVal name As String, Optional ByVal e As EventArgs = Nothing)
-        o.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(o, {Nothing, If(e, EventArgs.Empty)})
+    ' Replaces the editor's text, as typing it does, and lets the editor check it.
+    Private Sub SetText(ByVal ed As UserControlEditorBase, ByVal text As String)
+        fx.Ui(Sub()
+                  ed.SyntaxEditorMain.Document.Text = text
+                  Application.DoEvents()
+              End Sub)
     End Sub
 
     Private Shared Function Rows(ByVal list As UserControlErrorList) As List(Of String)
@@ -50,18 +50,17 @@ Public Class XmlEditorTests
     ' the outline shows the elements.
     <Fact>
     Public Sub XmlErrorsAndOutlineFollowTheText()
-        Dim ed = Shown(New EditXML(Nothing), "<root>" & vbLf & "  <item>" & vbLf & "</root>" & vbLf)
-        Dim errors = Rows(ed.UserControlErrorList1)
+        Dim ed = Opened(Of EditXML)(".xml", "<root>" & vbLf & "  <item>" & vbLf & "</root>" & vbLf)
+        Dim errors = fx.Ui(Function() Rows(ed.UserControlErrorList1))
         Assert.Single(errors)
         Assert.StartsWith("3:", errors(0))
 
-        ed.SyntaxEditorMain.Document.Text = "<root>" & vbLf & "  <item/>" & vbLf & "  <group><item/></group>" & vbLf & "</root>" & vbLf
-        Application.DoEvents()
-        Assert.Empty(Rows(ed.UserControlErrorList1))
-        Dim outline = ed.xmlDocumentOutlineTreeView.Nodes
-        Assert.Equal("root", outline(0).Text)
-        Assert.Equal({"item", "group"}, outline(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
-        Assert.Equal("item", outline(0).Nodes(1).Nodes(0).Text)
+        SetText(ed, "<root>" & vbLf & "  <item/>" & vbLf & "  <group><item/></group>" & vbLf & "</root>" & vbLf)
+        Assert.Empty(fx.Ui(Function() Rows(ed.UserControlErrorList1)))
+        Dim outline = fx.Ui(Function() ed.xmlDocumentOutlineTreeView.Nodes)
+        Assert.Equal("root", fx.Ui(Function() outline(0).Text))
+        Assert.Equal({"item", "group"}, fx.Ui(Function() outline(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()))
+        Assert.Equal("item", fx.Ui(Function() outline(0).Nodes(1).Nodes(0).Text))
     End Sub
 
     ' Choosing the XML Schema validates the open document against XMLSchema.xsd at once, without
@@ -89,14 +88,16 @@ Public Class XmlEditorTests
     ' Double-clicking an error marks the line it names, also on the first lines.
     <Fact>
     Public Sub ErrorDoubleClickMarksTheErrorLine()
-        Dim ed = Shown(New EditXML(Nothing), "<root>" & vbLf & "<a></b>" & vbLf & "</root>" & vbLf & "<!-- end -->" & vbLf)
+        Dim ed = Opened(Of EditXML)(".xml", "<root>" & vbLf & "<a></b>" & vbLf & "</root>" & vbLf & "<!-- end -->" & vbLf)
         Dim lv = ed.UserControlErrorList1.errorsListViewEX
-        Assert.Equal("2", lv.Items(0).Text)
-        Dim r = lv.Items(0).Bounds
-        Handler(ed, "UserControlErrorList1_ErrorDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, r.X + 2, r.Y + r.Height \ 2, 0))
-        Application.DoEvents()
-        Dim layer = ed.SyntaxEditorMain.Document.SpanIndicatorLayers("Current statement")
-        Assert.Equal(1, ed.SyntaxEditorMain.Document.OffsetToPosition(layer(0).TextRange.StartOffset).Line)
+        Assert.Equal("2", fx.Ui(Function() lv.Items(0).Text))
+        fx.Ui(Sub()
+                  Dim r = lv.Items(0).Bounds
+                  GetType(Control).GetMethod("OnMouseDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(lv, {New MouseEventArgs(MouseButtons.Left, 2, r.X + 2, r.Y + r.Height \ 2, 0)})
+                  Application.DoEvents()
+              End Sub)
+        Dim layer = fx.Ui(Function() ed.SyntaxEditorMain.Document.SpanIndicatorLayers("Current statement"))
+        Assert.Equal(1, fx.Ui(Function() ed.SyntaxEditorMain.Document.OffsetToPosition(layer(0).TextRange.StartOffset).Line))
     End Sub
 
     ' A malformed page opened in the main window shows its error list with the error's line.
@@ -118,15 +119,14 @@ Public Class XmlEditorTests
     <Fact>
     Public Sub HtmlIsCheckedAgainstXhtmlAndOutlined()
         Dim page = "<html xmlns=""http://www.w3.org/1999/xhtml"">" & vbLf & "<head><title>t</title></head>" & vbLf & "<body><p>x</p></body>" & vbLf & "</html>" & vbLf
-        Dim ed = Shown(New EditHTM(Nothing), page)
-        Assert.True(ed.ButtonItem7.Checked)
-        Assert.Empty(Rows(ed.UserControlErrorList1))
-        Assert.Equal("html", ed.xmlDocumentOutlineTreeView.Nodes(0).Text)
-        Assert.Equal({"head", "body"}, ed.xmlDocumentOutlineTreeView.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray())
+        Dim ed = Opened(Of EditHTM)(".htm", page)
+        Assert.True(fx.Ui(Function() ed.ButtonItem7.Checked))
+        Assert.Empty(fx.Ui(Function() Rows(ed.UserControlErrorList1)))
+        Assert.Equal("html", fx.Ui(Function() ed.xmlDocumentOutlineTreeView.Nodes(0).Text))
+        Assert.Equal({"head", "body"}, fx.Ui(Function() ed.xmlDocumentOutlineTreeView.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToArray()))
 
-        ed.SyntaxEditorMain.Document.Text = page.Replace("<p>x</p>", "<blink>x</blink>")
-        Application.DoEvents()
-        Dim errors = Rows(ed.UserControlErrorList1)
+        SetText(ed, page.Replace("<p>x</p>", "<blink>x</blink>"))
+        Dim errors = fx.Ui(Function() Rows(ed.UserControlErrorList1))
         Assert.Single(errors)
         Assert.StartsWith("3:", errors(0))
     End Sub
