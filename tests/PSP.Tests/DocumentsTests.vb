@@ -54,6 +54,16 @@ Public Class DocumentsTests
         fx.Ui(Sub() o.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(o, {sender, If(e, EventArgs.Empty)}))
     End Sub
 
+    ' Clicks a ribbon button or menu item of the main window, as the user does.
+    Private Sub Click(ByVal item As Object)
+        If TypeOf item Is ToolStripItem Then fx.Ui(Sub() CType(item, ToolStripItem).PerformClick()) Else fx.Click(item)
+    End Sub
+
+    ' Presses the mouse button on a ribbon item (as on a recent document's pin).
+    Private Sub MouseDownOn(ByVal item As BaseItem)
+        fx.Ui(Sub() GetType(BaseItem).GetMethod("RaiseMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(item, {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)}))
+    End Sub
+
     ' Runs act on the UI thread and answers each modal window it shows (message box, file or
     ' save-all dialog) with reply; returns their captions.
     Private Function Answering(ByVal reply As Action(Of Form), ByVal act As Action) As List(Of String)
@@ -186,7 +196,7 @@ Public Class DocumentsTests
     <Fact>
     Public Sub OpenButtonOpensTheFileChosenInTheDialog()
         Dim f As String = NewFile("chosen.ps1", "'chosen'")
-        Answering(FileName(f), Sub() Handler("ButtonItemOpen_Click"))
+        Answering(FileName(f), Sub() Click(app.ButtonItemOpen))
         Assert.Equal("chosen.ps1", Selected().Text)
         Assert.Equal("'chosen'", SelectedText())
     End Sub
@@ -196,7 +206,7 @@ Public Class DocumentsTests
     Public Sub OpenTemplatesStartsInTheTemplatesFolder()
         Dim templates As String = CStr(cGetFolder.GetAppFolder(PSP.PermissionCheck.PermissionChecker.FolderType.Templates))
         Assert.True(File.Exists(Path.Combine(templates, "default.ps1")))
-        Answering(FileName("default.ps1"), Sub() Handler("ButtonItemOpenTemplates_Click"))
+        Answering(FileName("default.ps1"), Sub() Click(app.ButtonItemOpenTemplates))
         Assert.Equal(Path.Combine(templates, "default.ps1"), Editor(Selected()).SyntaxEditorMain.Document.Filename)
     End Sub
 
@@ -204,26 +214,26 @@ Public Class DocumentsTests
     <Fact>
     Public Sub NewCommandsCreateEachKindOfDocument()
         Dim templates As String = CStr(cGetFolder.GetAppFolder(PSP.PermissionCheck.PermissionChecker.FolderType.Templates))
-        Dim kinds As New List(Of Tuple(Of String, Type, String)) From {
-            Tuple.Create("ButtonItemNew_Click", GetType(PSEditorControl), "default.ps1"),
-            Tuple.Create("ButtonItemPS1_Click", GetType(PSEditorControl), "default.ps1"),
-            Tuple.Create("NewToolStripMenuItem_Click", GetType(PSEditorControl), "default.ps1"),
-            Tuple.Create("ButtonItemPSM_Click", GetType(PSEditorControl), "default.psm1"),
-            Tuple.Create("ButtonItemPSD_Click", GetType(PSEditorControl), ""),
-            Tuple.Create("ButtonItemVBS_Click", GetType(VBSEditorControl), ""),
-            Tuple.Create("ButtonItemBatch_Click", GetType(BATEditorControl), ""),
-            Tuple.Create("ButtonItemTxt_Click", GetType(EditorGenericText), ""),
-            Tuple.Create("ButtonItemSQL_Click", GetType(EditorSQL), ""),
-            Tuple.Create("ButtonItemXml_Click", GetType(EditXML), "default.xml"),
-            Tuple.Create("ButtonItemCS_Click", GetType(EditDotNet), "default.cs"),
-            Tuple.Create("ButtonItemVB_Click", GetType(EditDotNet), "default.vb"),
-            Tuple.Create("ButtonItemHtml_Click", GetType(EditHTM), "default.htm"),
-            Tuple.Create("ButtonItemNewSnippets_Click", GetType(EditorSnippets), "")}
+        Dim kinds As New List(Of Tuple(Of Object, Type, String)) From {
+            Tuple.Create(Of Object, Type, String)(app.ButtonItemNew, GetType(PSEditorControl), "default.ps1"),
+            Tuple.Create(Of Object, Type, String)(app.ButtonItemNewPSMain, GetType(PSEditorControl), "default.ps1"),
+            Tuple.Create(Of Object, Type, String)(app.NewToolStripMenuItem, GetType(PSEditorControl), "default.ps1"),
+            Tuple.Create(Of Object, Type, String)(app.ButtonItemNewPSM, GetType(PSEditorControl), "default.psm1"),
+            Tuple.Create(Of Object, Type, String)(app.ButtonItemPSDNew, GetType(PSEditorControl), ""),
+            Tuple.Create(Of Object, Type, String)(app.ButtonItemNewVBSMain, GetType(VBSEditorControl), ""),
+            Tuple.Create(Of Object, Type, String)(app.ButtonItemNewBatchMain, GetType(BATEditorControl), ""),
+            Tuple.Create(Of Object, Type, String)(app.ButtonItemNewPlainTextMain, GetType(EditorGenericText), ""),
+            Tuple.Create(Of Object, Type, String)(app.ButtonItemNewSQLMain, GetType(EditorSQL), ""),
+            Tuple.Create(Of Object, Type, String)(app.ButtonItemNewXMLMain, GetType(EditXML), "default.xml"),
+            Tuple.Create(Of Object, Type, String)(app.ButtonItemNewCMain, GetType(EditDotNet), "default.cs"),
+            Tuple.Create(Of Object, Type, String)(app.ButtonItemNewVBMain, GetType(EditDotNet), "default.vb"),
+            Tuple.Create(Of Object, Type, String)(app.ButtonItemNewHTMLMain, GetType(EditHTM), "default.htm"),
+            Tuple.Create(Of Object, Type, String)(app.ButtonItemNewSnippets, GetType(EditorSnippets), "")}
         For Each k In kinds
             Dim before As Integer = Docs().Count
             ' A new .NET document is checked once it shows; a message the check gives is answered.
             Answering(Reply(DialogResult.OK), Sub()
-                                                  Handler(k.Item1)
+                                                  Click(k.Item1)
                                                   Application.DoEvents()
                                               End Sub)
             Assert.Equal(before + 1, Docs().Count)
@@ -241,6 +251,24 @@ Public Class DocumentsTests
         fx.Ui(Sub() app.BarMainApp.SelectedDockContainerItem = app.newtab)
         Assert.Equal(count + 1, Docs().Count)
         Assert.IsType(Of PSEditorControl)(Editor(Selected()))
+    End Sub
+
+    ' The start page's New Script and New Module create untitled documents from their templates;
+    ' a recent file listed there opens.
+    <Fact>
+    Public Sub StartPageCreatesDocumentsAndOpensRecentFiles()
+        Dim templates As String = CStr(cGetFolder.GetAppFolder(PSP.PermissionCheck.PermissionChecker.FolderType.Templates))
+        Dim page = app.UserControlStartPage1
+        For Each k In {Tuple.Create(page.ButtonItemNewPS1, "default.ps1"), Tuple.Create(page.ButtonItemNewPSM, "default.psm1")}
+            Click(k.Item1)
+            Assert.StartsWith("Untitled", Selected().Text)
+            Assert.Equal(File.ReadAllText(Path.Combine(templates, k.Item2)).Replace(vbCrLf, vbLf), SelectedText().Replace(vbCrLf, vbLf))
+        Next
+        Dim f As String = NewFile("start.ps1", "'from the start page'")
+        Open(f)
+        fx.Ui(Sub() app.BarMainApp.CloseDockTab(Selected()))
+        Click(fx.Ui(Function() page.ItemPanelRecent.Items.Cast(Of BaseItem).First(Function(i) CStr(i.Tag) = f)))
+        Assert.Equal("start.ps1", Selected().Text)
     End Sub
 
     ' Files dropped on the tab strip open when their kind is one the program edits.
@@ -281,7 +309,7 @@ Public Class DocumentsTests
         Open(f)
         TypeText("a")
         Assert.Equal("save.ps1*", Selected().Text)
-        Handler("ButtonItemSaveFile_Click")
+        Click(app.ButtonItemSaveFile)
         Assert.Equal("ab", File.ReadAllText(f))
         Assert.Equal("save.ps1", Selected().Text)
         Assert.False(Editor(Selected()).SyntaxEditorMain.Document.Modified)
@@ -290,7 +318,7 @@ Public Class DocumentsTests
         File.Delete(f)
         Directory.CreateDirectory(f)
         TypeText("c")
-        Dim captions = Answering(Reply(DialogResult.OK), Sub() Handler("ButtonItemSaveFile_Click"))
+        Dim captions = Answering(Reply(DialogResult.OK), Sub() Click(app.ButtonItemSaveFile))
         Assert.Single(captions)
         Assert.True(Editor(Selected()).SyntaxEditorMain.Document.Modified)
         Directory.Delete(f)
@@ -304,17 +332,17 @@ Public Class DocumentsTests
         Open(f)
         TypeText("y")
         Dim target As String = Path.Combine(dir, "new.ps1")
-        Answering(FileName(target), Sub() Handler("ButtonItemSavetoFile_Click"))
+        Answering(FileName(target), Sub() Click(app.ButtonItemSavetoFile))
         Assert.Equal("yx", File.ReadAllText(target))
         Assert.Equal("x", File.ReadAllText(f))
         Assert.Equal("new.ps1", Selected().Text)
         Assert.Equal(target, Editor(Selected()).SyntaxEditorMain.Document.Filename)
 
-        Handler("ButtonItemNew_Click")
+        Click(app.ButtonItemNew)
         TypeText("z")
         Dim name As String = Selected().Text
         Dim suggested As New List(Of String)
-        Answering(FileName(Nothing, suggested), Sub() Handler("ButtonItemSavetoFile_Click"))
+        Answering(FileName(Nothing, suggested), Sub() Click(app.ButtonItemSavetoFile))
         Assert.Equal(name.TrimEnd("*"c), suggested.Single())
         Assert.True(Editor(Selected()).SyntaxEditorMain.Document.Modified)
     End Sub
@@ -339,7 +367,7 @@ Public Class DocumentsTests
         Assert.False(result)
         Assert.Equal("1", File.ReadAllText(a))
 
-        Answering(Reply(DialogResult.Yes), Sub() Handler("ButtonItemSaveAll_Click"))
+        Answering(Reply(DialogResult.Yes), Sub() Click(app.ButtonItemSaveAll))
         Assert.Equal("a1", File.ReadAllText(a))
         Assert.Equal("b2", File.ReadAllText(b))
         Assert.Empty(Answering(Reply(DialogResult.Cancel), Sub() result = app.SaveAllDocuments(False)))
@@ -355,22 +383,22 @@ Public Class DocumentsTests
         TypeText("2")
         Dim backup As String = Path.Combine(PSP.FolderFactory.GetFolder(PSP.FolderFactory.FolderType.Backup), "close.ps1")
         File.WriteAllText(backup, "21")
-        Assert.Equal({"Document changed"}, Answering(Reply(DialogResult.Cancel), Sub() Handler("ButtonItemClose_Click")))
+        Assert.Equal({"Document changed"}, Answering(Reply(DialogResult.Cancel), Sub() Click(app.ButtonItemClose)))
         Assert.Single(Docs())
         Assert.True(File.Exists(backup))
-        Answering(Reply(DialogResult.No), Sub() Handler("ButtonItemClose_Click"))
+        Answering(Reply(DialogResult.No), Sub() Click(app.ButtonItemClose))
         Assert.Empty(Docs())
         Assert.Equal("1", File.ReadAllText(f))
         Assert.False(File.Exists(backup))
 
         Open(f)
         TypeText("3")
-        Answering(Reply(DialogResult.Yes), Sub() Handler("ButtonItemClose_Click"))
+        Answering(Reply(DialogResult.Yes), Sub() Click(app.ButtonItemClose))
         Assert.Empty(Docs())
         Assert.Equal("31", File.ReadAllText(f))
 
-        Handler("ButtonItemShowConsole_Click")
-        Handler("ButtonItemClose_Click")
+        Click(app.ButtonItemShowConsole)
+        Click(app.ButtonItemClose)
         Assert.Same(app.DockContainerItemConsole, Selected())
         Assert.True(app.DockContainerItemConsole.Visible)
     End Sub
@@ -380,10 +408,10 @@ Public Class DocumentsTests
     Public Sub CloseAllCommandsKeepTheConsole()
         Open(NewFile("k1.ps1", "1"), NewFile("k2.ps1", "2"), NewFile("k3.ps1", "3"))
         fx.Ui(Sub() app.SelectBarTabName("k2.ps1"))
-        Handler("CloseAllButThisAndTheConsoleToolStripMenuItem_Click")
+        Click(app.CloseAllButThisAndTheConsoleToolStripMenuItem)
         Assert.Equal({"k2.ps1"}, Docs().Select(Function(d) d.Text))
         Assert.Equal("k2.ps1", Selected().Text)
-        Handler("CloseAllExceptForConsoleToolStripMenuItem_Click")
+        Click(app.CloseAllExceptForConsoleToolStripMenuItem)
         Assert.Empty(Docs())
         Assert.Same(app.DockContainerItemConsole, Selected())
         Assert.True(fx.Ui(Function() app.DockContainerItemConsole.Visible AndAlso app.BarMainApp.Items.Contains(app.newtab)))
@@ -398,18 +426,18 @@ Public Class DocumentsTests
         Directory.CreateDirectory(sub1)
         File.WriteAllText(Path.Combine(sub1, "m1.ps1"), "3")
         Open(Path.Combine(sub1, "m1.ps1"))
-        Handler("ButtonItemShowConsole_Click")
+        Click(app.ButtonItemShowConsole)
         Dim visible = fx.Ui(Function() app.BarMainApp.Items.OfType(Of DockContainerItem).Where(Function(i) i.Visible AndAlso i IsNot app.newtab).ToList())
         For i As Integer = 1 To visible.Count - 1
-            Handler("ButtonItemTabRight_Click")
+            Click(app.ButtonItemTabRight)
             Assert.Same(visible(i), Selected())
         Next
-        Handler("ButtonItemTabRight_Click")
+        Click(app.ButtonItemTabRight)
         Assert.Same(app.DockContainerItemConsole, Selected())
-        Handler("ButtonItemTabLeft_Click")
+        Click(app.ButtonItemTabLeft)
         Assert.Same(app.DockContainerItemConsole, Selected())
         fx.Ui(Sub() app.SelectBarTab(app.BarMainApp.Items.IndexOf(visible.Last())))
-        Handler("ButtonItemTabLeft_Click")
+        Click(app.ButtonItemTabLeft)
         Assert.Same(visible(visible.Count - 2), Selected())
 
         fx.Ui(Sub() app.SelectBarTabName("m1.ps1"))
@@ -427,22 +455,22 @@ Public Class DocumentsTests
     Public Sub TabMenuCopiesThePathAndReloadsFromDisk()
         Dim f As String = NewFile("menu.ps1", "one")
         Open(f)
-        Handler("FullFilenameToClipboardToolStripMenuItem_Click")
+        Click(app.FullFilenameToClipboardToolStripMenuItem)
         Assert.Equal(f, fx.Ui(Function() Clipboard.GetText()))
         File.WriteAllText(f, "two")
-        Handler("ReloadFromDiskToolStripMenuItem_Click")
+        Click(app.ReloadFromDiskToolStripMenuItem)
         Assert.Equal("two", SelectedText())
 
         File.WriteAllText(f, "three")
         TypeText("x")
-        Assert.Equal({"Reload from Disk"}, Answering(Reply(DialogResult.No), Sub() Handler("ReloadFromDiskToolStripMenuItem_Click")))
+        Assert.Equal({"Reload from Disk"}, Answering(Reply(DialogResult.No), Sub() Click(app.ReloadFromDiskToolStripMenuItem)))
         Assert.Equal("xtwo", SelectedText())
-        Answering(Reply(DialogResult.Yes), Sub() Handler("ReloadFromDiskToolStripMenuItem_Click"))
+        Answering(Reply(DialogResult.Yes), Sub() Click(app.ReloadFromDiskToolStripMenuItem))
         Assert.Equal("three", SelectedText())
 
-        Handler("ButtonItemNew_Click")
+        Click(app.ButtonItemNew)
         Dim name As String = Selected().Text
-        Handler("FullFilenameToClipboardToolStripMenuItem_Click")
+        Click(app.FullFilenameToClipboardToolStripMenuItem)
         Assert.Equal(name, fx.Ui(Function() Clipboard.GetText()))
     End Sub
 
@@ -451,24 +479,24 @@ Public Class DocumentsTests
     <Fact>
     Public Sub RecentDocumentsArePinnedClearedAndOpened()
         Dim recents As String = app._recentsfile
-        Handler("ButtonItemClear_Click")
+        Click(app.ButtonItemClear)
         Dim a As String = NewFile("r1.ps1", "1"), b As String = NewFile("r2.ps1", "2"), c As String = NewFile("r3.ps1", "3")
         Open(a, b)
         Assert.Equal({b, a}, RecentPaths(recents))
-        Handler("Lockbut_MouseDown", app.lockbut2, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+        MouseDownOn(app.lockbut2)
         Open(c)
         Assert.Equal({c, a, b}, RecentPaths(recents))
         Open(b)
         Assert.Equal({c, a, b}, RecentPaths(recents))
         Assert.Equal(3, fx.Ui(Function() app.UserControlStartPage1.ItemPanelRecent.Items.Count))
 
-        Handler("ButtonItemClear_Click")
+        Click(app.ButtonItemClear)
         Assert.Equal({a}, RecentPaths(recents))
         fx.Ui(Sub() app.BarMainApp.CloseDockTab(Docs().First(Function(d) d.Text = "r1.ps1")))
-        Handler("ButDoc_Click", app.ButDoc1)
+        Click(app.ButDoc1)
         Assert.Equal("r1.ps1", Selected().Text)
-        Handler("Lockbut_MouseDown", app.lockbut1, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
-        Handler("ButtonItemClear_Click")
+        MouseDownOn(app.lockbut1)
+        Click(app.ButtonItemClear)
         Assert.Empty(RecentPaths(recents))
     End Sub
 
@@ -484,7 +512,7 @@ Public Class DocumentsTests
     Public Sub LastOpenedDocumentsOpenAgain()
         Dim a As String = NewFile("l1.ps1", "1"), b As String = NewFile("l2.txt", "2")
         Open(a, b)
-        Handler("ButtonItemNew_Click")
+        Click(app.ButtonItemNew)
         fx.Ui(Sub() app.SaveLastOpened())
         Dim ds As New DataSet
         ds.ReadXml(Path.Combine(PSP.FolderFactory.GetFolder(PSP.FolderFactory.FolderType.Settings), "lastopened.xml"))
@@ -506,10 +534,10 @@ Public Class DocumentsTests
             File.Delete(old)
         Next
         Open(NewFile("auto.ps1", "1"), NewFile("kept.ps1", "k"))
-        Handler("ButtonItemNew_Click")
+        Click(app.ButtonItemNew)
         TypeText("untitled text")
         Dim untitled As String = SelectedText()
-        Handler("ButtonItemNew_Click")
+        Click(app.ButtonItemNew)
         fx.Ui(Sub() Editor(app.BarMainApp.SelectedDockContainerItem).SyntaxEditorMain.Document.Text = "  ")
         fx.Ui(Sub() app.SelectBarTabName("auto.ps1"))
         TypeText("0")
@@ -548,7 +576,7 @@ Public Class DocumentsTests
         fx.Ui(Sub() app.PrintCurrentDoc())
         Assert.StartsWith("print.ps1 ", fx.Ui(Function() app._activeEdit.PrintSettings.DocumentTitle))
         Assert.True(fx.Ui(Function() app._activeEdit.PrintSettings.LineNumberMarginVisible))
-        Handler("ButtonItemNew_Click")
+        Click(app.ButtonItemNew)
         fx.Ui(Sub() app.PrintCurrentDoc())
         Assert.StartsWith("Untitled - ", fx.Ui(Function() app._activeEdit.PrintSettings.DocumentTitle))
         ' Without a printer Mono's preview reports so in a message box, and draws the preview again
@@ -559,7 +587,7 @@ Public Class DocumentsTests
                       shown.Add(f.GetType())
                       If TypeOf f Is PrintPreviewDialog Then CType(f, PrintPreviewDialog).Document = Nothing
                       f.DialogResult = DialogResult.Cancel
-                  End Sub, Sub() Handler("Button_PrintMenu_PrintPreview_Click"))
+                  End Sub, Sub() Click(app.Button_PrintMenu_PrintPreview))
         Assert.Equal(GetType(PrintPreviewDialog), shown(0))
     End Sub
 
@@ -568,20 +596,20 @@ Public Class DocumentsTests
     Public Sub UndoRedoCutCopyPasteActOnTheDocument()
         Open(NewFile("edit.ps1", "abc"))
         TypeText("X")
-        Handler("ButtonItemUndo_Click")
+        Click(app.ButtonItemUndo)
         Assert.Equal("abc", SelectedText())
-        Handler("ButtonItemRedo_Click")
+        Click(app.ButtonItemRedo)
         Assert.Equal("Xabc", SelectedText())
         fx.Ui(Sub()
                   app._activeEdit.Focus()
                   app._activeEdit.SelectedView.Selection.SelectRange(1, 2)
               End Sub)
-        Handler("ButtonItemCopy_Click")
+        Click(app.ButtonItemCopy)
         Assert.Equal("ab", fx.Ui(Function() Clipboard.GetText()))
-        Handler("ButtonItemCut_Click")
+        Click(app.ButtonItemCut)
         Assert.Equal("Xc", SelectedText())
         fx.Ui(Sub() app._activeEdit.Caret.Offset = 2)
-        Handler("ButtonItemPaste_Click")
+        Click(app.ButtonItemPaste)
         Assert.Equal("Xcab", SelectedText())
     End Sub
 
@@ -590,7 +618,7 @@ Public Class DocumentsTests
     <Fact>
     Public Sub ReplaceAllInTheDocumentAndInAllOpenDocuments()
         Open(NewFile("r2.ps1", "foo"), NewFile("r1.ps1", "foo bar foo"))
-        Handler("ButtonItemReplace_Click")
+        Click(app.ButtonItemReplace)
         Dim form = UserControlEditorBase.findReplaceForm
         Assert.Equal("foo", fx.Ui(Function() form.cbFind2.Text))
         Assert.Same(form.tabReplace, fx.Ui(Function() form.tabControl.SelectedTab))
@@ -616,7 +644,7 @@ Public Class DocumentsTests
         Dim a As String = NewFile("fa.ps1", "x" & vbCrLf & "y foo")
         Dim b As String = NewFile("fb.txt", "foo foo")
         NewFile("fc.bin", "foo")
-        Handler("ButtonItemFindInFiles_Click")
+        Click(app.ButtonItemFindInFiles)
         Dim form = UserControlEditorBase.findReplaceForm
         Assert.Same(form.tabFindInFiles, fx.Ui(Function() form.tabControl.SelectedTab))
         fx.Ui(Sub()
@@ -631,11 +659,11 @@ Public Class DocumentsTests
 
         Dim results = app.UserControlFindResults1
         fx.Ui(Sub() results.lstFindResults.Items(1).Selected = True)
-        Handler("lstFindResults_DoubleClick", o:=results)
+        fx.Ui(Sub() GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(results.lstFindResults, {EventArgs.Empty}))
         Assert.Equal("fa.ps1", Selected().Text)
         Assert.Equal("foo", fx.Ui(Function() app._activeEdit.SelectedView.SelectedText))
         Assert.Equal(1, fx.Ui(Function() app._activeEdit.Caret.DocumentPosition.Line))
-        Handler("ButtonItemLeft_Click", o:=results)
+        Click(results.ButtonItemLeft)
         Assert.True(fx.Ui(Function() results.lstFindResults.Items(3).Selected))
     End Sub
 
@@ -648,12 +676,12 @@ Public Class DocumentsTests
         fx.Ui(Sub() UserSettingValues.GetUserSettingNumeric(UserSettingValues.settingprops.EditorSpaces, spaces, 1, 9))
         fx.Ui(Sub() UserSettingValues.SetUserSettingNumeric(UserSettingValues.settingprops.EditorSpaces, 3))
         Open(NewFile("fmt.ps1", vbTab & "x"))
-        Handler("ButtonItemTabtoSpace_Click")
+        Click(app.ButtonItemTabtoSpace)
         Assert.Equal("   x", SelectedText())
 
         Open(NewFile("fmt2.ps1", "if ($a) {" & vbCrLf & "x" & vbCrLf & "}"))
         fx.Ui(Sub() UserSettingValues.SetUserSettingBoolean(UserSettingValues.settingprops.AutoConvertTabs, True))
-        Handler("ButtonItemFormat_Click")
+        Click(app.ButtonItemFormat)
         Assert.Contains(vbLf & "   x", SelectedText())
         fx.Ui(Sub()
                   UserSettingValues.SetUserSettingNumeric(UserSettingValues.settingprops.EditorSpaces, spaces)
@@ -677,7 +705,7 @@ Public Class DocumentsTests
                       lists.First(Function(l) l.Items.Contains("Bold")).SelectedItem = "Bold"
                       lists.First(Function(l) l.Items.Contains("16")).SelectedItem = "16"
                       f.Controls.Cast(Of Control).OfType(Of Button).First(Function(x) x.Text = "OK").PerformClick()
-                  End Sub, Sub() Handler("ButtonItemFont_Click"))
+                  End Sub, Sub() Click(app.ButtonItemFont))
         Dim font = fx.Ui(Function() app._activeEdit.Font)
         Assert.Equal(16.0F, font.Size)
         Assert.Equal(font.FontFamily.Name, fx.Ui(Function() UserSettingValues.GetUserSettingString(UserSettingValues.settingprops.EditorFontFace)))
@@ -700,7 +728,7 @@ Public Class DocumentsTests
     Public Sub ExitCancelledAtTheSavePromptKeepsRunning()
         Open(NewFile("exit.ps1", "1"))
         TypeText("2")
-        Answering(Reply(DialogResult.Cancel), Sub() Handler("ButtonItemExit_Click"))
+        Answering(Reply(DialogResult.Cancel), Sub() Click(app.ButtonItemExit))
         Assert.True(fx.Ui(Function() app.Visible AndAlso Not GlobalVars._isExiting))
         Assert.Single(Docs())
     End Sub

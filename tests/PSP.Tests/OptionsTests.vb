@@ -42,13 +42,15 @@ Public Class OptionsTests
         If err IsNot Nothing Then Throw New Exception("in the dialog: " & err.Message, err)
     End Sub
 
-    ' Opens the options dialog as the ribbon does (ShowPSSettings), edits it and presses OK.
-    Private Sub EditOptions(page As Integer, edit As Action(Of PSP.dlgGeneralOptions))
-        WithDialog(Sub() _app.App.ShowPSSettings(page),
+    ' Opens the options dialog with the ribbon's Options button, goes to the page with its button
+    ' on the dialog's side bar, edits it and presses OK.
+    Private Sub EditOptions(page As Func(Of PSP.dlgGeneralOptions, ButtonItem), edit As Action(Of PSP.dlgGeneralOptions))
+        WithDialog(Sub() _app.Click(_app.App.ButtonItemOptions),
                    Sub()
                        Dim dlg As PSP.dlgGeneralOptions = PSP.My.MyProject.Forms.dlgGeneralOptions
+                       _app.Click(page(dlg))
                        edit(dlg)
-                       Run(dlg, "OK_Button_Click", Nothing, EventArgs.Empty)
+                       dlg.OK_Button.PerformClick()
                    End Sub)
     End Sub
 
@@ -56,8 +58,11 @@ Public Class OptionsTests
     ' file.
     <Fact>
     Public Sub OptionsAreSavedAndReadAgainAtTheNextStart()
+        ' The next start follows the first start's cache build, which clears the rebuild flag that
+        ' the settings read there hold.
+        Assert.True(AppFixture.Within(300, Function() PSP.Components.PlusHost.main.isIsenseInitialized))
         Try
-            EditOptions(3, Sub(d)
+            EditOptions(Function(d) d.ButtonItemEditor, Sub(d)
                                d.checkUseWordWrap.Checked = True
                                d.TextTabSize.Text = "7"
                            End Sub)
@@ -92,6 +97,9 @@ Public Class OptionsTests
     ' page and takes a click; OK keeps the value, and after the next start the page shows it again.
     <Fact>
     Public Sub OptionClickedOnItsPageIsShownAgainAfterTheNextStart()
+        ' The next start follows the first start's cache build, which clears the rebuild flag that
+        ' the settings read there hold.
+        Assert.True(AppFixture.Within(300, Function() PSP.Components.PlusHost.main.isIsenseInitialized))
         Dim before As Boolean = GetUserSettingBoolean(settingprops.SaveAlias)
         Dim shown As New List(Of Boolean)
         Dim page As Action(Of PSP.dlgGeneralOptions, Boolean) =
@@ -125,7 +133,7 @@ Public Class OptionsTests
     ' E-mail options and the proxy password are stored encrypted, and the dialog shows them again.
     <Fact>
     Public Sub MailSettingsAndProxyPasswordAreStoredEncrypted()
-        EditOptions(6, Sub(d)
+        EditOptions(Function(d) d.ButtonItemEmail, Sub(d)
                            d.ControlSMTPEmailConfig1.TextBoxXServer.Text = "smtp.test.invalid"
                            d.ControlSMTPEmailConfig1.CheckBoxRequiresAuthentication.Checked = True
                            d.ControlSMTPEmailConfig1.TextBoxXUserName.Text = "me"

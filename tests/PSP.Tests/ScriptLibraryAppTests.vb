@@ -231,6 +231,21 @@ Public Class ScriptLibraryAppTests
         Assert.Equal("Get-Date; Get-Location", text)
     End Sub
 
+    ' Job: edit a library entry in an editor tab (Edit in Editor); Save (ribbon) writes the changed
+    ' script back into the entry in the set's file.
+    <Fact>
+    Public Sub EntryEditedInTheEditorIsSavedBackIntoTheSet()
+        Dim tvs = OpenSet("1", "Get-Date")
+        _app.Ui(Sub()
+                    tvs.TreeView1.SelectedNode = tvs.TreeView1.Nodes(1)
+                    tvs.EditInEditorToolStripMenuItem.PerformClick()
+                    _app.App._ActiveEditor.SyntaxEditorMain.Document.Text = "Get-Location"
+                End Sub)
+        _app.Click(_app.App.ButtonItemSaveFile)
+        Assert.False(_app.Ui(Function() _app.App._ActiveEditor.SyntaxEditorMain.Document.Modified))
+        Assert.Contains("<![CDATA[Get-Location]]>", File.ReadAllText(Path.Combine(folder, "Run.xml")))
+    End Sub
+
     ' Job: insert a snippet from the snippet window (double-click) into the editor.
     <Fact>
     Public Sub DoubleClickedSnippetIsInsertedIntoTheEditor()

@@ -3,10 +3,18 @@ Imports DevComponents.AdvTree
 ' System Explorer panes in the running program: folder scripts run through the program's engine.
 <Collection("App")>
 Public Class SystemExplorerAppTests
+    Implements IDisposable
+
     Private ReadOnly _app As AppFixture
+    Private _restore As Action
 
     Public Sub New(ByVal app As AppFixture)
         _app = app
+    End Sub
+
+    ' The System Explorer window a test showed is put back.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If _restore IsNot Nothing Then _restore()
     End Sub
 
     Private Function MyComputer() As UserControlSystemExplorer
@@ -35,11 +43,43 @@ Public Class SystemExplorerAppTests
         Dim shown = _app.Ui(Function() CType(tvs.PropertyGridMain.SelectedObject, System.Management.Automation.PSObject).Properties("Value").Value)
         Assert.Equal(Environment.GetEnvironmentVariable("HOME"), shown)
 
+        ShowPane(tvs)
         Assert.Empty(_app.Ui(Function() RemoteTests.Answer(Sub()
-                                                               tvs.AdvTreeObject.SelectedNode = env
-                                                               RemoteTests.Click(tvs, "RefreshThisToolStripMenuItem_Click")
+                                                               RightClickNode(tvs, env)
+                                                               tvs.RefreshToolStripMenuItem.PerformClick()
                                                            End Sub)))
         Assert.Equal(names, Children(env))
+    End Sub
+
+    ''' <summary>Shows the System Explorer window with the pane in front, as the user sees it (put back at the test's end).</summary>
+    Private Sub ShowPane(tvs As UserControlSystemExplorer)
+        _restore = _app.ShowToolWindow(_app.App.SystemExplorer)
+        _app.Ui(Sub()
+                    _app.App.SystemExplorer.NavigationPane1.SelectedPanel = CType(tvs.Parent, DevComponents.DotNetBar.NavigationPanePanel)
+                    Application.DoEvents()
+                End Sub)
+    End Sub
+
+    ''' <summary>The right mouse button pressed on the control at the middle of the area (client coordinates), as the control raises it.</summary>
+    Private Shared Sub RightPress(c As Control, area As Drawing.Rectangle)
+        GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {New MouseEventArgs(MouseButtons.Right, 1, area.Left + area.Width \ 2, area.Top + area.Height \ 2, 0)})
+    End Sub
+
+    ''' <summary>A right click on the node: it is selected, and the tree's menu offers what fits it.</summary>
+    Private Shared Sub RightClickNode(tvs As UserControlSystemExplorer, node As Node)
+        ' The tree is scrolled to show the node, as the user does.
+        Dim view = CType(GetType(AdvTree).GetField("View", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(tvs.AdvTreeObject), TreeView)
+        view.TopNode = view.Nodes(0)
+        node.EnsureVisible()
+        Application.DoEvents()
+        RightPress(view, node.Bounds)
+        If tvs.AdvTreeObject.SelectedNode IsNot node Then Throw New InvalidOperationException("the right click at " & node.Bounds.ToString & " missed the node " & node.Text)
+    End Sub
+
+    ''' <summary>A right click on the task's row: the task menu offers what fits the task and the checked objects.</summary>
+    Private Shared Sub RightClickTask(tvs As UserControlSystemExplorer, name As String)
+        Dim row = tvs.DataGridViewXTask.Rows.Cast(Of DataGridViewRow).First(Function(r) CType(r.Tag, SystemTaskItem).Display = name)
+        RightPress(tvs.DataGridViewXTask, tvs.DataGridViewXTask.GetRowDisplayRectangle(row.Index, False))
     End Sub
 
     Private Function ExpandedEnvironment(tvs As UserControlSystemExplorer) As Node
@@ -107,14 +147,15 @@ Public Class SystemExplorerAppTests
         File.WriteAllText(script, "param([string]$Name) ""TASK:$Name""")
         Dim taskName As String = "Echo" & Guid.NewGuid().ToString("N").Substring(0, 6)
         Dim logs As String = cGetFolder.GetAppFolder(PermissionCheck.PermissionChecker.FolderType.SystemExplorerLog)
+        ShowPane(tvs)
         Dim seen = _app.Ui(Function()
                                tvs.AddTaskFileAPI(taskName, CType(env.Tag, SystemNodeProperties).Key, script, "[Name]")
                                For Each n As Node In env.Nodes
                                    n.Checked = (n.Text = "HOME" OrElse n.Text = "PATH")
                                Next
-                               tvs.AdvTreeObject.SelectedNode = env.Nodes.Cast(Of Node).First(Function(n) n.Text = "HOME")
-                               tvs.selectSystemTaskItem(taskName)
-                               Return RemoteTests.Answer(Sub() RemoteTests.Click(tvs, "ExecuteToolStripMenuItem_Click"), Sub(f) f.DialogResult = DialogResult.Yes)
+                               RightClickNode(tvs, env.Nodes.Cast(Of Node).First(Function(n) n.Text = "HOME"))
+                               RightClickTask(tvs, taskName)
+                               Return RemoteTests.Answer(Sub() tvs.ExecuteToolStripMenuItem.PerformClick(), Sub(f) f.DialogResult = DialogResult.Yes)
                            End Function)
         Assert.Equal({"Confirm before execution"}, seen.ToArray)
         Dim log As String = File.ReadAllText(Directory.GetFiles(logs, taskName & "_*.log").Single())
@@ -130,18 +171,22 @@ Public Class SystemExplorerAppTests
     Public Sub FolderScriptsAreInsertedIntoTheEditor()
         Dim tvs = MyComputer()
         Dim env As Node = ExpandedEnvironment(tvs)
+        ShowPane(tvs)
         Dim text = _app.Ui(Function()
                                _app.App.CreateNewDocumentTab()
-                               tvs.AdvTreeObject.SelectedNode = env
-                               RemoteTests.Click(tvs, "InsertCmdletFragmentToolStripMenuItem_Click")
-                               RemoteTests.Click(tvs, "InsertSelectScripttToolStripMenuItem_Click")
-                               tvs.AdvTreeObject.SelectedNode = env.Nodes.Cast(Of Node).First(Function(n) n.Text = "HOME")
-                               tvs.PropertyGridMain.SelectedGridItem = tvs.GetAllGridEntries(tvs.PropertyGridMain).Cast(Of GridItem).First(Function(g) g.Label = "Name")
-                               RemoteTests.Click(tvs, "InsertSelectScripttToolStripMenuItem_Click")
-                               Dim inserted As String = _app.App._activeEdit.Document.Text
-                               _app.App._activeEdit.Document.Modified = False
-                               _app.App.BarMainApp.CloseDockTab(_app.App.BarMainApp.SelectedDockContainerItem)
-                               Return inserted
+                               Dim doc = _app.App._activeEdit.Document
+                               Try
+                                   RightClickNode(tvs, env)
+                                   tvs.InsertCmdletFragmentToolStripMenuItem.PerformClick()
+                                   tvs.InsertSelectScripttToolStripMenuItem.PerformClick()
+                                   RightClickNode(tvs, env.Nodes.Cast(Of Node).First(Function(n) n.Text = "HOME"))
+                                   tvs.PropertyGridMain.SelectedGridItem = tvs.GetAllGridEntries(tvs.PropertyGridMain).Cast(Of GridItem).First(Function(g) g.Label = "Name")
+                                   tvs.InsertSelectScripttToolStripMenuItem.PerformClick()
+                                   Return doc.Text
+                               Finally
+                                   doc.Modified = False
+                                   _app.App.BarMainApp.CloseDockTab(_app.App.BarMainApp.SelectedDockContainerItem)
+                               End Try
                            End Function)
         Assert.Contains("Get-ChildItem Env:" & vbLf & "$Environment = Get-ChildItem Env:" & vbLf & "$Environment = Get-ChildItem Env:| Where-Object {$_.Name -eq ""HOME""}" & vbLf, text.Replace(vbCrLf, vbLf))
     End Sub
@@ -152,13 +197,14 @@ Public Class SystemExplorerAppTests
     Public Sub CheckAllAndClearAllMarkTheObjectsOfAFolder()
         Dim tvs = MyComputer()
         Dim env As Node = ExpandedEnvironment(tvs)
-        Dim marks = Function(click As String) _app.Ui(Function()
-                                                         tvs.AdvTreeObject.SelectedNode = env.Nodes.Cast(Of Node).First(Function(n) n.Text = "HOME")
-                                                         RemoteTests.Click(tvs, click)
-                                                         Return env.Nodes.Cast(Of Node).Select(Function(n) n.Checked).Distinct().ToArray
-                                                     End Function)
-        Assert.Equal({True}, marks("CheckAllNodeToolStripMenuItem_Click"))
-        Assert.Equal({False}, marks("ClearAllNodeToolStripMenuItem_Click"))
+        Dim marks = Function(click As ToolStripMenuItem) _app.Ui(Function()
+                                                                    RightClickNode(tvs, env.Nodes.Cast(Of Node).First(Function(n) n.Text = "HOME"))
+                                                                    click.PerformClick()
+                                                                    Return env.Nodes.Cast(Of Node).Select(Function(n) n.Checked).Distinct().ToArray
+                                                                End Function)
+        ShowPane(tvs)
+        Assert.Equal({True}, marks(tvs.CheckAllNodeToolStripMenuItem))
+        Assert.Equal({False}, marks(tvs.ClearAllNodeToolStripMenuItem))
         Assert.False(_app.Ui(Function() env.Checked))
     End Sub
 
@@ -173,11 +219,14 @@ Public Class SystemExplorerAppTests
         File.WriteAllText(script, "param([int]$Count, [string]$Who) ""RUN:$($Count + 1):$Who""")
         Dim taskName As String = "Ask" & Guid.NewGuid().ToString("N").Substring(0, 6)
         Dim logs As String = cGetFolder.GetAppFolder(PermissionCheck.PermissionChecker.FolderType.SystemExplorerLog)
+        ShowPane(tvs)
         Dim seen = _app.Ui(Function()
                                Dim id As String = tvs.AddTaskFileAPI(taskName, CType(env.Tag, SystemNodeProperties).Key, script, "")
-                               tvs.AdvTreeObject.SelectedNode = env.Nodes.Cast(Of Node).First(Function(n) n.Text = "HOME")
-                               tvs.selectSystemTaskItem(taskName)
-                               Dim asked = RemoteTests.Answer(Sub() RemoteTests.Click(tvs, "PropertyToolStripMenuItem_Click"),
+                               Dim home As Node = env.Nodes.Cast(Of Node).First(Function(n) n.Text = "HOME")
+                               home.Checked = True
+                               RightClickNode(tvs, home)
+                               RightClickTask(tvs, taskName)
+                               Dim asked = RemoteTests.Answer(Sub() tvs.PropertyToolStripMenuItem.PerformClick(),
                                                               Sub(f)
                                                                   Dim d = CType(f, FormNewTask)
                                                                   d.CheckBoxConfirm.Checked = False
@@ -186,14 +235,15 @@ Public Class SystemExplorerAppTests
                                                               End Sub)
                                Dim stored = tvs.ListTask(CType(env.Tag, SystemNodeProperties).Key).Single(Function(t) t.GUID = id)
                                asked.Add(stored.Confirm & "/" & stored.Log)
-                               tvs.selectSystemTaskItem(taskName)
-                               asked.AddRange(RemoteTests.Answer(Sub() RemoteTests.Click(tvs, "ExecuteToolStripMenuItem_Click"),
+                               RightClickTask(tvs, taskName)
+                               asked.AddRange(RemoteTests.Answer(Sub() tvs.ExecuteToolStripMenuItem.PerformClick(),
                                                                  Sub(f)
                                                                      Dim grid = CType(f, FormSystemExplorerUserInput).DataGridViewXParameter
                                                                      grid.Rows(0).Cells(3).Value = "3"
                                                                      grid.Rows(1).Cells(3).Value = "it's"
                                                                      CType(f, FormSystemExplorerUserInput).ButtonOK.PerformClick()
                                                                  End Sub))
+                               home.Checked = False
                                Return asked
                            End Function)
         Assert.Equal({"System Explorer Folder Task", "false/false", "Specify required user values for parameters"}, seen.ToArray)
@@ -225,10 +275,11 @@ Public Class SystemExplorerAppTests
                                                                     CType(f, FormNewTask).ButtonOK.PerformClick()
                                                                 End Sub)
         Dim asked As List(Of String) = Nothing
+        ShowPane(tvs)
         Dim task = _app.Ui(Function()
                                _app.App.CreateNewDocumentTab()
                                _app.App._activeEdit.Document.Text = "param($Who) ""Hi $Who"""
-                               tvs.AdvTreeObject.SelectedNode = env
+                               RightClickNode(tvs, env)
                                asked = RemoteTests.Answer(Sub() tvs.AddCurrentScriptToolStripMenuItemToolStripMenuItem.PerformClick(), named(""), Sub(f) f.Close(), named(taskName))
                                closeTab()
                                Return tvs.ListTask(key).Single(Function(t) t.Display = taskName)
@@ -237,11 +288,11 @@ Public Class SystemExplorerAppTests
         Assert.Equal({"param($Who) ""Hi $Who""", "Who|X||X||X||Z|"}, {task.Script, task.Parameter})
 
         Dim saved = _app.Ui(Function()
-                                tvs.selectSystemTaskItem(taskName)
-                                RemoteTests.Click(tvs, "EditInEditorToolStripMenuItem_Click")
+                                RightClickTask(tvs, taskName)
+                                tvs.EditInEditorToolStripMenuItem.PerformClick()
                                 Dim opened As String = _app.App._activeEdit.Document.Text
                                 _app.App._activeEdit.Document.Text = "param($Who, [int]$Times) ""Bye $Who"""
-                                asked = RemoteTests.Answer(Sub() _app.App.SaveCurrentDoc(False, ""), Sub(f) CType(f, FormNewTask).ButtonOK.PerformClick())
+                                asked = RemoteTests.Answer(Sub() _app.Click(_app.App.ButtonItemSaveFile), Sub(f) CType(f, FormNewTask).ButtonOK.PerformClick())
                                 closeTab()
                                 Dim stored = tvs.ListTask(key).Single(Function(t) t.Display = taskName)
                                 Return {opened, stored.Script, stored.Parameter}

@@ -77,8 +77,9 @@ Public Class ToolsTests
         End Try
     End Sub
 
-    ' Keyword lists: OK writes both list files and reloads the shared table from them; a keyword in
-    ' both lists stays blocked, entries are trimmed and lowercased.
+    ' Keyword lists (Options, Code Completion page, its list button): OK writes both list files and
+    ' reloads the shared table from them; a keyword in both lists stays blocked, entries are
+    ' trimmed and lowercased.
     <Fact>
     Public Sub ListManagerSavesAndReloadsTheKeywordLists()
         Dim dir As String = NewTempDir()
@@ -87,11 +88,20 @@ Public Class ToolsTests
         PSP.GlobalVars.keyfilename1 = Path.Combine(dir, "whitelist.txt")
         PSP.GlobalVars.keyfilename2 = Path.Combine(dir, "blacklist.txt")
         Try
-            Using dlg As New PSP.dlgListManager()
-                dlg.TextBoxWhite.Text = "Get-Item" & vbCrLf & " Remove-Item " & vbCrLf
-                dlg.TextBoxBlack.Text = "remove-item" & vbCrLf & "Stop-Computer" & vbCrLf
-                Run(dlg, "OK_Button_Click", dlg, EventArgs.Empty)
-            End Using
+            Dim seen = fx.Ui(Function() RemoteTests.Answer(Sub() fx.Click(fx.App.ButtonItemOptions),
+                                                            Sub(f)
+                                                                Dim options = CType(f, PSP.dlgGeneralOptions)
+                                                                fx.Click(options.ButtonItemAutoCompletion)
+                                                                fx.Click(options.ButtonItemUpdateBWLists)
+                                                            End Sub,
+                                                            Sub(f)
+                                                                Dim dlg = CType(f, PSP.dlgListManager)
+                                                                dlg.TextBoxWhite.Text = "Get-Item" & vbCrLf & " Remove-Item " & vbCrLf
+                                                                dlg.TextBoxBlack.Text = "remove-item" & vbCrLf & "Stop-Computer" & vbCrLf
+                                                                dlg.OK_Button.PerformClick()
+                                                            End Sub,
+                                                            Sub(f) CType(f, PSP.dlgGeneralOptions).Cancel_Button.PerformClick()))
+            Assert.Equal(3, seen.Count)
             Assert.Contains("Stop-Computer", File.ReadAllText(PSP.GlobalVars.keyfilename2))
             Dim table = PSP.GlobalVars._authorizedexec
             Assert.True(table("get-item"))
@@ -169,6 +179,30 @@ Public Class ToolsTests
             Directory.Delete(dir, True)
         End Try
     End Sub
+    ' Context help in the console: F1 shows the help page of the command typed at the prompt.
+    <Fact>
+    Public Sub F1InTheConsoleShowsHelpForTheTypedCommand()
+        ' The help pages are written from the cache the program builds after its start.
+        Assert.True(AppFixture.Within(180, Function() PSP.Components.PlusHost.main.isIsenseInitialized))
+        fx.WaitForPrompt()
+        NativeAPI.Native.SendText("gci")
+        Try
+            Assert.True(AppFixture.Within(20, Function() fx.ConsoleText.TrimEnd().EndsWith("> gci")))
+            fx.Ui(Sub()
+                      fx.App.Activate()
+                      fx.App.ct.p1.Focus()
+                  End Sub)
+            fx.Press(fx.App.ct.p1, Keys.F1)
+            Assert.True(fx.Ui(Function() fx.App.helpform.Visible))
+            Assert.Contains("Get-ChildItem", fx.Ui(Function() fx.App.helpform.WebHelp1.TextBoxPlain.Text))
+        Finally
+            fx.Ui(Sub() fx.App.helpform.Hide())
+            ' The typed word is taken back, as the user does.
+            NativeAPI.Native.SendText(New String(ControlChars.Back, 3))
+            fx.WaitForPrompt()
+        End Try
+    End Sub
+
     ' Help: a cmdlet's help page is written from the engine's Get-Help data; an alias writes the
     ' page of its cmdlet; a name without help writes nothing.
     <Fact>
