@@ -425,6 +425,12 @@ Namespace ActiproSoftware.SyntaxEditor
         Private _lineColors As New Dictionary(Of Integer, Color)
         Private _markColors As New Dictionary(Of Integer, Color)
         Public Event LineColorChanged As EventHandler
+        ''' <summary>Span indicators came or went: the editors showing the document paint again.</summary>
+        Friend Event IndicatorsChanged As EventHandler
+
+        Friend Sub OnIndicatorsChanged()
+            RaiseEvent IndicatorsChanged(Me, EventArgs.Empty)
+        End Sub
 
         Friend Function LineColor(ByVal line As Integer, ByVal mark As Boolean) As Color
             Dim c As Color = Color.Empty
@@ -506,9 +512,9 @@ Namespace ActiproSoftware.SyntaxEditor
         End Sub
 
         Public Sub SaveFile(ByVal path As String, ByVal encoding As Encoding, ByVal lineTerminator As LineTerminator)
-            ' Writing a copy (backup, temp script) leaves the document's own file name alone.
+            ' Writing a copy (backup, temp script) leaves the document's own file name and its
+            ' modified mark alone: the program's save paths clear the mark themselves.
             File.WriteAllText(path, GetText(lineTerminator), If(encoding, Encoding.Default))
-            Modified = False
         End Sub
 
         ''' <summary>Loads a language definition file and makes it this document's language.</summary>
