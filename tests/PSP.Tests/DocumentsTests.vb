@@ -48,12 +48,6 @@ Public Class DocumentsTests
         Return fx.Ui(Function() Editor(app.BarMainApp.SelectedDockContainerItem).SyntaxEditorMain.Document.Text)
     End Function
 
-    ' Runs a handler of o (most are Private) on the UI thread, as its button or menu item does.
-    Private Sub Handler(ByVal name As String, Optional ByVal sender As Object = Nothing, Optional ByVal e As EventArgs = Nothing, Optional ByVal o As Object = Nothing)
-        o = If(o, app)
-        fx.Ui(Sub() o.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(o, {sender, If(e, EventArgs.Empty)}))
-    End Sub
-
     ' Clicks a ribbon button or menu item of the main window, as the user does.
     Private Sub Click(ByVal item As Object)
         If TypeOf item Is ToolStripItem Then fx.Ui(Sub() CType(item, ToolStripItem).PerformClick()) Else fx.Click(item)
@@ -541,8 +535,17 @@ Public Class DocumentsTests
         fx.Ui(Sub() Editor(app.BarMainApp.SelectedDockContainerItem).SyntaxEditorMain.Document.Text = "  ")
         fx.Ui(Sub() app.SelectBarTabName("auto.ps1"))
         TypeText("0")
-        Handler("TimerAutoSave_Tick")
-        Assert.True(fx.Ui(Function() app.TimerAutoSave.Enabled))
+        ' The timer's next tick, brought forward.
+        Dim timer As Integer() = fx.Ui(Function() New Integer() {app.TimerAutoSave.Interval, CInt(app.TimerAutoSave.Enabled)})
+        fx.Ui(Sub()
+                  app.TimerAutoSave.Interval = 100
+                  app.TimerAutoSave.Enabled = True
+              End Sub)
+        Assert.True(AppFixture.Within(20, Function() Directory.GetFiles(backupDir).Length = 2))
+        fx.Ui(Sub()
+                  app.TimerAutoSave.Interval = timer(0)
+                  app.TimerAutoSave.Enabled = CBool(timer(1))
+              End Sub)
         Dim saved = Directory.GetFiles(backupDir).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(n) n, StringComparer.Ordinal).ToList()
         Assert.Equal(2, saved.Count)
         Assert.Equal("auto.ps1", saved(0))
@@ -644,27 +647,33 @@ Public Class DocumentsTests
         Dim a As String = NewFile("fa.ps1", "x" & vbCrLf & "y foo")
         Dim b As String = NewFile("fb.txt", "foo foo")
         NewFile("fc.bin", "foo")
-        Click(app.ButtonItemFindInFiles)
-        Dim form = UserControlEditorBase.findReplaceForm
-        Assert.Same(form.tabFindInFiles, fx.Ui(Function() form.tabControl.SelectedTab))
-        fx.Ui(Sub()
-                  form.cbFind3.Text = "foo"
-                  form.txtStartPath.Text = dir
-                  Field(form, "cbFilters").Text = "*.*"
-                  CType(Field(form, "cmdFindAll"), Button).PerformClick()
-              End Sub)
-        Dim rows = fx.Ui(Function() app.UserControlFindResults1.lstFindResults.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToList())
-        Assert.Equal({" Find all 'foo', Subfolders, Filters = *.*", "   " & a & "(2):y foo", "   " & b & "(1):foo foo", "   " & b & "(1):foo foo", "   Matching Lines: 3"}, rows)
-        Assert.True(fx.Ui(Function() app.ButtonItemFindResultsView.Checked))
+        ' The Find Results window the search shows is hidden again afterwards, if it was hidden.
+        Dim shown As Boolean = fx.Ui(Function() app.ButtonItemFindResultsView.Checked)
+        Try
+            Click(app.ButtonItemFindInFiles)
+            Dim form = UserControlEditorBase.findReplaceForm
+            Assert.Same(form.tabFindInFiles, fx.Ui(Function() form.tabControl.SelectedTab))
+            fx.Ui(Sub()
+                      form.cbFind3.Text = "foo"
+                      form.txtStartPath.Text = dir
+                      Field(form, "cbFilters").Text = "*.*"
+                      CType(Field(form, "cmdFindAll"), Button).PerformClick()
+                  End Sub)
+            Dim rows = fx.Ui(Function() app.UserControlFindResults1.lstFindResults.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToList())
+            Assert.Equal({" Find all 'foo', Subfolders, Filters = *.*", "   " & a & "(2):y foo", "   " & b & "(1):foo foo", "   " & b & "(1):foo foo", "   Matching Lines: 3"}, rows)
+            Assert.True(fx.Ui(Function() app.ButtonItemFindResultsView.Checked))
 
-        Dim results = app.UserControlFindResults1
-        fx.Ui(Sub() results.lstFindResults.Items(1).Selected = True)
-        fx.Ui(Sub() GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(results.lstFindResults, {EventArgs.Empty}))
-        Assert.Equal("fa.ps1", Selected().Text)
-        Assert.Equal("foo", fx.Ui(Function() app._activeEdit.SelectedView.SelectedText))
-        Assert.Equal(1, fx.Ui(Function() app._activeEdit.Caret.DocumentPosition.Line))
-        Click(results.ButtonItemLeft)
-        Assert.True(fx.Ui(Function() results.lstFindResults.Items(3).Selected))
+            Dim results = app.UserControlFindResults1
+            fx.Ui(Sub() results.lstFindResults.Items(1).Selected = True)
+            fx.Ui(Sub() GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(results.lstFindResults, {EventArgs.Empty}))
+            Assert.Equal("fa.ps1", Selected().Text)
+            Assert.Equal("foo", fx.Ui(Function() app._activeEdit.SelectedView.SelectedText))
+            Assert.Equal(1, fx.Ui(Function() app._activeEdit.Caret.DocumentPosition.Line))
+            Click(results.ButtonItemLeft)
+            Assert.True(fx.Ui(Function() results.lstFindResults.Items(3).Selected))
+        Finally
+            If Not shown Then fx.Ui(Sub() app.ToggleBar(app.UserControlFindResults1, False))
+        End Try
     End Sub
 
     ' Tabs to Spaces replaces each tab by the configured number of spaces; Format indents the

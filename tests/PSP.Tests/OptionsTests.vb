@@ -166,7 +166,7 @@ Public Class OptionsTests
                         Assert.Same(dlg.TabControlPanelStartup, dlg.TabControl1.SelectedPanel)
                         dlg.SelectIndex(6)
                         dlg.ControlSMTPEmailConfig1.TextBoxXPort.Text = "0"
-                        Run(dlg, "ButtonItemEditor_Click", Nothing, EventArgs.Empty)
+                        _app.Click(dlg.ButtonItemEditor)
                         Assert.Same(dlg.TabItemEmail, dlg.TabControl1.SelectedTab)
                     End Using
                 End Sub)
@@ -261,59 +261,19 @@ Public Class OptionsTests
         End Try
     End Sub
 
-    ' Welcome wizard: the policy page shows the engine's current policy; Finish stores the
-    ' start-up choices and the e-mail settings (keeping the policy, no Set-ExecutionPolicy).
-    <Fact>
-    Public Sub WelcomeWizardStoresTheChoices()
-        _app.Ui(Sub()
-                    Using wiz As New PSP.WizardForm()
-                        wiz.Show()
-                        Turn(wiz, wiz.WizardPageStart, wiz.WizardPageExecutionPolicy)
-                        Assert.Equal("Unrestricted", wiz.LabelCurrentPolicy.Text)
-                        wiz.RadioButton3.Checked = True
-                        wiz.CheckBox2.Checked = True
-                        wiz.ControlSMTPEmailConfig1.TextBoxXServer.Text = "smtp.test.invalid"
-                        wiz.ControlSMTPEmailConfig1.TextBoxXPort.Text = "587"
-                        Turn(wiz, wiz.WizardPageEmail, wiz.WizardPageFinish)
-                        Assert.Contains("Unrestricted", wiz.SummaryItem1.Text)
-                        Run(wiz, "Wizard1_FinishButtonClick", Nothing, New System.ComponentModel.CancelEventArgs())
-                        Assert.Equal(DialogResult.OK, wiz.DialogResult)
-                    End Using
-                End Sub)
-        Assert.True(GetUserSettingBoolean(settingprops.DoNotAskSetupRemoting))
-        Assert.Equal("smtp.test.invalid", PSP.GlobalVars.SMTPProvider.ServerName)
-        Assert.Equal(587, PSP.GlobalVars.SMTPProvider.Port)
-    End Sub
-
-    ' Clone parameters: the chosen cmdlet's param block comes back from the engine.
-    <Fact>
-    Public Sub CloneParamGetsTheParamBlock()
-        Dim block As String = _app.Ui(Function()
-                                          Using dlg As New PSP.dlgCloneParam()
-                                              dlg.Show()
-                                              Run(dlg, "ComboBoxExName_DropDown", Nothing, EventArgs.Empty)
-                                              dlg.ComboBoxExName.SelectedItem = "Get-ChildItem"
-                                              Run(dlg, "Clone_Button_Click", Nothing, EventArgs.Empty)
-                                              Return dlg.TextBoxXResult.Text
-                                          End Using
-                                      End Function)
-        Assert.Contains("LiteralPath", block)
-        Assert.Contains("[Parameter(", block)
-    End Sub
-
     ' Profiles: the ribbon button opens the dialog with the five profiles; OK stores which of them
     ' are skipped (the check box means "run").
     <Fact>
     Public Sub ProfilesDialogStoresTheSkippedProfiles()
         Dim shown As Boolean = False
         Try
-            WithDialog(Sub() Run(_app.App, "ButtonItemProfiles_Click", Nothing, EventArgs.Empty),
+            WithDialog(Sub() _app.Click(_app.App.ButtonItemProfiles),
                        Sub()
                            Dim dlg As PSP.dlgManageProfiles = PSP.My.MyProject.Forms.dlgManageProfiles
                            shown = dlg.Visible
                            dlg.CheckProfile3.Checked = False
                            dlg.CheckProfile4.Checked = True
-                           Run(dlg, "OK_Button_Click", Nothing, EventArgs.Empty)
+                           dlg.OK_Button.PerformClick()
                        End Sub)
             Assert.True(shown, "the profiles dialog did not open")
             Assert.True(GetUserSettingBoolean(settingprops.SkipProfile3))

@@ -225,18 +225,29 @@ Public Class ScriptLibraryTests
     End Sub
 
     ' Job: expand a library shortcut: loading a set registers each entry's shortcut word, and the
-    ' main window hands the editor the entry's code for it (a script file entry gives the file's
-    ' text).
+    ' word before the caret in a PowerShell editor becomes the entry's code on Ctrl+Space (a script
+    ' file entry gives the file's text).
     <Fact>
     Public Sub ShortcutWordGivesTheEntrysCode()
         Dim script As String = Path.Combine(folder, "Top.ps1")
         File.WriteAllText(script, "Get-Process | Select-Object -First 5")
         OpenSet(WriteSet("Short.xml", Entry("One-Liner", "Date", "Get-Date -Format s", "Shortcut=""now""") & Entry("Script", "Top", script, "Shortcut=""Top5""")))
-        Dim code As String = ""
-        fx.Ui(Sub() fx.App.GetQuickClickCode(PSP.GlobalVars.QuickClickShortcutRef("now"), code))
-        Assert.Equal("Get-Date -Format s", code)
-        fx.Ui(Sub() fx.App.GetQuickClickCode(PSP.GlobalVars.QuickClickShortcutRef("top5"), code))
-        Assert.Equal("Get-Process | Select-Object -First 5", code)
+        Dim ed = fx.NewEditor(Of PSP.PSEditorControl)(fx.App.ButtonItemNew)
+        Dim expand = Function(word As String)
+                         fx.Ui(Sub()
+                                   ed.SyntaxEditorMain.Document.Text = word
+                                   ed.SyntaxEditorMain.Caret.Offset = word.Length
+                               End Sub)
+                         fx.FocusKeys(ed.SyntaxEditorMain)
+                         fx.PressKeys("ctrl+space")
+                         Return fx.Ui(Function() ed.SyntaxEditorMain.Document.Text)
+                     End Function
+        Try
+            Assert.Equal("Get-Date -Format s", expand("now"))
+            Assert.Equal("Get-Process | Select-Object -First 5", expand("top5"))
+        Finally
+            fx.CloseEditor(ed)
+        End Try
     End Sub
 
     ' Job: e-mail a library entry (context menu): the entry's code goes as the body to the address

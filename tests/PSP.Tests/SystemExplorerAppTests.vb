@@ -73,7 +73,7 @@ Public Class SystemExplorerAppTests
         node.EnsureVisible()
         Application.DoEvents()
         RightPress(view, node.Bounds)
-        If tvs.AdvTreeObject.SelectedNode IsNot node Then Throw New InvalidOperationException("the right click at " & node.Bounds.ToString & " missed the node " & node.Text)
+        If tvs.AdvTreeObject.SelectedNode IsNot node Then Throw New InvalidOperationException("the right click at " & node.Bounds.ToString & " missed the node " & node.Text & " (tree " & view.Height & " high)")
     End Sub
 
     ''' <summary>A right click on the task's row: the task menu offers what fits the task and the checked objects.</summary>

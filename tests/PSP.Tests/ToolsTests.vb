@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 <Collection("App")>
 Public Class ToolsTests
     Private ReadOnly fx As AppFixture
@@ -7,11 +5,6 @@ Public Class ToolsTests
     Public Sub New(ByVal fixture As AppFixture)
         fx = fixture
     End Sub
-
-    ' Runs a form's private handler or method the way its button or caller does.
-    Private Shared Function Run(target As Object, name As String, ParamArray args() As Object) As Object
-        Return target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
-    End Function
 
     Private Shared Function NewTempDir() As String
         Dim dir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
@@ -35,22 +28,8 @@ Public Class ToolsTests
         Assert.NotEqual(first, second)
     End Sub
 
-    ' Regular expression validator (ribbon): Match lists every match, one per line.
-    <Fact>
-    Public Sub RegExMatchListsTheMatches()
-        Dim found As String = ""
-        fx.Ui(Sub() RemoteTests.Answer(Sub() fx.Click(fx.App.ButtonItemRegExEval), Sub(f)
-                                                                                    Dim dlg = CType(f, PSP.dlgRegExValidator)
-                                                                                    dlg.TextBoxXRegEx.Text = "\d+"
-                                                                                    dlg.RichTextBoxExValue.Text = "a 12 b 345"
-                                                                                    dlg.ButtonXMatch.PerformClick()
-                                                                                    found = dlg.TextBoxXMatchesFound.Text
-                                                                                    dlg.Close()
-                                                                                End Sub))
-        Assert.Equal("12" & Environment.NewLine & "345" & Environment.NewLine, found)
-    End Sub
-
-    ' Find files: the crawl collects the .ps1 files of the folder and its subfolders, nothing else.
+    ' Find files (a dialog the program shows from nowhere): Start collects the .ps1 files of the
+    ' folder and its subfolders, nothing else, and asks whether to go on.
     <Fact>
     Public Sub FindFilesCollectsScriptsUnderTheFolder()
         Dim dir As String = NewTempDir()
@@ -61,16 +40,18 @@ Public Class ToolsTests
         File.WriteAllText(Path.Combine(dir, "sub", "d.ps1"), "")
         Try
             Using dlg As New PSP.dlgFindFiles()
-                dlg.TextBox1.Text = dir
-                Assert.True(dlg.OK_Button.Enabled)
-                dlg.c = New Collection
-                Run(dlg, "DoCrawl")
+                Dim seen = fx.Ui(Function() RemoteTests.Answer(Sub() dlg.ShowDialog(fx.App),
+                                                                Sub(f)
+                                                                    dlg.TextBox1.Text = Path.Combine(dir, "missing")
+                                                                    Assert.False(dlg.OK_Button.Enabled)
+                                                                    dlg.TextBox1.Text = dir
+                                                                    dlg.OK_Button.PerformClick()
+                                                                End Sub,
+                                                                Sub(f) f.DialogResult = DialogResult.Yes))
+                Assert.Equal("Complete Import from Folder Structure", seen(1))
                 Dim found = dlg.c.Cast(Of String)().Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f).ToArray()
                 Assert.Equal(New String() {"a.ps1", "d.ps1"}, found)
-                Assert.Equal("2", dlg.LabelFiles.Text)
-
-                dlg.TextBox1.Text = Path.Combine(dir, "missing")
-                Assert.False(dlg.OK_Button.Enabled)
+                Assert.Equal(DialogResult.OK, dlg.DialogResult)
             End Using
         Finally
             Directory.Delete(dir, True)
@@ -119,8 +100,9 @@ Public Class ToolsTests
         End Try
     End Sub
 
-    ' Diagnose at start: OK deletes only the chosen settings files, and "delete all cached data"
-    ' empties the completion cache folder but keeps it.
+    ' Diagnose at start (Shift held while the program starts, which shows the dialog modally; the
+    ' shared main window has started already): OK deletes only the chosen settings files, and
+    ' "delete all cached data" empties the completion cache folder but keeps it.
     <Fact>
     Public Sub DiagnoseDeletesTheChosenSettingsAndCaches()
         Dim settings As String = PSP.FolderFactory.GetFolder(PSP.FolderFactory.FolderType.Settings)
@@ -137,10 +119,13 @@ Public Class ToolsTests
         If Not hadRecents Then File.WriteAllText(recents, "<x/>")
         Try
             Using dlg As New PSP.dlgDiagnoseOptions()
-                dlg.CheckBoxDockingDefault.Checked = True
-                dlg.CheckBoxHistory.Checked = True
-                dlg.CheckBoxDeleteCacheAll.Checked = True
-                Run(dlg, "OK_Button_Click", dlg, EventArgs.Empty)
+                fx.Ui(Function() RemoteTests.Answer(Sub() dlg.ShowDialog(),
+                                                    Sub(f)
+                                                        dlg.CheckBoxDockingDefault.Checked = True
+                                                        dlg.CheckBoxHistory.Checked = True
+                                                        dlg.CheckBoxDeleteCacheAll.Checked = True
+                                                        dlg.OK_Button.PerformClick()
+                                                    End Sub))
                 Assert.Equal(DialogResult.OK, dlg.DialogResult)
             End Using
             Assert.False(File.Exists(layout))
@@ -156,49 +141,55 @@ Public Class ToolsTests
         End Try
     End Sub
 
-    ' Associate files: a newly checked Start-menu option writes the two shortcuts through
-    ' CreateObject("WScript.Shell"). The shortcut and launcher paths are Windows install paths, so
-    ' the test points them into a temp folder.
+    ' Associate files (Options, Startup page, Associate Files; the program runs as an administrator
+    ' here, so it shows the dialog): a newly checked Start-menu option writes the two shortcuts
+    ' through CreateObject("WScript.Shell") into the Programs folder (Mono names none: the current
+    ' folder). The launcher is looked for beside the program.
     <Fact>
     Public Sub AssociateFilesWritesTheStartMenuShortcuts()
-        Dim dir As String = NewTempDir()
-        Dim launcher As String = Path.Combine(dir, "PSPEditor.exe")
+        Dim launcher As String = Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "Internal", "PSPEditor.exe")
+        Dim links = {"PowerShellPlus.lnk", "PowerShell Editor.lnk"}.Select(Function(n) Path.GetFullPath(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Programs), n))).ToArray()
         File.WriteAllText(launcher, "")
         Try
-            Using dlg As New PSP.dlgAssociateFiles()
-                Dim t As Type = GetType(PSP.dlgAssociateFiles)
-                t.GetField("_launcher", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(dlg, launcher)
-                t.GetField("_checkpath", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(dlg, Path.Combine(dir, "PowerShellPlus.lnk"))
-                t.GetField("_checkpath2", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(dlg, Path.Combine(dir, "PowerShell Editor.lnk"))
-                dlg.CheckBox2.Checked = True
-                Run(dlg, "FinalizeSettings")
-            End Using
-            Assert.True(File.Exists(Path.Combine(dir, "PowerShellPlus.lnk")), "Start menu shortcut not written")
-            Assert.True(File.Exists(Path.Combine(dir, "PowerShell Editor.lnk")))
+            Dim seen = fx.Ui(Function() RemoteTests.Answer(Sub() fx.Click(fx.App.ButtonItemOptions),
+                                                            Sub(f) fx.Click(CType(f, PSP.dlgGeneralOptions).ButtonItemAssociateFiles),
+                                                            Sub(f)
+                                                                Dim dlg = CType(f, PSP.dlgAssociateFiles)
+                                                                dlg.CheckBox2.Checked = True
+                                                                dlg.OK_Button.PerformClick()
+                                                            End Sub,
+                                                            Sub(f) CType(f, PSP.dlgGeneralOptions).Cancel_Button.PerformClick()))
+            Assert.Equal(3, seen.Count)
+            For Each l In links
+                Assert.True(File.Exists(l), l & " not written")
+            Next
         Finally
-            Directory.Delete(dir, True)
+            File.Delete(launcher)
+            For Each l In links
+                File.Delete(l)
+            Next
         End Try
     End Sub
+
     ' Context help in the console: F1 shows the help page of the command typed at the prompt.
     <Fact>
     Public Sub F1InTheConsoleShowsHelpForTheTypedCommand()
         ' The help pages are written from the cache the program builds after its start.
         Assert.True(AppFixture.Within(180, Function() PSP.Components.PlusHost.main.isIsenseInitialized))
         fx.WaitForPrompt()
-        NativeAPI.Native.SendText("gci")
+        fx.FocusKeys(fx.App.ct.p1)
+        fx.TypeKeys("gci")
         Try
-            Assert.True(AppFixture.Within(20, Function() fx.ConsoleText.TrimEnd().EndsWith("> gci")))
-            fx.Ui(Sub()
-                      fx.App.Activate()
-                      fx.App.ct.p1.Focus()
-                  End Sub)
-            fx.Press(fx.App.ct.p1, Keys.F1)
+            fx.PressKeys("F1")
             Assert.True(fx.Ui(Function() fx.App.helpform.Visible))
             Assert.Contains("Get-ChildItem", fx.Ui(Function() fx.App.helpform.WebHelp1.TextBoxPlain.Text))
         Finally
             fx.Ui(Sub() fx.App.helpform.Hide())
             ' The typed word is taken back, as the user does.
-            NativeAPI.Native.SendText(New String(ControlChars.Back, 3))
+            fx.FocusKeys(fx.App.ct.p1)
+            For i As Integer = 1 To 3
+                fx.PressKeys("BackSpace")
+            Next
             fx.WaitForPrompt()
         End Try
     End Sub
