@@ -192,6 +192,7 @@ Public Class ToolsTests
             Next
             fx.WaitForPrompt()
         End Try
+        Assert.EndsWith(">", fx.ConsoleText.TrimEnd())
     End Sub
 
     ' Help: a cmdlet's help page is written from the engine's Get-Help data; an alias writes the
