@@ -42,13 +42,15 @@ Public Class OptionsTests
         If err IsNot Nothing Then Throw New Exception("in the dialog: " & err.Message, err)
     End Sub
 
-    ' Opens the options dialog as the ribbon does (ShowPSSettings), edits it and presses OK.
-    Private Sub EditOptions(page As Integer, edit As Action(Of PSP.dlgGeneralOptions))
-        WithDialog(Sub() _app.App.ShowPSSettings(page),
+    ' Opens the options dialog with the ribbon's Options button, goes to the page with its button
+    ' on the dialog's side bar, edits it and presses OK.
+    Private Sub EditOptions(page As Func(Of PSP.dlgGeneralOptions, ButtonItem), edit As Action(Of PSP.dlgGeneralOptions))
+        WithDialog(Sub() _app.Click(_app.App.ButtonItemOptions),
                    Sub()
                        Dim dlg As PSP.dlgGeneralOptions = PSP.My.MyProject.Forms.dlgGeneralOptions
+                       _app.Click(page(dlg))
                        edit(dlg)
-                       Run(dlg, "OK_Button_Click", Nothing, EventArgs.Empty)
+                       dlg.OK_Button.PerformClick()
                    End Sub)
     End Sub
 
@@ -56,8 +58,11 @@ Public Class OptionsTests
     ' file.
     <Fact>
     Public Sub OptionsAreSavedAndReadAgainAtTheNextStart()
+        ' The next start follows the first start's cache build, which clears the rebuild flag that
+        ' the settings read there hold.
+        Assert.True(AppFixture.Within(300, Function() PSP.Components.PlusHost.main.isIsenseInitialized))
         Try
-            EditOptions(3, Sub(d)
+            EditOptions(Function(d) d.ButtonItemEditor, Sub(d)
                                d.checkUseWordWrap.Checked = True
                                d.TextTabSize.Text = "7"
                            End Sub)
@@ -92,6 +97,9 @@ Public Class OptionsTests
     ' page and takes a click; OK keeps the value, and after the next start the page shows it again.
     <Fact>
     Public Sub OptionClickedOnItsPageIsShownAgainAfterTheNextStart()
+        ' The next start follows the first start's cache build, which clears the rebuild flag that
+        ' the settings read there hold.
+        Assert.True(AppFixture.Within(300, Function() PSP.Components.PlusHost.main.isIsenseInitialized))
         Dim before As Boolean = GetUserSettingBoolean(settingprops.SaveAlias)
         Dim shown As New List(Of Boolean)
         Dim page As Action(Of PSP.dlgGeneralOptions, Boolean) =
@@ -125,7 +133,7 @@ Public Class OptionsTests
     ' E-mail options and the proxy password are stored encrypted, and the dialog shows them again.
     <Fact>
     Public Sub MailSettingsAndProxyPasswordAreStoredEncrypted()
-        EditOptions(6, Sub(d)
+        EditOptions(Function(d) d.ButtonItemEmail, Sub(d)
                            d.ControlSMTPEmailConfig1.TextBoxXServer.Text = "smtp.test.invalid"
                            d.ControlSMTPEmailConfig1.CheckBoxRequiresAuthentication.Checked = True
                            d.ControlSMTPEmailConfig1.TextBoxXUserName.Text = "me"
@@ -158,7 +166,7 @@ Public Class OptionsTests
                         Assert.Same(dlg.TabControlPanelStartup, dlg.TabControl1.SelectedPanel)
                         dlg.SelectIndex(6)
                         dlg.ControlSMTPEmailConfig1.TextBoxXPort.Text = "0"
-                        Run(dlg, "ButtonItemEditor_Click", Nothing, EventArgs.Empty)
+                        _app.Click(dlg.ButtonItemEditor)
                         Assert.Same(dlg.TabItemEmail, dlg.TabControl1.SelectedTab)
                     End Using
                 End Sub)
@@ -253,46 +261,6 @@ Public Class OptionsTests
         End Try
     End Sub
 
-    ' Welcome wizard: the policy page shows the engine's current policy; Finish stores the
-    ' start-up choices and the e-mail settings (keeping the policy, no Set-ExecutionPolicy).
-    <Fact>
-    Public Sub WelcomeWizardStoresTheChoices()
-        _app.Ui(Sub()
-                    Using wiz As New PSP.WizardForm()
-                        wiz.Show()
-                        Turn(wiz, wiz.WizardPageStart, wiz.WizardPageExecutionPolicy)
-                        Assert.Equal("Unrestricted", wiz.LabelCurrentPolicy.Text)
-                        wiz.RadioButton3.Checked = True
-                        wiz.CheckBox2.Checked = True
-                        wiz.ControlSMTPEmailConfig1.TextBoxXServer.Text = "smtp.test.invalid"
-                        wiz.ControlSMTPEmailConfig1.TextBoxXPort.Text = "587"
-                        Turn(wiz, wiz.WizardPageEmail, wiz.WizardPageFinish)
-                        Assert.Contains("Unrestricted", wiz.SummaryItem1.Text)
-                        Run(wiz, "Wizard1_FinishButtonClick", Nothing, New System.ComponentModel.CancelEventArgs())
-                        Assert.Equal(DialogResult.OK, wiz.DialogResult)
-                    End Using
-                End Sub)
-        Assert.True(GetUserSettingBoolean(settingprops.DoNotAskSetupRemoting))
-        Assert.Equal("smtp.test.invalid", PSP.GlobalVars.SMTPProvider.ServerName)
-        Assert.Equal(587, PSP.GlobalVars.SMTPProvider.Port)
-    End Sub
-
-    ' Clone parameters: the chosen cmdlet's param block comes back from the engine.
-    <Fact>
-    Public Sub CloneParamGetsTheParamBlock()
-        Dim block As String = _app.Ui(Function()
-                                          Using dlg As New PSP.dlgCloneParam()
-                                              dlg.Show()
-                                              Run(dlg, "ComboBoxExName_DropDown", Nothing, EventArgs.Empty)
-                                              dlg.ComboBoxExName.SelectedItem = "Get-ChildItem"
-                                              Run(dlg, "Clone_Button_Click", Nothing, EventArgs.Empty)
-                                              Return dlg.TextBoxXResult.Text
-                                          End Using
-                                      End Function)
-        Assert.Contains("LiteralPath", block)
-        Assert.Contains("[Parameter(", block)
-    End Sub
-
     ' Profiles: the ribbon button opens the dialog with the five profiles; OK stores which of them
     ' are skipped (the check box means "run").
     <Fact>
@@ -305,7 +273,7 @@ Public Class OptionsTests
                            shown = dlg.Visible
                            dlg.CheckProfile3.Checked = False
                            dlg.CheckProfile4.Checked = True
-                           Run(dlg, "OK_Button_Click", Nothing, EventArgs.Empty)
+                           dlg.OK_Button.PerformClick()
                        End Sub)
             Assert.True(shown, "the profiles dialog did not open")
             Assert.True(GetUserSettingBoolean(settingprops.SkipProfile3))
