@@ -183,12 +183,11 @@ Public Class LayoutTests
     ' next start reads them.
     <Fact>
     Public Sub ThemeAndTintAreAppliedAndStored()
-        fx.Ui(Sub() app.AppCommandTheme.Execute(app.ButtonStyleOffice2010Blue))
+        fx.Click(app.ButtonStyleOffice2010Blue)
         Assert.Equal(eStyle.Office2010Blue, StyleManager.Style)
-        fx.Ui(Sub()
-                  app.buttonStyleCustom.SelectedColor = Drawing.Color.FromArgb(255, 200, 30, 40)
-                  app.AppCommandTheme.Execute(app.buttonStyleCustom)
-              End Sub)
+        ' The colour dialog of Custom Color opens on the colour picked last; OK takes it.
+        fx.Ui(Sub() app.buttonStyleCustom.SelectedColor = Drawing.Color.FromArgb(255, 200, 30, 40))
+        fx.Ui(Function() RemoteTests.Answer(Sub() fx.Click(app.buttonStyleCustom), Sub(f) f.DialogResult = DialogResult.OK))
         Assert.Equal(Drawing.Color.FromArgb(255, 200, 30, 40).ToArgb(), StyleManager.ColorTint.ToArgb())
         Method("SaveUserSettings", "default")
         Dim style As Integer = -1

@@ -164,8 +164,9 @@ Public Class OptionsTests
                 End Sub)
     End Sub
 
-    ' Publish to module: the checked scripts that pass the analysis (not runs.ps1, which would
-    ' print "hi" on import) become a module in the user's module folder, which the engine imports.
+    ' Job: publish scripts as a module (ribbon Publish to Module): the checked scripts that pass
+    ' the analysis (not runs.ps1, which would print "hi" on import) become a module in the user's
+    ' module folder, which the engine imports.
     <Fact>
     Public Sub PublishWizardWritesAModuleTheEngineImports()
         Dim dir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
@@ -173,19 +174,23 @@ Public Class OptionsTests
         File.WriteAllText(Path.Combine(dir, "tools.ps1"), "function Get-H12A { 'from module' }")
         File.WriteAllText(Path.Combine(dir, "runs.ps1"), "Write-Output hi")
         Try
-            Dim summary As String = _app.Ui(Function()
-                                                Using wiz As New PublishToModuleWizard()
-                                                    wiz.Show()
-                                                    wiz.txtStartPath.Text = dir
-                                                    Turn(wiz, wiz.WizardPageScope, wiz.WizardPageSelectScripts)
-                                                    wiz.tvwSelectScripts.Nodes(0).Checked = True
-                                                    Turn(wiz, wiz.WizardPageSelectScripts, wiz.WizardPageAnalysis)
-                                                    Turn(wiz, wiz.WizardPageAnalysis, wiz.WizardPageManifest)
-                                                    wiz.txtModuleName.Text = "H12Mod"
-                                                    Turn(wiz, wiz.WizardPageManifest, wiz.WizardPageFinish)
-                                                    Return wiz.lblSummary.Text
-                                                End Using
-                                            End Function)
+            Dim summary As String = ""
+            Dim press = Sub(w As Form, text As String) SystemExplorerTests.Descendants(w).OfType(Of Button).First(Function(b) b.Text = text AndAlso b.Visible).PerformClick()
+            Dim seen = _app.Ui(Function() RemoteTests.Answer(Sub() _app.Click(_app.App.ButtonItemPublishToModule),
+                                                             Sub(f)
+                                                                 Dim wiz = CType(f, PublishToModuleWizard)
+                                                                 press(wiz, "Next >")
+                                                                 wiz.txtStartPath.Text = dir
+                                                                 press(wiz, "Next >")
+                                                                 wiz.tvwSelectScripts.Nodes(0).Checked = True
+                                                                 press(wiz, "Next >")
+                                                                 press(wiz, "Next >")
+                                                                 wiz.txtModuleName.Text = "H12Mod"
+                                                                 press(wiz, "Next >")
+                                                                 summary = wiz.lblSummary.Text
+                                                                 press(wiz, "Finish")
+                                                             End Sub))
+            Assert.Single(seen)
             Assert.Contains("succeeded", summary)
             Assert.Equal("from module", _app.Ui(Function() _app.App.ExecuteSilentReturnString("Import-Module H12Mod; Get-H12A")))
         Finally

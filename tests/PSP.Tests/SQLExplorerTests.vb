@@ -293,6 +293,44 @@ Public Class SQLExplorerTests
         End Try
     End Sub
 
+    ' Job: create and delete SQL Explorer tasks. A task made from the current editor (Add Current
+    ' Script on the task list's menu) is listed for the selected server with the editor's script;
+    ' Delete on the menu, answered Yes, removes it again.
+    <Fact>
+    Public Sub TaskFromTheEditorIsListedAndDeleted()
+        Dim restore = ShowPane()
+        Dim taskName As String = "Ed" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Try
+            Dim n As Node = MachineServer()
+            ClickNode(n)
+            Dim key As String = _app.Ui(Function() CType(n.Tag, SQLServerNodeProperties).Key)
+            Dim seen = _app.Ui(Function()
+                                   _app.App.CreateNewDocumentTab()
+                                   _app.App._activeEdit.Document.Text = "param($Name) ""Hi $Name"""
+                                   Dim asked = RemoteTests.Answer(Sub() Pane.AddCurrentScriptToolStripMenuItemToolStripMenuItem.PerformClick(),
+                                                                  Sub(f)
+                                                                      CType(f, FormNewSQLTask).Taskname = taskName
+                                                                      CType(f, FormNewSQLTask).ButtonOK.PerformClick()
+                                                                  End Sub)
+                                   _app.App._activeEdit.Document.Modified = False
+                                   _app.App.BarMainApp.CloseDockTab(_app.App.BarMainApp.SelectedDockContainerItem)
+                                   Return asked
+                               End Function)
+            Assert.Single(seen)
+            Dim mine = Function() _app.Ui(Function() If(Pane.ListTask(key), {}).Where(Function(t) t.Display = taskName).ToArray)
+            Assert.Equal({"param($Name) ""Hi $Name"""}, mine().Select(Function(t) t.Script).ToArray)
+            seen = _app.Ui(Function()
+                               Pane.DataGridViewXTask.ClearSelection()
+                               Pane.DataGridViewXTask.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = taskName).Selected = True
+                               Return RemoteTests.Answer(Sub() Pane.DeleteToolStripMenuItem.PerformClick(), Sub(f) f.DialogResult = DialogResult.Yes)
+                           End Function)
+            Assert.Equal({"Delete Task Configuration"}, seen.ToArray)
+            Assert.Empty(mine())
+        Finally
+            restore()
+        End Try
+    End Sub
+
     ' Job: the SQL Explorer in the script object model: $psplus.SQLPlugin.ListTask("") lists the
     ' pane's tasks.
     <Fact>

@@ -167,6 +167,24 @@ Public Class SharingTests
         Assert.Equal("uploaded 1: Get-Uptime by alice", posted.Result)
     End Sub
 
+    ' Job: publish a script to a network share (ribbon Publish Script): what the editor holds,
+    ' unsaved edits too, is copied to the file chosen in the share.
+    <Fact>
+    Public Sub PublishedScriptIsCopiedToTheShare()
+        Dim target As String = Path.Combine(folder, "Published.ps1")
+        Dim app = fx.App
+        Dim seen = fx.Ui(Function()
+                             app.CreateNewDocumentTab()
+                             app._activeEdit.Document.Text = "Get-Date # published"
+                             Dim asked = RemoteTests.Answer(Sub() fx.Click(app.ButtonItemPublishScript), DocumentsTests.FileName(target))
+                             app._activeEdit.Document.Modified = False
+                             app.BarMainApp.CloseDockTab(app.BarMainApp.SelectedDockContainerItem)
+                             Return asked
+                         End Function)
+        Assert.Equal({"Publish Shared Script"}, seen.ToArray)
+        Assert.Equal("Get-Date # published", File.ReadAllText(target))
+    End Sub
+
     ' Job: read the community news feed on the start page: one item per post, the newest on top.
     <Fact>
     Public Sub NewsFeedShowsThePostsNewestFirst()
