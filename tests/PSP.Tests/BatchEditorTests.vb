@@ -55,9 +55,10 @@ Public Class BatchEditorTests
     Private Function ConsoleShows(ByVal text As String) As Boolean
         Dim until As Date = Date.Now.AddSeconds(30)
         While Date.Now < until
-            Dim all As String = fx.Ui(Function() fx.ConsoleText)
+            ' The console wraps long lines at its width: its rows are read as one text.
+            Dim all As String = fx.Ui(Function() fx.ConsoleText).Replace(vbCrLf, "")
             Dim i As Integer = all.LastIndexOf(text)
-            If i >= 0 AndAlso all.IndexOf(vbCrLf & "PS ", i) > 0 AndAlso PSP.Components.PlusHost.main.EngineState = PSP.Components.PlusHost.main.EngineStateMode.InputLoop Then Return True
+            If i >= 0 AndAlso all.IndexOf("PS ", i + text.Length) > 0 AndAlso PSP.Components.PlusHost.main.EngineState = PSP.Components.PlusHost.main.EngineStateMode.InputLoop Then Return True
             Thread.Sleep(200)
         End While
         Return False

@@ -262,7 +262,8 @@ Public Class ConsoleTests
             Components.PlusHost.ConsoleHost.PSPlusHost.theConsoleHost.RestoreSession(main.pMainExec)
             _app.TypeLine("")
             Assert.True(HistoryListed("'kept' + 'command'"))
-            Assert.StartsWith(name, _app.TypeLine("(Get-Module " & name & ").Name"))
+            ' The typed line may wrap at the console's width: its tail row comes before the output.
+            Assert.Contains(name, _app.TypeLine("(Get-Module " & name & ").Name").Split({vbCrLf}, StringSplitOptions.None))
         Finally
             _app.TypeLine("Remove-Module " & name)
             _app.Ui(Sub()

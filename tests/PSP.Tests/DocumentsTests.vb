@@ -616,27 +616,33 @@ Public Class DocumentsTests
         Dim a As String = NewFile("fa.ps1", "x" & vbCrLf & "y foo")
         Dim b As String = NewFile("fb.txt", "foo foo")
         NewFile("fc.bin", "foo")
-        Handler("ButtonItemFindInFiles_Click")
-        Dim form = UserControlEditorBase.findReplaceForm
-        Assert.Same(form.tabFindInFiles, fx.Ui(Function() form.tabControl.SelectedTab))
-        fx.Ui(Sub()
-                  form.cbFind3.Text = "foo"
-                  form.txtStartPath.Text = dir
-                  Field(form, "cbFilters").Text = "*.*"
-                  CType(Field(form, "cmdFindAll"), Button).PerformClick()
-              End Sub)
-        Dim rows = fx.Ui(Function() app.UserControlFindResults1.lstFindResults.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToList())
-        Assert.Equal({" Find all 'foo', Subfolders, Filters = *.*", "   " & a & "(2):y foo", "   " & b & "(1):foo foo", "   " & b & "(1):foo foo", "   Matching Lines: 3"}, rows)
-        Assert.True(fx.Ui(Function() app.ButtonItemFindResultsView.Checked))
+        Dim shown As Boolean = fx.Ui(Function() CType(app.UserControlFindResults1.Parent, PanelDockContainer).DockContainerItem.Visible)
+        Try
+            Handler("ButtonItemFindInFiles_Click")
+            Dim form = UserControlEditorBase.findReplaceForm
+            Assert.Same(form.tabFindInFiles, fx.Ui(Function() form.tabControl.SelectedTab))
+            fx.Ui(Sub()
+                      form.cbFind3.Text = "foo"
+                      form.txtStartPath.Text = dir
+                      Field(form, "cbFilters").Text = "*.*"
+                      CType(Field(form, "cmdFindAll"), Button).PerformClick()
+                  End Sub)
+            Dim rows = fx.Ui(Function() app.UserControlFindResults1.lstFindResults.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToList())
+            Assert.Equal({" Find all 'foo', Subfolders, Filters = *.*", "   " & a & "(2):y foo", "   " & b & "(1):foo foo", "   " & b & "(1):foo foo", "   Matching Lines: 3"}, rows)
+            Assert.True(fx.Ui(Function() app.ButtonItemFindResultsView.Checked))
 
-        Dim results = app.UserControlFindResults1
-        fx.Ui(Sub() results.lstFindResults.Items(1).Selected = True)
-        Handler("lstFindResults_DoubleClick", o:=results)
-        Assert.Equal("fa.ps1", Selected().Text)
-        Assert.Equal("foo", fx.Ui(Function() app._activeEdit.SelectedView.SelectedText))
-        Assert.Equal(1, fx.Ui(Function() app._activeEdit.Caret.DocumentPosition.Line))
-        Handler("ButtonItemLeft_Click", o:=results)
-        Assert.True(fx.Ui(Function() results.lstFindResults.Items(3).Selected))
+            Dim results = app.UserControlFindResults1
+            fx.Ui(Sub() results.lstFindResults.Items(1).Selected = True)
+            Handler("lstFindResults_DoubleClick", o:=results)
+            Assert.Equal("fa.ps1", Selected().Text)
+            Assert.Equal("foo", fx.Ui(Function() app._activeEdit.SelectedView.SelectedText))
+            Assert.Equal(1, fx.Ui(Function() app._activeEdit.Caret.DocumentPosition.Line))
+            Handler("ButtonItemLeft_Click", o:=results)
+            Assert.True(fx.Ui(Function() results.lstFindResults.Items(3).Selected))
+        Finally
+            ' The Find Results window the search opened (docked below the documents) is closed again.
+            If Not shown Then fx.Ui(Sub() app.ToggleBar(app.UserControlFindResults1, False))
+        End Try
     End Sub
 
     ' Tabs to Spaces replaces each tab by the configured number of spaces; Format indents the
@@ -698,6 +704,9 @@ Public Class DocumentsTests
     ' Exit first offers to save modified documents; cancelling that keeps the program running.
     <Fact>
     Public Sub ExitCancelledAtTheSavePromptKeepsRunning()
+        ' Closing the window stops the first start's cache build at its next step (to run again at
+        ' the next start): the build is let end first, so that this session keeps its cache.
+        Assert.True(AppFixture.Within(300, Function() PSP.Components.PlusHost.main.isIsenseInitialized))
         Open(NewFile("exit.ps1", "1"))
         TypeText("2")
         Answering(Reply(DialogResult.Cancel), Sub() Handler("ButtonItemExit_Click"))

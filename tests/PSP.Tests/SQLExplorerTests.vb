@@ -307,7 +307,8 @@ Public Class SQLExplorerTests
     End Sub
 
     ' A server name that does not exist: Connect shows the program's message for the server, with
-    ' the provider's "could not connect", and the server stays disconnected.
+    ' the provider's "could not connect", the server stays disconnected, and the tree and
+    ' Configuration take input again.
     <Fact>
     Public Sub ConnectingAServerThatDoesNotExistReportsTheFailure()
         Dim restore = ShowPane()
@@ -320,6 +321,7 @@ Public Class SQLExplorerTests
             Assert.Equal({instance}, seen.ToArray)
             Assert.Contains("Could not connect to '" & instance & "'", texts.Single())
             Assert.False(Connected(n))
+            Assert.True(_app.Ui(Function() Pane.AdvTreeObject.Enabled AndAlso Pane.ButtonItemConfiguration.Enabled))
         Finally
             restore()
         End Try
