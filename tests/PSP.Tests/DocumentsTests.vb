@@ -735,6 +735,9 @@ Public Class DocumentsTests
     ' Exit first offers to save modified documents; cancelling that keeps the program running.
     <Fact>
     Public Sub ExitCancelledAtTheSavePromptKeepsRunning()
+        ' Closing the window stops the first start's cache build at its next step (to run again at
+        ' the next start): the build is let end first, so that this session keeps its cache.
+        Assert.True(AppFixture.Within(300, Function() PSP.Components.PlusHost.main.isIsenseInitialized))
         Open(NewFile("exit.ps1", "1"))
         TypeText("2")
         Answering(Reply(DialogResult.Cancel), Sub() Click(app.ButtonItemExit))
