@@ -164,7 +164,8 @@ Public Class SQLRunSpace
 
     End Sub
     Private Sub TimerDo_Tick(sender As Object, e As System.EventArgs) Handles TimerDo.Elapsed
-        Application.DoEvents()
+        ' The tick runs on a pool thread, which has no window messages to pump: Mono's DoEvents
+        ' there takes X events of the UI thread, which may then wait for one for ever.
         If _cmd <> "" Then
             ExecuteCmdLoop(_cmd, _show)
         End If
