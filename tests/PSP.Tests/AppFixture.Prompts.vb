@@ -35,8 +35,7 @@ Partial Public Class AppFixture
                 End Function, "the message box " & caption, seconds)
         box.BeginInvoke(New MethodInvoker(Sub() box.DialogResult = answer))
         WaitFor(Function() _prompts > n, "the prompt after " & line, seconds)
-        Dim rows As String() = ConsoleText.Split({vbCrLf}, StringSplitOptions.None)
-        Return String.Join(vbCrLf, rows, Math.Min(row + 1, rows.Length), Math.Max(0, rows.Length - row - 1))
+        Return RowsAfter(row, line)
     End Function
 
 End Class

@@ -91,8 +91,26 @@ Partial Public Class AppFixture
         Dim row As Integer = App.ct.CursorPosition.Y
         NativeAPI.Native.SendText(line & vbCr)
         WaitFor(Function() _prompts > n, "the prompt after " & line, seconds)
+        Return RowsAfter(row, line)
+    End Function
+
+    ''' <summary>
+    ''' The console rows below the line typed on row: a line longer than the console's width
+    ''' (the prompt shows the working folder) goes on over the next rows.
+    ''' </summary>
+    Friend Function RowsAfter(ByVal row As Integer, ByVal line As String) As String
         Dim rows As String() = ConsoleText.Split({vbCrLf}, StringSplitOptions.None)
-        Return String.Join(vbCrLf, rows, Math.Min(row + 1, rows.Length), Math.Max(0, rows.Length - row - 1))
+        Dim first As Integer = row + 1
+        Dim typed As String = ""
+        For i As Integer = row To rows.Length - 1
+            typed &= rows(i)
+            If typed.Contains(line) Then
+                first = i + 1
+                Exit For
+            End If
+        Next
+        first = Math.Min(first, rows.Length)
+        Return String.Join(vbCrLf, rows, first, rows.Length - first)
     End Function
 
     ''' <summary>

@@ -84,6 +84,8 @@ Public Class ScriptLibraryAppTests
                     End Sub)
             ' The mouse rests on the entry: the tree's hover shows its tooltip.
             _app.PointAt(tvs.TreeView1, _app.Ui(Function() tvs.TreeView1.Nodes(0).Bounds))
+            ' The resting pointer's own hover comes first, so it can't show the tooltip again later.
+            Threading.Thread.Sleep(SystemInformation.MouseHoverTime + 500)
             _app.Ui(Sub() tvs.refreshTooltip(tvs.TreeView1.Nodes(0)))
             WaitFor(Function() _app.TreeTooltipShown)
             Assert.True(_app.TreeTooltipShown)
