@@ -84,7 +84,7 @@ Public Class ScriptLibraryAppTests
                     End Sub)
             ' The mouse rests on the entry: the tree's hover shows its tooltip.
             _app.PointAt(tvs.TreeView1, _app.Ui(Function() tvs.TreeView1.Nodes(0).Bounds))
-            ' The resting pointer's own hover comes first, so it can't show the tooltip again later.
+            ' The resting pointer's own hover comes first, so it can't hide or show the tooltip later.
             Threading.Thread.Sleep(SystemInformation.MouseHoverTime + 500)
             _app.Ui(Sub() tvs.refreshTooltip(tvs.TreeView1.Nodes(0)))
             WaitFor(Function() _app.TreeTooltipShown)
@@ -151,6 +151,8 @@ Public Class ScriptLibraryAppTests
             _app.Ui(Sub() _app.App.UserControlSnippets.LoadSnippet())
             ' The mouse rests on the folder: the tree's hover shows its tooltip.
             _app.PointAt(fv.TreeView1, _app.Ui(Function() fv.TreeView1.Nodes(0).Nodes("EditorSnippets").Bounds))
+            ' The resting pointer's own hover comes first, so it can't hide or show the tooltip later.
+            Threading.Thread.Sleep(SystemInformation.MouseHoverTime + 500)
             _app.Ui(Sub() fv.refreshTooltip(fv.TreeView1.Nodes(0).Nodes("EditorSnippets")))
             WaitFor(Function() _app.TreeTooltipShown)
             Assert.True(_app.TreeTooltipShown)

@@ -101,6 +101,8 @@ Public Class SystemExplorerAppTests
                 End Sub)
         ' The mouse rests on the folder: the tree's hover shows its tooltip.
         _app.PointAt(tvs.AdvTreeObject, _app.Ui(Function() env.Bounds))
+        ' The resting pointer's own hover comes first, so it can't hide or show the tooltip later.
+        Threading.Thread.Sleep(SystemInformation.MouseHoverTime + 500)
         _app.Ui(Sub() tvs.refreshTooltip(env))
         Dim until As Date = Date.Now.AddSeconds(20)
         While Not _app.TreeTooltipShown AndAlso Date.Now < until
