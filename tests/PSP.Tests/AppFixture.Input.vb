@@ -9,6 +9,8 @@ Imports System.Reflection
 '                                      and KeyUp.
 '   fixture.PointAt(control, area)     puts the mouse pointer on the middle of the area (client
 '                                      coordinates of the control), as a user resting it there.
+'   fixture.RestPointerOn(control, area)  the same, then waits until the resting pointer's own
+'                                      hover has come (call it off the UI thread).
 Partial Public Class AppFixture
 
     Public Sub Press(ByVal target As Control, ByVal key As Keys, Optional ByVal ch As Char = Nothing)
@@ -27,5 +29,14 @@ Partial Public Class AppFixture
 
     Public Sub PointAt(ByVal target As Control, ByVal area As Drawing.Rectangle)
         Ui(Sub() Cursor.Position = target.PointToScreen(New Drawing.Point(area.Left + area.Width \ 2, area.Top + area.Height \ 2)))
+    End Sub
+
+    ''' <summary>
+    ''' Rests the pointer on the area and waits out the hover time: the hover, and the crossing
+    ''' and focus events of the move, land now, so they can't hide or show a tooltip later.
+    ''' </summary>
+    Public Sub RestPointerOn(ByVal target As Control, ByVal area As Drawing.Rectangle)
+        PointAt(target, area)
+        Threading.Thread.Sleep(SystemInformation.MouseHoverTime + 500)
     End Sub
 End Class

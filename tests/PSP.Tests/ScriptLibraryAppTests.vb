@@ -83,9 +83,7 @@ Public Class ScriptLibraryAppTests
                         tvs.TreeView1.SelectedNode = tvs.TreeView1.Nodes(0)
                     End Sub)
             ' The mouse rests on the entry: the tree's hover shows its tooltip.
-            _app.PointAt(tvs.TreeView1, _app.Ui(Function() tvs.TreeView1.Nodes(0).Bounds))
-            ' The resting pointer's own hover comes first, so it can't hide or show the tooltip later.
-            Threading.Thread.Sleep(SystemInformation.MouseHoverTime + 500)
+            _app.RestPointerOn(tvs.TreeView1, _app.Ui(Function() tvs.TreeView1.Nodes(0).Bounds))
             _app.Ui(Sub() tvs.refreshTooltip(tvs.TreeView1.Nodes(0)))
             WaitFor(Function() _app.TreeTooltipShown)
             Assert.True(_app.TreeTooltipShown)
@@ -150,9 +148,7 @@ Public Class ScriptLibraryAppTests
         Try
             _app.Ui(Sub() _app.App.UserControlSnippets.LoadSnippet())
             ' The mouse rests on the folder: the tree's hover shows its tooltip.
-            _app.PointAt(fv.TreeView1, _app.Ui(Function() fv.TreeView1.Nodes(0).Nodes("EditorSnippets").Bounds))
-            ' The resting pointer's own hover comes first, so it can't hide or show the tooltip later.
-            Threading.Thread.Sleep(SystemInformation.MouseHoverTime + 500)
+            _app.RestPointerOn(fv.TreeView1, _app.Ui(Function() fv.TreeView1.Nodes(0).Nodes("EditorSnippets").Bounds))
             _app.Ui(Sub() fv.refreshTooltip(fv.TreeView1.Nodes(0).Nodes("EditorSnippets")))
             WaitFor(Function() _app.TreeTooltipShown)
             Assert.True(_app.TreeTooltipShown)

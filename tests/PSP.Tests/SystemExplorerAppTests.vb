@@ -100,15 +100,9 @@ Public Class SystemExplorerAppTests
                     tvs.AdvTreeObject.Focus()
                 End Sub)
         ' The mouse rests on the folder: the tree's hover shows its tooltip.
-        _app.PointAt(tvs.AdvTreeObject, _app.Ui(Function() env.Bounds))
-        ' The resting pointer's own hover comes first, so it can't hide or show the tooltip later.
-        Threading.Thread.Sleep(SystemInformation.MouseHoverTime + 500)
+        _app.RestPointerOn(tvs.AdvTreeObject, _app.Ui(Function() env.Bounds))
         _app.Ui(Sub() tvs.refreshTooltip(env))
-        Dim until As Date = Date.Now.AddSeconds(20)
-        While Not _app.TreeTooltipShown AndAlso Date.Now < until
-            Threading.Thread.Sleep(100)
-        End While
-        Assert.True(_app.TreeTooltipShown)
+        Assert.True(AppFixture.Within(20, Function() _app.TreeTooltipShown))
         Assert.True(_app.Ui(Function() tvs.AdvTreeObject.ContainsFocus))
         Assert.Empty(_app.Ui(Function() RemoteTests.Answer(Sub() env.Expand())))
         Assert.False(_app.TreeTooltipShown)
