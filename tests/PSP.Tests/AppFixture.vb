@@ -54,6 +54,22 @@ Partial Public Class AppFixture
         End While
     End Sub
 
+    ''' <summary>
+    ''' A mono run of arguments from the tests' folder, its output redirected, with home as its
+    ''' home folder (the program keeps its settings and caches there).
+    ''' </summary>
+    Friend Shared Function MonoInHome(ByVal arguments As String, ByVal home As String) As Diagnostics.ProcessStartInfo
+        Dim psi As New Diagnostics.ProcessStartInfo("mono", arguments)
+        psi.WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory
+        psi.UseShellExecute = False
+        psi.RedirectStandardOutput = True
+        psi.RedirectStandardError = True
+        psi.EnvironmentVariables("HOME") = home
+        psi.EnvironmentVariables("XDG_DATA_HOME") = Path.Combine(home, ".local", "share")
+        psi.EnvironmentVariables("XDG_CONFIG_HOME") = Path.Combine(home, ".config")
+        Return psi
+    End Function
+
     Public Function Ui(Of T)(ByVal f As Func(Of T)) As T
         Return CType(App.Invoke(f), T)
     End Function

@@ -24,14 +24,7 @@ Public Class PSEditorExitTests
     Private Shared Function RunScenario(ByVal stepName As String, ByVal home As String) As String
         Dim output As String = ""
         For attempt As Integer = 1 To 2
-            Dim psi As New ProcessStartInfo("mono", "xunit.console.exe PSP.Tests.dll -noshadow -method PSP.Tests.PSEditorExitScenario." & stepName)
-            psi.WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory
-            psi.UseShellExecute = False
-            psi.RedirectStandardOutput = True
-            psi.RedirectStandardError = True
-            psi.EnvironmentVariables("HOME") = home
-            psi.EnvironmentVariables("XDG_DATA_HOME") = Path.Combine(home, ".local", "share")
-            psi.EnvironmentVariables("XDG_CONFIG_HOME") = Path.Combine(home, ".config")
+            Dim psi = AppFixture.MonoInHome("xunit.console.exe PSP.Tests.dll -noshadow -method PSP.Tests.PSEditorExitScenario." & stepName, home)
             psi.EnvironmentVariables("PSP_EXIT_SCENARIO") = Path.Combine(home, "exit.ps1")
             Using p As Process = Process.Start(psi)
                 Dim out = p.StandardOutput.ReadToEndAsync()

@@ -116,14 +116,7 @@ Public Class CommandLineTests
         File.WriteAllText(script, "'profile ' + [bool]$profileRan | Set-Content '" & answer & "'")
         File.WriteAllText(edited, "'edited'")
         Dim recents As String = Path.Combine(home, ".local", "share", "PowerShellPlus", "Settings", "recents.xml")
-        Dim psi As New Diagnostics.ProcessStartInfo("mono", String.Format("PSP.exe -noprofile -command ""{0}"" -editor ""{1}""", script, edited))
-        psi.WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory
-        psi.UseShellExecute = False
-        psi.RedirectStandardOutput = True
-        psi.RedirectStandardError = True
-        psi.EnvironmentVariables("HOME") = home
-        psi.EnvironmentVariables("XDG_DATA_HOME") = Path.Combine(home, ".local", "share")
-        psi.EnvironmentVariables("XDG_CONFIG_HOME") = Path.Combine(home, ".config")
+        Dim psi = AppFixture.MonoInHome(String.Format("PSP.exe -noprofile -command ""{0}"" -editor ""{1}""", script, edited), home)
         psi.EnvironmentVariables("TMPDIR") = Path.Combine(home, "tmp")
         Using p As Diagnostics.Process = Diagnostics.Process.Start(psi)
             p.BeginOutputReadLine()
