@@ -849,12 +849,25 @@ Namespace DevComponents.DotNetBar
     Public Class TextBoxItem
         Inherits BaseItem
 
-        Private ReadOnly _box As ToolStripTextBox = Keep(New SizedTextBox)
+        Private ReadOnly _box As SizedTextBox = Keep(New SizedTextBox)
         Private _updating As Boolean
 
-        ''' <summary>Mono measures a text box in a strip by its text box control, which has no width: it keeps its own.</summary>
+        ''' <summary>
+        ''' A plain text box in a host: Mono's strip text box fails on the pointer and on painting
+        ''' outside a strip, where an item panel shows it. In a strip it keeps its own width.
+        ''' </summary>
         Private Class SizedTextBox
-            Inherits ToolStripTextBox
+            Inherits ToolStripControlHost
+
+            Public Sub New()
+                MyBase.New(New TextBox)
+            End Sub
+
+            Public ReadOnly Property TextBox As TextBox
+                Get
+                    Return DirectCast(Control, TextBox)
+                End Get
+            End Property
 
             Public Overrides Function GetPreferredSize(constrainingSize As Size) As Size
                 Return New Size(Width, MyBase.GetPreferredSize(constrainingSize).Height)
@@ -867,7 +880,7 @@ Namespace DevComponents.DotNetBar
         Public Event KeyPress As KeyPressEventHandler
 
         Public Sub New()
-            AddHandler _box.TextChanged, Sub(s, e)
+            AddHandler _box.TextBox.TextChanged, Sub(s, e)
                                              If _updating Then Return
                                              _updating = True
                                              MyBase.Text = _box.Text
@@ -877,7 +890,7 @@ Namespace DevComponents.DotNetBar
                                          End Sub
             AddHandler _box.KeyDown, Sub(s, e) RaiseEvent KeyDown(Me, e)
             AddHandler _box.KeyPress, Sub(s, e) RaiseEvent KeyPress(Me, e)
-            AddHandler _box.Click, Sub(s, e) RaiseClick()
+            AddHandler _box.TextBox.Click, Sub(s, e) RaiseClick()
         End Sub
 
         Public Sub New(name As String)
@@ -911,10 +924,10 @@ Namespace DevComponents.DotNetBar
 
         Public Property MaxLength As Integer
             Get
-                Return _box.MaxLength
+                Return _box.TextBox.MaxLength
             End Get
             Set(value As Integer)
-                _box.MaxLength = value
+                _box.TextBox.MaxLength = value
             End Set
         End Property
 
@@ -929,10 +942,10 @@ Namespace DevComponents.DotNetBar
 
         Public Property SelectionLength As Integer
             Get
-                Return _box.SelectionLength
+                Return _box.TextBox.SelectionLength
             End Get
             Set(value As Integer)
-                _box.SelectionLength = value
+                _box.TextBox.SelectionLength = value
             End Set
         End Property
 

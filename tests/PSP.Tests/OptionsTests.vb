@@ -83,6 +83,42 @@ Public Class OptionsTests
         End Try
     End Sub
 
+    ' Options, a text box of a page as the user meets it: the pointer crosses it, the digits typed
+    ' into it show (Mono hides a control whose painting failed behind a red cross), and OK keeps
+    ' them.
+    <Fact>
+    Public Sub OptionsTextBoxShowsWhatIsTypedAfterThePointerCrossedIt()
+        Dim dlg As PSP.dlgGeneralOptions = Nothing
+        _app.Ui(Sub() _app.App.BeginInvoke(Sub() _app.Click(_app.App.ButtonItemOptions)))
+        Try
+            Assert.True(AppFixture.Within(30, Function() _app.Ui(Function()
+                                                                      dlg = PSP.My.MyProject.Forms.dlgGeneralOptions
+                                                                      Return dlg.Visible
+                                                                  End Function)), "the options dialog did not open")
+            _app.Click(dlg.ButtonItemEditor)
+            Dim box As TextBox = dlg.TextTabSize.TextBox
+            _app.RestPointerOn(box, _app.Ui(Function() box.ClientRectangle))
+            _app.FocusKeys(box)
+            _app.PressKeys("ctrl+a")
+            _app.TypeKeys("7")
+            _app.Ui(Sub() box.Refresh())
+            Assert.True(_app.Ui(Function() box.Visible), "the box was hidden behind a red cross")
+            Assert.Equal("7", _app.Ui(Function() box.Text))
+            _app.Ui(Sub() dlg.OK_Button.PerformClick())
+            Assert.Equal("7", GetUserSettingString(settingprops.TabSize))
+        Finally
+            ' The next test opens the dialog again: its modal loop has ended first.
+            If dlg IsNot Nothing Then
+                _app.Ui(Sub() If dlg.Visible Then dlg.Close())
+                Assert.True(AppFixture.Within(30, Function() Not _app.Ui(Function() dlg.Modal)), "the options dialog did not close")
+            End If
+            _app.Ui(Sub()
+                        SetUserSettingString(settingprops.TabSize, "4")
+                        _app.App.SettingsChanged()
+                    End Sub)
+        End Try
+    End Sub
+
     ' The check box the page shows for an item, or Nothing.
     Private Shared Function ShownCheckBox(root As Control, text As String) As CheckBox
         For Each c As Control In root.Controls
