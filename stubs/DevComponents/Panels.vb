@@ -484,7 +484,17 @@ Namespace DevComponents.DotNetBar
                         ' Out of a tool strip a text box or list draws its own frame.
                         If TypeOf ctl Is TextBoxBase Then DirectCast(ctl, TextBoxBase).BorderStyle = BorderStyle.FixedSingle
                         If TypeOf ctl Is ComboBox Then DirectCast(ctl, ComboBox).FlatStyle = FlatStyle.Standard
-                        If Not _sizes.ContainsKey(ctl) Then _sizes(ctl) = ctl.Size
+                        If Not _sizes.ContainsKey(ctl) Then
+                            _sizes(ctl) = ctl.Size
+                            ' A hosted control (a check box) passes its clicks on to the panel, as an item view
+                            ' does; Mono's check box gives no click for the right button, so its mouse-up is taken.
+                            AddHandler ctl.MouseUp, Sub(s, e)
+                                                        Dim c = DirectCast(s, Control)
+                                                        If Not c.ClientRectangle.Contains(e.Location) Then Return
+                                                        Dim p = PointToClient(c.PointToScreen(e.Location))
+                                                        OnMouseClick(New MouseEventArgs(e.Button, e.Clicks, p.X, p.Y, e.Delta))
+                                                    End Sub
+                        End If
                     Else
                         Dim v As ItemView = Nothing
                         If Not _views.TryGetValue(t, v) Then
