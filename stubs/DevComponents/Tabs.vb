@@ -487,11 +487,15 @@ Namespace DevComponents.DotNetBar
             End Set
         End Property
 
+        ' The strip's Visible is False while the form is hidden: the layout goes by what was set.
+        Private _tabsVisible As Boolean = True
+
         Public Property TabsVisible As Boolean
             Get
-                Return _strip.Visible
+                Return _tabsVisible
             End Get
             Set(value As Boolean)
+                _tabsVisible = value
                 _strip.Visible = value
                 PerformLayout()
             End Set
@@ -571,7 +575,7 @@ Namespace DevComponents.DotNetBar
         Protected Overrides Sub OnLayout(e As LayoutEventArgs)
             MyBase.OnLayout(e)
             Dim r = ClientRectangle
-            If _strip.Visible Then
+            If _tabsVisible Then
                 Dim h = Math.Max(_strip.Font.Height + 10, 24)
                 If TabAlignment = eTabStripAlignment.Bottom Then
                     _strip.SetBounds(0, r.Height - h, r.Width, h)
