@@ -24,8 +24,11 @@ Namespace PspSqlps
 
         Private Const Drive As String = "SQLSERVER:"
 
+        ' The root ends in the separator pwsh writes the roots of mapped drives with (here "/"): a mapped
+        ' drive's root must start with it, or pwsh keeps a location there as typed, and ".." and "."
+        ' from it name nothing.
         Protected Overrides Function InitializeDefaultDrives() As Collection(Of PSDriveInfo)
-            Return New Collection(Of PSDriveInfo) From {New PSDriveInfo("SQLSERVER", ProviderInfo, Drive & "\", "SQL Server", Nothing)}
+            Return New Collection(Of PSDriveInfo) From {New PSDriveInfo("SQLSERVER", ProviderInfo, Drive & IO.Path.DirectorySeparatorChar, "SQL Server", Nothing)}
         End Function
 
         Protected Overrides Function NewDrive(ByVal drive As PSDriveInfo) As PSDriveInfo

@@ -227,7 +227,8 @@ Public Class SQLExplorerTests
     End Sub
 
     ' Job: browse SQL servers. Expanding the connected server lists its folders; Databases lists
-    ' the server's own databases, and a database's Tables its tables.
+    ' the server's own databases, and a database's Tables its tables. Set Location in Console on a
+    ' table moves the console there, and "cd .." from it lands in the Tables folder.
     <Fact>
     Public Sub ExpandingTheServerListsItsDatabasesAndTables()
         Dim restore = ShowPane()
@@ -242,6 +243,10 @@ Public Class SQLExplorerTests
             Dim a As Node = Child(databases, _db.Databases(0))
             Assert.Equal({"Tables"}, Expand(a))
             Assert.Equal({"public." & _db.Table}, Expand(Child(a, "Tables")))
+            _app.TypeLine("Push-Location")
+            ClickNode(Child(Child(a, "Tables"), "public." & _db.Table))
+            _app.Ui(Sub() Pane.SetPSPathToolStripMenuItem.PerformClick())
+            Assert.Contains("localhost-DEFAULT:/Databases/" & _db.Databases(0) & "/Tables", _app.TypeLine("cd ..; $pwd.Path; Pop-Location").Split({vbCrLf}, StringSplitOptions.None))
         Finally
             restore()
         End Try
