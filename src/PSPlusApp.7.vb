@@ -262,6 +262,10 @@ Partial Friend Class PSPlusApp
                                 End If
                             End If
                             UserControlRemote.LoadRemoteSetting()
+                            ' The SQL Explorer pane comes back with its saved servers, as the
+                            ' welcome wizard's Finish sets it up on the first start.
+                            SystemExplorer.UserControlSQLExplorer1.setupsqlrs()
+                            SystemExplorer.UserControlSQLExplorer1.Enabled = True
                             If UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.ShowExecuteWarning) Then
                                 Dim d As New dlgAskEmbeddedScript
                                 d.ShowDialog()

@@ -150,7 +150,8 @@ Public Class SystemExplorer
                     Directory.CreateDirectory(internalglobaldir)
                 End If
                 Dim di As New DirectoryInfo(internallocaldir)
-                For Each diFile As FileInfo In di.GetFiles("*.xml")
+                ' The extension is matched in any case, as on Windows (SQLExplorer.XML).
+                For Each diFile As FileInfo In di.GetFiles().Where(Function(f) f.Extension.ToLower = ".xml")
                     Try
                         Dim targetFilePath As String = Path.Combine(internalglobaldir, diFile.Name)
                         If Not File.Exists(targetFilePath) Then

@@ -18,13 +18,13 @@ Public Class PSEditorExitTests
         End Try
     End Sub
 
-    ' Runs one step of PSEditorExitScenario in a test runner of its own; returns "" when the step
-    ' passed and the process ended, else what the runner printed. A run that the native graphics
-    ' library crashes before its summary is run again once.
-    Private Shared Function RunScenario(ByVal stepName As String, ByVal home As String) As String
+    ' Runs one step of PSEditorExitScenario (or of the class named) in a test runner of its own;
+    ' returns "" when the step passed and the process ended, else what the runner printed. A run
+    ' that the native graphics library crashes before its summary is run again once.
+    Friend Shared Function RunScenario(ByVal stepName As String, ByVal home As String, Optional ByVal scenario As String = "PSEditorExitScenario") As String
         Dim output As String = ""
         For attempt As Integer = 1 To 2
-            Dim psi = AppFixture.MonoInHome("xunit.console.exe PSP.Tests.dll -noshadow -method PSP.Tests.PSEditorExitScenario." & stepName, home)
+            Dim psi = AppFixture.MonoInHome("xunit.console.exe PSP.Tests.dll -noshadow -method PSP.Tests." & scenario & "." & stepName, home)
             psi.EnvironmentVariables("PSP_EXIT_SCENARIO") = Path.Combine(home, "exit.ps1")
             Using p As Process = Process.Start(psi)
                 Dim out = p.StandardOutput.ReadToEndAsync()

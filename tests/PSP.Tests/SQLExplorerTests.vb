@@ -190,6 +190,31 @@ Public Class SQLExplorerTests
         End Try
     End Sub
 
+    ' The two starts of SQLExplorerRestartTests, each in a runner of its own: the first adds this
+    ' machine's server in the welcome wizard and ends with File > Exit; on the next start the pane
+    ' is enabled with that server, which connects.
+    <ExitScenarioFact>
+    Public Sub AddsTheServerInTheWizardAndExits()
+        ServerAddedInTheWelcomeWizardShowsInThePane()
+        UserSettingValues.SetUserSettingBoolean(UserSettingValues.settingprops.ShowExecuteWarning, False)
+        _app.Click(_app.App.ButtonItemExit)
+        Assert.True(_app.Ended(60))
+    End Sub
+
+    <ExitScenarioFact>
+    Public Sub FindsTheServerAfterTheRestartAndConnects()
+        Dim restore = ShowPane()
+        Try
+            Dim n As Node = Node(Net.Dns.GetHostName() & "\DEFAULT")
+            Assert.NotNull(n)
+            Assert.True(_app.Ui(Function() Pane.Enabled))
+            Assert.Empty(Connect(n))
+            Assert.True(Connected(n))
+        Finally
+            restore()
+        End Try
+    End Sub
+
     ' Job: add SQL servers through the pane's Configuration button: a server added there shows in
     ' the pane and is saved to the explorer file, also on a pane that the welcome wizard, closed
     ' without Finish, did not set up.
@@ -367,6 +392,23 @@ Public Class SQLExplorerTests
             Assert.True(_app.Ui(Function() Pane.AdvTreeObject.Enabled AndAlso Pane.ButtonItemConfiguration.Enabled))
         Finally
             restore()
+        End Try
+    End Sub
+End Class
+
+' SQL Explorer on a later start (issue 31): the servers the welcome wizard added come back with
+' the pane. Each start is a program of its own, with a home folder of its own.
+Public Class SQLExplorerRestartTests
+
+    <Fact>
+    Public Sub ServerAddedInTheWizardIsInThePaneAfterARestart()
+        Dim home As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(home)
+        Try
+            Assert.Equal("", PSEditorExitTests.RunScenario("AddsTheServerInTheWizardAndExits", home, "SQLExplorerTests"))
+            Assert.Equal("", PSEditorExitTests.RunScenario("FindsTheServerAfterTheRestartAndConnects", home, "SQLExplorerTests"))
+        Finally
+            Directory.Delete(home, True)
         End Try
     End Sub
 End Class
