@@ -430,7 +430,7 @@ Namespace DevComponents.DotNetBar
             _strip.Font = Font
         End Sub
         Private ReadOnly _title As New Label
-        Private ReadOnly _more As New Button
+        Private ReadOnly _more As New GroupButton
         Private _popup As ToolStripDropDown
         Private _fullWidth As Integer
         Private _collapsed As Boolean
@@ -508,8 +508,9 @@ Namespace DevComponents.DotNetBar
 
         ''' <summary>Shows the group's items in a drop-down under its button; they come back when it closes.</summary>
         Private Sub DropDownItems()
-            Dim host As New ToolStripControlHost(New Panel) With {.AutoSize = False, .Margin = Padding.Empty, .Size = New Size(_fullWidth, _strip.Height)}
-            _popup = New ToolStripDropDown With {.Padding = Padding.Empty}
+            ' The panel is made at its size: Mono leaves a hosted control where it centred it in its host's first size.
+            Dim host As New ToolStripControlHost(New Panel With {.Size = New Size(_fullWidth, _strip.Height)}) With {.AutoSize = False, .Margin = Padding.Empty, .Size = New Size(_fullWidth, _strip.Height)}
+            _popup = New GroupDropDown With {.Padding = Padding.Empty}
             _popup.Items.Add(host)
             host.Control.Controls.Add(_strip)
             _strip.SetBounds(0, 0, _fullWidth, _strip.Height)
@@ -527,10 +528,44 @@ Namespace DevComponents.DotNetBar
             MyBase.Dispose(disposing)
         End Sub
 
-        ''' <summary>A click on an item of the dropped-down group closes the drop-down.</summary>
+        ''' <summary>A click on an item of the dropped-down group, or of an item's menu, closes the drop-down.</summary>
         Private Sub CloseDropDown(sender As Object, e As ToolStripItemClickedEventArgs)
-            If _popup IsNot Nothing AndAlso _popup.Visible AndAlso Not TypeOf e.ClickedItem Is ToolStripDropDownItem Then BeginInvoke(New Action(AddressOf _popup.Close))
+            Dim d = TryCast(e.ClickedItem, ToolStripDropDownItem)
+            If _popup IsNot Nothing AndAlso _popup.Visible AndAlso (d Is Nothing OrElse Not d.HasDropDownItems) Then BeginInvoke(New Action(AddressOf _popup.Close))
         End Sub
+
+        ''' <summary>Mono raises a click on an item of a menu on the menu's owner item only.</summary>
+        Private Sub CloseOnMenus(strip As ToolStrip)
+            For Each d In strip.Items.OfType(Of ToolStripDropDownItem)()
+                RemoveHandler d.DropDownItemClicked, AddressOf CloseDropDown
+                AddHandler d.DropDownItemClicked, AddressOf CloseDropDown
+            Next
+        End Sub
+
+        ''' <summary>A click on the button of a collapsed group leaves the keyboard focus where it was, as a click on the ribbon's items does.</summary>
+        Private Class GroupButton
+            Inherits Button
+
+            Protected Overrides Sub WndProc(ByRef m As Message)
+                Dim down = m.Msg = &H201
+                If down Then SetStyle(ControlStyles.Selectable, False)
+                MyBase.WndProc(m)
+                If down Then SetStyle(ControlStyles.Selectable, True)
+            End Sub
+        End Class
+
+        ''' <summary>
+        ''' Mono's drop-down takes the keyboard when it shows and keeps it when Close hides it; only a
+        ''' click on one of its own items gives it back. Closed, it gives it back as such a click does.
+        ''' </summary>
+        Private Class GroupDropDown
+            Inherits ToolStripDropDown
+
+            Protected Overrides Sub OnClosed(e As ToolStripDropDownClosedEventArgs)
+                OnItemClicked(New ToolStripItemClickedEventArgs(Items(0)))
+                MyBase.OnClosed(e)
+            End Sub
+        End Class
 
         Public Sub RecalcLayout()
             RebuildItems()
@@ -549,6 +584,7 @@ Namespace DevComponents.DotNetBar
                     If t IsNot Nothing Then _strip.Items.Add(t)
                 End If
             Next
+            CloseOnMenus(_strip)
             Rehost(_strip)
             If Dock = DockStyle.Left OrElse Dock = DockStyle.Right Then
                 Dim w = 0
@@ -576,6 +612,7 @@ Namespace DevComponents.DotNetBar
                 Dim inner = TryCast(i, ItemContainer)
                 If inner Is Nothing Then ts.Items.AddRange(BaseItem.BuildToolItems({i}, False).ToArray()) Else ts.Items.Add(ContainerStrip(inner))
             Next
+            CloseOnMenus(ts)
             ' Mono lays out a hosted strip before it is sized: its size is summed from the items'.
             Dim vertical = c.LayoutOrientation = eOrientation.Vertical, w = 0, h = 0
             For Each t As ToolStripItem In ts.Items
