@@ -132,6 +132,8 @@ Namespace DevComponents.DotNetBar
             _strip.Font = Font
             _strip.Dock = DockStyle.None
             _strip.CanOverflow = True
+            ' Mono dismisses the strip's items on a click of an item, not its overflow: it would stay open.
+            AddHandler _strip.OverflowButton.DropDown.ItemClicked, Sub(s, e) _strip.OverflowButton.HideDropDown()
             _captionText.AutoSize = False
             _captionText.Dock = DockStyle.Fill
             _captionText.TextAlign = ContentAlignment.MiddleLeft
