@@ -522,8 +522,9 @@ Namespace DevComponents.DotNetBar
             If Command IsNot Nothing Then Command.Execute(Me)
         End Sub
 
+        ''' <summary>A button with sub items is a split button when it has a Click handler (added in code after the form was built too).</summary>
         Protected Overrides Function ToolFits(t As ToolStripItem) As Boolean
-            Return (SubItems.Count > 0) = (TypeOf t Is ToolStripDropDownItem) OrElse TypeOf t Is ToolStripMenuItem
+            Return (SubItems.Count > 0) = (TypeOf t Is ToolStripDropDownItem) AndAlso (TypeOf t Is ToolStripSplitButton) = (SubItems.Count > 0 AndAlso HasClickHandlers()) OrElse TypeOf t Is ToolStripMenuItem
         End Function
 
         Protected Overrides Function HasDropDownTool() As Boolean

@@ -134,6 +134,21 @@ Public Class PSEditorRunTests
         Assert.True(Ready(ed))
     End Sub
 
+    ' A click on the face of the ribbon's Run button runs the script; its arrow offers the run modes.
+    <Fact>
+    Public Sub AClickOnTheRunButtonRunsTheScript()
+        Dim ed = Open("face.ps1", "Write-Output ('run' + '-face')" & vbCrLf)
+        fx.Ui(Sub() AppFixture.Tool(ed.Execution.RibbonTabItem).PerformClick())
+        Dim run = CType(AppFixture.Tool(ed.ButtonItemRun), ToolStripDropDownItem)
+        Dim c = Count(fx.ConsoleText, "run-face")
+        ' The face is the button's left part, the arrow its right edge.
+        fx.ClickOn(run.Owner, fx.Ui(Function() New Drawing.Rectangle(run.Bounds.X, run.Bounds.Y, run.Bounds.Width \ 2, run.Bounds.Height)))
+        Assert.True(WaitUntil(Function() Count(fx.ConsoleText, "run-face") > c AndAlso Ready(ed)))
+        fx.ClickOn(run.Owner, fx.Ui(Function() New Drawing.Rectangle(run.Bounds.Right - 6, run.Bounds.Y, 4, run.Bounds.Height)))
+        Assert.True(fx.Ui(Function() run.DropDown.Visible AndAlso run.DropDownItems.Count = 2))
+        fx.Ui(Sub() run.HideDropDown())
+    End Sub
+
     ' A line typed in the console leaves every open editor ready to run.
     <Fact>
     Public Sub AConsoleCommandLeavesTheEditorsReady()
