@@ -354,7 +354,8 @@ Public Class DocumentToolTests
         Assert.Contains("[int]", block)
     End Sub
 
-    ' Job: the Learning Center's search finds cmdlets and shows the page of the only hit.
+    ' Job: the Learning Center's search finds cmdlets and shows the page of the only hit; the
+    ' topics hold the engine's core cmdlets too.
     <Fact>
     Public Sub LearningCenterSearchFindsACmdlet()
         ' The topic tree is filled from the cache the program builds after its start.
@@ -365,7 +366,7 @@ Public Class DocumentToolTests
         Directory.CreateDirectory(GlobalVars._manpagesfolder)
         fx.Click(app.ButtonItemStartHelp)
         Dim help = fx.Ui(Function() app.helpform.WebHelp1)
-        Assert.True(AppFixture.Within(60, Function() fx.Ui(Function() help.TreeViewTopics.Nodes.Cast(Of TreeNode).Any(Function(g) g.Nodes.Cast(Of TreeNode).Any(Function(n) n.Text = "Get-Date")))))
+        Assert.True(AppFixture.Within(60, Function() fx.Ui(Function() {"Get-Date", "ForEach-Object", "Invoke-Command"}.All(Function(c) help.TreeViewTopics.Nodes.Cast(Of TreeNode).Any(Function(g) g.Nodes.Cast(Of TreeNode).Any(Function(n) n.Text = c))))))
         fx.Ui(Sub()
                   help.TextBoxXSearch.Text = "Get-Date"
                   help.TextBoxXSearch.Focus()

@@ -85,6 +85,10 @@ Namespace PspPwshBridge
             ' clear program's output to the console).
             iss.Commands.Remove("Clear-Host", GetType(SessionStateFunctionEntry))
             iss.Commands.Add(New SessionStateFunctionEntry("Clear-Host", "$RawUI = $Host.UI.RawUI; $RawUI.CursorPosition = @{X=0;Y=0}; $RawUI.SetBufferContents(@{Top = -1; Bottom = -1; Right = -1; Left = -1}, @{Character = ' '; ForegroundColor = $RawUI.ForegroundColor; BackgroundColor = $RawUI.BackgroundColor})"))
+            ' Get-PSSnapin, which pwsh lacks: the snap-ins the engine's loaded cmdlets come from, but
+            ' for those pwsh has as modules (as Windows PowerShell lists Microsoft.PowerShell.Core
+            ' only); none is registered.
+            iss.Commands.Add(New SessionStateFunctionEntry("Get-PSSnapin", "param([Parameter(Position = 0)][string[]]$Name = '*', [switch]$Registered) if (-not $Registered) { Get-Command -CommandType Cmdlet -ListImported | ForEach-Object PSSnapIn | Sort-Object Name -Unique | Where-Object { $n = $_.Name; -not (Get-Module -ListAvailable $n) -and ($Name | Where-Object { $n -like $_ }) } }"))
             Remoting.AddFunctions(iss)
             _rs = RunspaceFactory.CreateRunspace(host, iss)
             _rs.ThreadOptions = PSThreadOptions.UseCurrentThread
