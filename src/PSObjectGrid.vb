@@ -125,10 +125,11 @@ Public Class PSObjectGrid
     End Sub
 
     Private Sub PSObjectGrid_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        ' Only the first inner control whose Text is "PropertyGridView" gets the filter.
-        ' Application.AddMessageFilter sees messages for the whole thread, not just this control.
-        For Each c As Control In PropertyGrid1.Controls
-            If c.Text = "PropertyGridView" Then
+        ' Only the first inner PropertyGridView gets the filter (Mono's has no Text and sits inside
+        ' the grid's border control). Application.AddMessageFilter sees messages for the whole
+        ' thread, not just this control.
+        For Each c As Control In PropertyGrid1.Controls.Cast(Of Control).SelectMany(Function(p) {p}.Concat(p.Controls.Cast(Of Control)))
+            If c.GetType().Name = "PropertyGridView" Then
                 Application.AddMessageFilter(New MessageFilter(c, AddressOf MyMouseDownHandler))
                 Exit Sub
             End If

@@ -721,11 +721,11 @@ Class VarControl
 
 #Region "Drag n Drop inside PowerShell"
 
-    Private Sub PsObjectGrid1_onItemDblClick(ByVal item As GridItem)
+    Private Sub PsObjectGrid1_onItemDblClick(ByVal item As GridItem) Handles PsObjectGrid1.onItemDblClick
         RaiseEvent onItemDblClick(item)
     End Sub
 
-    Private Sub PsObjectGrid1_onMouseItemDown(ByVal item As System.Windows.Forms.GridItem)
+    Private Sub PsObjectGrid1_onMouseItemDown(ByVal item As System.Windows.Forms.GridItem) Handles PsObjectGrid1.onMouseItemDown
 
         ' Root and category rows are not draggable.
         Select Case item.GridItemType

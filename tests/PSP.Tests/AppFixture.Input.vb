@@ -11,6 +11,8 @@ Imports System.Reflection
 '                                      coordinates of the control), as a user resting it there.
 '   fixture.RestPointerOn(control, area)  the same, then waits until the resting pointer's own
 '                                      hover has come (call it off the UI thread).
+'   fixture.ClickPointer(control, area, 2, "shift")  clicks the real pointer (xdotool) that many
+'                                      times on the middle of the area, the modifier key held.
 Partial Public Class AppFixture
 
     Public Sub Press(ByVal target As Control, ByVal key As Keys, Optional ByVal ch As Char = Nothing)
@@ -38,5 +40,14 @@ Partial Public Class AppFixture
     Public Sub RestPointerOn(ByVal target As Control, ByVal area As Drawing.Rectangle)
         PointAt(target, area)
         Threading.Thread.Sleep(SystemInformation.MouseHoverTime + 500)
+    End Sub
+
+    Public Sub ClickPointer(ByVal target As Control, ByVal area As Drawing.Rectangle, Optional ByVal clicks As Integer = 1, Optional ByVal modifier As String = Nothing)
+        Dim p As Drawing.Point = Ui(Function() target.PointToScreen(New Drawing.Point(area.Left + area.Width \ 2, area.Top + area.Height \ 2)))
+        Dim args As New List(Of String) From {"mousemove", "--sync", p.X.ToString(), p.Y.ToString()}
+        If modifier IsNot Nothing Then args.AddRange({"keydown", modifier})
+        args.AddRange({"click", "--repeat", clicks.ToString(), "1"})
+        If modifier IsNot Nothing Then args.AddRange({"keyup", modifier})
+        Xdotool(args.ToArray())
     End Sub
 End Class

@@ -252,6 +252,26 @@ Public Class ConsoleTests
         End Try
     End Sub
 
+    ' A Shift+double-click on the variable selected in the Variables window puts $name at the prompt.
+    <Fact>
+    Public Sub ShiftDoubleClickOnAVariablePutsItAtThePrompt()
+        Dim shown As Boolean = _app.App.ButtonItemVariablesView.Checked
+        If Not shown Then _app.Click(_app.App.ButtonItemVariablesView)
+        Try
+            _app.TypeLine("$alpha = 1")
+            _app.Ui(Sub() _app.App.UserControlVar.inpRegEx.Text = "^alpha$")
+            WaitFor(Function() ShownVariables().SequenceEqual({"alpha"}), 20)
+            Dim view As Control = _app.Ui(Function() _app.App.UserControlVar.PsObjectGrid1.GetGrid().Controls.Cast(Of Control).SelectMany(Function(c) c.Controls.Cast(Of Control)).First(Function(c) c.GetType().Name = "PropertyGridView"))
+            _app.ClickPointer(view, New Drawing.Rectangle(20, 0, 40, 16), 2, "shift")
+            WaitFor(Function() _app.ConsoleText.TrimEnd().EndsWith("> $alpha"), 10)
+        Finally
+            _app.FocusKeys(_app.App.ct.p1)
+            _app.PressKeys("Escape")
+            _app.Ui(Sub() _app.App.UserControlVar.inpRegEx.Text = "")
+            If Not shown Then _app.Click(_app.App.ButtonItemVariablesView)
+        End Try
+    End Sub
+
     ''' <summary>
     ''' The variable names the Variables window's grid shows (under its categories, if shown).
     ''' </summary>
