@@ -519,9 +519,9 @@ Class EditorSnippets
 
                 If TypeOf (indicator.Tag) Is Collection Then
 
-                    If indicator.Tag.count = 3 Then
-                        previousText = indicator.Tag(2)
-                        defaultText = indicator.Tag(3)
+                    If indicator.Tag.count = 2 Then
+                        previousText = indicator.Tag(1)
+                        defaultText = indicator.Tag(2)
 
                     End If
 
@@ -620,9 +620,9 @@ Class EditorSnippets
 
                     If TypeOf (indicator.Tag) Is Collection Then
 
-                        If indicator.Tag.count = 3 Then
-                            previousText = indicator.Tag(2)
-                            defaultText = indicator.Tag(3)
+                        If indicator.Tag.count = 2 Then
+                            previousText = indicator.Tag(1)
+                            defaultText = indicator.Tag(2)
 
                         End If
 

@@ -67,7 +67,7 @@ Public Class SnippetEditorTests
         Dim saved = CodeSnippet.LoadFromXml(file, False)(0)
         Assert.Equal({"Greet someone", "me"}, {saved.Title, saved.Author})
         Assert.Equal("Write-Host ""Hello $param1$""", saved.CodeText)
-        Assert.Equal({"param1", "World"}, {saved.Declarations(0).ID, saved.Declarations(0).Default})
+        Assert.Equal({"param1", "World", "Who to greet"}, {saved.Declarations(0).ID, saved.Declarations(0).Default, saved.Declarations(0).ToolTip})
         Assert.Single(saved.Declarations)
 
         shown += Boxes(Sub() ed = fx.OpenEditor(Of EditorSnippets)(file))
