@@ -51,5 +51,14 @@ Friend Class ListViewScroll : Inherits ListView
 
     End Sub
 
+    ''' <summary>
+    ''' Mono's ListView selects its focused item on a Space key-down before KeyPress runs; the
+    ''' Space is left to the owner's KeyPress, which decides by the current selection.
+    ''' </summary>
+    Public Overrides Function PreProcessMessage(ByRef msg As System.Windows.Forms.Message) As Boolean
+        If msg.Msg = &H100 AndAlso CInt(msg.WParam) = Keys.Space Then Return False
+        Return MyBase.PreProcessMessage(msg)
+    End Function
+
 
 End Class

@@ -306,7 +306,7 @@ Namespace ActiproSoftware.SyntaxEditor
             TextRenderer.DrawText(e.Graphics, item.Text, e.Font, New Point(x, e.Bounds.Y + 2), fore)
         End Sub
 
-        ''' <summary>Selects the first item that starts with the text typed since the list opened.</summary>
+        ''' <summary>Selects the first item that starts with the text typed since the list opened; none when no item does.</summary>
         Friend Sub SelectMatch()
             If _list Is Nothing Then Return
             Dim typed As String = _editor.Document.GetSubstring(_start, Math.Max(0, _editor.Caret.Offset - _start))
@@ -319,6 +319,7 @@ Namespace ActiproSoftware.SyntaxEditor
                     Return
                 End If
             Next
+            _list.SelectedIndex = -1
         End Sub
 
         Friend Sub MoveSelection(ByVal delta As Integer)

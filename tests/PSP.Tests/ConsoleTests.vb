@@ -416,6 +416,22 @@ Public Class ConsoleTests
         Assert.Contains(vbCrLf & "chess vivid check" & vbCrLf, _app.TypeLineKeys("echo ""chess vivid check"""))
     End Sub
 
+    ' A Space in the completion list that "Get-" opens accepts only an entry the typed text still
+    ' selects: no entry starts with "Get-Date;", so the Space is typed and the line runs as typed.
+    <Fact>
+    Public Sub ASpaceInTheCompletionListAcceptsOnlyAnEntryTheTextSelects()
+        _app.Click(_app.App.ButtonItemShowConsole)
+        Dim row As Integer = _app.Ui(Function() _app.App.ct.CursorPosition.Y)
+        _app.FocusKeys(_app.App.ct.p1)
+        _app.TypeKeys("Get-")
+        WaitFor(Function() _app.Ui(Function() Application.OpenForms.OfType(Of contextmenuContainer).Any(Function(f) f.Visible)), 30)
+        _app.TypeKeys("Date; ")
+        _app.TypeLineKeys("'x'")
+        Dim rows As String() = _app.RowsAfter(row, "Get-Date; 'x'").Split({vbCrLf}, StringSplitOptions.None)
+        Assert.Contains(rows, Function(r) r.Contains(Date.Now.ToString("yyyy")))
+        Assert.Contains("x", rows)
+    End Sub
+
     ' Ctrl+V pastes what another program copied, also after the program itself put text on the
     ' clipboard (here the Screenshot button).
     <Fact>

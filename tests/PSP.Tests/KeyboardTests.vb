@@ -92,4 +92,15 @@ Public Class KeyboardTests
         Assert.Same(app.RibbonTabItemView, fx.Ui(Function() app.RibbonControlPSP.SelectedRibbonTabItem))
         fx.PressKeys("Escape")
     End Sub
+
+    ' A Space in the completion list that "$" opens accepts only an entry the typed text still
+    ' selects: no variable starts with "$profmark5", so the text stays as typed.
+    <Fact>
+    Public Sub ASpaceAcceptsNoCompletionTheTypedTextDoesNotSelect()
+        Dim ed = Open("space.ps1", "")
+        fx.TypeKeys("$")
+        Assert.True(WaitUntil(Function() fx.Ui(Function() ed.SyntaxEditorMain.IntelliPrompt.MemberList.Visible), 60))
+        fx.TypeKeys("profmark5 = 1")
+        Assert.Equal("$profmark5 = 1", fx.Ui(Function() ed.SyntaxEditorMain.Document.Text))
+    End Sub
 End Class
