@@ -1026,7 +1026,9 @@ Namespace ActiproSoftware.SyntaxEditor
                         End If
                     End If
                 Case Keys.Tab
-                    If ml.Visible Then
+                    If ctrl Then
+                        handled = False
+                    ElseIf ml.Visible Then
                         ml.Complete()
                     ElseIf _document.ReadOnly Then
                         handled = True
