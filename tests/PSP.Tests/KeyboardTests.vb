@@ -94,13 +94,18 @@ Public Class KeyboardTests
     End Sub
 
     ' A Space in the completion list that "$" opens accepts only an entry the typed text still
-    ' selects: no variable starts with "$profmark5", so the text stays as typed.
+    ' selects: no variable starts with "$profmark5", so the text stays as typed. (The list took the
+    ' engine for the editor: an Enter in the console hands it back.)
     <Fact>
     Public Sub ASpaceAcceptsNoCompletionTheTypedTextDoesNotSelect()
         Dim ed = Open("space.ps1", "")
-        fx.TypeKeys("$")
-        Assert.True(WaitUntil(Function() fx.Ui(Function() ed.SyntaxEditorMain.IntelliPrompt.MemberList.Visible), 60))
-        fx.TypeKeys("profmark5 = 1")
-        Assert.Equal("$profmark5 = 1", fx.Ui(Function() ed.SyntaxEditorMain.Document.Text))
+        Try
+            fx.TypeKeys("$")
+            Assert.True(WaitUntil(Function() fx.Ui(Function() ed.SyntaxEditorMain.IntelliPrompt.MemberList.Visible), 60))
+            fx.TypeKeys("profmark5 = 1")
+            Assert.Equal("$profmark5 = 1", fx.Ui(Function() ed.SyntaxEditorMain.Document.Text))
+        Finally
+            fx.TypeLineKeys("")
+        End Try
     End Sub
 End Class
