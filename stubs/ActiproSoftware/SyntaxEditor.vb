@@ -529,16 +529,28 @@ Namespace ActiproSoftware.SyntaxEditor
 
         Public ReadOnly Property CanPaste() As Boolean
             Get
-                Return Not _editor.Document.ReadOnly AndAlso Clipboard.ContainsText()
+                Return Not _editor.Document.ReadOnly AndAlso ClipboardText() IsNot Nothing
             End Get
         End Property
+
+        ''' <summary>
+        ''' The clipboard's text. Mono's Clipboard.GetDataObject asks the owner for every format it
+        ''' knows and deserializes what comes under a name the program once put serializable data
+        ''' under (any Clipboard.SetText); an owner that answers every name (xclip) makes it throw.
+        ''' So the text format alone is asked for, as the console's paste does.
+        ''' </summary>
+        Private Shared Function ClipboardText() As String
+            Dim xplat As Type = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI")
+            Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static
+            Dim clip As Object = xplat.GetMethod("ClipboardOpen", flags).Invoke(Nothing, {False})
+            Return TryCast(xplat.GetMethod("ClipboardRetrieve", flags).Invoke(Nothing, {clip, DataFormats.GetFormat(DataFormats.UnicodeText).Id, Nothing}), String)
+        End Function
 
         ''' <summary>Pastes the clipboard text; PasteDragDrop handlers may change or drop it.</summary>
         Public Sub PasteFromClipboard()
             If _editor.Document.ReadOnly Then Return
-            Dim data As IDataObject = Clipboard.GetDataObject()
-            Dim text As String = If(Clipboard.ContainsText(), Clipboard.GetText(), Nothing)
-            Dim e As New PasteDragDropEventArgs(data, text, Nothing, PasteDragDropSource.Paste)
+            Dim text As String = ClipboardText()
+            Dim e As New PasteDragDropEventArgs(New DataObject(DataFormats.UnicodeText, If(text, "")), text, Nothing, PasteDragDropSource.Paste)
             _editor.OnPasteDragDrop(e)
             If Not String.IsNullOrEmpty(e.Text) Then ReplaceSelectedText(DocumentModificationType.Paste, e.Text)
         End Sub

@@ -64,6 +64,23 @@ Public Class KeyboardTests
         Assert.True(WaitUntil(Function() File.ReadAllText(Path.Combine(dir, "typed.ps1")).Contains(typed)))
     End Sub
 
+    ' Ctrl+V pastes into the editor what another program copied, also after the program itself
+    ' put text on the clipboard (here Ctrl+C in the editor).
+    <Fact>
+    Public Sub CtrlVPastesTextCopiedElsewhere()
+        Dim ed = Open("pasted.ps1", "# ")
+        fx.PressKeys("ctrl+a")
+        fx.PressKeys("ctrl+c")
+        Using xclip = Process.Start(New ProcessStartInfo("xclip", "-selection clipboard") With {.UseShellExecute = False, .RedirectStandardInput = True})
+            xclip.StandardInput.Write("from outside")
+            xclip.StandardInput.Close()
+            xclip.WaitForExit()
+        End Using
+        fx.PressKeys("End")
+        fx.PressKeys("ctrl+v")
+        Assert.Equal("# from outside", fx.Ui(Function() ed.SyntaxEditorMain.Document.Text))
+    End Sub
+
     ' F9 toggles a breakpoint on the caret's line also while another ribbon tab than the editor's
     ' Execution tab is shown.
     <Fact>
