@@ -473,6 +473,10 @@ Partial Class PSPlusApp
                         code = code & Chr(13) & Chr(10)
                     End If
                     PlusHost1.ReleaseHost()
+                    ' A console hidden behind an editor can't take the focus: the console tab comes
+                    ' to the front, so what the user types next (an answer to Read-Host) goes to
+                    ' the console and not to the library, whose Enter would run the entry again.
+                    If Not ct.p1.Visible Then BarMainApp.SelectedDockContainerItem = DockContainerItemConsole
                     ct.p1.Focus()
                     ct.SendEsc()
                     If type = TreeEntry.EntryType.EmbeddedScript Or _

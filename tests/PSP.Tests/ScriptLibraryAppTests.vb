@@ -71,6 +71,37 @@ Public Class ScriptLibraryAppTests
         Assert.Contains("qc42", _app.ConsoleText)
     End Sub
 
+    ' Job: run a library script that asks (Read-Host) from the pane's Execute button while an
+    ' editor is in front: the name the user then types is the script's answer.
+    <Fact>
+    Public Sub ExecuteOverAnEditorTakesTheTypedAnswer()
+        Dim script As String = Path.Combine(folder, "ask.ps1")
+        File.WriteAllText(script, "$n = Read-Host ""Your name""; ""Hello, $n!""")
+        Dim setfile As String = Path.Combine(folder, "Ask.xml")
+        File.WriteAllText(setfile, "<?xml version=""1.0"" encoding=""utf-8""?><TreeView Name=""Ask""><Script Name=""Ask""><Content><![CDATA[" & script & "]]></Content></Script></TreeView>")
+        Dim tvs = _app.Ui(Function()
+                              _app.App.QuickClickLibrary.LoadNewPane(setfile, "Ask", "Ask")
+                              Return _app.App.QuickClickLibrary.NavSelectedPanel()
+                          End Function)
+        Dim front As String = Path.Combine(folder, "front.ps1")
+        File.WriteAllText(front, "")
+        Dim ed = _app.OpenEditor(Of PSP.PSEditorControl)(front)
+        Dim restore = _app.ShowToolWindow(_app.App.QuickClickLibrary)
+        Try
+            _app.FocusKeys(tvs.TreeView1)
+            _app.Ui(Sub() tvs.TreeView1.SelectedNode = tvs.TreeView1.Nodes(0))
+            _app.Click(tvs.ToolStripButtonLocal)
+            WaitFor(Function() _app.ConsoleText.Contains("Your name:"))
+            _app.TypeKeys("Ann")
+            _app.PressKeys("Return")
+            WaitFor(Function() _app.ConsoleText.Contains("Hello, "))
+            Assert.Contains("Hello, Ann!", _app.ConsoleText)
+        Finally
+            restore()
+            _app.CloseEditor(ed)
+        End Try
+    End Sub
+
     ' Job: run a library entry with Enter after hovering over it: its tooltip shows without taking
     ' the keyboard, and Enter runs the entry in the console.
     <Fact>
