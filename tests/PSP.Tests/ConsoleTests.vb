@@ -36,6 +36,9 @@ Public Class ConsoleTests
             Dim output As String = _app.TypeLine("Get-Dat" & vbTab)
             Assert.Contains("> Get-Date" & vbCrLf, _app.ConsoleText)
             Assert.Contains(Date.Now.ToString("yyyy"), output)
+            ' Invoke-Command (the engine's remoting stands in front of the cmdlet) completes by its name.
+            Assert.Contains("invoked", _app.TypeLine("Invoke-Com" & vbTab & " { 'inv' + 'oked' }"))
+            Assert.Contains("> Invoke-Command { ", _app.ConsoleText)
         Finally
             applyMode(2)
         End Try

@@ -89,10 +89,14 @@ Namespace PspPwshBridge
             ' for those pwsh has as modules (as Windows PowerShell lists Microsoft.PowerShell.Core
             ' only); none is registered.
             iss.Commands.Add(New SessionStateFunctionEntry("Get-PSSnapin", "param([Parameter(Position = 0)][string[]]$Name = '*', [switch]$Registered) if (-not $Registered) { Get-Command -CommandType Cmdlet -ListImported | ForEach-Object PSSnapIn | Sort-Object Name -Unique | Where-Object { $n = $_.Name; -not (Get-Module -ListAvailable $n) -and ($Name | Where-Object { $n -like $_ }) } }"))
-            Remoting.AddFunctions(iss)
+            Dim remotingFunctions As String = Remoting.FunctionsScript(iss)
             _rs = RunspaceFactory.CreateRunspace(host, iss)
             _rs.ThreadOptions = PSThreadOptions.UseCurrentThread
             _rs.Open()
+            Using ps As PowerShell = PowerShell.Create()
+                ps.Runspace = _rs
+                ps.AddScript(remotingFunctions).Invoke()
+            End Using
             Runspace.DefaultRunspace = _rs
             AddHandler _rs.Debugger.DebuggerStop, AddressOf OnDebuggerStop
             AddHandler _rs.Debugger.BreakpointUpdated, AddressOf OnBreakpointUpdated

@@ -39,16 +39,22 @@ Namespace PspPwshBridge
         Private Sub New()
         End Sub
 
-        ''' <summary>Adds the functions that stand in front of the cmdlets, with the cmdlets' parameters.</summary>
-        Friend Shared Sub AddFunctions(ByVal iss As InitialSessionState)
+        ''' <summary>
+        ''' A script that makes the functions that stand in front of the cmdlets, with the cmdlets'
+        ''' parameters, in a module of the cmdlets' own name that is not imported: completion then
+        ''' offers them by their plain names, and the module-qualified names still find the cmdlets.
+        ''' </summary>
+        Friend Shared Function FunctionsScript(ByVal iss As InitialSessionState) As String
+            Dim script As String = "$null = New-Module -Name Microsoft.PowerShell.Core -ScriptBlock {" & vbLf
             For Each name As String In Commands
                 Dim md As New CommandMetadata(iss.Commands(name).OfType(Of SessionStateCmdletEntry)().First().ImplementingType)
-                iss.Commands.Add(New SessionStateFunctionEntry(name, ProxyCommand.GetCmdletBindingAttribute(md) & vbLf & "param(" & ProxyCommand.GetParamBlock(md) & ")" & vbLf &
+                script &= "function " & name & " {" & vbLf & ProxyCommand.GetCmdletBindingAttribute(md) & vbLf & "param(" & ProxyCommand.GetParamBlock(md) & ")" & vbLf &
                     "begin { try { $remoting = [PspPwshBridge.Remoting]::Begin($PSCmdlet, $PSBoundParameters) } catch { $PSCmdlet.ThrowTerminatingError($_) } }" & vbLf &
                     "process { $remoting.Process($_) }" & vbLf & "end { $remoting.End() }" & vbLf & "clean { if ($remoting) { $remoting.Clean() } }" & vbLf &
-                    "<#" & vbLf & ".ForwardHelpTargetName Microsoft.PowerShell.Core\" & name & vbLf & ".ForwardHelpCategory Cmdlet" & vbLf & "#>"))
+                    "<#" & vbLf & ".ForwardHelpTargetName Microsoft.PowerShell.Core\" & name & vbLf & ".ForwardHelpCategory Cmdlet" & vbLf & "#>" & vbLf & "}" & vbLf
             Next
-        End Sub
+            Return script & "}"
+        End Function
 
         ''' <summary>
         ''' Begins the command: computer names become sessions (or connection errors), and the cmdlet
