@@ -882,13 +882,13 @@ Namespace DevComponents.DotNetBar
 
         Public Sub New()
             AddHandler _box.TextBox.TextChanged, Sub(s, e)
-                                             If _updating Then Return
-                                             _updating = True
-                                             MyBase.Text = _box.Text
-                                             _updating = False
-                                             RaiseEvent InputTextChanged(Me)
-                                             RaiseEvent TextChanged(Me, EventArgs.Empty)
-                                         End Sub
+                                                     If _updating Then Return
+                                                     _updating = True
+                                                     MyBase.Text = _box.Text
+                                                     _updating = False
+                                                     RaiseEvent InputTextChanged(Me)
+                                                     RaiseEvent TextChanged(Me, EventArgs.Empty)
+                                                 End Sub
             AddHandler _box.KeyDown, Sub(s, e) RaiseEvent KeyDown(Me, e)
             AddHandler _box.KeyPress, Sub(s, e) RaiseEvent KeyPress(Me, e)
             AddHandler _box.TextBox.Click, Sub(s, e) RaiseClick()
