@@ -6,8 +6,6 @@
 '   fixture.PressKeys("ctrl+s")     presses a combination: modifiers down, the key, modifiers up
 '   fixture.TypeLineKeys("1+1")     focuses the console, types the line and Enter, waits for the
 '                                   next prompt and returns all the console shows
-'   fixture.ClickOn(control, area)  clicks the left mouse button with the pointer on the middle of
-'                                   the area (client coordinates of the control)
 ' They return once the window has handled the keys.
 Imports System.Diagnostics
 Imports System.Linq
@@ -49,11 +47,6 @@ Partial Public Class AppFixture
         WaitFor(Function() _prompts > n, "the prompt after " & line, 60)
         Return ConsoleText
     End Function
-
-    Public Sub ClickOn(ByVal target As Control, ByVal area As Drawing.Rectangle)
-        Dim pt = Ui(Function() target.PointToScreen(New Drawing.Point(area.Left + area.Width \ 2, area.Top + area.Height \ 2)))
-        Xdotool("mousemove", "--sync", pt.X.ToString(), pt.Y.ToString(), "click", "1")
-    End Sub
 
     ''' <summary>
     ''' Runs xdotool with the arguments after giving the main window the X input focus, with the

@@ -142,9 +142,9 @@ Public Class PSEditorRunTests
         Dim run = CType(AppFixture.Tool(ed.ButtonItemRun), ToolStripDropDownItem)
         Dim c = Count(fx.ConsoleText, "run-face")
         ' The face is the button's left part, the arrow its right edge.
-        fx.ClickOn(run.Owner, fx.Ui(Function() New Drawing.Rectangle(run.Bounds.X, run.Bounds.Y, run.Bounds.Width \ 2, run.Bounds.Height)))
+        fx.ClickPointer(run.Owner, fx.Ui(Function() New Drawing.Rectangle(run.Bounds.X, run.Bounds.Y, run.Bounds.Width \ 2, run.Bounds.Height)))
         Assert.True(WaitUntil(Function() Count(fx.ConsoleText, "run-face") > c AndAlso Ready(ed)))
-        fx.ClickOn(run.Owner, fx.Ui(Function() New Drawing.Rectangle(run.Bounds.Right - 6, run.Bounds.Y, 4, run.Bounds.Height)))
+        fx.ClickPointer(run.Owner, fx.Ui(Function() New Drawing.Rectangle(run.Bounds.Right - 6, run.Bounds.Y, 4, run.Bounds.Height)))
         Assert.True(fx.Ui(Function() run.DropDown.Visible AndAlso run.DropDownItems.Count = 2))
         fx.Ui(Sub() run.HideDropDown())
     End Sub
