@@ -43,14 +43,14 @@ Public Class PSEditorExitTests
 End Class
 
 ''' <summary>
-''' A fact that runs only in the program PSEditorExitTests starts for it; in the shared run it is
+''' A fact that runs only in the program PSEditorExitTests (or SQLExplorerRestartTests) starts for it; in the shared run it is
 ''' skipped, as it ends the program.
 ''' </summary>
 Public Class ExitScenarioFactAttribute
     Inherits FactAttribute
 
     Public Sub New()
-        If Environment.GetEnvironmentVariable("PSP_EXIT_SCENARIO") Is Nothing Then Skip = "runs in a program of its own, started by PSEditorExitTests"
+        If Environment.GetEnvironmentVariable("PSP_EXIT_SCENARIO") Is Nothing Then Skip = "runs in a program of its own, started by PSEditorExitTests or SQLExplorerRestartTests"
     End Sub
 End Class
 
