@@ -75,6 +75,9 @@ Namespace PspPwshBridge
                 End If
                 _inbox.Add(m)
             Loop
+            ' The program has ended or closed this runspace: pwsh ends here. On its own way out it
+            ' would close the runspace and wait for a pipeline that may never end.
+            Environment.Exit(0)
         End Sub
 
         Private Shared Sub Execute(ByVal hello As XElement)
@@ -153,17 +156,23 @@ Namespace PspPwshBridge
             End If
             input.Complete()
             Dim output As New PSDataCollection(Of PSObject)()
-            AddHandler output.DataAdded, Sub(sender, e)
-                                              Dim item As PSObject = output(e.Index)
-                                              Dim msg As XElement = Wire.Msg("out", id)
-                                              msg.Add(ToNode(item, 1, 0))
-                                              Send(msg)
-                                          End Sub
-            AddHandler ps.Streams.Error.DataAdded, Sub(sender, e)
-                                                       Dim msg As XElement = Wire.Msg("err", id)
-                                                       msg.Add(ToNode(ps.Streams.Error(e.Index), 2, 0))
-                                                       Send(msg)
-                                                   End Sub
+            ' An object written by another thread of this runspace (a provider's worker, while the
+            ' pipeline waits for it) is sent once the pipeline has returned: its script properties
+            ' would run on the pipeline's thread, and the worker would wait for it for ever.
+            Dim pipelineThread As Thread = If(m.Attribute("rs") Is Nothing, Thread.CurrentThread, Nothing)
+            Dim later As New ConcurrentQueue(Of Action)()
+            Dim sendItem As Action(Of String, Object, Integer) = Nothing
+            sendItem = Sub(kind, item, depth)
+                           If pipelineThread IsNot Nothing AndAlso Thread.CurrentThread IsNot pipelineThread Then
+                               later.Enqueue(Sub() sendItem(kind, item, depth))
+                               Return
+                           End If
+                           Dim msg As XElement = Wire.Msg(kind, id)
+                           msg.Add(ToNode(item, depth, 0))
+                           Send(msg)
+                       End Sub
+            AddHandler output.DataAdded, Sub(sender, e) sendItem("out", output(e.Index), 1)
+            AddHandler ps.Streams.Error.DataAdded, Sub(sender, e) sendItem("err", ps.Streams.Error(e.Index), 2)
             Dim done As XElement = Wire.Msg("done", id)
             SyncLock _current
                 _current.Push(id)
@@ -186,6 +195,9 @@ Namespace PspPwshBridge
                 ps.Dispose()
                 If Not nested Then Remoting.CloseLeft()
             End Try
+            For Each deferred As Action In later
+                deferred()
+            Next
             Send(done)
         End Sub
 
