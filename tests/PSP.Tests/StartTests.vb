@@ -102,7 +102,9 @@ End Class
 
 ' The command line: -noprofile skips the profiles, -command runs its script in the console at the
 ' start, and -editor opens its file once the start is done. The program runs in a process of its
-' own, with a home and temp folder of its own.
+' own, with a home and temp folder of its own. Its script leaves a pipeline of a runspace of its
+' own in a call that can't be stopped: the pwsh processes of the program's runspaces still end
+' when the program is killed.
 Public Class CommandLineTests
 
     <Fact>
@@ -113,11 +115,13 @@ Public Class CommandLineTests
         Directory.CreateDirectory(Path.Combine(home, "tmp"))
         File.WriteAllText(profile, "$profileRan = $true")
         Dim script As String = Path.Combine(home, "start.ps1"), answer As String = Path.Combine(home, "answer.txt"), edited As String = Path.Combine(home, "edit.ps1")
-        File.WriteAllText(script, "'profile ' + [bool]$profileRan | Set-Content '" & answer & "'")
+        File.WriteAllText(script, "$rs = [runspacefactory]::CreateRunspace(); $rs.Open(); $ps = [powershell]::Create(); $ps.Runspace = $rs; $null = $ps.AddScript('[Threading.Thread]::Sleep(-1)').BeginInvoke()" & vbLf &
+                                  "'profile ' + [bool]$profileRan | Set-Content '" & answer & "'")
         File.WriteAllText(edited, "'edited'")
         Dim recents As String = Path.Combine(home, ".local", "share", "PowerShellPlus", "Settings", "recents.xml")
         Dim psi = AppFixture.MonoInHome(String.Format("PSP.exe -noprofile -command ""{0}"" -editor ""{1}""", script, edited), home)
         psi.EnvironmentVariables("TMPDIR") = Path.Combine(home, "tmp")
+        Dim pwsh As String() = Nothing
         Using p As Diagnostics.Process = Diagnostics.Process.Start(psi)
             p.BeginOutputReadLine()
             p.BeginErrorReadLine()
@@ -127,10 +131,13 @@ Public Class CommandLineTests
                 ' The file opens (and is listed as recent) after the completion cache is built.
                 Assert.True(AppFixture.Within(300, Function() File.Exists(recents) AndAlso File.ReadAllText(recents).Contains(edited)))
             Finally
+                pwsh = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("pgrep", "-P " & p.Id & " pwsh") With {.UseShellExecute = False, .RedirectStandardOutput = True}).StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
                 p.Kill()
                 p.WaitForExit()
             End Try
         End Using
+        Assert.NotEmpty(pwsh)
+        Assert.True(AppFixture.Within(30, Function() pwsh.All(Function(id) Not Directory.Exists("/proc/" & id))))
         Directory.Delete(home, True)
     End Sub
 End Class
