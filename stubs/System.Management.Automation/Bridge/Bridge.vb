@@ -158,7 +158,8 @@ Namespace PspPwshBridge
             Dim output As New PSDataCollection(Of PSObject)()
             ' An object written by another thread of this runspace (a provider's worker, while the
             ' pipeline waits for it) is sent once the pipeline has returned: its script properties
-            ' would run on the pipeline's thread, and the worker would wait for it for ever.
+            ' would run on the pipeline's thread, and the worker would wait for it for ever. (A remote
+            ' session's pipeline writes from threads of its own: its objects go as they come.)
             Dim pipelineThread As Thread = If(m.Attribute("rs") Is Nothing, Thread.CurrentThread, Nothing)
             Dim later As New ConcurrentQueue(Of Action)()
             Dim sendItem As Action(Of String, Object, Integer) = Nothing
