@@ -296,7 +296,7 @@ Public Class SQLExplorerTests
             Dim tables As Node = Child(a, "Tables")
             If _app.Ui(Function() tables.Nodes.Count) = 0 Then Expand(tables)
             Dim table As Node = Child(tables, "public." & _db.Table)
-            Dim docs As Integer = _app.Ui(Function() _app.App.BarMainApp.Items.Count)
+            Dim docs = _app.Ui(Function() _app.App.BarMainApp.Items.OfType(Of DevComponents.DotNetBar.DockContainerItem).ToList())
             Dim seen = _app.Ui(Function()
                                    Pane.AddTaskFileAPI(taskName, CType(table.Tag, SQLServerNodeProperties).Key, script, "[Name],[RowCount]")
                                    table.Checked = True
@@ -314,9 +314,10 @@ Public Class SQLExplorerTests
             Assert.Contains("TASK:" & _db.Table & " has 3 rows", log)
             _app.Ui(Sub()
                         table.Checked = False
-                        While _app.App.BarMainApp.Items.Count > docs
-                            _app.App.BarMainApp.CloseDockTab(_app.App.BarMainApp.SelectedDockContainerItem)
-                        End While
+                        ' The task's log opened in an editor; the console, running the task, is in front.
+                        For Each d In _app.App.BarMainApp.Items.OfType(Of DevComponents.DotNetBar.DockContainerItem).Except(docs).ToList()
+                            _app.App.BarMainApp.CloseDockTab(d)
+                        Next
                     End Sub)
         Finally
             restore()
