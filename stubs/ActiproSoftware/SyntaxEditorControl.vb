@@ -1111,7 +1111,8 @@ Namespace ActiproSoftware.SyntaxEditor
             If _document.ReadOnly Then Return
             Dim ml As IntelliPromptMemberList = _intelliPrompt.MemberList
             If ml.Visible AndAlso Not ml.IsAllowed(c) Then
-                If c = "("c OrElse c = "."c OrElse c = " "c OrElse c = ";"c Then
+                ' A Space is typed: the partly typed word it ends ($v = 1) is the user's, not the entry it matches.
+                If c = "("c OrElse c = "."c OrElse c = ";"c Then
                     ml.Complete()
                 Else
                     ml.Abort()

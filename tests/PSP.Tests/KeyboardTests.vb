@@ -110,17 +110,16 @@ Public Class KeyboardTests
         fx.PressKeys("Escape")
     End Sub
 
-    ' A Space in the completion list that "$" opens accepts only an entry the typed text still
-    ' selects: no variable starts with "$profmark5", so the text stays as typed. (The list took the
-    ' engine for the editor: an Enter in the console hands it back.)
+    ' A Space in the completion list that "$" opens is typed: "$v" stays, though entries start
+    ' with it. (The list took the engine for the editor: an Enter in the console hands it back.)
     <Fact>
-    Public Sub ASpaceAcceptsNoCompletionTheTypedTextDoesNotSelect()
+    Public Sub ASpaceInTheEditorsCompletionListIsTyped()
         Dim ed = Open("space.ps1", "")
         Try
             fx.TypeKeys("$")
             Assert.True(WaitUntil(Function() fx.Ui(Function() ed.SyntaxEditorMain.IntelliPrompt.MemberList.Visible), 60))
-            fx.TypeKeys("profmark5 = 1")
-            Assert.Equal("$profmark5 = 1", fx.Ui(Function() ed.SyntaxEditorMain.Document.Text))
+            fx.TypeKeys("v = 1")
+            Assert.Equal("$v = 1", fx.Ui(Function() ed.SyntaxEditorMain.Document.Text))
         Finally
             fx.TypeLineKeys("")
         End Try
