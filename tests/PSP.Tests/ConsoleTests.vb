@@ -258,8 +258,7 @@ Public Class ConsoleTests
     ' A Shift+double-click on the variable selected in the Variables window puts $name at the prompt.
     <Fact>
     Public Sub ShiftDoubleClickOnAVariablePutsItAtThePrompt()
-        Dim shown As Boolean = _app.App.ButtonItemVariablesView.Checked
-        If Not shown Then _app.Click(_app.App.ButtonItemVariablesView)
+        Dim restore = _app.ShowToolWindow(_app.App.UserControlVar)
         Try
             _app.TypeLine("$alpha = 1")
             _app.Ui(Sub() _app.App.UserControlVar.inpRegEx.Text = "^alpha$")
@@ -271,7 +270,7 @@ Public Class ConsoleTests
             _app.FocusKeys(_app.App.ct.p1)
             _app.PressKeys("Escape")
             _app.Ui(Sub() _app.App.UserControlVar.inpRegEx.Text = "")
-            If Not shown Then _app.Click(_app.App.ButtonItemVariablesView)
+            restore()
         End Try
     End Sub
 
