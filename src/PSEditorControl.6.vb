@@ -188,7 +188,7 @@ Partial Class PSEditorControl
     Private Sub _host_onExecutionStart() Handles _parent.onExecutionStart
         ' Skipped while _isExecuting is set; the button update is marshalled to the UI thread.
         If _isExecuting = False Then
-            Me.Invoke(New _ButtonState_Step(AddressOf PRV_ButtonState_Step))
+            Me.Invoke(New _ButtonState_StepNoDebug(AddressOf PRV_ButtonState_StepNoDebug))
         End If
     End Sub
 

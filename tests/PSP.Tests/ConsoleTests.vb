@@ -99,6 +99,18 @@ Public Class ConsoleTests
         Assert.DoesNotContain("not stopped", _app.ConsoleText)
     End Sub
 
+    ' An open PowerShell editor takes a console line as a run without the debugger: Stop still ends it.
+    <Fact>
+    Public Sub StopEndsTheRunningCommandWithAScriptOpen()
+        Dim file As String = Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString & ".ps1")
+        _app.OpenScript(file, "'open'")
+        Try
+            StopEndsTheRunningCommand()
+        Finally
+            _app.CloseScripts(file)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ClearScreenThenRestoreTheSavedBuffer()
         _app.TypeLine("'kept' + 'text'")
