@@ -202,29 +202,31 @@ Partial Public Class UserControlSQLExplorer
                 cti.Log = CType(dgr.Tag, SQLTaskItem).Log
 
                 Dim isbind As Boolean = False
-                If cti.Confirm.ToLower <> "false" Then
-                    If hasbindparam(cti.Parameter.Trim) Then
-                        Dim fce As New _
-                            FormConfirmExecution
-                        fce.TaskMessage = "Are you sure you want to execute this task on the selected objects in the list?<br/><br/>Disable this message by unchecking 'Confirm before executing' in this task's configuration."
-                        fce.ListBoxObject.Items.Clear()
-                        _CheckedNodes.Clear()
-                        getcheckedNodes(AdvTreeObject.Nodes)
-                        For Each an1 As Node In _CheckedNodes
-                            If TypeOf (an1.Tag) Is SQLServerNodeProperties Then
-                                Dim s As SQLServerNodeProperties
-                                s = CType(an1.Tag, SQLServerNodeProperties)
-                                If s.Key = cti.FolderGUID Then
-                                    If Not s._object Is Nothing Then
-                                        If s._objecttype <> "System.String" Then
-                                            fce.ListBoxObject.Items.Add(an1.FullPath)
-                                            cnt = cnt + 1
-                                            isbind = True
-                                        End If
+                Dim fce As New _
+                    FormConfirmExecution
+                fce.ListBoxObject.Items.Clear()
+                If hasbindparam(cti.Parameter.Trim) Then
+                    _CheckedNodes.Clear()
+                    getcheckedNodes(AdvTreeObject.Nodes)
+                    For Each an1 As Node In _CheckedNodes
+                        If TypeOf (an1.Tag) Is SQLServerNodeProperties Then
+                            Dim s As SQLServerNodeProperties
+                            s = CType(an1.Tag, SQLServerNodeProperties)
+                            If s.Key = cti.FolderGUID Then
+                                If Not s._object Is Nothing Then
+                                    If s._objecttype <> "System.String" Then
+                                        fce.ListBoxObject.Items.Add(an1.FullPath)
+                                        cnt = cnt + 1
+                                        isbind = True
                                     End If
                                 End If
                             End If
-                        Next
+                        End If
+                    Next
+                End If
+                If cti.Confirm.ToLower <> "false" Then
+                    If hasbindparam(cti.Parameter.Trim) Then
+                        fce.TaskMessage = "Are you sure you want to execute this task on the selected objects in the list?<br/><br/>Disable this message by unchecking 'Confirm before executing' in this task's configuration."
                         If fce.ShowDialog() = DialogResult.No Then
                             ButtonItemStopBatchRun.Enabled = False
                             AdvTreeObject.Enabled = True

@@ -1,8 +1,9 @@
 Imports DevComponents.AdvTree
 
 ''' <summary>
-''' What the SQL Explorer tests browse: two databases and a table of three rows, made through this
-''' machine's PostgreSQL server (psql, as this machine's user) and dropped at the end.
+''' What the SQL Explorer tests browse: two databases, each with a table of the same name (three
+''' rows in the first, two in the second), made through this machine's PostgreSQL server (psql, as
+''' this machine's user) and dropped at the end.
 ''' </summary>
 Public Class SqlServerData
     Implements IDisposable
@@ -18,6 +19,7 @@ Public Class SqlServerData
             Psql("postgres", "CREATE DATABASE " & d)
         Next
         Psql(Databases(0), "CREATE TABLE " & Table & " (id int); INSERT INTO " & Table & " VALUES (1), (2), (3)")
+        Psql(Databases(1), "CREATE TABLE " & Table & " (id int); INSERT INTO " & Table & " VALUES (1), (2)")
     End Sub
 
     Friend Shared Function Psql(database As String, sql As String) As String
@@ -315,6 +317,66 @@ Public Class SQLExplorerTests
             _app.Ui(Sub()
                         table.Checked = False
                         ' The task's log opened in an editor; the console, running the task, is in front.
+                        For Each d In _app.App.BarMainApp.Items.OfType(Of DevComponents.DotNetBar.DockContainerItem).Except(docs).ToList()
+                            _app.App.BarMainApp.CloseDockTab(d)
+                        Next
+                    End Sub)
+        Finally
+            restore()
+        End Try
+    End Sub
+
+    ' Job: run SQL Explorer tasks without confirmation. With "Confirm before executing" unticked
+    ' in the task's Properties, the task runs, with no dialog, on each checked table, and its log
+    ' holds the output of both runs.
+    <Fact>
+    Public Sub TaskWithoutConfirmationRunsOnEachCheckedTable()
+        Dim restore = ShowPane()
+        Dim script As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".ps1")
+        File.WriteAllText(script, "param([string]$Name, [long]$RowCount) ""TASK:$Name has $RowCount rows""")
+        Dim taskName As String = "NoAsk" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Try
+            Dim n As Node = ConnectedMachineServer()
+            If _app.Ui(Function() n.Nodes.Count) = 0 Then Expand(n)
+            Dim databases As Node = Child(n, "Databases")
+            If _app.Ui(Function() databases.Nodes.Count) = 0 Then Expand(databases)
+            Dim tables As Node() = _db.Databases.Select(Function(d)
+                                                            Dim a As Node = Child(databases, d)
+                                                            If _app.Ui(Function() a.Nodes.Count) = 0 Then Expand(a)
+                                                            Dim t As Node = Child(a, "Tables")
+                                                            If _app.Ui(Function() t.Nodes.Count) = 0 Then Expand(t)
+                                                            Return Child(t, "public." & _db.Table)
+                                                        End Function).ToArray()
+            Dim docs = _app.Ui(Function() _app.App.BarMainApp.Items.OfType(Of DevComponents.DotNetBar.DockContainerItem).ToList())
+            ' The task's row is pressed with the right button, and the item taken from its menu.
+            Dim onRow = Function(item As ToolStripMenuItem, answer As Action(Of Form))
+                            Return _app.Ui(Function()
+                                               Dim row As Integer = Pane.DataGridViewXTask.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = taskName).Index
+                                               Dim b As Drawing.Rectangle = Pane.DataGridViewXTask.GetRowDisplayRectangle(row, True)
+                                               GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Pane.DataGridViewXTask, {New MouseEventArgs(MouseButtons.Right, 1, b.Left + 40, b.Top + b.Height \ 2, 0)})
+                                               Return RemoteTests.Answer(Sub() item.PerformClick(), answer)
+                                           End Function)
+                        End Function
+            _app.Ui(Sub()
+                        Pane.AddTaskFileAPI(taskName, CType(tables(0).Tag, SQLServerNodeProperties).Key, script, "[Name],[RowCount]")
+                        For Each t In tables
+                            t.Checked = True
+                        Next
+                        Pane.AdvTreeObject.SelectedNode = tables(0)
+                    End Sub)
+            onRow(Pane.PropertyToolStripMenuItem, Sub(f)
+                                                      CType(f, FormNewSQLTask).CheckBoxConfirm.Checked = False
+                                                      CType(f, FormNewSQLTask).ButtonOK.PerformClick()
+                                                  End Sub)
+            Assert.Empty(onRow(Pane.ExecuteToolStripMenuItem, Sub(f) f.Close()))
+            Dim logs As String = cGetFolder.GetAppFolder(PermissionCheck.PermissionChecker.FolderType.SystemExplorerLog)
+            Dim log As String = File.ReadAllText(Directory.GetFiles(logs, taskName & "_*.log").Single())
+            Assert.Contains("TASK:" & _db.Table & " has 3 rows", log)
+            Assert.Contains("TASK:" & _db.Table & " has 2 rows", log)
+            _app.Ui(Sub()
+                        For Each t In tables
+                            t.Checked = False
+                        Next
                         For Each d In _app.App.BarMainApp.Items.OfType(Of DevComponents.DotNetBar.DockContainerItem).Except(docs).ToList()
                             _app.App.BarMainApp.CloseDockTab(d)
                         Next
