@@ -165,7 +165,6 @@ Partial Class FormNewSQLTask
         Me.ButtonOK.AccessibleRole = System.Windows.Forms.AccessibleRole.PushButton
         Me.ButtonOK.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.ButtonOK.ColorTable = CType(3, DevComponents.DotNetBar.eButtonColor)
-        Me.ButtonOK.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.ButtonOK.Location = New System.Drawing.Point(269, 28)
         Me.ButtonOK.Name = "ButtonOK"
         Me.ButtonOK.Size = New System.Drawing.Size(75, 23)

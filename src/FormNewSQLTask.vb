@@ -207,9 +207,10 @@ Public Class FormNewSQLTask
     Private Sub ButtonOk_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonOK.Click
         If Me.TextBoxTaskname.Text.Trim = "" Then
             DevComponents.DotNetBar.MessageBoxEx.Show("Name field can't be blank.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            ' ButtonOK has DialogResult OK. Resetting it to None keeps the dialog open while the
-            ' name is blank.
+            ' The result stays None, which keeps the dialog open while the name is blank.
             Me.DialogResult = System.Windows.Forms.DialogResult.None
+        Else
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
         End If
     End Sub
 

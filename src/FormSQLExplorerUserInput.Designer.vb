@@ -111,7 +111,6 @@ Partial Class FormSQLExplorerUserInput
         '
         Me.ButtonOK.AccessibleRole = System.Windows.Forms.AccessibleRole.PushButton
         Me.ButtonOK.ColorTable = DevComponents.DotNetBar.eButtonColor.OrangeWithBackground
-        Me.ButtonOK.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.ButtonOK.Location = New System.Drawing.Point(251, 8)
         Me.ButtonOK.Name = "ButtonOK"
         Me.ButtonOK.Size = New System.Drawing.Size(75, 23)

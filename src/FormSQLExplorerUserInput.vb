@@ -72,13 +72,14 @@ Public Class FormSQLExplorerUserInput
                 ' such row ends the check.
                 If r.Cells(2).Value.ToString.Trim = "" And r.Cells(3).Value.ToString.Trim = "" Then
                     MessageBoxEx.Show("Parameter without a default value can't be blank.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    ' ButtonOK has DialogResult OK, so setting None here keeps the dialog open for
-                    ' the user to correct the row.
+                    ' The result stays None, so the dialog stays open for the user to correct the
+                    ' row.
                     Me.DialogResult = Windows.Forms.DialogResult.None
-                    Exit For
+                    Exit Sub
                 End If
             Catch ex As Exception
             End Try
         Next
+        Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 End Class

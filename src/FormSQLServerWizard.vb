@@ -168,8 +168,8 @@ Public Class FormSQLServerWizard
     Private Sub ButtonOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOK.Click
         If Me.TextBoxServer.Text.Trim = "" Then
             DevComponents.DotNetBar.MessageBoxEx.Show("Server field can not be blank", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            ' ButtonOK closes the form with OK, so resetting DialogResult to None here keeps the
-            ' dialog open. Both checks always run, so two messages can appear.
+            ' The result stays None so the dialog stays open. Both checks always run, so two
+            ' messages can appear; the form closes with OK only when both pass.
             Me.DialogResult = Windows.Forms.DialogResult.None
         End If
         ' The used names must be wrapped in "|" separators, such as "|HOST-SQLEXPRESS-sa|", so
@@ -177,6 +177,8 @@ Public Class FormSQLServerWizard
         If _avt.Contains("|" & Me.TextBoxServerName.Text & "|") Then
             DevComponents.DotNetBar.MessageBoxEx.Show("PSDrive is already used", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.DialogResult = Windows.Forms.DialogResult.None
+        ElseIf Me.TextBoxServer.Text.Trim <> "" Then
+            Me.DialogResult = Windows.Forms.DialogResult.OK
         End If
     End Sub
 

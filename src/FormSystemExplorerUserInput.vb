@@ -92,16 +92,16 @@ Public Class FormSystemExplorerUserInput
                 Dim dgvrow As Windows.Forms.DataGridViewRow = DataGridViewXParameter.Rows(row)
                 If dgvrow.Cells(2).Value.ToString.Trim = "" And dgvrow.Cells(3).Value.ToString.Trim = "" Then
                     MessageBoxEx.Show("Parameter without a default value can't be blank.", "Error", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Error)
-                    ' ButtonOK's DialogResult is OK, so the form would close after this handler
-                    ' runs. Resetting it to None keeps the dialog open so the user can fill in the
-                    ' value.
+                    ' The result stays None, which keeps the dialog open so the user can fill in
+                    ' the value.
                     DialogResult = System.Windows.Forms.DialogResult.None
                     ' Stop at the first blank row so only one message box is shown.
-                    Exit For
+                    Exit Sub
                 End If
             Catch ex As Exception
             Finally
             End Try
         Next
+        DialogResult = System.Windows.Forms.DialogResult.OK
     End Sub
 End Class

@@ -177,7 +177,6 @@ Partial Class dlgBreakpoint
         Me.OK_Button.AccessibleRole = System.Windows.Forms.AccessibleRole.PushButton
         Me.OK_Button.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.OK_Button.ColorTable = CType(3, DevComponents.DotNetBar.eButtonColor)
-        Me.OK_Button.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.OK_Button.Location = New System.Drawing.Point(461, 5)
         Me.OK_Button.Name = "OK_Button"
         Me.OK_Button.Size = New System.Drawing.Size(75, 23)

@@ -35,8 +35,7 @@ Public Class dlgBreakpoint
     Private Sub DisplayValidationMessage(ByVal msg As String)
         DevComponents.DotNetBar.MessageBoxEx.Show _
          (msg, "Breakpoint Invalid", MessageBoxButtons.OK, MessageBoxIcon.Error)
-        ' The OK button's DialogResult is OK in the designer, so resetting it to None here stops
-        ' the click from closing the dialog.
+        ' The result stays None, so the click does not close the dialog.
         Me.DialogResult = System.Windows.Forms.DialogResult.None
     End Sub
 

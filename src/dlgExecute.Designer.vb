@@ -72,7 +72,6 @@ Partial Class dlgExecute
     'OK_Button
     '
     Me.OK_Button.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right),System.Windows.Forms.AnchorStyles)
-    Me.OK_Button.DialogResult = System.Windows.Forms.DialogResult.OK
     Me.OK_Button.Location = New System.Drawing.Point(310, 11)
     Me.OK_Button.Name = "OK_Button"
     Me.OK_Button.Size = New System.Drawing.Size(67, 23)

@@ -240,8 +240,7 @@ Public Class dlgProperties
             ' missing file still passes.
             If _entry.Content.Trim <> txtContent.Text.Trim AndAlso Not System.IO.File.Exists(txtContent.Text.Trim) Then
                 MessageBoxEx.Show("The file you specified does not exist. Script filename update cancelled.", "Properties", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                ' btnOK has DialogResult OK from the designer. Setting None here cancels the
-                ' automatic close and keeps the dialog open.
+                ' The result stays None, which keeps the dialog open.
                 Me.DialogResult = DialogResult.None
                 Return
             End If

@@ -326,11 +326,13 @@ Public Class SQLExplorerTests
 
     ' Job: create and delete SQL Explorer tasks. A task made from the current editor (Add Current
     ' Script on the task list's menu) is listed for the selected server with the editor's script;
+    ' a blank name is refused with a message and the dialog stays open with what was typed;
     ' Delete on the menu, answered Yes, removes it again.
     <Fact>
     Public Sub TaskFromTheEditorIsListedAndDeleted()
         Dim restore = ShowPane()
         Dim taskName As String = "Ed" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim kept As String = ""
         Try
             Dim n As Node = MachineServer()
             ClickNode(n)
@@ -340,6 +342,13 @@ Public Class SQLExplorerTests
                                    _app.App._activeEdit.Document.Text = "param($Name) ""Hi $Name"""
                                    Dim asked = RemoteTests.Answer(Sub() Pane.AddCurrentScriptToolStripMenuItemToolStripMenuItem.PerformClick(),
                                                                   Sub(f)
+                                                                      CType(f, FormNewSQLTask).Taskname = " "
+                                                                      CType(f, FormNewSQLTask).Description = "Greets"
+                                                                      CType(f, FormNewSQLTask).ButtonOK.PerformClick()
+                                                                  End Sub,
+                                                                  Sub(f) f.Close(),
+                                                                  Sub(f)
+                                                                      kept = CType(f, FormNewSQLTask).Description
                                                                       CType(f, FormNewSQLTask).Taskname = taskName
                                                                       CType(f, FormNewSQLTask).ButtonOK.PerformClick()
                                                                   End Sub)
@@ -347,7 +356,8 @@ Public Class SQLExplorerTests
                                    _app.App.BarMainApp.CloseDockTab(_app.App.BarMainApp.SelectedDockContainerItem)
                                    Return asked
                                End Function)
-            Assert.Single(seen)
+            Assert.Equal({"SQL Server Folder Task", "Error", "SQL Server Folder Task"}, seen.ToArray)
+            Assert.Equal("Greets", kept)
             Dim mine = Function() _app.Ui(Function() If(Pane.ListTask(key), {}).Where(Function(t) t.Display = taskName).ToArray)
             Assert.Equal({"param($Name) ""Hi $Name"""}, mine().Select(Function(t) t.Script).ToArray)
             seen = _app.Ui(Function()
