@@ -23,7 +23,15 @@ xml=$(mktemp --suffix=.xml)
 for attempt in 1 2 3; do
   rm -f "$xml"
   home=$(mktemp -d)
-  HOME=$home XDG_DATA_HOME=$home/.local/share XDG_CONFIG_HOME=$home/.config "${xvfb[@]}" mono "$out/xunit.console.exe" "$out/PSP.Tests.dll" -noshadow -xml "$xml" "$@"
+  # Mono now and then hangs unloading the tests' domain after the last test (its timer thread,
+  # aborted while sorting, raises an exception whose handler waits for that unload): a run that
+  # printed its end and then nothing for two minutes is killed, and so run again.
+  HOME=$home XDG_DATA_HOME=$home/.local/share XDG_CONFIG_HOME=$home/.config "${xvfb[@]}" mono "$out/xunit.console.exe" "$out/PSP.Tests.dll" -noshadow -xml "$xml" "$@" > >(tee "$home/run.log") 2>&1 &
+  runner=$!
+  while sleep 5 && kill -0 $runner 2>/dev/null; do
+    if grep -q '^  Finished:' "$home/run.log" && [[ $(find "$home/run.log" -mmin +2) ]]; then pkill -KILL -P $runner -x mono || kill -KILL $runner; fi
+  done
+  wait $runner
   rc=$?
   [[ -s $xml ]] && break
   echo "the test run ended without results (exit code $rc): running it again"
