@@ -158,6 +158,28 @@ Public Class SQLExplorerTests
         Return _app.Ui(Function() n.Nodes.Cast(Of Node).Single(Function(c) c.Text = text))
     End Function
 
+    ''' <summary>The test table's node in the database, the folders on the way expanded.</summary>
+    Private Function TableNode(database As String) As Node
+        Dim n As Node = ConnectedMachineServer()
+        For Each name In {"Databases", database, "Tables"}
+            If _app.Ui(Function() n.Nodes.Count) = 0 Then Expand(n)
+            n = Child(n, name)
+        Next
+        If _app.Ui(Function() n.Nodes.Count) = 0 Then Expand(n)
+        Return Child(n, "public." & _db.Table)
+    End Function
+
+    ''' <summary>
+    ''' The task's row is pressed with the right button and the item taken from its menu (on the UI
+    ''' thread), its windows handed to answer; returns their titles and texts.
+    ''' </summary>
+    Private Function OnTaskRow(taskName As String, item As ToolStripMenuItem, answer As Action(Of Form)) As List(Of String)
+        Dim row As Integer = Pane.DataGridViewXTask.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = taskName).Index
+        Dim b As Drawing.Rectangle = Pane.DataGridViewXTask.GetRowDisplayRectangle(row, True)
+        GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Pane.DataGridViewXTask, {New MouseEventArgs(MouseButtons.Right, 1, b.Left + 40, b.Top + b.Height \ 2, 0)})
+        Return RemoteTests.Answer(Sub() item.PerformClick(), answer)
+    End Function
+
     ' Job: add SQL servers in the welcome wizard. A server for this machine added on the wizard's
     ' SQL page (Add Server, then Finish) shows in the pane, which is set up on the explorer file.
     <Fact>
@@ -289,25 +311,13 @@ Public Class SQLExplorerTests
         File.WriteAllText(script, "param([string]$Name, [long]$RowCount) ""TASK:$Name has $RowCount rows""")
         Dim taskName As String = "Rows" & Guid.NewGuid().ToString("N").Substring(0, 6)
         Try
-            Dim n As Node = ConnectedMachineServer()
-            If _app.Ui(Function() n.Nodes.Count) = 0 Then Expand(n)
-            Dim databases As Node = Child(n, "Databases")
-            If _app.Ui(Function() databases.Nodes.Count) = 0 Then Expand(databases)
-            Dim a As Node = Child(databases, _db.Databases(0))
-            If _app.Ui(Function() a.Nodes.Count) = 0 Then Expand(a)
-            Dim tables As Node = Child(a, "Tables")
-            If _app.Ui(Function() tables.Nodes.Count) = 0 Then Expand(tables)
-            Dim table As Node = Child(tables, "public." & _db.Table)
+            Dim table As Node = TableNode(_db.Databases(0))
             Dim docs = _app.Ui(Function() _app.App.BarMainApp.Items.OfType(Of DevComponents.DotNetBar.DockContainerItem).ToList())
             Dim seen = _app.Ui(Function()
                                    Pane.AddTaskFileAPI(taskName, CType(table.Tag, SQLServerNodeProperties).Key, script, "[Name],[RowCount]")
                                    table.Checked = True
                                    Pane.AdvTreeObject.SelectedNode = table
-                                   ' The task's row is pressed with the right button, and Execute taken from its menu.
-                                   Dim row As Integer = Pane.DataGridViewXTask.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = taskName).Index
-                                   Dim b As Drawing.Rectangle = Pane.DataGridViewXTask.GetRowDisplayRectangle(row, True)
-                                   GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Pane.DataGridViewXTask, {New MouseEventArgs(MouseButtons.Right, 1, b.Left + 40, b.Top + b.Height \ 2, 0)})
-                                   Return RemoteTests.Answer(Sub() Pane.ExecuteToolStripMenuItem.PerformClick(), Sub(f) f.DialogResult = DialogResult.Yes)
+                                   Return OnTaskRow(taskName, Pane.ExecuteToolStripMenuItem, Sub(f) f.DialogResult = DialogResult.Yes)
                                End Function)
             Assert.Equal({"Confirm before execution"}, seen.ToArray)
             Dim logs As String = cGetFolder.GetAppFolder(PermissionCheck.PermissionChecker.FolderType.SystemExplorerLog)
@@ -336,27 +346,8 @@ Public Class SQLExplorerTests
         File.WriteAllText(script, "param([string]$Name, [long]$RowCount) ""TASK:$Name has $RowCount rows""")
         Dim taskName As String = "NoAsk" & Guid.NewGuid().ToString("N").Substring(0, 6)
         Try
-            Dim n As Node = ConnectedMachineServer()
-            If _app.Ui(Function() n.Nodes.Count) = 0 Then Expand(n)
-            Dim databases As Node = Child(n, "Databases")
-            If _app.Ui(Function() databases.Nodes.Count) = 0 Then Expand(databases)
-            Dim tables As Node() = _db.Databases.Select(Function(d)
-                                                            Dim a As Node = Child(databases, d)
-                                                            If _app.Ui(Function() a.Nodes.Count) = 0 Then Expand(a)
-                                                            Dim t As Node = Child(a, "Tables")
-                                                            If _app.Ui(Function() t.Nodes.Count) = 0 Then Expand(t)
-                                                            Return Child(t, "public." & _db.Table)
-                                                        End Function).ToArray()
+            Dim tables As Node() = _db.Databases.Select(AddressOf TableNode).ToArray()
             Dim docs = _app.Ui(Function() _app.App.BarMainApp.Items.OfType(Of DevComponents.DotNetBar.DockContainerItem).ToList())
-            ' The task's row is pressed with the right button, and the item taken from its menu.
-            Dim onRow = Function(item As ToolStripMenuItem, answer As Action(Of Form))
-                            Return _app.Ui(Function()
-                                               Dim row As Integer = Pane.DataGridViewXTask.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = taskName).Index
-                                               Dim b As Drawing.Rectangle = Pane.DataGridViewXTask.GetRowDisplayRectangle(row, True)
-                                               GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Pane.DataGridViewXTask, {New MouseEventArgs(MouseButtons.Right, 1, b.Left + 40, b.Top + b.Height \ 2, 0)})
-                                               Return RemoteTests.Answer(Sub() item.PerformClick(), answer)
-                                           End Function)
-                        End Function
             _app.Ui(Sub()
                         Pane.AddTaskFileAPI(taskName, CType(tables(0).Tag, SQLServerNodeProperties).Key, script, "[Name],[RowCount]")
                         For Each t In tables
@@ -364,11 +355,11 @@ Public Class SQLExplorerTests
                         Next
                         Pane.AdvTreeObject.SelectedNode = tables(0)
                     End Sub)
-            onRow(Pane.PropertyToolStripMenuItem, Sub(f)
-                                                      CType(f, FormNewSQLTask).CheckBoxConfirm.Checked = False
-                                                      CType(f, FormNewSQLTask).ButtonOK.PerformClick()
-                                                  End Sub)
-            Assert.Empty(onRow(Pane.ExecuteToolStripMenuItem, Sub(f) f.Close()))
+            _app.Ui(Function() OnTaskRow(taskName, Pane.PropertyToolStripMenuItem, Sub(f)
+                                                                                  CType(f, FormNewSQLTask).CheckBoxConfirm.Checked = False
+                                                                                  CType(f, FormNewSQLTask).ButtonOK.PerformClick()
+                                                                              End Sub))
+            Assert.Empty(_app.Ui(Function() OnTaskRow(taskName, Pane.ExecuteToolStripMenuItem, Sub(f) f.Close())))
             Dim logs As String = cGetFolder.GetAppFolder(PermissionCheck.PermissionChecker.FolderType.SystemExplorerLog)
             Dim log As String = File.ReadAllText(Directory.GetFiles(logs, taskName & "_*.log").Single())
             Assert.Contains("TASK:" & _db.Table & " has 3 rows", log)
