@@ -210,7 +210,7 @@ Partial Class BATEditorControl
         '
         Me.ButtonItemRemoveComment.CanCustomize = False
         Me.ButtonItemRemoveComment.Image = My.Resources.Resources.comment2
-        Me.ButtonItemRemoveComment.KeyTips = "R"
+        Me.ButtonItemRemoveComment.KeyTips = "U"
         Me.ButtonItemRemoveComment.Name = "ButtonItemRemoveComment"
         Me.SuperTooltip1.SetSuperTooltip(Me.ButtonItemRemoveComment, New DevComponents.DotNetBar.SuperTooltipInfo(resources.GetString("ButtonItemRemoveComment.SuperTooltip"), My.Resources.Messages.txtTrial1, resources.GetString("ButtonItemRemoveComment.SuperTooltip1"), Nothing, Nothing, CType(resources.GetObject("ButtonItemRemoveComment.SuperTooltip2"), DevComponents.DotNetBar.eTooltipColor), CType(resources.GetObject("ButtonItemRemoveComment.SuperTooltip3"), Boolean), CType(resources.GetObject("ButtonItemRemoveComment.SuperTooltip4"), Boolean), CType(resources.GetObject("ButtonItemRemoveComment.SuperTooltip5"), System.Drawing.Size)))
         resources.ApplyResources(Me.ButtonItemRemoveComment, "ButtonItemRemoveComment")
