@@ -554,7 +554,7 @@ Partial Friend Class BATEditorControl
             e.Cancel = True
             SyntaxEditorMain.ShowGoToLineForm(Me)
         End If
-        If (e.KeyData And Keys.Enter) = Keys.Enter Then
+        If (e.KeyData And Keys.KeyCode) = Keys.Enter Then
             If (SyntaxEditorMain.IntelliPrompt.MemberList.Visible()) Then
                 SyntaxEditorMain.IntelliPrompt.MemberList.Abort()
             End If
@@ -756,6 +756,7 @@ Partial Friend Class BATEditorControl
 
         ' Runs requested before the main form has finished loading are ignored.
         If Not GlobalVars._formloaded Then Exit Sub
+        Dim suspended As Boolean = False
         Try
             Dim name As String = SyntaxEditorMain.Document.Filename
             Dim modi As Boolean = SyntaxEditorMain.Document.Modified
@@ -765,8 +766,7 @@ Partial Friend Class BATEditorControl
 
             ' The file checks only apply to a saved file in a full run that was not started by
             ' quick-click or debug. Partial runs turn into a selection below and go through the
-            ' temp file. With the caret at offset 0, "up to here" selects nothing and the document
-            ' is saved and run under its own name.
+            ' temp file. With the caret at offset 0, "up to here" runs nothing.
             If Not name = "" And Not qc AndAlso range = run_range.all Then
                 'sanity check file exists - if not check if file is modified and path of file can be saved
                 Dim chksrc As New System.IO.FileInfo(name)
@@ -823,11 +823,16 @@ Partial Friend Class BATEditorControl
             ' branch below.
             If name Is Nothing Then name = ""
             SyntaxEditorMain.SuspendPainting()
+            suspended = True
 
             ' Partial runs become a selection here, so the selection path below handles them. Up
             ' to here covers offset 0 to the caret, and from here covers the caret to the document
             ' end.
             If range = run_range.toPosition Then
+                If SyntaxEditorMain.Caret.Offset = 0 Then
+                    SyntaxEditorMain.ResumePainting()
+                    Exit Sub
+                End If
                 Dim txtr As New TextRange(0, SyntaxEditorMain.Caret.Offset)
                 SyntaxEditorMain.SelectedView.Selection.SelectRange(txtr)
             ElseIf range = run_range.fromPosition Then
@@ -856,7 +861,7 @@ Partial Friend Class BATEditorControl
                     Dim myWriter4 As TextWriter
                     myWriter4 = New StreamWriter(name, False, GlobalData.DetectEncoding(name))
                     For y As Integer = 0 To SyntaxEditorMain.SelectedView.Selection.StartDocumentPosition.Line - 1
-                        myWriter4.WriteLine("' discarded")
+                        myWriter4.WriteLine("REM discarded")
                     Next
                     myWriter4.Write(SyntaxEditorMain.SelectedView.SelectedText)
                     myWriter4.Close()
@@ -899,6 +904,7 @@ Partial Friend Class BATEditorControl
             End If
             SyntaxEditorMain.SelectedView.Selection.Collapse()
             SyntaxEditorMain.ResumePainting()
+            suspended = False
             PlusHost.main.debugShouldExit = False
             ShowRunControls()
             Dim args As String = _txtArgument
@@ -925,6 +931,7 @@ Partial Friend Class BATEditorControl
 
         Catch ex As Exception
             CLog.WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
+            If suspended Then SyntaxEditorMain.ResumePainting()
         End Try
     End Sub
     Private Sub ShowRunControls()
@@ -1270,7 +1277,7 @@ Partial Friend Class BATEditorControl
     End Function
     <DoNotObfuscate()>
     Friend Function GetDocumentLineText(ByVal index As Integer) As String
-        If index > SyntaxEditorMain.Document.Lines.Count Then Return ""
+        If index >= SyntaxEditorMain.Document.Lines.Count Then Return ""
         On Error Resume Next
         Return SyntaxEditorMain.Document.Lines.Item(index).Text
     End Function
@@ -1304,7 +1311,7 @@ Partial Friend Class BATEditorControl
     End Function
 
     Public Overloads Sub OpenFile(ByVal path As String)
-        OpenFile(path)
+        _parent.OpenFile(path)
     End Sub
     ''' <summary>
     ''' Has the MemberFilter shape used by Type.FindMembers. It matches a member whose name equals
@@ -1820,6 +1827,7 @@ Partial Friend Class BATEditorControl
 
             ' Replacing the ToolTip gives it the Runtime Error title and error icon instead of the
             ' warning balloon set up in Control_Load.
+            ToolTip1.Dispose()
             ToolTip1 = New ToolTip
             ToolTip1.Active = False
             ToolTip1.IsBalloon = True
