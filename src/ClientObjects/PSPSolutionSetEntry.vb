@@ -24,13 +24,15 @@ Namespace ClientObjects
         Dim bRunSilent As Boolean
         Sub New()
             timerex.Enabled = False
+            timerex.AutoReset = False
             AddHandler timerex.Elapsed, AddressOf exElapsed
             timerexr.Enabled = False
+            timerexr.AutoReset = False
             AddHandler timerexr.Elapsed, AddressOf exrElapsed
         End Sub
         ''' <summary>
         ''' Elapsed runs on a pool thread, so the node execution is handed to the main form with
-        ''' Invoke. Disabling the timer afterwards gives one run per Execute call.
+        ''' Invoke. The timer does not reset itself, so there is one run per Execute call.
         ''' </summary>
         Private Sub exElapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs)
             'Run once only
