@@ -45,9 +45,11 @@ Public ReadOnly Property FullPath() As String
 Public ReadOnly Property IsSaved() As Boolean
             Get
                 If GlobalVars._CurrentTab.Name = "DockContainerItemGettingStarted" Then
-                    IsSaved = ""
+                    IsSaved = True
                 ElseIf GlobalVars._CurrentTab.Name = "DockContainerItemWeb" Then
-                    IsSaved = ""
+                    IsSaved = True
+                ElseIf GlobalVars._CurrentTab.Name = "DockContainerItemConsole" Then
+                    IsSaved = True
                 Else
                     Dim t As System.Windows.Forms.Panel = GlobalVars._CurrentTab.Control
                     Dim SyntaxPanel As UserControlEditorBase = t.Controls(0)
