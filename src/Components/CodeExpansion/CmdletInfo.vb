@@ -344,7 +344,7 @@ Namespace Components.CodeExpansion
 						Try
 							Dim lecoll As ICollection = TryCast(links.Properties("navigationlink").Value, Collections.Generic.ICollection(Of PSObject))
 							If lecoll Is Nothing Then
-								Dim linktext As String = GetString(links, "linktext")
+								Dim linktext As String = GetString(links.Properties("navigationlink").Value, "linktext")
 								If linktext Is Nothing Then Exit Try
 								info.links.Add(linktext)
 							Else
@@ -543,11 +543,11 @@ Namespace Components.CodeExpansion
 									s = s.TrimStart.Substring(2)
 								End If
 								If newcode = "" Then
-									newcode = s.Trim
+									newcode = s.Substring(exa.Description.Length).Trim
 								ElseIf newcode.EndsWith(" ") Then
-									newcode += s.Trim
+									newcode += s.Substring(exa.Description.Length).Trim
 								Else
-									newcode = newcode & " " & s.Trim
+									newcode = newcode & " " & s.Substring(exa.Description.Length).Trim
 								End If
 								' Pieces are joined until the whole text parses without errors, so
 								' a statement spread over several lines becomes one codeline. A
