@@ -149,7 +149,6 @@ Public Class CodeExpansion
         Private Sub HandleQuote(ByRef inQuote As Boolean, ByRef inOppositeQuote As Boolean, ByVal c As Char)
             If inOppositeQuote Then
                 Consume(c)
-                inOppositeQuote = False
             Else
                 If inQuote Then
                     Consume(c)
