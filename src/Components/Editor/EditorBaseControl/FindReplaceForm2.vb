@@ -149,7 +149,7 @@ Public Class FindReplaceForm2
                 If resultSet.Count = 0 Then
 
                     ' Check if we've gone past the search start offset, it's different wrapping case)
-                    If resultSet.PastDocumentEnd AndAlso resultSet.ReplaceOccurred Then
+                    If resultSet.PastSearchStartOffset Then
                         MessageBoxEx.Show(Me, AssemblyInfo.Instance.Resources.GetString("FindReplaceForm_PastSearchStartOffset_Message"), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Else
                         MessageBoxEx.Show(Me, AssemblyInfo.Instance.Resources.GetString("FindReplaceForm_NotFound_Message"), Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -400,7 +400,7 @@ Public Class FindReplaceForm2
             UpdateFindReplaceOptionsFromUI()
             ' This editor is never shown. Each file's text is loaded into it so FindAll runs
             ' without touching any open editor.
-            Dim se As New SyntaxEditor()
+            Using se As New SyntaxEditor()
             If Not se Is Nothing Then
                 ' The exception is caught below and shown as the error message. No results are
                 ' written in that case.
@@ -521,6 +521,7 @@ Public Class FindReplaceForm2
                 GlobalVars._mainapp.UserControlFindResults1.ButtonItemStop.Enabled = False
                 LabelXFilename.Text = ""
             End If
+            End Using
         Catch exc As Exception
             CLog.WriteLog("Error :" + exc.Message + vbCrLf + exc.Source + vbCrLf + exc.StackTrace)
             MessageBoxEx.Show(Me, AssemblyInfo.Instance.Resources.GetString("FindReplaceForm_Error_Message") + vbCrLf + exc.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -547,7 +548,7 @@ Public Class FindReplaceForm2
             ' Options are read again here so the search uses what the dialog shows now.
             UpdateCombos()
             UpdateFindReplaceOptionsFromUI()
-            Dim se As New SyntaxEditor()
+            Using se As New SyntaxEditor()
             If Not se Is Nothing Then
                 ' turn on stop button
                 GlobalVars._mainapp.UserControlFindResults1.ButtonItemStop.Enabled = True
@@ -621,6 +622,7 @@ Public Class FindReplaceForm2
                 GlobalVars._mainapp.UserControlFindResults1.ButtonItemStop.Enabled = False
                 LabelXFilename.Text = ""
             End If
+            End Using
         Catch exc As Exception
             CLog.WriteLog("Error :" + exc.Message + vbCrLf + exc.Source + vbCrLf + exc.StackTrace)
             MessageBoxEx.Show(Me, AssemblyInfo.Instance.Resources.GetString("FindReplaceForm_Error_Message") + vbCrLf + exc.Message, Application.ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -633,8 +635,8 @@ Public Class FindReplaceForm2
 
     ''' <summary>
     ''' Lists the files to search under path, using the filter box and the sub-folder check box. An
-    ''' empty filter becomes "*.*". If listing fails, the result is Nothing. An access error is
-    ''' logged and shown to the user. Any other error is only logged.
+    ''' empty filter becomes "*.*". An access error is logged and shown to the user, and the
+    ''' result is Nothing. Any other error is logged and thrown again.
     ''' </summary>
     Private Function GetMatchingFiles(ByVal path As String) As String()
         Dim result As String() = Nothing
@@ -662,6 +664,7 @@ Public Class FindReplaceForm2
             End Try
         Catch exc As Exception
             CLog.WriteLog("Error :" + exc.Message + vbCrLf + exc.Source + vbCrLf + exc.StackTrace)
+            Throw
         End Try
         Return result
     End Function
@@ -1057,12 +1060,12 @@ Public Class FindReplaceForm2
         End If
 
         ' Show the menu
-        Select Case tabControl.SelectedTabIndex
-            Case 0
+        Select Case tabControl.SelectedTab.Text
+            Case "Find"
                 menu.Show(findInsertButton1, New System.Drawing.Point(findInsertButton1.ClientRectangle.Right, findInsertButton1.ClientRectangle.Top))
-            Case 1
+            Case "Replace"
                 menu.Show(findInsertButton2, New System.Drawing.Point(findInsertButton2.ClientRectangle.Right, findInsertButton2.ClientRectangle.Top))
-            Case 2
+            Case "Find in Files"
                 menu.Show(findInsertButton3, New System.Drawing.Point(findInsertButton3.ClientRectangle.Right, findInsertButton3.ClientRectangle.Top))
         End Select
     End Sub
