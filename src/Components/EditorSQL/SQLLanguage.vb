@@ -547,7 +547,7 @@ Friend Class SQLLanguage
 
                     Else
                         If memberlist.Count = 1 Then
-                            editor.Document.InsertText(CType(3, DocumentModificationType), dt.StartOffset, memberlist(0).Text)
+                            editor.Document.ReplaceText(CType(3, DocumentModificationType), New TextRange(dt.StartOffset, dt.StartOffset + word.Length), memberlist(0).Text)
 
                         End If
                     End If
@@ -938,7 +938,7 @@ Friend Class SQLLanguage
             ' The prefix match ignores case. The shown text drops the prefix and one separator, so
             ' with word "Scripting" the key "Scripting.FileSystemObject" is shown as
             ' "FileSystemObject".
-            If Not sKey.ToLower.StartsWith(word.ToLower) Then
+            If Not sKey.ToLower.StartsWith(word.ToLower) OrElse sKey.Length <= word.Length Then
                 Continue For
             End If
             memberlist.Add(New IntelliPromptMemberListItem(sKey.Substring((word.Length + 1)), 26))
