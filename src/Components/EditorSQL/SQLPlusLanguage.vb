@@ -156,6 +156,7 @@ Class SQLPlusLanguage
                     Case 7
                         newline = False
                         If startline Then
+                            startline = False
                             Formatted.Append(Chr(9), tctr)
                         End If
                         Formatted.Append("{")
@@ -179,6 +180,7 @@ Class SQLPlusLanguage
                     Case 25
                         newline = False
                         If startline Then
+                            startline = False
                             Formatted.Append(Chr(9), tctr)
                         End If
                         Formatted.Append("(")
@@ -208,7 +210,7 @@ Class SQLPlusLanguage
                         If token.Key = "HereStringEndToken" Then
                             Dim end_ As Integer = 0
                             Dim idx As Integer = Formatted.Length - 1
-                            While Formatted(idx) = Chr(9) Or Formatted(idx) = " "c
+                            While idx >= 0 AndAlso (Formatted(idx) = Chr(9) Or Formatted(idx) = " "c)
                                 end_ = idx
                                 idx = idx - 1
                             End While
