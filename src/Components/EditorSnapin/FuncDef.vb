@@ -146,7 +146,7 @@ Friend Class FuncDef
 		Try
 			'make sure the _parameters array contains at least 1 overload with the required
 			'number of parameters
-			If _parameters.Count < index - 1 Then Return _parameters.Count - 1
+			If _parameters.Count > 0 AndAlso index >= _parameters.Count Then Return _parameters.Count - 1
 			' A property entry has no parameter list to check.
 			If _parameters(index) Is Nothing Then Return index
 			If CType(_parameters(index), Collection).Count >= parameters Then Return index
@@ -366,6 +366,7 @@ Friend Class FuncDef
                 _parameters.Add(values(key))
                 _order.Add(_parameters.Count, pos(key))
             Next
+            _overload = _parameters.Count - 1 'only the overloads actually stored can be selected
         End If
     End Sub
 
