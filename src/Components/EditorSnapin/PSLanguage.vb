@@ -530,7 +530,7 @@ Namespace Components.EditorSnapin
 					If word = "-" Then
 						Dim pi As ParseInfo = ParseFromPosition(editor)
 						' Without a recognised command, nothing is listed.
-						If pi.Commandlet = "" Then
+						If pi.Commandlet = "" OrElse pi.CommandInfo Is Nothing Then
 							Exit Sub
 						End If
 						DoCmdletOptions(pi, memberlist)
@@ -921,7 +921,7 @@ Namespace Components.EditorSnapin
 			For Each progId As String In rootKey.GetSubKeyNames()
 				' ProgIDs are matched by prefix, ignoring case, and listed without the prefix and
 				' its dot: "Excel" and "Excel.Application" give "Application".
-				If progId.ToLower.StartsWith(word.ToLower) Then
+				If progId.ToLower.StartsWith(word.ToLower & ".") Then
 					memberlist.Add(New IntelliPromptMemberListItem(progId.Substring(word.Length + 1), 26))
 				End If
 			Next
@@ -1012,11 +1012,11 @@ Namespace Components.EditorSnapin
                             Return pi
                         End If
 
-                        ' CommandInfo is only set when the lookup returns exactly one command.
+                        ' CommandInfo is only set when the lookup returns exactly one cmdlet.
                         ' With zero or several matches, Commandlet is still set but CommandInfo
                         ' stays empty.
                         If commandinfo.Count = 1 Then
-                            pi.CommandInfo = DirectCast(commandinfo.Item(0).BaseObject, CmdletInfo)
+                            pi.CommandInfo = TryCast(commandinfo.Item(0).BaseObject, CmdletInfo)
 
                         End If
                         Return pi
@@ -1028,7 +1028,7 @@ Namespace Components.EditorSnapin
                         If aliasinfo.Count = 1 Then
                             ' An alias is reported under its resolved command's name.
                             pi.Commandlet = CStr(aliasinfo(0).Members("ResolvedCommand").Value.Name)
-                            pi.CommandInfo = DirectCast(aliasinfo(0).Members("ResolvedCommand").Value, CmdletInfo)
+                            pi.CommandInfo = TryCast(aliasinfo(0).Members("ResolvedCommand").Value, CmdletInfo)
                         End If
                         Return pi
                     Case Else
