@@ -116,9 +116,11 @@ Namespace Components.EditorSnapin
                         formatted.Append(document.GetTokenText(lastToken))
                         '#REGION
                     Case DotNetTokenID.Region
-                        If Not (expectIndent) Or start Then
-                            formatted.Append(document.GetTokenText(lastToken))
+                        If expectIndent And Not start Then
+                            expectIndent = False
+                            formatted.Append(vbTab, indentLv)
                         End If
+                        formatted.Append(document.GetTokenText(lastToken))
                         '#OPERATOR
                     Case DotNetTokenID.Operator
                         start = False
@@ -128,7 +130,7 @@ Namespace Components.EditorSnapin
                         End If
 
                         'Space out +/-/*/= etc   (also ++ -- for PS)
-                        Select Case tempToken.ID
+                        Select Case lastToken.ID
 
                             Case DotNetTokenID.PlusSign, DotNetTokenID.MinusSign
 
@@ -136,7 +138,7 @@ Namespace Components.EditorSnapin
                                 ' "++" and "--" are written without surrounding spaces.
                                 Dim lastOpSkip As Boolean = lastOp = "++" Or lastOp = "--"
 
-                                If tempToken.ID <> DotNetTokenID.Whitespace AndAlso Not lastOpSkip Then formatted.Append(" ")
+                                If tempToken IsNot Nothing AndAlso tempToken.ID <> DotNetTokenID.Whitespace AndAlso Not lastOpSkip Then formatted.Append(" ")
                                 formatted.Append(document.GetTokenText(lastToken))
                                 ' No space is added when whitespace follows, because that
                                 ' whitespace is written anyway.
@@ -168,6 +170,7 @@ Namespace Components.EditorSnapin
                     Case DotNetTokenID.OpenCurlyBrace
                         start = False
                         If expectIndent Or uninden Then
+                            expectIndent = False
                             formatted.Append(vbTab, indentLv)
                             uninden = False
                         End If
@@ -197,6 +200,7 @@ Namespace Components.EditorSnapin
                     Case DotNetTokenID.OpenParenthesis
                         start = False
                         If expectIndent Then
+                            expectIndent = False
                             formatted.Append(vbTab, indentLv)
                         End If
                         formatted.Append("(")
