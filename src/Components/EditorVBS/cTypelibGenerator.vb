@@ -121,6 +121,7 @@ Namespace Components.EditorVBS
             End If
 
             locked = True
+            Try
 
             'SECRET: You can define interface for PIDs 
             'Example: dim fs: set fs=createobject("scripting.filesystemobject:filesystem")
@@ -252,6 +253,7 @@ Namespace Components.EditorVBS
 
                 Dim returnvalue As cReturnTypelib
                 returnvalue = GenerateXMLTypelib(RequestInfo, False, infofile)
+                If returnvalue Is Nothing Then returnvalue = New cReturnTypelib
                 If returnvalue.Err = cReturnTypelib.Errorcode.err_typelib_not_found Then
                     locked = False
 
@@ -309,7 +311,9 @@ Namespace Components.EditorVBS
 
             End If
 
-            locked = False
+            Finally
+                locked = False
+            End Try
 
         End Function
 
@@ -627,6 +631,7 @@ Namespace Components.EditorVBS
 
             If Not key Is Nothing Then
                 Dim svalue As String = key.GetValue("")
+                key.Close()
                 p_tlibguid = svalue
 
                 GetTypelibFromCLSID = FindTypelib(svalue)
@@ -649,6 +654,7 @@ Namespace Components.EditorVBS
             If key Is Nothing Then Exit Function
 
             Dim filename As String = key.GetValue("")
+            key.Close()
             If filename <> "" Then
                 If doublecheck Then
                     'NO BREAKING DOUBLECHECK
@@ -711,6 +717,7 @@ Namespace Components.EditorVBS
             key = Registry.ClassesRoot.OpenSubKey("CLSID\" & clsid & "\InprocServer32")
             If key Is Nothing Then Return True
             Dim Value As String = key.GetValue("")
+            key.Close()
             If IO.Path.GetFileName(Value).ToLower <> "scrrun.dll" Then
                 Return True
             End If
@@ -1262,7 +1269,7 @@ Namespace Components.EditorVBS
                     Case VariantType.Boolean
                         ProduceDefaultValue = DefVal 'True or False
                     Case VariantType.Date
-                        If CBool(DefVal) Then
+                        If CDate(DefVal).ToOADate <> 0 Then
                             ProduceDefaultValue = "#" & DefVal & "#"
                         End If
                     Case Else
@@ -1584,9 +1591,14 @@ Namespace Components.EditorVBS
                                 On Error GoTo 0
                                 Dim destination As String
                                 destination = IO.Path.Combine(IO.Path.GetDirectoryName(filename), onevar.name & ".xml")
-                                CreateWMIEnum(destination, proptype, vals, valmap)
+                                Dim newkey As String = ""
+                                CreateWMIEnum(destination, proptype, vals, valmap, newkey)
                                 .ReturnVarType = proptype
-                                .GUIDName = "Enum_" & onevar.name
+                                If newkey = "" Then
+                                    .GUIDName = "Enum_" & onevar.name
+                                Else
+                                    .GUIDName = "Enum_" & newkey
+                                End If
                             Else
                                 .ReturnVarType = proptype
                             End If
@@ -1817,6 +1829,7 @@ Namespace Components.EditorVBS
                                 If handling_file <> "" Then
                                     AddCommonTypelibFromFile(handling_file, mytable, "ADsTSUserEx", "Extension requires tsuserex.dll to be installed on machine")
                                 End If
+                                soft.Close()
                             End If
                             ' Members added by hand for WinNT users. A name already taken by an
                             ' interface above is skipped.
@@ -2152,6 +2165,8 @@ Namespace Components.EditorVBS
                                         ' One interface that cannot be added makes the whole
                                         ' export return Nothing.
                                         If Not AddCommonTypelib(tlbinfo, mytable, ifac) Then
+                                            subkey.Close()
+                                            providerkey.Close()
                                             Return Nothing
                                         End If
                                     Next
@@ -3212,8 +3227,8 @@ Namespace Components.EditorVBS
                 Application.DoEvents()
                 tf = FindTypelib(typelib)
                 If tf <> "" Then
+                    tf = RemoveIllegalPathComponents(tf)
                     If Not returnlist.ContainsKey(tf) Then
-                        tf = RemoveIllegalPathComponents(tf)
                         returnlist.Add(tf, typelib)
                     End If
                 End If
