@@ -353,7 +353,8 @@ Namespace Components.EditorVBS
                             Else
                                 Exit Do
                             End If
-
+                        Else
+                            Exit Do
                         End If
                     Case 8000
                         varname = Editor1.Document.GetTokenText(tok).ToLower
@@ -1050,7 +1051,7 @@ Namespace Components.EditorVBS
                     GetTokenTextAsStringResolved &= Editor1.Document.GetTokenText(tok)
                 ElseIf tok.ID = 8000 Then
                     If tok.Key.ToLower = "variableassignmentarg" Then
-                        GetTokenTextAsStringResolved = GetTokenTextAsStringResolved & GetTokenTextAsStringResolved(funcargs.Item(Editor1.Document.GetTokenText(tok))).ToString.ToLower
+                        GetTokenTextAsStringResolved = GetTokenTextAsStringResolved & GetTokenTextAsStringResolved(funcargs.Item(Editor1.Document.GetTokenText(tok).ToLower)).ToString.ToLower
                     Else
                         GetTokenTextAsStringResolved &= GetVarContent(tok)
                     End If
@@ -1080,6 +1081,7 @@ Namespace Components.EditorVBS
                         If Editor1.Document.GetTokenText(token).ToLower = strVarToResolve Then
                             instring = False
                             Dim coll As Collection = GetVarAssignments(token, instring)
+                            Dim assignTok As TokenBase = token
                             If instring Then
                                 For Each token In coll
 
@@ -1088,7 +1090,11 @@ Namespace Components.EditorVBS
                                         Case 100018, 100022, 100016, 100015
                                             GetVarContent = GetVarContent & Editor1.Document.GetTokenText(token)
                                         Case 8000
-                                            GetVarContent = GetVarContent & GetVarContent(token)
+                                            If Editor1.Document.GetTokenText(token).ToLower = strVarToResolve Then
+                                                GetVarContent = GetVarContent & GetVarContent(assignTok)
+                                            Else
+                                                GetVarContent = GetVarContent & GetVarContent(token)
+                                            End If
                                     End Select
                                 Next
                                 Exit Do
