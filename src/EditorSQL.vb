@@ -851,7 +851,7 @@ Partial Class EditorSQL
             SyntaxEditorMain.ShowGoToLineForm(Me)
         End If
 
-        If ((e.KeyData And Keys.Enter) = Keys.Enter) Then
+        If ((e.KeyData And Keys.KeyCode) = Keys.Enter) Then
             If SyntaxEditorMain.IntelliPrompt.MemberList.Visible Then
                 SyntaxEditorMain.IntelliPrompt.MemberList.Abort()
             End If
@@ -1139,6 +1139,7 @@ Partial Class EditorSQL
             ' Painting stays suspended while the selection and line colours change, and it resumes
             ' only after the selection is collapsed.
             SyntaxEditorMain.SuspendPainting()
+            Try
 
             ' Range runs turn the caret position into a selection so they share the selection path
             ' below. toPosition takes offset 0 to the caret, and fromPosition takes the caret to
@@ -1178,7 +1179,7 @@ Partial Class EditorSQL
 
                 If Not SyntaxEditorMain.SelectedView.SelectedText = "" Then
 
-                    Dim writer As System.IO.TextWriter = New System.IO.StreamWriter(filename, False, GlobalData.DetectEncoding(filename))
+                    Using writer As System.IO.TextWriter = New System.IO.StreamWriter(filename, False, GlobalData.DetectEncoding(filename))
 
                     ' Pads the temp file with one "-- discarded" line for each line above the
                     ' selection. The selected text then starts on the same line number it has in
@@ -1193,7 +1194,7 @@ Partial Class EditorSQL
                     writer.Write(SyntaxEditorMain.SelectedView.SelectedText)
 
 
-                    writer.Close()
+                    End Using
 
                     Dim startLineNumber As Integer = SyntaxEditorMain.SelectedView.Selection.StartDocumentPosition.Line
                     Dim endLineNumber As Integer = SyntaxEditorMain.SelectedView.Selection.EndDocumentPosition.Line
@@ -1239,6 +1240,16 @@ Partial Class EditorSQL
                 End If
 
             End If
+
+            Catch
+                SyntaxEditorMain.ResumePainting()
+                If _iscopyscript Then
+                    SyntaxEditorMain.Document.Filename = _isOldFileName
+                    _isOldFileName = ""
+                    _iscopyscript = False
+                End If
+                Throw
+            End Try
 
             SyntaxEditorMain.SelectedView.Selection.Collapse()
             SyntaxEditorMain.ResumePainting()
@@ -1646,8 +1657,8 @@ Partial Class EditorSQL
 
     Friend Function GetDocumentLineText(ByVal index As Integer) As String
 
-        ' An index equal to Count still reaches Item, and errors there are suppressed.
-        If index > SyntaxEditorMain.Document.Lines.Count Then Return ""
+        ' An index equal to or past Count returns "", and errors in Item are suppressed.
+        If index >= SyntaxEditorMain.Document.Lines.Count Then Return ""
 
         On Error Resume Next
 
@@ -2164,6 +2175,7 @@ Partial Class EditorSQL
 
                 ' A new ToolTip is built for each error. It is shown while inactive, then
                 ' activated and shown again with an 8000 ms duration.
+                ToolTip1.Dispose()
                 ToolTip1 = New System.Windows.Forms.ToolTip
                 ToolTip1.Active = False
                 ToolTip1.IsBalloon = True
