@@ -91,13 +91,20 @@ Friend Class FolderView
                 End If
 
             Case Keys.Delete
+                If Not (Me.TreeView1.SelectedNode Is Nothing) AndAlso Me.TreeView1.SelectedNode.IsEditing Then
+                    Return MyBase.ProcessCmdKey(msg, keyData)
+                End If
                 If Not (Me.TreeView1.SelectedNode Is Nothing) Then
                     ' delete treenode and file
 
                     Dim tentry As TreeEntry = DirectCast(Me.TreeView1.SelectedNode.Tag, TreeEntry)
-                    ' Delete works on the selected node, which can be any folder or snippet. The
-                    ' node is removed only after the disk delete succeeds; if it fails, the error
-                    ' is logged and the node stays.
+                    ' Delete works on the selected node, which can be any folder or snippet except
+                    ' the root and the built-in folders below it. The node is removed only after
+                    ' the disk delete succeeds; if it fails, the error is logged and the node stays.
+                    Dim selnode As TreeNode = Me.TreeView1.SelectedNode
+                    If selnode.Parent Is Nothing OrElse (selnode.Parent.FullPath = "Snippets" AndAlso (selnode.FullPath = "Snippets\CommonSnippets" OrElse selnode.FullPath = "Snippets\ConsoleSnippets" OrElse selnode.FullPath = "Snippets\EditorSnippets")) Then
+                        Return False
+                    End If
                     deletefilename = tentry.Origin
                     If MessageBoxEx.Show(Messages.fv7 & vbCrLf & deletefilename, "Delete?", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                         Try
@@ -324,14 +331,14 @@ Friend Class FolderView
                             Return
 
                         Else
-                            ' The Tags of this node and its descendants are updated before the
-                            ' directory is moved. If MoveTo throws, the exception is only logged
-                            ' and the entries keep the new path.
+                            ' The directory is moved before the Tags of this node and its
+                            ' descendants are updated. If MoveTo throws, the exception is logged,
+                            ' the edit is cancelled and the entries keep the old path.
+                            info = New DirectoryInfo(foldername)
+                            info.MoveTo(testPath) 'rename folder
                             tentry.Origin = testPath
                             e.Node.Tag = tentry
                             UpdateLabel(e.Node, foldername, testPath) 'rename and update labels
-                            info = New DirectoryInfo(foldername)
-                            info.MoveTo(testPath) 'rename folder
                         End If
                     Else
                         ' snippet
@@ -348,10 +355,10 @@ Friend Class FolderView
                             MessageBoxEx.Show(Messages.fv12)
                             Return
                         Else
-                            tentry.Origin = testPath
-                            e.Node.Tag = tentry
                             Dim myInfo As New DirectoryInfo(newfolderpath)
                             myInfo.MoveTo(testPath) 'rename file
+                            tentry.Origin = testPath
+                            e.Node.Tag = tentry
                         End If
 
                     End If
@@ -363,6 +370,7 @@ Friend Class FolderView
             ' disable after renaming
             TreeView1.LabelEdit = False
         Catch ex As System.Exception
+            e.CancelEdit = True
             CLog.WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
             Exit Sub
         End Try
@@ -442,7 +450,7 @@ Friend Class FolderView
 
             Dim mybrush As New SolidBrush(Color.FromKnownColor(KnownColor.Highlight))
             e.Graphics.FillRectangle(mybrush, RowBounds)
-            mybrush = Nothing
+            mybrush.Dispose()
             Dim nodeFont As Font = e.Node.NodeFont
             If nodeFont Is Nothing Then nodeFont = DirectCast(sender, TreeView).Font
 
@@ -701,6 +709,10 @@ Friend Class FolderView
 
                     ' The node text is the generated title, matching how Addfile names snippet
                     ' nodes, and not the file name typed in the dialog.
+                    If Not String.Equals(Path.GetDirectoryName(newsnippetpath), Path.GetDirectoryName(Path.Combine(snippetpath, snippetname & ".snippet")), StringComparison.OrdinalIgnoreCase) Then
+                        SearchFolder(_currentRoot)
+                        Exit Do
+                    End If
                     pathnode = _contextnode.Nodes.Add(newsnippetpath, snippetname, 2)
                     pathnode.SelectedImageIndex = 2
 
@@ -1107,6 +1119,8 @@ Friend Class FolderView
                         Try
                             If IO.File.Exists(tentry.Content) Then
                                 content = My.Computer.FileSystem.ReadAllText(tentry.Content, System.Text.Encoding.Default).Trim
+                            Else
+                                content = tentry.Content.Trim
                             End If
 
                             'remove signature
@@ -1131,10 +1145,10 @@ Friend Class FolderView
                         ' description
                         If Not (tentry.Description = "") Then
                             ' description
-                            s = warningblock & shortcutText & EscapeMarkupText(tentry.Description) & "<br/><span style=""color:DarkGray"">" & EscapeMarkupText(tentry.Content) & "</span><br/><br/><span style=""font-family:Courier New;color:Green"">" & EscapeMarkupText(content) & "</span>" & contentSignature
+                            s = warningblock & shortcutText & EscapeMarkupText(tentry.Description) & "<br/><span style=""color:DarkGray"">" & EscapeMarkupText(tentry.Origin) & "</span><br/><br/><span style=""font-family:Courier New;color:Green"">" & EscapeMarkupText(content) & "</span>" & contentSignature
                         Else
                             ' no description
-                            s = warningblock & shortcutText & "External Script:" & "<br/><span style=""color:DarkGray"">" & EscapeMarkupText(tentry.Content) & "</span><br/><br/><span style=""font-family:Courier New;color:Green"">" & EscapeMarkupText(content) & "</span>" & contentSignature
+                            s = warningblock & shortcutText & "External Script:" & "<br/><span style=""color:DarkGray"">" & EscapeMarkupText(tentry.Origin) & "</span><br/><br/><span style=""font-family:Courier New;color:Green"">" & EscapeMarkupText(content) & "</span>" & contentSignature
                         End If
                     Case TreeEntry.EntryType.EmbeddedScript
                         ' script is embedded
