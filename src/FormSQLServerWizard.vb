@@ -112,6 +112,7 @@ Public Class FormSQLServerWizard
             Me.TextboxUserName.Enabled = True
             Me.TextboxPassword.Enabled = True
         End If
+        TextBoxServer_TextChanged(sender, e)
     End Sub
 
     Private Sub ButtonSQLServer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonSQLServer.Click
@@ -130,6 +131,7 @@ Public Class FormSQLServerWizard
         End Try
         ' This runs after the Catch too, so the wait cursor is always cleared.
         Me.Cursor = Cursors.Default
+        f.Dispose()
 
     End Sub
 
