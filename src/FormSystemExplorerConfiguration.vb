@@ -17,8 +17,9 @@ Public Class FormSystemExplorerConfiguration
     End Property
     Private _xmlfilename As String
     Public _nsep As New SystemExplorerProperties
-    Private TextBoxXDescription As System.Windows.Forms.RichTextBox
-    Private TextBoxXStartupScript As System.Windows.Forms.RichTextBox
+    Private TextBoxXDescription As New System.Windows.Forms.RichTextBox
+    Private TextBoxXStartupScript As New System.Windows.Forms.RichTextBox
+    Private _savefailed As Boolean = False
 
     Public Function getGUID() As String
         ' A new GUID in braces, 38 characters in all.
@@ -403,6 +404,7 @@ Public Class FormSystemExplorerConfiguration
         Try
             ' Only a new plugin asks for a file name. A plugin that was loaded is saved back to
             ' the file it came from.
+            Dim wasnew As Boolean = (_xmlfilename = "")
             If _xmlfilename = "" Then
                 Dim filename As String = ""
                 Dim _fileexists As String = ""
@@ -424,7 +426,7 @@ Public Class FormSystemExplorerConfiguration
                         If dlgresult = DialogResult.OK Then
                             filename = .FileName
                         ElseIf dlgresult = DialogResult.Cancel Then
-                            Exit Sub
+                            Exit Try
                         End If
                     End With
 
@@ -445,9 +447,16 @@ Public Class FormSystemExplorerConfiguration
                 _xmlfilename = filename
             End If
             SaveXML(_xmlfilename)
+            If _savefailed Then
+                If wasnew Then _xmlfilename = ""
+                DevComponents.DotNetBar.MessageBoxEx.Show("The file could not be saved.", "Save Error", _
+                    MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Return
+            End If
         Catch ex As Exception
             CLog.WriteLog("Error :" & ex.Message & vbCrLf + ex.Source + vbCrLf + ex.StackTrace)
         End Try
+        Me.DialogResult = DialogResult.OK
     End Sub
 
     ''' <summary>
@@ -456,10 +465,12 @@ Public Class FormSystemExplorerConfiguration
     ''' </summary>
     Public Sub SaveXML(ByVal _xmlfilename As String)
         Try
+            _savefailed = False
             _nsep.Modified = Now
             AdvTreeSetting.Tag = _nsep
             GlobalTreeView.SerializeTreeViewSystem(AdvTreeSetting, _xmlfilename)
         Catch ex As Exception
+            _savefailed = True
             CLog.WriteLog("Error :" & ex.Message & vbCrLf + ex.Source + vbCrLf + ex.StackTrace)
         End Try
     End Sub
