@@ -122,6 +122,7 @@ Public Class FormSystemExplorerWizard
                         PictureBoxFolderImage.Image = bmp
                         PictureBoxSelectImage.Image = bmp
                     Else
+                        bmp.Dispose()
                         MessageBoxEx.Show("The image selected must be between 16x16 to 32x32 image size. Please select another image", "Folder Image Selection", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
                     End If
