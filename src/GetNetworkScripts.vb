@@ -68,6 +68,11 @@ Public Class GetNetworkScripts
             DevComponents.DotNetBar.MessageBoxEx.Show("Share is invalid.", "Get Network Scripts", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return
         End If
+        If Me.TextBoxXKeyword.Text.Trim.Contains("*") Or Me.TextBoxXKeyword.Text.Trim.Contains("#") Or _
+        Me.TextBoxXKeyword.Text.Trim.Contains("?") Then
+            DevComponents.DotNetBar.MessageBoxEx.Show("Wildcard characters (*, #, ?) are not supported.", "Keyword Search", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Return
+        End If
         Me.Cursor = Cursors.WaitCursor
 
         SearchFolder(Me.TextBoxXNetworkShareDir.Text)
@@ -136,6 +141,9 @@ Public Class GetNetworkScripts
                     If cancelled = True Then
                         Return
                     End If
+                    If Not file.EndsWith(".ps1", StringComparison.OrdinalIgnoreCase) Then
+                        Continue For
+                    End If
                     Addfile(file)
                 Next
             End If
@@ -172,6 +180,7 @@ Public Class GetNetworkScripts
 
         Catch ex As Exception
             CLog.WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
+            DevComponents.DotNetBar.MessageBoxEx.Show(Me, ex.Message, "Search Files", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         ToolStripStatusLabelStatus.Text = ""
@@ -237,14 +246,6 @@ Public Class GetNetworkScripts
 
         If Me.TextBoxXKeyword.Text.Trim <> "" Then
 
-            ' Any "*", "#" or "?" in the keywords shows the warning and leaves the current file
-            ' out of the results.
-            If Me.TextBoxXKeyword.Text.Trim.Contains("*") Or Me.TextBoxXKeyword.Text.Trim.Contains("#") Or _
-            Me.TextBoxXKeyword.Text.Trim.Contains("?") Then
-                DevComponents.DotNetBar.MessageBoxEx.Show("Wildcard characters (*, #, ?) are not supported.", "Keyword Search", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-
-                Return
-            End If
             Dim bfound As Boolean = False
 
 
