@@ -185,7 +185,9 @@ Module GlobalTreeView
             ' EndUpdate runs in Finally so the tree is redrawn even when loading fails; this
             ' method has no Catch, so errors still reach the caller.
             treeView.EndUpdate()
-            r.Close()
+            If r IsNot Nothing Then
+                r.Close()
+            End If
         End Try
     End Sub
 
@@ -348,7 +350,8 @@ Module GlobalTreeView
     'Serialize a system tree view to an xml file
     Public Sub SerializeTreeViewSystem(ByVal treeView As AdvTree, ByVal fileName As String)
 
-        Dim textWriter As New XmlTextWriter(fileName, System.Text.Encoding.ASCII)
+        Dim textWriter As New XmlTextWriter(fileName, System.Text.Encoding.UTF8)
+        Try
         'Save the tree main settings
         Dim _SystemExplorerProperties As SystemExplorerProperties = TryCast(treeView.Tag, SystemExplorerProperties)
 
@@ -374,8 +377,10 @@ Module GlobalTreeView
         SaveNodesSystem(treeView.Nodes, textWriter)
 
         textWriter.WriteEndElement()
-        ' There is no Try, so an exception leaves the writer open and the file incomplete.
-        textWriter.Close()
+        Finally
+            ' The writer is closed even when an exception occurs, though the file may then be incomplete.
+            textWriter.Close()
+        End Try
     End Sub
 
     'Save system nodes
