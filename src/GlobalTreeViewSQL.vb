@@ -296,8 +296,9 @@ Module GlobalTreeViewSQL
     ''' </summary>
     Public Sub SerializeTreeViewSQL(ByVal treeView As AdvTree, ByVal fileName As String)
         Dim SQLExplorerProperties As SQLExplorerProperties
+        Dim textWriter As XmlTextWriter = Nothing
         Try
-            Dim textWriter As New XmlTextWriter(fileName, System.Text.Encoding.ASCII)
+            textWriter = New XmlTextWriter(fileName, System.Text.Encoding.ASCII)
             SQLExplorerProperties = TryCast(treeView.Tag, SQLExplorerProperties)
 
             textWriter.WriteStartDocument()
@@ -320,6 +321,10 @@ Module GlobalTreeViewSQL
         Catch ex As Exception
             ' Failures are logged only, and the caller gets no exception.
             CLog.WriteLog("Error: " + ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
+        Finally
+            If textWriter IsNot Nothing Then
+                textWriter.Close()
+            End If
         End Try
     End Sub
 
@@ -382,6 +387,7 @@ Module GlobalTreeViewSQL
             Next
         Catch ex As Exception
             CLog.WriteLog("Error: " + ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
+            Throw
         End Try
 
     End Sub
