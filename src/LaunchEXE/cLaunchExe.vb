@@ -10,6 +10,7 @@ Namespace LaunchEXE
         Private Declare Function OpenProcess Lib "kernel32" (ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal dwProcessId As Integer) As Integer
         Private Declare Function TerminateProcess Lib "kernel32" (ByVal hProcess As Integer, ByVal uExitCode As Integer) As Integer
         Private Declare Auto Function SHGetFileInfo Lib "shell32.dll" (ByVal pszPath As String, ByVal dwFileAttributes As Integer, ByRef psfi As SHFILEINFO, ByVal cbFileInfo As Integer, ByVal uFlags As Integer) As IntPtr
+        Private Declare Function CloseHandle Lib "kernel32" (ByVal hObject As IntPtr) As Integer
 
         Private Const SYNCHRONIZE As Integer = &H100000
         Private Const PROCESS_TERMINATE As Integer = &H1
@@ -67,10 +68,14 @@ ByRef lpProcessInformation As PROCESS_INFORMATION) As Boolean
 
             Dim PtrReturn As Integer = 0
             Dim strBuffer, Extension As String
-            Dim File_Part As Integer
+            Dim File_Part As String = StrDup(IntPtr.Size, Chr(0))
             Extension = Nothing
             strBuffer = StrDup(260, Chr(0))
             PtrReturn = PSP.LaunchEXE.cLaunchExe.SearchPath(Nothing, path, Extension, 260, strBuffer, File_Part)
+            If PtrReturn > strBuffer.Length Then
+                strBuffer = StrDup(PtrReturn, Chr(0))
+                PtrReturn = PSP.LaunchEXE.cLaunchExe.SearchPath(Nothing, path, Extension, strBuffer.Length, strBuffer, File_Part)
+            End If
             ' The API returns the length it copied, so a name that is not found gives an empty
             ' string.
             Return strBuffer.Substring(0, PtrReturn)
@@ -93,6 +98,8 @@ ByRef lpProcessInformation As PROCESS_INFORMATION) As Boolean
                 path = SearchPath(path)
                 If Not System.IO.File.Exists(path) Then
                     DevComponents.DotNetBar.MessageBoxEx.Show("Path not available. LaunchExe")
+                    processID = 0
+                    Return 0
                 End If
             End If
 
@@ -120,6 +127,10 @@ ByRef lpProcessInformation As PROCESS_INFORMATION) As Boolean
 
             ' pInfo starts zeroed, so processID is 0 if CreateProcess fails.
             processID = CType(pInfo.dwProcessID, Integer)
+            If bSuccess Then
+                CloseHandle(pInfo.hThread)
+                CloseHandle(pInfo.hProcess)
+            End If
             ' The new process may not have made its window yet, so this polls up to 10 times, 200
             ' ms apart (about 2 seconds). It returns 0 if no window appears.
             For i As Integer = 1 To 10
@@ -172,6 +183,7 @@ ByRef lpProcessInformation As PROCESS_INFORMATION) As Boolean
             End If
             ' The ended process gets exit code 0. The message appears only on success.
             RetVal = TerminateProcess(hProc, 0)
+            CloseHandle(New IntPtr(hProc))
             If CType(RetVal, Boolean) Then
                 'end process
                 DevComponents.DotNetBar.MessageBoxEx.Show("Killed Process ID=" & id)
