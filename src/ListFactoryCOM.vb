@@ -107,6 +107,7 @@ Public Class ListFactoryCOM
             Return Nothing
         End If
         _busy = True
+        Try
 
         Dim tablename As String = "Namespaces"
         Dim fields As String = "Namespace"
@@ -147,7 +148,9 @@ Public Class ListFactoryCOM
         Next
         __WMINamespaces = list.ToArray
 
-        _busy = False
+        Finally
+            _busy = False
+        End Try
 
         Return __WMINamespaces
 
@@ -170,6 +173,7 @@ Public Class ListFactoryCOM
             Return Nothing
         End If
         _busy = True
+        Try
 
         Dim tablename As String = "WMIClasses"
         Dim fields As String = "Class;Description"
@@ -205,7 +209,9 @@ Public Class ListFactoryCOM
         Next
         __WMIClasses.Add(ns.ToLower, list.ToArray)
 
-        _busy = False
+        Finally
+            _busy = False
+        End Try
 
         Return __WMIClasses(ns.ToLower)
 
@@ -224,12 +230,13 @@ Public Class ListFactoryCOM
         Dim binFile As String = IO.Path.Combine(GlobalVars._cachefolder, "pids.bin")
         If System.IO.File.Exists(binFile) Then
             Try
-                Dim fileStream1 As System.IO.FileStream = System.IO.File.Open(binFile, IO.FileMode.Open)
+                Using fileStream1 As System.IO.FileStream = System.IO.File.Open(binFile, IO.FileMode.Open)
                 Dim inStream2 As IO.Stream = New ICSharpCode.SharpZipLib.GZip.GZipInputStream(fileStream1)
                 _pids.ReadXml(inStream2)
                 inStream2.Close()
                 fileStream1.Close()
                 Return _pids
+                End Using
             Catch ex As Exception
                 CLog.WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
             End Try
@@ -308,13 +315,14 @@ Public Class ListFactoryCOM
         options.EnumerateDeep = True
         options.UseAmendedQualifiers = True
 
-        Dim searcher As New System.Management.ManagementObjectSearcher( _
+        Using searcher As New System.Management.ManagementObjectSearcher( _
             New System.Management.ManagementScope(ns), _
             New System.Management.WqlObjectQuery("select * from meta_class"), _
             options)
         Dim tablename As String = "WMIClasses"
         Try
-            For Each info As System.Management.ManagementClass In searcher.Get()
+            Using results As System.Management.ManagementObjectCollection = searcher.Get()
+            For Each info As System.Management.ManagementClass In results
                 Dim cn As String = info.ClassPath.ClassName
 
                 ' This prefix test is case-sensitive, unlike the lowercased "ms_" test in the
@@ -359,11 +367,14 @@ Public Class ListFactoryCOM
                     End If
 
                 End If
+                info.Dispose()
             Next
+            End Using
         Catch e As Exception
             ' If enumeration fails partway, the rows added so far stay in the table.
             CLog.WriteLog("Error :" & e.Message & vbCrLf & e.Source & vbCrLf & e.StackTrace)
         End Try
+        End Using
 
     End Sub
 
