@@ -233,7 +233,7 @@ Public Class ManifestProperties
     End Property
 
     ''' <summary>
-    ''' The setter keeps this at one of the canonical spellings or a value containing one.
+    ''' The setter keeps this at one of the canonical spellings.
     ''' </summary>
     Private _ProcessorArchitecture As String = "None"
     <DefaultValue("")> _
@@ -261,13 +261,12 @@ Public Class ManifestProperties
                 value = "IA64"
             End If
 
-            ' This check is a case-sensitive substring test. A value that merely contains one of
-            ' the four names is kept as typed. An unrewritten lowercase value such as " x86"
-            ' fails.
-            If value.Contains("None") Or _
-                value.Contains("X86") Or _
-                value.Contains("Amd64") Or _
-                value.Contains("IA64") Then
+            ' This check is a case-sensitive whole-string test. Only one of the four canonical
+            ' names is kept. A value with extra characters, such as " x86", fails.
+            If value = "None" Or _
+                value = "X86" Or _
+                value = "Amd64" Or _
+                value = "IA64" Then
                 _ProcessorArchitecture = value
             Else
                 ' A rejected value shows a modal error box and then resets to "None". The previous
