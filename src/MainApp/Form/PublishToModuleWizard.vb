@@ -260,6 +260,11 @@ Friend Class PublishToModuleWizard
             Next
             DataGridViewXScript.ResumeLayout()
             UpdateAnalysisCounts()
+            If _selectedScripts= 0
+                WizardPageAnalysis.NextButtonEnabled= eWizardButtonState.False
+            Else
+                WizardPageAnalysis.NextButtonEnabled= eWizardButtonState.True
+            End If
             
         Catch ex As Exception
             CLog.WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
@@ -414,9 +419,9 @@ Friend Class PublishToModuleWizard
             ' Identify all function and scripts with commands outside the functions/filters
             Dim tokens As Collections.ObjectModel.Collection(Of PSToken)
             ' Functions are counted from keyword tokens "function" and "filter". Brace depth then
-            ' tracks plain "{" and "}" group tokens until the body closes. Any Command token seen
-            ' at depth zero marks the script as executing on import. For example, "function f { if
-            ' ($x) { g } }; Write-Host hi" gives one function, ignores g and flags Write-Host.
+            ' tracks "{" and "@{" against "}" group tokens until the body closes. Any Command token
+            ' seen at depth zero marks the script as executing on import. For example, "function f {
+            ' if ($x) { g } }; Write-Host hi" gives one function, ignores g and flags Write-Host.
             tokens= PSParser.Tokenize(code, [parseErrors])
             For Each token As PSToken In tokens
                 ' Find all function/filter
@@ -430,9 +435,9 @@ Friend Class PublishToModuleWizard
                     ' If we are already in a function
                     If inFunc
                         ' Track depth for each if, for, foreach, while, etc.. block                    
-                        If (token.type= PSTokenType.GroupStart) And (token.Content = "{") Then
-                            ' Only a bare "{" is counted, since "@{" and "$(" are group tokens
-                            ' with other content. A nested function keyword adds to functionCount
+                        If (token.type= PSTokenType.GroupStart) And (token.Content = "{" Or token.Content = "@{") Then
+                            ' Both "{" and "@{" are counted, since each is closed by "}", while
+                            ' "$(" is not. A nested function keyword adds to functionCount
                             ' without touching the depth.
                             funcDepth += 1
                         End If
@@ -542,6 +547,7 @@ Friend Class PublishToModuleWizard
                 
                 ' Write file contents followed by a couple lines
                 wtr.Write(rdr.ReadToEnd() & Environment.NewLine)
+                rdr.Close()
             Next
             wtr.Close()
             
@@ -551,6 +557,8 @@ Friend Class PublishToModuleWizard
             CLog.WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
             _publishError.errorMsg= "Error creating '" & DestinationFileName & "'."
             _publishError.errorExtended= ex.Message
+            If rdr IsNot Nothing Then rdr.Close()
+            If wtr IsNot Nothing Then wtr.Close()
         End Try
 
         Return bok
@@ -879,6 +887,11 @@ Friend Class PublishToModuleWizard
                         End If
                     End If
                 End If
+            Else
+                If _publishError.errorMsg = "" Then
+                    _publishError.errorMsg= "Not able to determine a valid user PowerShell Module path ($PSModulePath)"
+                End If
+                cancel= True
             End If
             
         Catch ex As Exception
@@ -914,7 +927,7 @@ Friend Class PublishToModuleWizard
                 Me.lblExample.Text= "Import-Module " & module_name
                 
             Else
-                If _isCancelled = True
+                If module_exist = False
                     final_msg= "<p>Publish to module failed.</p>"
                     final_msg= final_msg & "<p>" & _publishError.errorMsg & "</p>"
                 Else
@@ -981,6 +994,7 @@ Friend Class PublishToModuleWizard
             _publishError.errorMsg= "Error occurred creating the manifest."
             _publishError.errorExtended= ex.Message
         End Try
+        m_runspace.Dispose()
         
         Return bok
     End Function
