@@ -31,9 +31,9 @@ Public Class NodeProperties
             Return _name
         End Get
         Set(ByVal Value As String)
-            ' Nothing equals "" in VB, so a null name is rejected too. The check runs before
-            ' trimming.
-            If Value <> "" Then
+            ' Nothing equals "" in VB, so a null name is rejected too. The check also runs on
+            ' the trimmed value.
+            If Value <> "" AndAlso Value.Trim <> "" Then
                 Me._name = Value.Trim
             Else
                 Throw New ArgumentException("Value can not be blank")
