@@ -77,7 +77,7 @@ Partial Friend Class PSEditorControl
         ' 'C:\s\a.ps1' becomes C:\s\a.ps1.
         If path.StartsWith("&") Then path = path.Substring(1)
         path = path.Replace("""", "").Replace("'", "").Trim
-        If path.StartsWith(".") Then path = path.Substring(1).Trim
+        If path.StartsWith(".") AndAlso Not path.StartsWith(".\") AndAlso Not path.StartsWith("..") Then path = path.Substring(1).Trim
 
         If Not System.IO.File.Exists(path) Then
             Return
