@@ -412,6 +412,10 @@ Partial Class PSEditorControl
 
             _isLoaded = True
 
+            ' This runs before the runspace check, so a pushed runspace still leaves the three
+            ' breakpoint buttons disabled.
+            UpdateBreakpointButtons()
+
             ' With a pushed runspace the debugging and breakpoint buttons start disabled.
             If GlobalVars._mainapp.PlusHost1.PSPlusHost.IsRunspacePushed Then
                 ButtonItem25.Enabled = False
@@ -420,10 +424,6 @@ Partial Class PSEditorControl
                 ButtonItem2.Enabled = False
                 ButtonItem7.Enabled = False
             End If
-
-            ' This runs after the runspace check, so for a titled document it enables the three
-            ' breakpoint buttons again.
-            UpdateBreakpointButtons()
 
         Catch ex As Exception
             CLog.WriteLog("Error :" + ex.Message + vbCrLf + ex.Source + vbCrLf + ex.StackTrace)
