@@ -37,6 +37,8 @@ Partial Friend Class PSEditorControl
                             SyntaxEditorMain.SelectedView.Selection.SelectBlockToPreviousWord()
                             SyntaxEditorMain.SelectedView.SelectedText = cCode
                             e.Handled = True
+                            _isCtrlK = False
+                            _isCtrlM = False
                             Exit Sub
                         Else
                             ' A shortcut whose code comes back empty is removed from both
