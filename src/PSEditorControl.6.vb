@@ -389,7 +389,7 @@ Partial Class PSEditorControl
                 Else
 
                     If Panel1.Visible = True Then
-                        Dim highestFound As Object = 0
+                        Dim highestFound As Object = -1
                         Dim functionName As String = ""
                         For Each combomb As ComboItem In Me.ComboBoxEx1.Items
                             ' Tag offsets are compared with the caret line, so they hold line
@@ -480,6 +480,7 @@ Partial Class PSEditorControl
 
             If ToolTip1.Active Then ToolTip1.Hide(SyntaxEditorMain)
 
+            ToolTip1.Dispose()
             ToolTip1 = New ToolTip
             ToolTip1.Active = False
             ToolTip1.IsBalloon = True
