@@ -58,12 +58,13 @@ Partial Friend Class PSEditorControl
             Panel1.SuspendLayout()
 
             ComboBoxEx1.Items.Clear()
-            ' Sorting is off during the scan, so items stay in insertion order and Items(Count -
-            ' 1) is the most recently added entry. Sorting is turned back on after the scan.
+            ' Sorting is off during the scan, so items stay in insertion order. Sorting is turned
+            ' back on after the scan.
             ComboBoxEx1.Sorted = False
 
             Dim funcstack As New Stack(Of String)
             Dim openlinestack As New Stack(Of Int32)
+            Dim itemstack As New Stack(Of ComboItem)
 
 
             Dim ts As ActiproSoftware.SyntaxEditor.TokenStream = Me.SyntaxEditorMain.Document.GetTokenStream(0)
@@ -100,6 +101,7 @@ Partial Friend Class PSEditorControl
                         citem.Tag = New Positioner(Me.SyntaxEditorMain.Document.Lines.IndexOf(t.StartOffset))
                         citem.Text = script & " [Line:" & (Me.SyntaxEditorMain.Document.Lines.IndexOf(t.StartOffset) + 1).ToString & "]"
                         ComboBoxEx1.Items.Add(citem)
+                        itemstack.Push(citem)
 
                         If wordstring.Trim.Contains("{") Then
                             openstackcount += 1
@@ -115,7 +117,7 @@ Partial Friend Class PSEditorControl
                                 Array.Reverse(b)
                                 funcstack.Pop()
                                 ' EndOffset receives a line index, not a character offset.
-                                TryCast(ComboBoxEx1.Items(ComboBoxEx1.Items.Count - 1).tag, Positioner).EndOffset = Me.SyntaxEditorMain.Document.Lines.IndexOf(t.EndOffset)
+                                TryCast(itemstack.Pop().Tag, Positioner).EndOffset = Me.SyntaxEditorMain.Document.Lines.IndexOf(t.EndOffset)
                             End If
                         End If
                 End Select
@@ -474,10 +476,10 @@ Partial Friend Class PSEditorControl
         Dim oldbreakpoint As LineBreakpoint
         Dim breakpoints As Collections.ObjectModel.Collection(Of System.Management.Automation.PSObject) = GlobalVars._mainapp.ExecuteSilent("get-psbreakpoint")
         For i As Int32 = 0 To breakpoints.Count - 1
-            oldbreakpoint = CType(breakpoints.Item(i).BaseObject, System.Management.Automation.LineBreakpoint)
+            oldbreakpoint = TryCast(breakpoints.Item(i).BaseObject, System.Management.Automation.LineBreakpoint)
             ' Only breakpoints in files open in an editor are removed. Breakpoints in other
             ' scripts are kept.
-            If mycvontrols.Contains(oldbreakpoint.Script) Then
+            If oldbreakpoint IsNot Nothing AndAlso mycvontrols.Contains(oldbreakpoint.Script) Then
                 GlobalVars._mainapp.ExecuteSilent("remove-psbreakpoint -id " & oldbreakpoint.Id)
             End If
         Next
@@ -535,7 +537,7 @@ Partial Friend Class PSEditorControl
 
     Private Sub ButtonArgumentsNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonArgumentsNew.Click
 
-        Dim Sd As FormInputBox = New FormInputBox("Enter arguments you want to submit", "Arguments", "")
+        Using Sd As FormInputBox = New FormInputBox("Enter arguments you want to submit", "Arguments", "")
         Sd.ShowDialog()
         If Sd.DialogResult = Windows.Forms.DialogResult.OK Then
             ' The argument is cleared first so a failed read leaves it empty. Edit and Delete are
@@ -564,5 +566,6 @@ Partial Friend Class PSEditorControl
             ButtonArgumentsEdit.Enabled = False
             ButtonArgumentsNew.Enabled = True
         End If
+        End Using
     End Sub
 End Class
