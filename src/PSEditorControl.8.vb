@@ -15,7 +15,7 @@ Partial Friend Class PSEditorControl
     Private Sub ButtonArgumentsEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonArgumentsEdit.Click
 
 
-        Dim argfm As New FormInputBox("Enter arguments you want to submit", "Arguments", _txtArgument)
+        Using argfm As New FormInputBox("Enter arguments you want to submit", "Arguments", _txtArgument)
         argfm.ShowDialog()
         If argfm.DialogResult = Windows.Forms.DialogResult.OK Then
             Try
@@ -44,6 +44,7 @@ Partial Friend Class PSEditorControl
             Me.ButtonArgumentsEdit.Enabled = True
             Me.ButtonArgumentsNew.Enabled = False
         End If
+        End Using
     End Sub
 
     Private Sub ButtonArgumentsDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonArgumentsDelete.Click
@@ -142,7 +143,8 @@ Partial Friend Class PSEditorControl
                 Dim errorid As String = pr.ErrorRecord.FullyQualifiedErrorId.ToLower
                 If errorid = "missingendcurlybrace" Then
 
-                    Me.SyntaxEditorMain.Caret.Offset = Me.SyntaxEditorMain.Document.Lines(linenumber).StartOffset + pr.ErrorRecord.InvocationInfo.OffsetInLine - 1 + pr.ErrorRecord.InvocationInfo.OffsetInLine - 1
+                    ' The column is the open brace's own, so the caret goes just after it.
+                    Me.SyntaxEditorMain.Caret.Offset = Me.SyntaxEditorMain.Document.Lines(linenumber).StartOffset + pr.ErrorRecord.InvocationInfo.OffsetInLine
                     Me.SyntaxEditorMain.SelectedView.InsertLineBreak()
                     ' Starting on line L, the two breaks and the "}" line leave the caret on L+3.
                     ' Going back two lines lands on the blank line L+1 between the braces, which
@@ -249,7 +251,7 @@ Partial Friend Class PSEditorControl
                     ' Set once a missingendcurlybrace completion has written a closing brace. In
                     ' that case only the While clause is added after it.
                     If Not position = Nothing Then
-                        Me.SyntaxEditorMain.Caret.Offset = Me.SyntaxEditorMain.Document.Lines(linenumber).StartOffset + pr.ErrorRecord.InvocationInfo.OffsetInLine - 1 + pr.ErrorRecord.InvocationInfo.OffsetInLine - 1
+                        Me.SyntaxEditorMain.Caret.Offset = Me.SyntaxEditorMain.Document.Lines(linenumber).StartOffset + pr.ErrorRecord.InvocationInfo.OffsetInLine - 1
                         Me.SyntaxEditorMain.SelectedView.ReplaceSelectedText(Nothing, " While ($condition -eq $false)" & vbNewLine)
                     Else
 
@@ -446,9 +448,9 @@ Partial Friend Class PSEditorControl
             e.Cancel = True
             Me.SyntaxEditorMain.ShowGoToLineForm(Me)
         End If
-        ' This is a bit test, so Shift+Enter also gets here after formatting. Open IntelliPrompt
-        ' popups are closed on Enter.
-        If ((e.KeyData And Keys.Enter) = Keys.Enter) Then
+        ' Only the key code is compared, so Shift+Enter also gets here after formatting. Open
+        ' IntelliPrompt popups are closed on Enter.
+        If ((e.KeyData And Keys.KeyCode) = Keys.Enter) Then
             If Me.SyntaxEditorMain.IntelliPrompt.MemberList.Visible Then
 
                 Me.SyntaxEditorMain.IntelliPrompt.MemberList.Abort()
