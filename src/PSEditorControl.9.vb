@@ -499,6 +499,7 @@ Partial Friend Class PSEditorControl
 				' CreateCert is not used; the store is searched by usage again instead.
 				store.Open(OpenFlags.OpenExistingOnly)
 				certs = store.Certificates
+				store.Close()
 
 				signingCerts = certs.Find(X509FindType.FindByApplicationPolicy, sEnhancedKeyUsage, False)
 				If signingCerts.Count = 0 Then
@@ -572,15 +573,22 @@ Partial Friend Class PSEditorControl
 
 		' Place all certificates in an X509Certificate2Collection object.
 		Dim signingCerts As X509Certificate2Collection = certs.Find(X509FindType.FindByIssuerDistinguishedName, "CN=" & certname, False)
-		If signingCerts.Count = 1 Then
+		If signingCerts.Count > 0 Then
+			' With several certificates of the same name, the most recently issued one is taken.
+			Dim newest As X509Certificate2 = signingCerts(0)
+			For Each c As X509Certificate2 In signingCerts
+				If c.NotBefore > newest.NotBefore Then
+					newest = c
+				End If
+			Next
 
 			' Trusting the certificate in the current user's Root and TrustedPublisher stores lets
 			' scripts signed with it validate. Any failure there is only shown, and the
 			' certificate is still returned.
-			makeTrust(signingCerts(0))
+			makeTrust(newest)
 
 
-			Return signingCerts(0)
+			Return newest
 		End If
 
 		Return Nothing
