@@ -415,7 +415,7 @@ Partial Class PSEditorControl
         Me.ButtonItem6.Enabled = False
         Me.ButtonItem6.Image = My.Resources.Resources.media_stop_32
         Me.ButtonItem6.ImagePosition = DevComponents.DotNetBar.eImagePosition.Top
-        Me.ButtonItem6.KeyTips = "EC"
+        Me.ButtonItem6.KeyTips = "EX"
         Me.ButtonItem6.Name = "ButtonItem6"
         Me.ButtonItem6.Shortcuts.Add(DevComponents.DotNetBar.eShortcut.F10)
         Me.SuperTooltip1.SetSuperTooltip(Me.ButtonItem6, New DevComponents.DotNetBar.SuperTooltipInfo(resources.GetString("ButtonItem6.SuperTooltip"), My.Resources.Messages.licInfo2, resources.GetString("ButtonItem6.SuperTooltip1"), CType(resources.GetObject("ButtonItem6.SuperTooltip2"), System.Drawing.Image), CType(resources.GetObject("ButtonItem6.SuperTooltip3"), System.Drawing.Image), CType(resources.GetObject("ButtonItem6.SuperTooltip4"), DevComponents.DotNetBar.eTooltipColor), CType(resources.GetObject("ButtonItem6.SuperTooltip5"), Boolean), CType(resources.GetObject("ButtonItem6.SuperTooltip6"), Boolean), CType(resources.GetObject("ButtonItem6.SuperTooltip7"), System.Drawing.Size)))
