@@ -45,6 +45,7 @@ Partial Friend Class PSPlusApp
         ' run logged an error and stopped early.
         If _threadinit Then Return
         _threadinit = True
+        Dim oldPriority As Threading.ThreadPriority = Threading.Thread.CurrentThread.Priority
 
         CLog.WriteLog("database Start: " & Now().ToString)
         Try
@@ -142,6 +143,8 @@ Partial Friend Class PSPlusApp
             CLog.WriteLog("database End: " & Now().ToString & " RunspaceHelp State : " & CodeExpansion.Database.runspaceHelp.RunspaceStateInfo.ToString)
         Catch ex As Exception
             CLog.WriteLog("Error :" & ex.Message & vbNewLine & ex.Source & vbNewLine & ex.StackTrace)
+        Finally
+            Threading.Thread.CurrentThread.Priority = oldPriority
         End Try
     End Sub
 
@@ -182,37 +185,54 @@ Partial Friend Class PSPlusApp
 
     ''' <summary>
     ''' The state must be a ManualResetEvent, or DirectCast throws before any work. The event is set
-    ''' only when the update returns without throwing, so a waiter is signalled only after success.
+    ''' once the update finishes, whether or not it throws; an error is logged.
     ''' The same rule holds for the ThreadPoolUpd methods below.
     ''' </summary>
     Private Sub ThreadPoolUpdCOM(ByVal [state] As [Object])
         Dim callback As ManualResetEvent = DirectCast([state], ManualResetEvent)
 
-        ListFactoryCOM.GetPIDsAsString()
-
-        callback.[Set]()
+        Try
+            ListFactoryCOM.GetPIDsAsString()
+        Catch ex As Exception
+            CLog.WriteLog("Error :" & ex.Message & vbNewLine & ex.Source & vbNewLine & ex.StackTrace)
+        Finally
+            callback.[Set]()
+        End Try
     End Sub
 
     Private Sub ThreadPoolUpdDBProviders(ByVal [state] As [Object])
         Dim callback As ManualResetEvent = DirectCast([state], ManualResetEvent)
 
-        CodeExpansion.Database.UpdateDBProviders(True)
-
-        callback.[Set]()
+        Try
+            CodeExpansion.Database.UpdateDBProviders(True)
+        Catch ex As Exception
+            CLog.WriteLog("Error :" & ex.Message & vbNewLine & ex.Source & vbNewLine & ex.StackTrace)
+        Finally
+            callback.[Set]()
+        End Try
     End Sub
 
     Private Sub ThreadPoolUpdWMI(ByVal [state] As [Object])
         Dim callback As ManualResetEvent = DirectCast([state], ManualResetEvent)
 
-        CodeExpansion.Database.UpdateWMI()
-
-        callback.[Set]()
+        Try
+            CodeExpansion.Database.UpdateWMI()
+        Catch ex As Exception
+            CLog.WriteLog("Error :" & ex.Message & vbNewLine & ex.Source & vbNewLine & ex.StackTrace)
+        Finally
+            callback.[Set]()
+        End Try
     End Sub
 
     Private Sub ThreadPoolUpdDBModules(ByVal [state] As [Object])
         Dim callback As ManualResetEvent = DirectCast([state], ManualResetEvent)
-        CodeExpansion.Database.UpdateDBModules(False)
-        callback.[Set]()
+        Try
+            CodeExpansion.Database.UpdateDBModules(False)
+        Catch ex As Exception
+            CLog.WriteLog("Error :" & ex.Message & vbNewLine & ex.Source & vbNewLine & ex.StackTrace)
+        Finally
+            callback.[Set]()
+        End Try
 
 
     End Sub
@@ -220,9 +240,13 @@ Partial Friend Class PSPlusApp
     Private Sub ThreadPoolUpdDBSnapins(ByVal [state] As [Object])
         Dim callback As ManualResetEvent = DirectCast([state], ManualResetEvent)
 
-        CodeExpansion.Database.UpdateDBSnapins(False)
-
-        callback.[Set]()
+        Try
+            CodeExpansion.Database.UpdateDBSnapins(False)
+        Catch ex As Exception
+            CLog.WriteLog("Error :" & ex.Message & vbNewLine & ex.Source & vbNewLine & ex.StackTrace)
+        Finally
+            callback.[Set]()
+        End Try
     End Sub
 
 #End Region
@@ -234,10 +258,12 @@ Partial Friend Class PSPlusApp
 #Region "File Commands"
 
     Private Sub ButtonItemOpen_Click(sender As Object, e As System.EventArgs) Handles ButtonItemOpen.Click
-        ' Any exception from OpenFile is swallowed without logging.
+        ' Any exception from OpenFile is logged and shown to the user.
         Try
             OpenFile("")
-        Catch
+        Catch ex As Exception
+            CLog.WriteLog("Error :" & ex.Message & vbNewLine & ex.Source & vbNewLine & ex.StackTrace)
+            MsgBox(ex.Message, MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal, "Open File")
         End Try
     End Sub
 
@@ -422,7 +448,7 @@ Partial Friend Class PSPlusApp
         ' A message box appears only when the save fails and a message was returned. A failure
         ' with an empty message shows nothing.
         If Not SaveCurrentDoc(False, errmgs) Then
-            If errmgs <> "" Then MsgBox(errmgs, MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.SystemModal)
+            If errmgs <> "" Then MsgBox(errmgs, MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal)
         Else
 
         End If
@@ -469,7 +495,7 @@ Partial Friend Class PSPlusApp
             ' means the document now has a new path.
             oldfilename = _ActiveEditor.SyntaxEditorMain.Document.Filename
             If Not SaveCurrentDoc(True, errmgs) Then
-                If errmgs <> "" Then MsgBox(errmgs, MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.SystemModal)
+                If errmgs <> "" Then MsgBox(errmgs, MsgBoxStyle.Critical Or MsgBoxStyle.SystemModal)
             End If
             Dim newfilename As String
             newfilename = _ActiveEditor.SyntaxEditorMain.Document.Filename
@@ -551,6 +577,7 @@ Partial Friend Class PSPlusApp
         Catch ex As Exception
             ' Any print error is shown to the user in a message box titled Print rather than
             ' written to the log.
+            Me.Cursor = Cursors.Default
             MsgBox(ex.Message, MsgBoxStyle.SystemModal, "Print")
         End Try
     End Sub
