@@ -308,6 +308,9 @@ Partial Class PSPlusApp
         wizard.UploadUserName = UserSettingValues.GetUserSettingString(UserSettingValues.settingprops.UploadUserName)
         wizard.UploadKey = UserSettingValues.GetUserSettingString(UserSettingValues.settingprops.UploadKey)
         wizard.ShowDialog(Me)
+        If File.Exists(tempFile) Then
+            File.Delete(tempFile)
+        End If
         ' The user name and key are written back whatever way the wizard was closed, including
         ' cancel.
         UserSettingValues.SetUserSettingString(UserSettingValues.settingprops.UploadUserName, wizard.UploadUserName)
@@ -441,9 +444,9 @@ Partial Class PSPlusApp
         Dim sigPos As Integer = mailBody.ToLower().IndexOf("# SIG # Begin signature block".ToLower())
         ' A signature block that starts at index 0 is not stripped, so the whole script is sent.
         If sigPos > 0 Then
-            ' The kept text ends one character before the marker. With the marker at index 40,
-            ' characters 0 to 38 are sent and the character at 39 is dropped as well.
-            mailBody = mailBody.Substring(0, sigPos - 1)
+            ' The kept text ends just before the marker. With the marker at index 40,
+            ' characters 0 to 39 are sent.
+            mailBody = mailBody.Substring(0, sigPos)
         End If
         ' A failed send opens the mail settings again.
         If Not GlobalVars.SMTPProvider.SendScript(mailBody) Then
