@@ -23,14 +23,14 @@ Partial Class PSPlusApp
                 recentitems = CommonTools.recents.Tables("recents").Rows
             End If
             'delete non existent files
-            For i As Integer = recentitems.Count - 1 To 0 Step -1
+            For i As Integer = If(recentitems Is Nothing, -1, recentitems.Count - 1) To 0 Step -1
                 ' Walking from the last row down keeps the remaining indices valid while rows are
                 ' removed.
                 Dim dr As DataRow = recentitems(i)
                 Dim recent As String = dr("path")
                 ' Embedded script entries are not files on disk, so they skip the existence check.
                 If Not recent.Contains("EmbedScript\.EMS.\") Then
-                    If Not File.Exists(recent) Then
+                    If Not File.Exists(If(Path.GetFileName(recent) = recent, Path.Combine(CommonTools.public_appfolder, recent), recent)) Then
                         recentitems.Remove(dr)
                     End If
                 End If
@@ -71,7 +71,7 @@ Partial Class PSPlusApp
                                 btn2.Tag = "locked"
                             End If
                         Else
-                            If File.Exists(recent) Then
+                            If File.Exists(If(Path.GetFileName(recent) = recent, Path.Combine(CommonTools.public_appfolder, recent), recent)) Then
                                 If Not filedist.ContainsKey(recent) Then
                                     filedist.Add(recent, True)
                                     ' A bare file name is one that SaveRecents stored relative to
@@ -241,6 +241,8 @@ Partial Class PSPlusApp
             btn1.Tag = ""
             btn1.Tooltip = ""
             btn3.Visible = False
+            btn3.Image = ImageList1.Images("lockgray")
+            btn3.Tag = ""
         Next
         SaveRecents()
         UserControlStartPage1.InitRecents(_recentsfile)
