@@ -348,6 +348,7 @@ Partial Class PSPlusApp
             If e.DockContainerItem Is DockContainerItemConsole Then
                 meMessageBox("The Console tab can't be closed because it is used to run PowerShell commands and scripts.", "Close Tab", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1, False)
                 e.Cancel = True
+                Exit Sub
             End If
             Dim Item As DevComponents.DotNetBar.DockContainerItem = e.DockContainerItem
             ' Closing the Getting Started tab needs no further handling, and closing the web tab
