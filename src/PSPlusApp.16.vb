@@ -95,6 +95,7 @@ Partial Friend Class PSPlusApp
             Dim saveres As DialogResult = Windows.Forms.DialogResult.No
             If doccount > 0 Then
                 saveres = thisSaveAllDialog.ShowDialog
+                thisSaveAllDialog.Dispose()
 
                 Select Case saveres
                     Case Windows.Forms.DialogResult.Yes
@@ -109,7 +110,7 @@ Partial Friend Class PSPlusApp
                         For Each mycont As DockContainerItem In BarMainApp.Items
                             ' Console and new-tab items are recognised only by Name, so renaming
                             ' either control breaks this test.
-                            If (Not mycont.Name = "DockContainerItemConsole" And Not mycont.Name = "DockContainerItemNewTab") Then
+                            If (Not mycont.Name = "DockContainerItemConsole" And Not mycont.Name = "DockContainerItemNewTab" And Not mycont Is mycontainer) Then
                                 p = DirectCast(mycont.Control, Panel)
                                 If p.Controls.Count > 0 Then
                                     If TypeOf p.Controls(0) Is UserControlEditorBase Then
@@ -195,6 +196,7 @@ Partial Friend Class PSPlusApp
             Dim saveres As DialogResult = Windows.Forms.DialogResult.No
             If doccount > 0 Then
                 saveres = thisSaveAllDialog.ShowDialog
+                thisSaveAllDialog.Dispose()
 
                 Select Case saveres
                     Case Windows.Forms.DialogResult.Yes
@@ -491,7 +493,7 @@ Partial Friend Class PSPlusApp
     Private Sub FullFilenameToClipboardToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FullFilenameToClipboardToolStripMenuItem.Click
         Try
             ' Console, start page and web tabs leave the clipboard empty.
-            If (BarMainApp.Items.Item(BarMainApp.SelectedDockTab).Name = "DockContainerItemConsole" Or BarMainApp.Items.Item(BarMainApp.SelectedDockTab).Name = "DockContainerItemGettingStarted" Or BarMainApp.Items.Item(BarMainApp.SelectedDockTab).Name = "DockContainerItemGettingWeb") Then
+            If (BarMainApp.Items.Item(BarMainApp.SelectedDockTab).Name = "DockContainerItemConsole" Or BarMainApp.Items.Item(BarMainApp.SelectedDockTab).Name = "DockContainerItemGettingStarted" Or BarMainApp.Items.Item(BarMainApp.SelectedDockTab) Is DockContainerItemWeb) Then
                 Clipboard.Clear()
             Else
                 Clipboard.Clear()
