@@ -74,8 +74,7 @@ Partial Friend Class PSPlusApp
   Private Sub SaveAuthorizedKeywords()
     Try
       'save authorized commands to file
-      Dim wr1 As StreamWriter = File.CreateText(keyfilename1)
-      Dim wr2 As StreamWriter = File.CreateText(keyfilename2)
+      Using wr1 As StreamWriter = File.CreateText(keyfilename1), wr2 As StreamWriter = File.CreateText(keyfilename2)
       For Each key In _authorizedexec.Keys
         If _authorizedexec.Item(key) Then
           wr1.WriteLine(key)
@@ -85,6 +84,7 @@ Partial Friend Class PSPlusApp
       Next
       wr1.Close()
       wr2.Close()
+      End Using
     Catch ex As Exception
       CLog.WriteLog("Error :" & ex.Message & vbNewLine & ex.Source & vbNewLine & ex.StackTrace)
     End Try
@@ -221,7 +221,7 @@ Partial Friend Class PSPlusApp
         ' With no registered plugins nothing is loaded, and the old plugin stays torn down.
         If _sccDict.Count > 0 Then
           If Not _sccDict.ContainsKey(newscc) Then
-            MsgBox(String.Format("Previously configured plugin '{0}' not found.", newscc), MsgBoxStyle.SystemModal Or MsgBoxStyle.Question Or MsgBoxStyle.Critical, "Plugin not found")
+            MsgBox(String.Format("Previously configured plugin '{0}' not found.", newscc), MsgBoxStyle.SystemModal Or MsgBoxStyle.Critical, "Plugin not found")
             Exit Try
           End If
           Dim sccprovider = _sccDict(newscc)
@@ -467,7 +467,9 @@ Partial Friend Class PSPlusApp
 
   Friend Sub MyOpacity(ByRef value As Double)
     If InvokeRequired Then
-      Me.Invoke(New _MyOpacity(AddressOf MyOpacity), value)
+      Dim args() As Object = {value}
+      Me.Invoke(New _MyOpacity(AddressOf MyOpacity), args)
+      value = CDbl(args(0))
     Else
       ' A negative value only reads the opacity; value is always set to the form's opacity
       ' afterwards.
