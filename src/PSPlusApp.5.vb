@@ -60,8 +60,8 @@ Partial Friend Class PSPlusApp
                     End If
                     'insert to module browser
                     Dim splitquickpath As String() = editor.QCPath.Split(New String() {"||"}, StringSplitOptions.None)
-                    syntaxeditor1.Document.Modified = False
                     SystemExplorer.InsertScript(splitquickpath(0), splitquickpath(1), syntaxeditor1.Document.Text)
+                    syntaxeditor1.Document.Modified = False
                     Return True
                 Catch ex As Exception
                     message = ex.Message
@@ -152,7 +152,9 @@ Partial Friend Class PSPlusApp
                             Catch ex As Exception
                             End Try
                         Else
-                            .InitialDirectory = System.IO.Path.GetDirectoryName(filename)
+                            If filename <> "" Then
+                                .InitialDirectory = System.IO.Path.GetDirectoryName(filename)
+                            End If
                         End If
                     ElseIf ty = ".snippet" Then
                         If filename = "" Then
@@ -217,7 +219,7 @@ Partial Friend Class PSPlusApp
                     If filenamex.Length > 40 Then
                         filenamex = filenamex.Substring(0, 32) & "..." & filenamex.Substring(filenamex.Length - 8, 8)
                     End If
-                    item.Text = filenamex
+                    If item IsNot Nothing Then item.Text = filenamex
                     ' Keeps the tab-name registry for this editor in step with the new file name.
                     _usedscriptnames.Item(editor._mytempname) = filenamex
                     Dim effe As String
@@ -228,7 +230,7 @@ Partial Friend Class PSPlusApp
                     Else
                         effe = editor.Encoding.EncodingName
                     End If
-                    item.Tooltip = "Encoding:" & effe & vbCrLf & filename.Replace("\n", "\\n")
+                    If item IsNot Nothing Then item.Tooltip = "Encoding:" & effe & vbCrLf & filename.Replace("\n", "\\n")
                     AddToRecent(filename)
                     PSEditorControl.SavedFileName = filename
                 Catch ex As Exception
@@ -303,8 +305,8 @@ Partial Friend Class PSPlusApp
 
     Private Sub WebHelp1_eNavigated(ByVal url As String) Handles WebHelp1.eNavigated
         ' URLs up to 25 characters are shown as they are. Longer ones lose any scheme prefix and
-        ' any compiled-help prefix up to "::/", then become the first 11 characters, "...", and
-        ' the last 11, which is 25 characters.
+        ' any compiled-help prefix up to "::/", then, if still over 25 characters, become the
+        ' first 11 characters, "...", and the last 11, which is 25 characters.
         If url.Length > 25 Then
             If url.Contains("//") Then
                 url = url.Substring(url.IndexOf("//") + 2)
@@ -312,7 +314,9 @@ Partial Friend Class PSPlusApp
             If url.Contains("::/") Then
                 url = url.Substring(url.IndexOf("::/") + 3)
             End If
-            url = url.Substring(0, 11) & "..." & url.Substring(url.Length - 11, 11)
+            If url.Length > 25 Then
+                url = url.Substring(0, 11) & "..." & url.Substring(url.Length - 11, 11)
+            End If
         End If
         DockContainerItemWeb.Text = url
     End Sub
@@ -548,7 +552,7 @@ Partial Friend Class PSPlusApp
                 DotNetBarManager1.LoadLayout(_designpath)
             Catch ex As Exception
                 CLog.WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
-                meMessageBox(My.Resources.Messages.TxtUnableLoadDesign & vbCrLf & _designdata, "", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, False)
+                meMessageBox(My.Resources.Messages.TxtUnableLoadDesign & vbCrLf & _designpath, "", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, False)
                 layoutloaded = False
             End Try
 
