@@ -73,7 +73,7 @@ Partial Class PSPlusApp
 
         ct.EnableFormMove(Me.Handle)
         ct.CloseButtonVisible = True
-        ct.SwitchTopmost(_minimode_topmost)
+        ct.SwitchTopmost(topmost)
 
         ' Kept so MiniModeOff can put the slider back to the full window value.
         _opacityConsole = SliderItemOpacity.Value
@@ -141,6 +141,7 @@ Partial Class PSPlusApp
         ButtonItemBreakpointsView.Enabled = True
         ButtonItemBookmarksView.Enabled = True
 
+        _minimode_topmost = Me.TopMost
         Me.TopMost = False
         EnableGlass = True
         Me.BarMainApp.Visible = True
@@ -152,7 +153,6 @@ Partial Class PSPlusApp
         ' Otherwise the saved mini mode opacity would be the full window value.
         UserSettingValues.SetUserSettingNumeric(UserSettingValues.settingprops.MiniModeOpacity, CInt(Me.Opacity * 100))
         ct.CheckForSelection(False)
-        _minimode_topmost = Me.TopMost
         Me.ControlBox = True
         SliderItemOpacity.Value = _opacityConsole
         Me.Opacity = SliderItemOpacity.Value / 100
