@@ -41,7 +41,6 @@ Partial Friend Class PSPlusApp
             If _debugpreference <> "" Then
                 exec.ExecuteCommand("$debugpreference=""" & _debugpreference & """")
             End If
-            _debugpreference = ""
             If debugActive Then
                 If _debugpreference <> "" Then
                     CType(PlusHost1.PSPlusHost.UI, PSP.RalleNix.PowerShell.PlusHostUserInterface).ClearLastMsg()
@@ -49,6 +48,7 @@ Partial Friend Class PSPlusApp
                 debugActive = False
                 GlobalVars._stepOut = False
             End If
+            _debugpreference = ""
             ' This is cleared before onExecutionEnd is raised so handlers already see no wait in
             ' progress. The start handler likewise sets it before raising onExecutionStart.
             GlobalVars.bExecuteWait = False
@@ -237,6 +237,7 @@ Partial Friend Class PSPlusApp
         Try
             If Me.InvokeRequired Then
                 Me.Invoke(New _RemoveInfo(AddressOf RemoveInfo))
+                Exit Sub
             Else
                 TimerHostReady.Interval = 1200
                 TimerHostReady.Enabled = True
