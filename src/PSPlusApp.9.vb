@@ -20,6 +20,7 @@ Partial Class PSPlusApp
             ' The handler is removed only after a normal return. An exception skips this and the
             ' Enabled line.
             RemoveHandler Welcomeform.updateRemoteSetting, AddressOf updateRemoteSetting
+            Welcomeform.Dispose()
             If result = System.Windows.Forms.DialogResult.OK Then
                 Me.SystemExplorer.UserControlSQLExplorer1.setupsqlrs()
             End If
@@ -35,6 +36,7 @@ Partial Class PSPlusApp
             Dim PublishToModuleWizard As New PublishToModuleWizard
             PublishToModuleWizard.TopLevel = True
             Dim result As System.Windows.Forms.DialogResult = PublishToModuleWizard.ShowDialog(Me)
+            PublishToModuleWizard.Dispose()
         Catch ex As Exception
             CLog.WriteLog("Error :" & ex.Message & Chr(13) & Chr(10) & ex.Source & Chr(13) & Chr(10) & ex.StackTrace)
         End Try
@@ -580,6 +582,8 @@ Partial Class PSPlusApp
             ct.ShowNormal()
             Me.Width = _bagWidth
             Me.Height = _bagHeight
+            Me.Top = _bagtop
+            Me.Left = _bagleft
             ' MiniModeOff runs only if the control box was shown before compact mode.
             If Not _bagmini = 0 Then
 
