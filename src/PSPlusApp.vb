@@ -293,7 +293,7 @@ Partial Friend Class PSPlusApp
     ''' Marshal.GetLastWin32Error then gives the reason.
     ''' </summary>
     <DllImport("wininet.dll", EntryPoint:="DeleteUrlCacheEntry", SetLastError:=True)> _
-    Private Shared Function DeleteUrlCacheEntry(ByVal lpszUrlName As String) As Long
+    Private Shared Function DeleteUrlCacheEntry(ByVal lpszUrlName As String) As Integer
     End Function
 
 
