@@ -617,6 +617,7 @@ Module PermissionChecker
                     End If
                 Case FolderType.SystemExplorerLog
                     globalpath = IO.Path.Combine(globalbase, "SystemExplorer\log")
+                    localpath = IO.Path.Combine(localbase, "SystemExplorer\log")
 
                     If Directory.Exists(globalpath) And Not Directory.Exists(localpath) Then
                         permissionCheck.Add(folder, globalpath)
