@@ -458,13 +458,15 @@ Friend Class PlusHost
 
         ' _nativeApps is a stack of "pid<Tab>path" entries keyed by pid, newest last. Adding a pid
         ' that is already present throws, because Collection keys must be unique.
-        _nativeApps.Add(i & vbTab & s, CStr(i))
-        ' Both watchers are retargeted to the newest process: its end, and any child it starts.
-        ' Nested launches therefore push onto the stack one level at a time.
-        WMI_watcher_End.Query.QueryString = "select * from __InstanceDeletionEvent Within 1 where targetinstance isa 'win32_process' and targetinstance.handle=" & i
-        WMI_watcher_End.Start()
-        WMI_watcher.Query.QueryString = "select * from __InstanceCreationEvent WITHIN 1 WHERE TargetInstance ISA 'Win32_Process' AND TargetInstance.ParentProcessID=" & i
-        WMI_watcher.Start()
+        SyncLock _nativeApps
+            _nativeApps.Add(i & vbTab & s, CStr(i))
+            ' Both watchers are retargeted to the newest process: its end, and any child it starts.
+            ' Nested launches therefore push onto the stack one level at a time.
+            WMI_watcher_End.Query.QueryString = "select * from __InstanceDeletionEvent Within 1 where targetinstance isa 'win32_process' and targetinstance.handle=" & i
+            WMI_watcher_End.Start()
+            WMI_watcher.Query.QueryString = "select * from __InstanceCreationEvent WITHIN 1 WHERE TargetInstance ISA 'Win32_Process' AND TargetInstance.ParentProcessID=" & i
+            WMI_watcher.Start()
+        End SyncLock
     End Sub
 
     ''' <summary>
@@ -476,18 +478,20 @@ Friend Class PlusHost
     Sub ApplicationEnded(ByVal obj As System.Management.ManagementBaseObject)
         Dim i As Integer = 0
         Dim s As String = ""
-        _nativeApps.Remove(_nativeApps.Count)
-        If _nativeApps.Count > 0 Then
-            Dim p As Int32 = _nativeApps.Count
-            Dim h = Split(_nativeApps.Item(p), vbTab)
-            i = CInt(h(0))
-            s = h(1)
+        SyncLock _nativeApps
+            _nativeApps.Remove(_nativeApps.Count)
+            If _nativeApps.Count > 0 Then
+                Dim p As Int32 = _nativeApps.Count
+                Dim h = Split(_nativeApps.Item(p), vbTab)
+                i = CInt(h(0))
+                s = h(1)
 
-            WMI_watcher_End.Query.QueryString = "select * from __InstanceDeletionEvent Within .3 where targetinstance isa 'win32_process' and targetinstance.handle=" & i
-            WMI_watcher_End.Start()
-            WMI_watcher.Query.QueryString = "select * from __InstanceCreationEvent WITHIN .3 WHERE TargetInstance ISA 'Win32_Process' AND TargetInstance.ParentProcessID=" & i
-            WMI_watcher.Start()
-        End If
+                WMI_watcher_End.Query.QueryString = "select * from __InstanceDeletionEvent Within .3 where targetinstance isa 'win32_process' and targetinstance.handle=" & i
+                WMI_watcher_End.Start()
+                WMI_watcher.Query.QueryString = "select * from __InstanceCreationEvent WITHIN .3 WHERE TargetInstance ISA 'Win32_Process' AND TargetInstance.ParentProcessID=" & i
+                WMI_watcher.Start()
+            End If
+        End SyncLock
         RaiseEvent onNativeAppEnd(s, i)
 
     End Sub
@@ -594,6 +598,7 @@ Friend Class PlusHost
 
     Function HandleArrowUp() As Boolean
         Dim cols, currentPos As Integer
+        GetCurrentText(currentPos, cols)
         If currentPos >= cols Then
             PSP.Components.PlusHost.main._HistoryLocked = True
             MoveKeys(37, cols)
@@ -721,7 +726,7 @@ Friend Class PlusHost
             Return PSP.Components.PlusHost.main._mowactive
         End Get
         Set(ByVal value As Boolean)
-            PSP.Components.PlusHost.main._mowactive = True
+            PSP.Components.PlusHost.main._mowactive = value
         End Set
     End Property
 
@@ -1544,7 +1549,7 @@ Friend Class PlusHost
 
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> ReadOnly Property canExecute() As Boolean
         Get
-            Return (PSP.Components.PlusHost.main.EngineState = PSP.Components.PlusHost.main.EngineStateMode.Busy)
+            Return (PSP.Components.PlusHost.main.EngineState <> PSP.Components.PlusHost.main.EngineStateMode.Busy)
         End Get
     End Property
 
@@ -1595,6 +1600,7 @@ Friend Class PlusHost
                 .ShowDialog()
                 code = .code
                 .Close()
+                .Dispose()
             End With
             If code <> "" Then
                 Dim oldNewLine As Boolean = (Control.ModifierKeys And (Keys.Alt Or Keys.Control)) <> 0
@@ -1733,10 +1739,12 @@ Friend Class PlusHost
     ''' </summary>
     Private Function isProcessAlive(ByVal handle As Integer) As Boolean
 
-        Dim searcher As ManagementObjectSearcher = New ManagementObjectSearcher("SELECT * FROM Win32_Process WHERE Handle = '" & handle & "'")
-        Dim col As ManagementObjectCollection = searcher.Get()
+        Using searcher As ManagementObjectSearcher = New ManagementObjectSearcher("SELECT * FROM Win32_Process WHERE Handle = '" & handle & "'")
+            Using col As ManagementObjectCollection = searcher.Get()
 
-        Return Not (col.Count = 0)
+                Return Not (col.Count = 0)
+            End Using
+        End Using
 
     End Function
 
