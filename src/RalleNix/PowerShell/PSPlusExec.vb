@@ -175,6 +175,7 @@ Friend Class PSPlusExec
     results = ExecuteCommand(command, exceptionThrown, PSPlusExec.ExecutionOptions.None)
 
     If exceptionThrown IsNot Nothing Then
+      AsyncPipelineFailureHandler(exceptionThrown)
     End If
 
     Return results
@@ -405,6 +406,7 @@ Friend Class PSPlusExec
 
 			' Wait for the pipeline to finish executing.
 			finished.Wait()
+			finished.Close()
 
 			' In text mode the failure is handed back to the caller. In other formats it is
 			' written as an error record and exceptionThrown stays Nothing.
@@ -531,6 +533,10 @@ Friend Class PSPlusExec
 
 		Friend Sub Wait()
 			eventHandle.WaitOne()
+		End Sub
+
+		Friend Sub Close()
+			eventHandle.Close()
 		End Sub
 
 		Private eventHandle As New ManualResetEvent(False)
