@@ -49,7 +49,7 @@ Friend Class PSDeserialize
 		' call returns it, so no line is lost.
 		firstLine = textReader.ReadLine()
 		If String.Compare(firstLine, Serialization.XmlCliTag, StringComparison.OrdinalIgnoreCase) = 0 Then
-			dataFormatValue = DataFormat.XML
+			format = DataFormat.XML
 		End If
 		Select Case format
 			Case DataFormat.XML
