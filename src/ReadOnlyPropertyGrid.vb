@@ -17,6 +17,7 @@ Class ReadOnlyPropertyGrid
             ' Takes effect at once on the current SelectedObject; with nothing selected only the
             ' flag is stored.
             SetBrowsablePropertiesAsReadOnly(SelectedObject, value)
+            Refresh()
         End Set
     End Property
 
@@ -35,7 +36,7 @@ Class ReadOnlyPropertyGrid
                 ' Properties whose type implements ICollection are left as they are.
                 If pd.IsBrowsable AndAlso pd.PropertyType.GetInterface("ICollection", True) Is Nothing Then
                     Dim RoAttr As ReadOnlyAttribute = TryCast(pd.Attributes(GetType(ReadOnlyAttribute)), ReadOnlyAttribute)
-                    If RoAttr IsNot Nothing Then
+                    If RoAttr IsNot Nothing AndAlso Not Object.ReferenceEquals(RoAttr, ReadOnlyAttribute.Default) Then
                         ' ReadOnlyAttribute has no public setter, so the field is found by name
                         ' through reflection.
                         Dim isReadOnlyField As FieldInfo = RoAttr.[GetType]().GetField("isReadOnly", BindingFlags.NonPublic Or BindingFlags.Instance)
