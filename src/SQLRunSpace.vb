@@ -105,10 +105,14 @@ Public Class SQLRunSpace
                                 ' When the newest entry is not an ErrorRecord, the entry before it
                                 ' is used.
                                 results = Me.runspaceSQL.CreatePipeline("$error[1]").Invoke()
-                                errRecord = CType(results(0).BaseObject, ErrorRecord)
+                                If results IsNot Nothing AndAlso results.Count > 0 AndAlso results(0) IsNot Nothing AndAlso TypeOf results(0).BaseObject Is ErrorRecord Then
+                                    errRecord = CType(results(0).BaseObject, ErrorRecord)
+                                End If
                             End If
 
-                            If showerror Then
+                            If errRecord Is Nothing Then
+                                CLog.WriteLog("Error executecmd: " & vbCrLf & GlobalVars.currentRunningScript)
+                            ElseIf showerror Then
                                 If _errorMessage = "" Then
                                     GlobalVars._mainapp.meMessageBox(WordWrap(errRecord.Exception.Message, 80), _errorTitle, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1, False)
                                 Else
@@ -160,6 +164,7 @@ Public Class SQLRunSpace
         ' Started only after the runspace is open and its variables are set, so queued commands
         ' never reach an unopened runspace.
         TimerDo.Interval = 25
+        TimerDo.AutoReset = False
         TimerDo.Enabled = True
 
     End Sub
@@ -171,8 +176,11 @@ Public Class SQLRunSpace
         End If
 
         ' The timer stops itself once the application is exiting.
+        ' Otherwise it is started again for the next tick after this one has finished.
         If GlobalVars._isExiting Then
             TimerDo.Enabled = False
+        Else
+            TimerDo.Enabled = True
         End If
     End Sub
 
