@@ -110,8 +110,9 @@ Public Class AssignmentStatement
 
     Public Overrides ReadOnly Property DisplayText() As String
         Get
-            ' Expects VariableName to be set, because Text is read without a check. Example: a
+            ' When VariableName is not set, only "Assignment" is returned. Example: a
             ' variable "x" gives "Assignment of x".
+            If Me.VariableName Is Nothing Then Return "Assignment"
             Return "Assignment of " + Me.VariableName.Text
         End Get
     End Property
