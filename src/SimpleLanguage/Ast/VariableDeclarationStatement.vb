@@ -76,10 +76,11 @@ Public Class VariableDeclarationStatement
         End Set
     End Property
 
-    Public ReadOnly Property DisplayText() As String
+    Public Overrides ReadOnly Property DisplayText() As String
         Get
-            ' Expects VariableName to be set, because Text is read without a check. Example: "x"
+            ' When VariableName is not set, only "Variable Declaration" is returned. Example: "x"
             ' gives "Variable Declaration of x".
+            If Me.VariableName Is Nothing Then Return "Variable Declaration"
             Return "Variable Declaration of " + Me.VariableName.Text
         End Get
     End Property
