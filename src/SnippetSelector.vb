@@ -68,6 +68,7 @@ Class SnippetSelector
                 cnt += 1
                 If cnt > 20 Then
                     Me.Close()
+                    Exit Sub
                 End If
 
                 hwnd = GetForegroundWindow()
