@@ -119,13 +119,15 @@ Public Class SystemExplorer
                 Dim settingsfilename As String = Path.Combine(cGetFolder.GetAppFolder(PermissionCheck.PermissionChecker.FolderType.Settings), "systemexplorer.bin")
                 ' FileMode.Create truncates any previous list, so the file always holds exactly
                 ' the current buttons.
-                Dim fs As FileStream = File.Open(settingsfilename, FileMode.Create)
-                Dim ds As Stream = New ICSharpCode.SharpZipLib.GZip.GZipOutputStream(fs)
-                cdb.WriteXml(ds)
-                ' The gzip stream is closed before the file stream so its trailer is written into
-                ' the file.
-                ds.Close()
-                fs.Close()
+                Using fs As FileStream = File.Open(settingsfilename, FileMode.Create)
+                    Using ds As Stream = New ICSharpCode.SharpZipLib.GZip.GZipOutputStream(fs)
+                        cdb.WriteXml(ds)
+                        ' The gzip stream is closed before the file stream so its trailer is written into
+                        ' the file.
+                        ds.Close()
+                        fs.Close()
+                    End Using
+                End Using
             End If
         Catch ex As Exception
             MessageBoxEx.Show("Unable to save System Explorer : " & ex.Message, "Save System Explorer", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -200,7 +202,7 @@ Public Class SystemExplorer
                                 tvso.Open(Path.Combine(localsyspath, diFile.Name))
                                 tvss.Open(targetFilePath)
 
-                                If DirectCast(tvss.AdvTreeObject.Tag, SystemExplorerProperties).Version.ToLower < DirectCast(tvso.AdvTreeObject.Tag, SystemExplorerProperties).Version.ToLower Then
+                                If IsOlderVersion(DirectCast(tvss.AdvTreeObject.Tag, SystemExplorerProperties).Version, DirectCast(tvso.AdvTreeObject.Tag, SystemExplorerProperties).Version) Then
                                     ' The backup name puts the old version in front of ".xml" and
                                     ' lower-cases the whole path. For example, "C:\Lib\Foo.xml" at
                                     ' version "1.0" becomes "c:\lib\foo1.0.xml". If that backup
@@ -293,11 +295,18 @@ Public Class SystemExplorer
                 Dim cdb As DataSet = PSP.Components.CodeExpansion.Database.CreateSolutionsDatabase()
                 ' The whole table is read and both streams closed before any pane loads, because
                 ' every LoadNewPane call ends in SavePlugin, which recreates this same file.
-                Dim fs As FileStream = File.Open(bfileset, FileMode.Open)
-                Dim ds As Stream = New ICSharpCode.SharpZipLib.GZip.GZipInputStream(fs)
-                cdb.ReadXml(ds)
-                ds.Close()
-                fs.Close()
+                Try
+                    Using fs As FileStream = File.Open(bfileset, FileMode.Open)
+                        Using ds As Stream = New ICSharpCode.SharpZipLib.GZip.GZipInputStream(fs)
+                            cdb.ReadXml(ds)
+                            ds.Close()
+                            fs.Close()
+                        End Using
+                    End Using
+                Catch
+                    RaiseEvent eEndUpdate()
+                    Throw
+                End Try
 
                 'load Library into saved plugin table if not already there
                 Dim globalsyspath As String = Path.Combine(PermissionCheck.PermissionChecker.globalbase, "SystemExplorer")
@@ -323,7 +332,7 @@ Public Class SystemExplorer
                                 tvso.Open(Path.Combine(localsyspath, diFile.Name))
                                 tvss.Open(targetFilePath)
 
-                                If DirectCast(tvss.AdvTreeObject.Tag, SystemExplorerProperties).Version.ToLower < DirectCast(tvso.AdvTreeObject.Tag, SystemExplorerProperties).Version.ToLower Then
+                                If IsOlderVersion(DirectCast(tvss.AdvTreeObject.Tag, SystemExplorerProperties).Version, DirectCast(tvso.AdvTreeObject.Tag, SystemExplorerProperties).Version) Then
                                     Dim backupfromlib As String = targetFilePath.Insert(targetFilePath.LastIndexOf(".xml"), DirectCast(tvss.AdvTreeObject.Tag, SystemExplorerProperties).Version.ToLower).ToLower
                                     If Not File.Exists(backupfromlib) Then
                                         MessageBoxEx.Show("A new version of '" + DirectCast(tvss.AdvTreeObject.Tag, SystemExplorerProperties).Name + "' was added to the library." + vbCrLf + "A backup of the older version will be saved to " + vbCrLf + backupfromlib + ".", "Loading Libraries", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -551,7 +560,6 @@ Public Class SystemExplorer
                 NavigationPane1.SuspendLayout()
                 Dim fi3 As New FileInfo(path)
                 Dim tvs As UserControlSystemExplorer = AddnewPane(title, description)
-                AddHandler tvs.ExecuteAction, AddressOf _ExecuteAction
                 AddHandler tvs.eUpdatePane, AddressOf UpdatePane
                 tvs.Open(path)
                 If Not DirectCast(tvs.AdvTreeObject.Tag, SystemExplorerProperties) Is Nothing AndAlso DirectCast(tvs.AdvTreeObject.Tag, SystemExplorerProperties).Name.Trim <> "" Then
@@ -614,7 +622,6 @@ Public Class SystemExplorer
             NavigationPane1.SuspendLayout()
             Dim fi3 As New FileInfo(path)
             Dim tvs As UserControlSystemExplorer = AddnewPane(title, description)
-            AddHandler tvs.ExecuteAction, AddressOf _ExecuteAction
             AddHandler tvs.eUpdatePane, AddressOf UpdatePane
             tvs.OpenAPI(path)
             If Not DirectCast(tvs.AdvTreeObject.Tag, SystemExplorerProperties) Is Nothing AndAlso DirectCast(tvs.AdvTreeObject.Tag, SystemExplorerProperties).Name.Trim <> "" Then
@@ -669,6 +676,7 @@ Public Class SystemExplorer
         Else
             bi.Image = My.Resources.Folder16
         End If
+        g.Dispose()
         bi.Name = "newButton" & c
         bi.OptionGroup = "navBar"
 
@@ -717,6 +725,7 @@ Public Class SystemExplorer
         Try
             If Not NavigationPane1.SelectedPanel Is Nothing Then
                 index = GetIndex(NavigationPane1.SelectedPanel.ParentItem)
+                If index >= 0 Then index += 1
 
             End If
         Catch ex As Exception
@@ -847,9 +856,7 @@ Public Class SystemExplorer
                     Dim tempsep As SystemExplorerProperties = tempview.AdvTreeObject.Tag
 
                     If tempsep.Name.ToLower = sep.Name.ToLower Then
-                        ' Versions are compared as lower-cased strings, character by character,
-                        ' not as numbers.
-                        If tempsep.Version.ToLower < sep.Version.ToLower Then
+                        If IsOlderVersion(tempsep.Version, sep.Version) Then
                             ' Automatic restore never asks. It refuses when a button named
                             ' "Name(Version)" already exists, and otherwise renames the older
                             ' loaded one.
@@ -955,12 +962,20 @@ Public Class SystemExplorer
     Public Function GetIndex(ByVal i As ButtonItem) As Integer
         Dim j As Integer = 0
         For Each cc As BaseItem In NavigationPane1.Items
-            If cc Is bi Then
+            If cc Is i Then
                 Return j
             End If
             j += 1
         Next
         Return -1
+    End Function
+
+    Private Function IsOlderVersion(ByVal installed As String, ByVal library As String) As Boolean
+        Try
+            Return New System.Version(installed) < New System.Version(library)
+        Catch ex As Exception
+            Return installed.ToLower < library.ToLower
+        End Try
     End Function
 
     ''' <summary>
