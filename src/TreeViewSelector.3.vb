@@ -213,6 +213,7 @@ Partial Friend Class TreeViewSelector
                 txr2.Close()
             Catch ex As Exception
                 CLog.WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
+                If txr2 IsNot Nothing Then txr2.Close()
             End Try
 
             If Not merge Then
@@ -485,7 +486,7 @@ Partial Friend Class TreeViewSelector
                                 If Not parentnode Is Nothing Then
                                     For Each tn As TreeNode In parentnode.Nodes
                                         If tn.Text = newNode.Text AndAlso tn.ImageIndex = 0 Then
-                                            parentnode = tn
+                                            If Not isEmptyElement Then parentnode = tn
                                             bFoundmerge = True
                                             Exit For
                                         End If
@@ -495,7 +496,7 @@ Partial Friend Class TreeViewSelector
                                     Else
 
                                         parentnode.Nodes.Add(newNode)
-                                        parentnode = newNode
+                                        If Not isEmptyElement Then parentnode = newNode
                                         Continue While
                                     End If
                                 Else
@@ -513,6 +514,7 @@ Partial Friend Class TreeViewSelector
                                         TreeView1.Nodes.Add(newNode)
                                         parentnode = newNode
                                     End If
+                                    If isEmptyElement Then parentnode = Nothing
                                     Continue While
                                 End If
                             End If
@@ -606,7 +608,7 @@ Partial Friend Class TreeViewSelector
 
     ''' <summary>
     ''' Shows the properties dialog for the set-level entry held in TreeView1.Tag. Returns Nothing
-    ''' on cancel or on any error, which is swallowed, and saves only when the dialog reports a
+    ''' on cancel or on any error, which is logged, and saves only when the dialog reports a
     ''' change.
     ''' </summary>
     Private Function EditPanelEntry() As TreeEntry
@@ -621,6 +623,7 @@ Partial Friend Class TreeViewSelector
             TreeView1.Tag = _te
             Return _te
         Catch ex As Exception
+            CLog.WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
         End Try
         Return Nothing
     End Function
@@ -699,7 +702,7 @@ Partial Friend Class TreeViewSelector
                 RemoveCheckedNodes(nodemarked)
             End If
 
-            If nodemarked.Checked Then
+            If nodemarked.Checked AndAlso nodemarked.Nodes.Count = 0 Then
                 _delnodes.Add(nodemarked)
             End If
 
