@@ -41,6 +41,7 @@ Partial Friend Class TreeViewSelector
                 Else
                     ' Without a prompt, an empty selection is reported by throwing, so callers
                     ' that pass False must handle the exception.
+                    TreeView1.EndUpdate()
                     Throw New Exception(MSG_NO_SELECTION_DELETE)
                 End If
                 End If
@@ -135,7 +136,10 @@ Partial Friend Class TreeViewSelector
         g.FillPolygon(Brushes.Black, MyPoints)
         g.FillPolygon(Brushes.Black, MyPoints2)
 
-        g.DrawLine(New Pen(Color.Black, 2), New Point(iMidPoint, NodeOver.Bounds.Top), New Point(iMidPoint2, NodeOver.Bounds.Top))
+        Using p As New Pen(Color.Black, 2)
+            g.DrawLine(p, New Point(iMidPoint, NodeOver.Bounds.Top), New Point(iMidPoint2, NodeOver.Bounds.Top))
+        End Using
+        g.Dispose()
         Me._refreshed = False
     End Sub
 
@@ -162,7 +166,10 @@ Partial Friend Class TreeViewSelector
         g.FillPolygon(Brushes.Black, MyPoints)
         g.FillPolygon(Brushes.Black, MyPoints2)
 
-        g.DrawLine(New Pen(Color.Black, 2), New Point(iMidPoint, NodeOver.Bounds.Bottom), New Point(iMidPoint2, NodeOver.Bounds.Bottom))
+        Using p As New Pen(Color.Black, 2)
+            g.DrawLine(p, New Point(iMidPoint, NodeOver.Bounds.Bottom), New Point(iMidPoint2, NodeOver.Bounds.Bottom))
+        End Using
+        g.Dispose()
         Me._refreshed = False
     End Sub
 
@@ -180,7 +187,10 @@ Partial Friend Class TreeViewSelector
         g.FillPolygon(Brushes.Black, MyPoints)
         g.FillPolygon(Brushes.Black, MyPoints2)
 
-        g.DrawLine(New Pen(Color.Black, 2), New Point(iMidPoint, NodeOver.Bounds.Top), New Point(iMidPoint2, NodeOver.Bounds.Top))
+        Using p As New Pen(Color.Black, 2)
+            g.DrawLine(p, New Point(iMidPoint, NodeOver.Bounds.Top), New Point(iMidPoint2, NodeOver.Bounds.Top))
+        End Using
+        g.Dispose()
         Me._refreshed = False
     End Sub
 
@@ -199,6 +209,7 @@ Partial Friend Class TreeViewSelector
         ' refreshme runs before the fill, so the arrow is drawn after anything refreshme repaints.
         refreshme()
         g.FillPolygon(Brushes.Black, MyPoints)
+        g.Dispose()
 
         Me._refreshed = False
     End Sub
@@ -344,7 +355,7 @@ Partial Friend Class TreeViewSelector
                                 ' example, with parent "Tools\", old text "Old" and label "New",
                                 ' the path "~" + FileName + "Tools\Old\x" becomes "~" + FileName +
                                 ' "Tools\New\x".
-                                nr("Document_Filename") = r("Document_Filename").ToString().Replace(parentname + e.Node.Text, parentname + e.Label)
+                                nr("Document_Filename") = "~" + FileName + parentname + e.Label + r("Document_Filename").ToString().Substring(("~" + FileName + parentname + e.Node.Text).Length)
                                 nr("StartOff") = r("StartOff")
                                 nr("Endoff") = r("Endoff")
                                 nr("ParseData") = r("ParseData")
