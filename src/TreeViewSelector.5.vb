@@ -204,11 +204,6 @@ Partial Friend Class TreeViewSelector
                             entry.Language = ".ps1"
                     End Select
                     Dim statement As String = entry.Content.Trim
-                    ' The grid pipe is appended before the signature cut and the "& { }" wrapping,
-                    ' so its final position depends on that order.
-                    If CBool(UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.UseOutGridView)) And GlobalVars._mainapp.PlusHost1.PSPlusHost.IsRunspacePushed = False Then
-                        statement += " | out-gridview -title '" + Replace(entry.Name, "'", "''") + "'"
-                    End If
                     Select Case entry.Language.ToLower
                         Case ".ps1", ""
                             ' The marker search runs on a lowered copy, so it matches any casing,
@@ -232,6 +227,11 @@ Partial Friend Class TreeViewSelector
                                     statement = "& { " & statement & vbCrLf & " } "
                             End Select
                     End Select
+                    ' The grid pipe is appended after the signature cut and the "& { }" wrapping,
+                    ' so its final position depends on that order.
+                    If CBool(UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.UseOutGridView)) And GlobalVars._mainapp.PlusHost1.PSPlusHost.IsRunspacePushed = False Then
+                        statement += " | out-gridview -title '" + Replace(entry.Name, "'", "''") + "'"
+                    End If
 
 
                     If trigger = True Then
@@ -603,11 +603,13 @@ Partial Friend Class TreeViewSelector
                 vbCrLf + "Do you wish to embed all the scripts now?", "Embed All Scripts", MessageBoxButtons.YesNo, _
                 MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
                 SerializeTreeView(TreeView1, _curPath, True)
+                Return True
             End If
         Else
             SerializeTreeView(TreeView1, _curPath, True)
+            Return True
         End If
-
+        Return False
     End Function
     ''' <summary>
     ''' Without a current path, the user picks one first, and Cancel returns False without writing.
@@ -617,6 +619,7 @@ Partial Friend Class TreeViewSelector
         If FileName = "" Then
             If SaveAs() Then
                 Save(FileName, False)
+                Return True
             Else
                 Return False
             End If
