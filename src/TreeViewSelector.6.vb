@@ -359,10 +359,10 @@ Partial Class TreeViewSelector
 
 
                         ' The editor data of an embedded script is keyed as "~" & FileName & the
-                        ' node's full path. Matching rows are rekeyed to entry.Origin so the data
-                        ' follows the script.
+                        ' node's full path. Matching rows are rekeyed to the written path so the
+                        ' data follows the script.
                         Dim tname As String = "~" & FileName & TreeView1.SelectedNode.FullPath
-                        Dim backupFilename As String = entry.Origin
+                        Dim backupFilename As String = path
 
                         Dim ds As DataSet = PSP.Components.CodeExpansion.Database.GetEditorDatabase()
                         ' Single quotes are doubled so a node path containing an apostrophe still
