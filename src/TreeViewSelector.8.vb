@@ -487,7 +487,7 @@ Partial Class TreeViewSelector
                     Dim le As TreeEntry = Nothing
 
                     le = pastedNode.Tag
-                    le.GUID = Guid.NewGuid
+                    AssignNewGuids(pastedNode)
 
                     Dim elements As TreeNodeCollection = Nothing
 
@@ -539,6 +539,17 @@ Partial Class TreeViewSelector
 
     End Sub
 
+
+    Private Sub AssignNewGuids(ByVal n As TreeNode)
+        Dim te As TreeEntry = TryCast(n.Tag, TreeEntry)
+        If Not te Is Nothing Then
+            te.GUID = Guid.NewGuid
+            n.Name = te.GUID.ToString
+        End If
+        For Each cn As TreeNode In n.Nodes
+            AssignNewGuids(cn)
+        Next
+    End Sub
 
     Private Sub CorrectImage(ByVal n As TreeNode)
         Dim le As TreeEntry = TryCast(n.Tag, TreeEntry)
