@@ -541,6 +541,7 @@ Partial Friend Class TreeViewSelector
                 ' produce.
                 Dim parentcomps As String() = parentfolder.Split(delimiter, StringSplitOptions.RemoveEmptyEntries)
                 If parentcomps.Length > 0 Then
+                    activeindex = -1
                     For Each _f As String In parentcomps
                         'check if folder exists
                         Dim nodeExists As Boolean = False
