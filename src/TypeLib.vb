@@ -307,7 +307,7 @@ Module TypeLib
                 sb.Append("<span style=""color: blue;"">Cmdlet</span> ")
                 sb.Append(String.Format("<span style=""color: teal;"">{0}</span>", name))
                 ' HtmlEncode keeps characters in the parameter name from being read as markup.
-                If functionDeclaration.ParameterDescription <> "" Then sb.Append(String.Format("<br/><span style=""color: green;""><b>{0}</b>: {1}</span>", System.Web.HttpUtility.HtmlEncode("-" & functionDeclaration.ParameterName), functionDeclaration.ParameterDescription))
+                If functionDeclaration.ParameterDescription <> "" Then sb.Append(String.Format("<br/><span style=""color: green;""><b>{0}</b>: {1}</span>", System.Web.HttpUtility.HtmlEncode("-" & functionDeclaration.ParameterName), System.Web.HttpUtility.HtmlEncode(functionDeclaration.ParameterDescription)))
                 If functionDeclaration.ParameterType <> "" Then
                     If functionDeclaration.ParameterType.ToLower() = "system.management.automation.switchparameter" Then
                         sb.Append("<br/><span style=""color: green;""><b>Switch Parameter</b>: No Argument required or allowed.</span>")
