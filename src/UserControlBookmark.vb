@@ -360,6 +360,7 @@ Public Class UserControlBookmark
   Private Sub ButtonItemToogle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonItemToogle.Click
 
     ' Toggles a bookmark on the caret line. This needs an active editor.
+    If GlobalVars._MainApp._ActiveEditor Is Nothing Then Exit Sub
     If GlobalVars._MainApp._ActiveEditor.SyntaxEditorMain.SelectedView.CurrentDocumentLine.LineIndicators.Contains(BookmarkLineIndicator.DefaultName) Then
       GlobalVars._MainApp._ActiveEditor.SyntaxEditorMain.SelectedView.CurrentDocumentLine.LineIndicators.Clear(BookmarkLineIndicator.DefaultName)
     Else
