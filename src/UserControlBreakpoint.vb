@@ -276,7 +276,7 @@ Public Class UserControlBreakpoint
                 Select Case e.UpdateType
 
                     Case BreakpointUpdateType.Disabled
-                        Dim gRowIndex As Integer
+                        Dim gRowIndex As Integer = -1
                         For Each r As DataGridViewRow In DataGridViewXBreakpoint.Rows
                             If (r.Cells("Id").Value = item.Id.ToString) Then
                                 gRowIndex = r.Index
@@ -286,16 +286,20 @@ Public Class UserControlBreakpoint
                         ' ImageList1 index 0 is the enabled image and index 1 is the disabled
                         ' image, the same pairing the Set branch uses. Keep the image order in the
                         ' designer intact.
-                        CType(DataGridViewXBreakpoint.Rows(gRowIndex).Cells("EnabledState"), DataGridViewImageCell).Value = ImageList1.Images(1)
+                        If gRowIndex > -1 Then
+                            CType(DataGridViewXBreakpoint.Rows(gRowIndex).Cells("EnabledState"), DataGridViewImageCell).Value = ImageList1.Images(1)
+                        End If
                     Case BreakpointUpdateType.Enabled
-                        Dim gRowIndex As Integer
+                        Dim gRowIndex As Integer = -1
                         For Each r As DataGridViewRow In DataGridViewXBreakpoint.Rows
                             If (r.Cells("Id").Value = item.Id.ToString) Then
                                 gRowIndex = r.Index
                                 Exit For
                             End If
                         Next
-                        CType(DataGridViewXBreakpoint.Rows(gRowIndex).Cells("EnabledState"), DataGridViewImageCell).Value = ImageList1.Images(0)
+                        If gRowIndex > -1 Then
+                            CType(DataGridViewXBreakpoint.Rows(gRowIndex).Cells("EnabledState"), DataGridViewImageCell).Value = ImageList1.Images(0)
+                        End If
                     Case BreakpointUpdateType.Removed
                         ' -1 marks "no row found", so a Removed update for a breakpoint that is
                         ' not listed changes nothing.
@@ -494,7 +498,7 @@ Public Class UserControlBreakpoint
             Try
                 Select Case result.Type
                     Case BPType.LineBreakPoint
-                        cmd = "Set-PSBreakPoint -Script " & result.Script & " -Line " & result.Line
+                        cmd = "Set-PSBreakPoint -Script '" & String.Join("','", result.Script.Split(","c).Select(Function(sc) sc.Trim.Replace("'", "''"))) & "' -Line " & result.Line
                         If result.Column.ToString() <> "" Then
                             ' -Col works because PowerShell accepts an unambiguous prefix of a
                             ' parameter name, here -Column.
@@ -506,7 +510,7 @@ Public Class UserControlBreakpoint
                     Case BPType.CommandBreakPoint
                         cmd = "Set-PSBreakPoint -Command " & result.command
                         If result.Script <> "" Then
-                            cmd = cmd + " -Script " & result.Script
+                            cmd = cmd + " -Script '" & String.Join("','", result.Script.Split(","c).Select(Function(sc) sc.Trim.Replace("'", "''"))) & "'"
                         End If
                         If result.action <> "" Then
                             cmd = cmd + " -Action " & result.action
@@ -517,7 +521,7 @@ Public Class UserControlBreakpoint
                             cmd = cmd + " -Mode " & result.AccessMode
                         End If
                         If result.Script <> "" Then
-                            cmd = cmd + " -Script " & result.Script
+                            cmd = cmd + " -Script '" & String.Join("','", result.Script.Split(","c).Select(Function(sc) sc.Trim.Replace("'", "''"))) & "'"
                         End If
                         If result.action <> "" Then
                             cmd = cmd + " -Action " & result.action
@@ -924,7 +928,7 @@ Public Class UserControlBreakpoint
     End Sub
     ''' <summary>
     ''' Opens or selects the editor for the first selected row and moves the caret to its line. A
-    ''' missing selection or a failed lookup ends in the Catch and is only logged. Any non-Nothing
+    ''' missing selection or a failed lookup ends in the Catch and is only logged. A Dictionary
     ''' Tag takes the quick-click path, where editors are matched by nodeFullPath instead of
     ''' Document.Filename.
     ''' </summary>
@@ -936,7 +940,7 @@ Public Class UserControlBreakpoint
             Dim item As DataGridViewRow = DataGridViewXBreakpoint.SelectedRows(0)
             Dim sName As String = item.Cells.Item("Script").Value
             Dim sLine As Integer = item.Cells.Item("Line").Value
-            Dim qc As Boolean = item.Tag IsNot Nothing
+            Dim qc As Boolean = TypeOf item.Tag Is Dictionary(Of String, String)
             If sName IsNot Nothing Then
                 Dim f_s As String = sName
                 For Each _window As DevComponents.DotNetBar.DockContainerItem In _mainapp.BarMainApp.Items
