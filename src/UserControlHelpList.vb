@@ -21,14 +21,19 @@ Public Class UserControlHelpList
             resultList = UniversalDatabase.Tables("feature").Rows
 
             PanelExFeature.SuspendLayout()
+            Dim oldItems(PanelExFeature.Controls.Count - 1) As Control
+            PanelExFeature.Controls.CopyTo(oldItems, 0)
             PanelExFeature.Controls.Clear()
+            For Each oldItem As Control In oldItems
+                oldItem.Dispose()
+            Next
 
             Dim th As Integer = 0
             Dim featureItem As UserControlFeatureItem
             Dim appPath As String
             For Each _tRow As DataRow In resultList
                 featureItem = New UserControlFeatureItem()
-                appPath = _tRow("imagepath")
+                appPath = _tRow("imagepath").ToString
                 ' An empty imagepath leaves ImageFile unset; otherwise it is relative to the
                 ' GetStarted folder.
                 If appPath <> "" Then
@@ -44,8 +49,8 @@ Public Class UserControlHelpList
                 End If
                 th = th + 1
 
-                featureItem.Title = _tRow("title")
-                featureItem.Description = _tRow("description")
+                featureItem.Title = _tRow("title").ToString
+                featureItem.Description = _tRow("description").ToString
                 ' Line breaks in the links text are removed before it is handed to the item.
                 featureItem.Links = _tRow("links").ToString.Replace(vbCrLf, "")
                 featureItem.Dock = DockStyle.Top
