@@ -23,15 +23,17 @@ Public Class UserControlMelretroList
             rows = tblFeature.Tables("feature").Rows
 
             Me.PanelExFeature.SuspendLayout()
+            Do While Me.PanelExFeature.Controls.Count > 0
+                Me.PanelExFeature.Controls(0).Dispose()
+            Loop
             Me.PanelExFeature.Controls.Clear()
 
             Dim k As Integer = 0
             For Each row As DataRow In rows
                 Dim featureItem As New UserControlFeatureItem()
-                ' CStr throws on DBNull, so a row missing imagepath, title or description ends the
-                ' load. The catch logs it, and the panel keeps only the rows added before that
-                ' one.
-                Dim imagename As String = CStr(row("imagepath"))
+                ' ToString turns a missing imagepath, title or description (DBNull) into an empty
+                ' string, so such a row is listed and does not end the load.
+                Dim imagename As String = row("imagepath").ToString
                 If imagename <> "" Then
                     featureItem.ImageFile = System.IO.Path.Combine(FolderFactory.GetFolder(FolderFactory.FolderType.GetStarted), imagename)
                 End If
@@ -42,8 +44,8 @@ Public Class UserControlMelretroList
                     featureItem.State = 0
                 End If
                 k += 1
-                featureItem.Title = CStr(row("title"))
-                featureItem.Description = CStr(row("description"))
+                featureItem.Title = row("title").ToString
+                featureItem.Description = row("description").ToString
                 ' Links uses ToString, so an empty value becomes an empty string rather than
                 ' failing. Line breaks from the XML text are stripped.
                 featureItem.Links = row("links").ToString.Replace(vbCrLf, "")
@@ -60,6 +62,7 @@ Public Class UserControlMelretroList
             Me.PanelExFeature.ResumeLayout()
             Me.PanelExFeature.Refresh()
         Catch ex As Exception
+            Me.PanelExFeature.ResumeLayout()
             CLog.WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
         End Try
     End Sub
