@@ -123,8 +123,11 @@ Public Class UserControlNews
                     ' Without a resolver, DTDs and external entities named in the feed are not
                     ' fetched.
                     xmlReader.XmlResolver = Nothing
-                    xml.Load(xmlReader)
-                    xmlReader.Close()
+                    Try
+                        xml.Load(xmlReader)
+                    Finally
+                        xmlReader.Close()
+                    End Try
 
                 Else
                     proxyPass = False
@@ -134,8 +137,11 @@ Public Class UserControlNews
                 ' This path fetches the URL directly and uses no proxy.
                 Dim xmlReader2 As XmlTextReader = New XmlTextReader(sUrl)
                 xmlReader2.XmlResolver = Nothing
-                xml.Load(xmlReader2)
-                xmlReader2.Close()
+                Try
+                    xml.Load(xmlReader2)
+                Finally
+                    xmlReader2.Close()
+                End Try
             End If
 
 
