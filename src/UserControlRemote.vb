@@ -305,7 +305,8 @@ Public Class UserControlRemote
 
     Private Sub ToolStripButtonInteractive_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButtonInteractive.Click
         If DataGridViewXRemote.SelectedRows.Count > 0 Then
-            RaiseEvent eExecuteStatementAndReturn(PSSessionCommand(DataGridViewXRemote.SelectedRows(0)))
+            Dim cmd As String = PSSessionCommand(DataGridViewXRemote.SelectedRows(0))
+            If cmd IsNot Nothing Then RaiseEvent eExecuteStatementAndReturn(cmd)
         End If
     End Sub
 
@@ -313,7 +314,7 @@ Public Class UserControlRemote
     ''' Builds the Enter-PSSession command line for a row. Example: computer srv1, port 5986, SSL
     ''' on, empty user name and Authentication 4 give "Enter-PSSession -ComputerName srv1  -Port
     ''' 5986  -Credential(Get-Credential)  -UseSSL  -Authentication Kerberos ". If a step throws,
-    ''' the message is shown and the text built so far is still returned.
+    ''' the message is shown and Nothing is returned.
     ''' </summary>
     Private Function PSSessionCommand(ByVal row As DataGridViewRow) As String
         Dim c As String = "Enter-PSSession"
@@ -376,6 +377,7 @@ Public Class UserControlRemote
         Catch ex As Exception
             MessageBoxEx.Show(ex.Message.ToString)
             CLog.WriteLog("Remoting Error: " + ex.Message + vbCrLf + ex.Source + vbCrLf + ex.StackTrace)
+            c = Nothing
         End Try
 
         Return c
@@ -422,9 +424,9 @@ Public Class UserControlRemote
 
     Private Sub InteractiveToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles InteractiveToolStripMenuItem.Click
         If DataGridViewXRemote.SelectedRows.Count > 0 Then
-            ' Uses the row under the mouse when the context menu opened, which can differ from the
-            ' selected row.
-            RaiseEvent eExecuteStatementAndReturn(PSSessionCommand(DataGridViewXRemote.Rows(mouseLocation.RowIndex)))
+            ' Uses the selected row, as the toolbar button does.
+            Dim cmd As String = PSSessionCommand(DataGridViewXRemote.SelectedRows(0))
+            If cmd IsNot Nothing Then RaiseEvent eExecuteStatementAndReturn(cmd)
         End If
     End Sub
     Private Sub dataGridView_CellMouseEnter(ByVal sender As Object, ByVal location As DataGridViewCellEventArgs) Handles DataGridViewXRemote.CellMouseEnter
