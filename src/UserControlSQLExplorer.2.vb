@@ -417,7 +417,7 @@ Partial Public Class UserControlSQLExplorer
 
                             Try
                                 If Not _parameter = "" Then
-                                    sTmp = _parameter.Substring(1)
+                                    sTmp = _parameter.Substring(1).Trim
 
                                     If sTmp.StartsWith("{") Then
                                         sTmp = sTmp.Substring(1, sTmp.LastIndexOf("}") - 1)
