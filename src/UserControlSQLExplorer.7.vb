@@ -75,11 +75,13 @@ Partial Public Class UserControlSQLExplorer
             DialogSaveFileOb.DefaultExt = ".xml"
 
             If DialogSaveFileOb.ShowDialog = DialogResult.OK Then
-                ' The table is cleared before reading so imported rows replace the current list
-                ' instead of being merged with it. The import is then saved straight into the
-                ' current task file.
+                ' The file is read into a separate set first, then the table is cleared so imported
+                ' rows replace the current list instead of being merged with it. The import is then
+                ' saved straight into the current task file.
+                Dim importSet As New DataSet
+                importSet.ReadXml(DialogSaveFileOb.FileName, XmlReadMode.ReadSchema)
                 _TasksDatabase.Clear()
-                _TasksDatabase.ReadXml(DialogSaveFileOb.FileName, XmlReadMode.ReadSchema)
+                _TasksDatabase.Merge(importSet)
                 ' Grid rows are only cleared here. They are not rebuilt from the imported list.
                 DataGridViewXTask.Rows.Clear()
                 SaveTasksDatabase(_curtaskfile)
@@ -151,7 +153,7 @@ Partial Public Class UserControlSQLExplorer
                         If currentfullpath = "" Then
                             drcnew = mytable.Select()
                         Else
-                            querynew = "Fullpath = '" & currentfullpath & "' OR FolderGUID = '" & currentguid & "'"
+                            querynew = "Fullpath = '" & currentfullpath.Replace("'", "''") & "' OR FolderGUID = '" & currentguid.Replace("'", "''") & "'"
 
                             drcnew = mytable.Select(querynew)
                         End If
@@ -229,7 +231,7 @@ Partial Public Class UserControlSQLExplorer
             varName = "$" + GlobalTreeViewSQL.MakeValidFileName(itm.Name.Replace(" ", "").Replace("-", ""))
             ' The statement goes into the script editor. The console variant below sends the same
             ' text to the host instead.
-            GlobalVars._mainapp.LoadTextInEditor(varName + " = Get-Item " + itm.PSPath + vbCrLf)
+            GlobalVars._mainapp.LoadTextInEditor(varName + " = Get-Item '" + itm.PSPath.Replace("'", "''") + "'" + vbCrLf)
 
         Catch ex As Exception
             CLog.WriteLog("Error inserting cmdlet statement: " & ex.Message & vbNewLine & ex.Source & vbNewLine & ex.StackTrace)
@@ -245,7 +247,7 @@ Partial Public Class UserControlSQLExplorer
             Dim itm As SQLServerNodeProperties = TryCast(node.Tag, SQLServerNodeProperties)
             Dim varName As String
             varName = "$" + GlobalTreeViewSQL.MakeValidFileName(itm.Name.Replace(" ", "").Replace("-", ""))
-            PSP.Components.PlusHost.main._hostControl.SendText(varName + " = Get-Item " + itm.PSPath + vbCrLf)
+            PSP.Components.PlusHost.main._hostControl.SendText(varName + " = Get-Item '" + itm.PSPath.Replace("'", "''") + "'" + vbCrLf)
 
         Catch ex As Exception
             CLog.WriteLog("Error inserting cmdlet statement: " & ex.Message & vbNewLine & ex.Source & vbNewLine & ex.StackTrace)
@@ -336,13 +338,12 @@ Partial Public Class UserControlSQLExplorer
     Public Function AddNodeAPI(ByVal nodeinfo As SQLServerNodeProperties, ByVal parentpath As String) As String
         Dim addedpath As String = ""
         Try
-            ' BeginInvoke queues the call on the UI thread and returns at once, so a caller on
-            ' another thread always gets an empty string back, not the path of the node that is
-            ' later added.
+            ' Invoke runs the call on the UI thread and waits for it, so a caller on another
+            ' thread gets back the path of the node that was added.
             If Me.InvokeRequired Then
                 Dim d As New _InvokeCallAddNode(AddressOf AddNodeAPI)
 
-                Me.BeginInvoke(d, New Object() {nodeinfo, parentpath})
+                addedpath = CStr(Me.Invoke(d, New Object() {nodeinfo, parentpath}))
             Else
                 Dim node As New DevComponents.AdvTree.Node()
                 Dim parent As DevComponents.AdvTree.Node
