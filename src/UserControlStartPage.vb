@@ -81,10 +81,10 @@ Public Class UserControlStartPage
                         item.HotForeColor = System.Drawing.Color.FromArgb(CType(CType(66, Byte), Integer), CType(CType(142, Byte), Integer), CType(CType(255, Byte), Integer))
                         item.HotTrackingStyle = eHotTrackingStyle.Image
                         Me.ItemPanelRecent.Items.Add(item)
-                    ElseIf System.IO.File.Exists(fileName) = True Then
-                        ' The existence check above ran on the name as stored. Only after it
-                        ' passes is a bare file name joined to the public app folder, so the Tag
-                        ' holds the full path.
+                    ElseIf System.IO.File.Exists(If(System.IO.Path.GetFileName(fileName) = fileName, System.IO.Path.Combine(CommonTools.public_appfolder, fileName), fileName)) = True Then
+                        ' The existence check above tests a bare file name joined to the public
+                        ' app folder. The same join is applied here, so the Tag holds the full
+                        ' path.
                         If System.IO.Path.GetFileName(fileName) = fileName Then
                             fileName = System.IO.Path.Combine(CommonTools.public_appfolder, fileName)
                         End If
