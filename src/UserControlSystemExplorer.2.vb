@@ -560,7 +560,7 @@ Partial Public Class UserControlSystemExplorer
 
 
                                     If tsnp.Property.ToLower.Contains("useapi") = False Then
-                                        sc.Clear()
+                                        If sc IsNot Nothing Then sc.Clear()
                                         bExecuteSilentWait = True
                                         _mainapp.ExecuteSilentWait("Remove-Variable -Name pstempobject")
                                         While bExecuteSilentWait
