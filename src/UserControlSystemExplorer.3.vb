@@ -106,8 +106,8 @@ Partial Public Class UserControlSystemExplorer
                                 RaiseEvent eUpdateStatus("Getting " & AdvTreeObject.Nodes(t).FullPath & " objects...")
                                 ' The loop runs backwards so removing a node does not shift the
                                 ' index of nodes still to be checked.
-                                For r As Integer = AdvTreeObject.Nodes.Count - 1 To 0 Step -1
-                                    Dim n As Node = AdvTreeObject.Nodes(r)
+                                For r As Integer = AdvTreeObject.Nodes(t).Nodes.Count - 1 To 0 Step -1
+                                    Dim n As Node = AdvTreeObject.Nodes(t).Nodes(r)
                                     If TryCast(n.Tag, SystemNodeProperties)._Type.ToLower.Contains("dynamic") = True Then
                                         n.Remove()
                                     End If
