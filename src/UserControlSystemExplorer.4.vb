@@ -177,7 +177,13 @@ Partial Public Class UserControlSystemExplorer
                     ' kept, because it is removed only after the save.
                     _TasksDatabase.Tables("Tasks").Rows.Remove(foundrows(0))
                     _TasksDatabase.AcceptChanges()
-                    SaveTasksDatabase(_curtaskfile)
+                    Try
+                        SaveTasksDatabase(_curtaskfile)
+                    Catch
+                        _TasksDatabase.Tables("Tasks").Rows.Add(foundrows(0))
+                        _TasksDatabase.AcceptChanges()
+                        Throw
+                    End Try
                     ' The grid row is removed only after the file is saved, so a failed delete
                     ' leaves the grid and the file matching.
                     DataGridViewXTask.Rows.Remove(DataGridViewXTask.SelectedRows(0))
@@ -290,7 +296,7 @@ Partial Public Class UserControlSystemExplorer
                                 evaluatedparam = "-" & values(0).Trim & " " & "$false"
                             End If
                         Case "string"
-                            evaluatedparam = "-" & values(0).Trim & " " & Chr(34) & values(3).ToString() & Chr(34)
+                            evaluatedparam = "-" & values(0).Trim & " " & ToPSQuotedLiteral(values(3).ToString())
                         Case "char"
                             evaluatedparam = "-" & values(0).Trim & " " & "'" & values(3).ToString() & "'"
                         Case Else
