@@ -80,8 +80,8 @@ Partial Public Class UserControlSystemExplorer
                     Dim printStart As New SystemTaskItem()
                     ' The ">" redirection creates or overwrites the log file with this header
                     ' before any task output.
-                    printStart.Script = """Task Name : " & curTask.Display & _
-                    vbCrLf & "Task Start Time : " & Now.ToString & vbCrLf & "Task Description : " & curTask.Description & vbCrLf & """ > " & logFile & ";"
+                    printStart.Script = """Task Name : " & curTask.Display.Replace("""", """""") & _
+                    vbCrLf & "Task Start Time : " & Now.ToString & vbCrLf & "Task Description : " & curTask.Description.Replace("""", """""") & vbCrLf & """ > '" & logFile.Replace("'", "''") & "';"
                     printStart.Parameter = ""
                     RunScript(printStart, Nothing, "")
                     While (GlobalVars.bExecuteWait)
@@ -154,9 +154,9 @@ Partial Public Class UserControlSystemExplorer
                                     Dim ProgressScriptTask As New SystemTaskItem
                                     Dim perc As Integer = CType(executecount / checkedcount * 100, Integer)
                                     If logFile = "" Then
-                                        ProgressScriptTask.Script = "for ($i = 1; $i -lt 101; $i++ ) { write-progress -Activity 'Execution Task " & curTask.Display & "' -status '" & perc.ToString & "% Complete: " & checknode.Text & "' -percentcomplete " & perc.ToString & ";}"
+                                        ProgressScriptTask.Script = "for ($i = 1; $i -lt 101; $i++ ) { write-progress -Activity 'Execution Task " & curTask.Display.Replace("'", "''") & "' -status '" & perc.ToString & "% Complete: " & checknode.Text.Replace("'", "''") & "' -percentcomplete " & perc.ToString & ";}"
                                     Else
-                                        ProgressScriptTask.Script = "CLS;for ($i = 1; $i -lt 101; $i++ ) { write-progress  -Activity 'Execution Task " & curTask.Display & "' -CurrentOperation 'Task output sent to file: " & logFile & "' -status '" & perc.ToString & "% Complete: " & checknode.Text & "' -percentcomplete " & perc.ToString & ";}"
+                                        ProgressScriptTask.Script = "CLS;for ($i = 1; $i -lt 101; $i++ ) { write-progress  -Activity 'Execution Task " & curTask.Display.Replace("'", "''") & "' -CurrentOperation 'Task output sent to file: " & logFile.Replace("'", "''") & "' -status '" & perc.ToString & "% Complete: " & checknode.Text.Replace("'", "''") & "' -percentcomplete " & perc.ToString & ";}"
 
                                     End If
                                     ProgressScriptTask.Parameter = ""
@@ -515,8 +515,10 @@ Partial Public Class UserControlSystemExplorer
 
             ' Clear removes all rows before the import, so the file replaces the task list rather
             ' than merging with it.
+            Dim importSet As New DataSet
+            importSet.ReadXml(sOpen.FileName, XmlReadMode.ReadSchema)
             _TasksDatabase.Clear()
-            _TasksDatabase.ReadXml(sOpen.FileName, XmlReadMode.ReadSchema)
+            _TasksDatabase.Merge(importSet)
             ' The grid is emptied rather than reloaded, so tasks reappear only when a folder is
             ' shown again.
             DataGridViewXTask.Rows.Clear()
