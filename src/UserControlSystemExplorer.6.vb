@@ -257,8 +257,8 @@ Partial Public Class UserControlSystemExplorer
                 DeleteToolStripMenuItem.Enabled = True
             End If
             PropertyToolStripMenuItem.Enabled = True
-            ' A task cannot run while a root node is selected.
-            If AdvTreeObject.SelectedNode.Parent Is Nothing Then
+            ' A task cannot run while no node or a root node is selected.
+            If AdvTreeObject.SelectedNode Is Nothing OrElse AdvTreeObject.SelectedNode.Parent Is Nothing Then
                 ExecuteToolStripMenuItem.Enabled = False
             Else
 
