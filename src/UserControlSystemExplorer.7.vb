@@ -158,9 +158,11 @@ Partial Public Class UserControlSystemExplorer
                                     puf.setupProperty(varg)
                                     If puf.ShowDialog = Windows.Forms.DialogResult.OK Then
                                         sparams = puf.Parameter
+                                        puf.Dispose()
                                     Else
                                         ' Cancelling the parameter dialog cancels the expansion
                                         ' and restores the controls disabled above.
+                                        puf.Dispose()
                                         e.Cancel = True
                                         ButtonItemStopBatchRun.Enabled = False
                                         Me.AdvTreeObject.Enabled = True
