@@ -221,10 +221,10 @@ Friend Module UserSettingValues
                     Return True
                 Case "editorpslinenumbering"
                     Return True
-                Case "CheckForCacheData"
+                Case "checkforcachedata"
                     Return False
-                Case "DoBuildCache"
-                    Return False
+                Case "dobuildcache"
+                    Return True
                 ' Any unset setting not listed above reads as False.
                 Case Else
                     Return False
