@@ -109,7 +109,12 @@ Partial Friend Class VBSEditorControl
                             On Error GoTo 0
                             'first element is our argument so remove it after saving
                             cData.Remove(cData.Count)
-                            _data = GetObjectInfo(cData, "").Data
+                            Dim cxmlCase As cXMLInfo = GetObjectInfo(cData, "")
+                            If cxmlCase Is Nothing Then
+                                inhandle = False
+                                Exit Sub
+                            End If
+                            _data = cxmlCase.Data
                             ti.isAssignment = True
                             blnFound = True
                     End Select
@@ -154,7 +159,10 @@ Partial Friend Class VBSEditorControl
             'Parameterinfo Objekte
             retInfo = _helper.ParseFromPosition(SyntaxEditorMain.Document, ti.MethodToken.StartOffset, False)
             'a function location can always be a object or a self-defined function
-            If HandleError(retInfo) Then Exit Sub
+            If HandleError(retInfo) Then
+                inhandle = False
+                Exit Sub
+            End If
             'collect function names/members
             cData = retInfo.Data
             If cData.Count = 0 Then
@@ -227,6 +235,7 @@ Partial Friend Class VBSEditorControl
         ElseIf drXML.Length > 1 Then
             'Show all info if there are more than one functions available 
             SyntaxEditorMain.IntelliPrompt.ParameterInfo.Hide()
+            SyntaxEditorMain.IntelliPrompt.ParameterInfo.Info.Clear()
         ElseIf Not blnProperty Then
             'Only one info could be found and this don't gives the user a therm so we search a function description
             'First split the arguments
@@ -351,7 +360,10 @@ Partial Friend Class VBSEditorControl
                     strFuncHint &= New String("]"c, CInt(i64isOptional))
 
                     ' Without a ReturnVarType no entry is added and nothing is shown.
-                    If drXML(0).Item("ReturnVarType") Is DBNull.Value Then Exit Sub
+                    If drXML(0).Item("ReturnVarType") Is DBNull.Value Then
+                        inhandle = False
+                        Exit Sub
+                    End If
 
                     'A Function can also be used to Assign a value to a unknown var so we allow this for lower risk
                     strFuncHint &= ")"
@@ -413,7 +425,7 @@ Partial Friend Class VBSEditorControl
                 If cCol.Count > 0 Then strFuncHint &= "]"
                 ' An object return (9) shows AlternateGUIDName; any other return type is named
                 ' through GetVarType.
-                If drXML(0).Item("ReturnVarType") = 9 Then
+                If drXML(0).Item("AlternateReturnVarType") = 9 Then
                     strFuncHint += " As " & drXML(0).Item("AlternateGUIDName")
                 Else
                     strFuncHint += " As " & _typelibgenerator.GetVarType(CType(drXML(0).Item("AlternateReturnVarType"), Int64), "")
