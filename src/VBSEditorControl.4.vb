@@ -225,7 +225,7 @@ Partial Class VBSEditorControl
         End If
 
         ' Open completion and parameter tips are dismissed, not committed, when Enter is typed.
-        If (e.KeyData And Keys.Enter) = Keys.Enter Then
+        If (e.KeyData And Keys.KeyCode) = Keys.Enter Then
             If Me.SyntaxEditorMain.IntelliPrompt.MemberList.Visible Then
                 Me.SyntaxEditorMain.IntelliPrompt.MemberList.Abort()
             End If
