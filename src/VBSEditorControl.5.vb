@@ -317,6 +317,7 @@ Partial Friend Class VBSEditorControl
     Dim myline As DocumentLine
 
     Dim argvalue As String
+    Dim paintingSuspended As Boolean = False
 
 
     Try
@@ -419,11 +420,16 @@ Partial Friend Class VBSEditorControl
       If quickrun Then filename = ""
 
       SyntaxEditorMain.SuspendPainting()
+      paintingSuspended = True
 
       ' Partial runs are turned into a selection so the selection branch below writes them. With
       ' the caret at 120 in a 500-character document, toPosition runs 0..120 and fromPosition
       ' runs 120..500.
       If range = run_range.toPosition Then
+        If SyntaxEditorMain.Caret.Offset = 0 Then
+          SyntaxEditorMain.ResumePainting()
+          Exit Sub
+        End If
         tr = New TextRange(0, SyntaxEditorMain.Caret.Offset)
         SyntaxEditorMain.SelectedView.Selection.SelectRange(tr)
       ElseIf range = run_range.fromPosition Then
@@ -494,6 +500,7 @@ Partial Friend Class VBSEditorControl
 
       SyntaxEditorMain.SelectedView.Selection.Collapse()
       SyntaxEditorMain.ResumePainting()
+      paintingSuspended = False
 
       PSP.Components.PlusHost.main.debugShouldExit = False
 
@@ -524,6 +531,10 @@ Partial Friend Class VBSEditorControl
       CLog.WriteLog("Error :" + ex.Message + _
                    vbCrLf + ex.Source + _
                    vbCrLf + ex.StackTrace)
+      If paintingSuspended Then
+        SyntaxEditorMain.ResumePainting()
+      End If
+      MessageBoxEx.Show(ex.Message, "Run Scripts", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
     End Try
 
