@@ -20,6 +20,7 @@ Partial Friend Class VBSEditorControl
             r = New TextRange(0, SyntaxEditorMain.Document.Length)
         End If
 
+        r = New TextRange(SyntaxEditorMain.Document.GetTextStream(r.StartOffset).Token.StartOffset, r.EndOffset)
         st = SyntaxEditorMain.Document.GetTokenStream(SyntaxEditorMain.Document.GetTextStream(r.StartOffset).Token)
 
         While True
@@ -32,6 +33,7 @@ Partial Friend Class VBSEditorControl
             ' A token that runs past the end of the range is left out, and everything before it is
             ' replaced.
             If (t.EndOffset > r.EndOffset) Then
+                r = New TextRange(r.StartOffset, t.StartOffset)
                 Exit While
             End If
 
@@ -153,7 +155,7 @@ Partial Friend Class VBSEditorControl
                             ElseIf FileIO.FileSystem.FileExists(linetext) Then
 
 
-                                Dim ts = New StreamReader(linetext)
+                                Using ts As New StreamReader(linetext)
                                 globalvars = New SortedList
                                 Dim line As String
 
@@ -189,13 +191,16 @@ Partial Friend Class VBSEditorControl
                                             End While
 
 
-                                            globalvars.Add(name, line)
+                                            If Not globalvars.ContainsKey(name) Then
+                                                globalvars.Add(name, line)
+                                            End If
                                             vartempfound = True
                                         End If
                                     End If
 
                                 End While
                                 ts.Close()
+                                End Using
                                 globallist.Add(linetext, globalvars)
                             Else
 
