@@ -108,9 +108,9 @@ Partial Friend Class VBSEditorControl
                      rows = ds.Tables("Typelib").Select("isevent is null")
                   Else
                      xi.ErrorNumber = PSP.Components.EditorVBS.cXMLInfo.ErrorKind.errorNoObject
-                     xi.ErrorData = rows(0)("ReturnVarType").ToString
+                     xi.ErrorData = genericowner("AlternateReturnVarType").ToString
                      xi.ErrorToken = CType(result(i - 1), TokenBase)
-                     xi.ErrorObjectInfo = rows(0)
+                     xi.ErrorObjectInfo = genericowner
                      _locked = False
                      Return xi
                   End If
@@ -350,6 +350,13 @@ Partial Friend Class VBSEditorControl
                                  rq.IsBasic = True
 
                                  ds = _typelibgenerator.GetObjectXML(rq, False, inffile).DataSet
+                                 If ds Is Nothing Then
+                                    xi.ErrorToken = tb
+                                    xi.ErrorNumber = PSP.Components.EditorVBS.cXMLInfo.ErrorKind.errorInvalidMoniker
+                                    xi.ErrorData = Moniker
+                                    _locked = False
+                                    Return xi
+                                 End If
                            End Select
                         Else
                            ' Monikers other than winmgmts:, WinNT: and LDAP: are not resolved.
@@ -686,12 +693,12 @@ Partial Friend Class VBSEditorControl
 
                      ' XML für Interface des Typlib lesen
                      rq.Name = xi.UsedInterface
-                     ' ISWbemObjectSet keeps the WMI request kind, so the class and namespace
-                     ' travel on to its items. Every other interface resets Kind to NONE, so a
-                     ' class-specific WMI request set in an earlier step does not carry into an
-                     ' unrelated interface.
+                     ' ISWbemObjectSet and ISWbemObject keep the WMI request kind, so the class
+                     ' and namespace travel on to their items and members. Every other interface
+                     ' resets Kind to NONE, so a class-specific WMI request set in an earlier step
+                     ' does not carry into an unrelated interface.
                      Select Case rq.Name.ToLower
-                        Case "iswbemobjectset"
+                        Case "iswbemobjectset", "iswbemobject"
                         Case Else
                            rq.Kind = PSP.Components.EditorVBS.cRequestInfo.specialKind.NONE
                      End Select
