@@ -150,6 +150,7 @@ Partial Friend Class VBSEditorControl
                         found = False
                         tmpcoll = GetVarAssignments(tmptoken, found)
                         If found Then
+                            Dim vartoken As TokenBase = tmptoken
                             Dim enumer As IEnumerator = tmpcoll.GetEnumerator
                             Do While enumer.MoveNext
                                 tmptoken = CType(enumer.Current, TokenBase)
@@ -161,7 +162,11 @@ Partial Friend Class VBSEditorControl
                                     ' only the returned text is appended here.
                                     Case 8000
                                         'Suche nach Variablen und ersetze die Variable
-                                        GetVarContent &= GetVarContent(tmptoken)
+                                        If Me.SyntaxEditorMain.Document.GetTokenText(tmptoken).ToLower = varname Then
+                                            GetVarContent &= GetVarContent(vartoken)
+                                        Else
+                                            GetVarContent &= GetVarContent(tmptoken)
+                                        End If
                                 End Select
                             Loop
                             If TypeOf enumer Is IDisposable Then TryCast(enumer, IDisposable).Dispose()
@@ -448,7 +453,7 @@ Partial Friend Class VBSEditorControl
             End If
 
             If pos3 = 0 Then
-                i.Server = rawmoniker.Substring(pos2 + 2, pos4 - pos2 - 2).Trim
+                i.Server = rawmoniker.Substring(pos2 + 2, pos4 - pos2 - 3).Trim
                 i.WMINamespace = rawmoniker.Substring(pos4)
                 i.WMIClass = ""
             Else
