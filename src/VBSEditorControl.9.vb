@@ -668,7 +668,7 @@ Partial Class VBSEditorControl
     End Function
 
     Sub OpenFile(ByVal path As String)
-        OpenFile(path)
+        Me._parent.OpenFile(path)
     End Sub
 
     Overrides Sub RecalcLayout()
@@ -722,7 +722,7 @@ Partial Class VBSEditorControl
 
     <DoNotObfuscate()> _
     Friend Function GetDocumentLineText(ByVal index As Integer) As String
-        If index > SyntaxEditorMain.Document.Lines.Count Then
+        If index >= SyntaxEditorMain.Document.Lines.Count Then
             Return ""
         End If
         On Error Resume Next
@@ -843,6 +843,7 @@ Partial Class VBSEditorControl
                 If ToolTip1.Active = True Then
                     ToolTip1.Hide(SyntaxEditorMain)
                 End If
+                ToolTip1.Dispose()
                 ToolTip1 = New ToolTip()
                 ToolTip1.Active = False
                 ToolTip1.IsBalloon = True
