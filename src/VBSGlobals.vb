@@ -61,13 +61,14 @@ Module VBSGlobals
             FullPath = filename
 
         Else
-            l = SearchPath(vbNullString, filename, "", Len(FL.Value), FL.Value, CStr(El))
+            Dim sBuf As String = FL.Value
+            l = SearchPath(vbNullString, filename, "", Len(sBuf), sBuf, vbNullString)
             If l = 0 Then
                 FullPath = ""
             Else
                 ' l is the number of characters SearchPath wrote, so Left cuts away the unused
                 ' padding of the fixed-length buffer.
-                FullPath = Left(FL.Value, l)
+                FullPath = Left(sBuf, l)
             End If
 
         End If
