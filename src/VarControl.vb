@@ -324,7 +324,10 @@ Class VarControl
 
                         ' Exits before the grid is touched, so a Nothing list leaves the current
                         ' entries in place.
-                        If result Is Nothing Then Exit Sub
+                        If result Is Nothing Then
+                            Cursor = Cursors.Default
+                            Exit Sub
+                        End If
                         For Each info In result
                             Try
                                 Dim x As PSObject
