@@ -310,29 +310,33 @@ Friend Class WizardForm
             ' create Powershell runspace
             Dim MyRunSpace As System.Management.Automation.Runspaces.Runspace = Management.Automation.Runspaces.RunspaceFactory.CreateRunspace()
 
-            ' open it
-            MyRunSpace.Open()
+            Try
+                ' open it
+                MyRunSpace.Open()
 
-            ' create a new pipeline object
-            Dim MyPipeline As System.Management.Automation.Runspaces.Pipeline = MyRunSpace.CreatePipeline()
+                ' create a new pipeline object
+                Dim MyPipeline As System.Management.Automation.Runspaces.Pipeline = MyRunSpace.CreatePipeline()
 
-            ' insert powershell script as a command
-            MyPipeline.Commands.AddScript(scriptText)
+                ' insert powershell script as a command
+                MyPipeline.Commands.AddScript(scriptText)
 
-            ' format object into string form
-            MyPipeline.Commands.Add("Out-String")
+                ' format object into string form
+                MyPipeline.Commands.Add("Out-String")
 
-            Dim results As Collections.ObjectModel.Collection(Of Management.Automation.PSObject) = MyPipeline.Invoke
+                Dim results As Collections.ObjectModel.Collection(Of Management.Automation.PSObject) = MyPipeline.Invoke
 
-            ' close the runspace
-            MyRunSpace.Close()
+                ' close the runspace
+                MyRunSpace.Close()
 
-            Dim sb As New System.Text.StringBuilder
+                Dim sb As New System.Text.StringBuilder
 
-            For Each obj In results
-                sb.AppendLine(obj.ToString())
-            Next
-            s = sb.ToString
+                For Each obj In results
+                    sb.AppendLine(obj.ToString())
+                Next
+                s = sb.ToString
+            Finally
+                MyRunSpace.Dispose()
+            End Try
 
         Catch ex As Exception
             MessageBoxEx.Show(ex.Message & vbCrLf & If(ex.InnerException Is Nothing, "", ex.InnerException.ToString), "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
