@@ -462,7 +462,7 @@ Class PSPEditorOptions
     <ComponentModel.Description("Gets or sets a property that determines if the Editor auto corrects keyword case.")> _
     Public ReadOnly Property AutoCorrectKeywordCase() As Boolean
         Get
-            Return UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.DontAutoCaseCorrect)
+            Return Not UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.DontAutoCaseCorrect)
         End Get
     End Property
 
@@ -1055,8 +1055,9 @@ Class PSPEditor
     ''' </summary>
     <ComponentModel.Description("Selects text from the startLine/startColumn to the endLine/endColumn in the selected Editor.")> _
     Public Function [Select](ByVal startLine As Integer, ByVal startColumn As Integer, ByVal endLine As Integer, ByVal endColumn As Integer)
-        ' The selection is extended to the end position. startLine and startColumn do not take
-        ' part in this call.
+        ' The caret is placed at the start position, and the selection is then extended from
+        ' there to the end position.
+        GlobalVars._CurrentEditor.SyntaxEditorMain.Caret.DocumentPosition = New ActiproSoftware.SyntaxEditor.DocumentPosition(startLine, startColumn)
         GlobalVars._CurrentEditor.SyntaxEditorMain.SelectedView.SelectToDocumentPosition(New ActiproSoftware.SyntaxEditor.DocumentPosition(endLine, endColumn))
     End Function
     ''' <summary>
@@ -1068,8 +1069,11 @@ Class PSPEditor
         ' right after it. The set, start, clear order must stay, so the flag is True only while
         ' this script is starting.
         UserSettingValues.SetUserSettingBoolean(UserSettingValues.settingprops.tempdotsource, True)
-        GlobalVars._CurrentEditor.StartScript()
-        UserSettingValues.SetUserSettingBoolean(UserSettingValues.settingprops.tempdotsource, False)
+        Try
+            GlobalVars._CurrentEditor.StartScript()
+        Finally
+            UserSettingValues.SetUserSettingBoolean(UserSettingValues.settingprops.tempdotsource, False)
+        End Try
     End Sub
     ''' <summary>
     ''' _Focus is the delegate passed to Invoke in Focus.
