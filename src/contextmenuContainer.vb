@@ -305,7 +305,7 @@ Partial Class contextmenuContainer
         _y = y
 
         Dim screenPoint As New Point(consoleLocation.X + xDist, consoleLocation.Y + yDist)
-        Me.Location = PointToScreen(screenPoint)
+        Me.Location = screenPoint
 
     End Sub
 
