@@ -111,6 +111,7 @@ Friend Class dlgAddFonts
             End If
             font.Dispose()
         End If
+        g.Dispose()
 
         Return ret
     End Function
@@ -162,9 +163,10 @@ Friend Class dlgAddFonts
     ''' </summary>
     Public Function EnumFonts() As Dictionary(Of String, String)
         Dim _list As New Dictionary(Of String, String)
+        Dim regkey As RegistryKey = Nothing
 
         Try
-            Dim regkey As RegistryKey = Registry.LocalMachine.OpenSubKey(_KeyToRegFonts, False)
+            regkey = Registry.LocalMachine.OpenSubKey(_KeyToRegFonts, False)
 
             Dim ValueName As String
             Dim DataValue As String
@@ -192,6 +194,8 @@ Friend Class dlgAddFonts
             End If
         Catch ex As Exception
             CLog.WriteLog("Error :" + ex.Message + ControlChars.NewLine + ex.Source + ControlChars.NewLine + ex.StackTrace)
+        Finally
+            If regkey IsNot Nothing Then regkey.Close()
         End Try
         Return _list
     End Function
