@@ -47,6 +47,8 @@ Friend Class dlgAssociateFiles
          ByVal cbFileInfo As Integer, _
          ByVal uFlags As Integer) As IntPtr
 
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
+
 
     Private Const SHGFI_ICON As Int32 = &H100
     Private Const SHGFI_SMALLICON As Int32 = &H1
@@ -124,6 +126,7 @@ Friend Class dlgAssociateFiles
         ElseIf CheckBox2.Checked = False And _startmenu = True Then
             Try
                 File.Delete(_checkpath)
+                File.Delete(_checkpath2)
             Catch ex As Exception
                 CLog.WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
             End Try
@@ -138,7 +141,7 @@ Friend Class dlgAssociateFiles
                 ' CreateSubKey opens the key if it already exists, so running this twice is
                 ' harmless.
                 Dim key2 As RegistryKey = Registry.ClassesRoot.OpenSubKey("Applications", True)
-                key2.CreateSubKey(_appname)
+                key2.CreateSubKey(_appname).Close()
                 key2.Close()
                 key = Registry.ClassesRoot.OpenSubKey("Applications\" & _appname, True)
 
@@ -147,6 +150,7 @@ Friend Class dlgAssociateFiles
                 If subkey Is Nothing Then
                     subkey = key.CreateSubKey("Shell")
                 End If
+                subkey.Close()
                 subkey = Nothing
                 Dim subkey2 As RegistryKey
                 subkey2 = key.CreateSubKey("Shell\openPSPlus", RegistryKeyPermissionCheck.ReadWriteSubTree)
@@ -198,6 +202,7 @@ Friend Class dlgAssociateFiles
                         If subkey Is Nothing Then
                             subkey = key.CreateSubKey("Shell")
                         End If
+                        subkey.Close()
                         subkey = Nothing
 
                         Dim subkey2 As RegistryKey
@@ -207,8 +212,9 @@ Friend Class dlgAssociateFiles
 
                         subkey2 = key.CreateSubKey("Shell\Run with PowerShell\command", RegistryKeyPermissionCheck.ReadWriteSubTree)
                         ' "-file" makes PowerShell run the clicked script given by "%1".
-                        subkey2.SetValue("", """C:\Windows\system32\WindowsPowerShell\v1.0\powershell.exe"" ""-file"" ""%1""")
+                        subkey2.SetValue("", """" & System.IO.Path.Combine([Environment].GetFolderPath([Environment].SpecialFolder.System), "WindowsPowerShell\v1.0\powershell.exe") & """ ""-file"" ""%1""")
                         subkey2.Close()
+                        key.Close()
 
                     End If
                 End If
@@ -256,6 +262,7 @@ Friend Class dlgAssociateFiles
                         If subkey Is Nothing Then
                             subkey = key.CreateSubKey("Shell")
                         End If
+                        subkey.Close()
                         subkey = Nothing
                         Dim subkey2 As RegistryKey
                         subkey2 = key.CreateSubKey("Shell\openPSPlus", RegistryKeyPermissionCheck.ReadWriteSubTree)
@@ -371,6 +378,7 @@ Friend Class dlgAssociateFiles
             Else
                 CheckBox1.Checked = True
                 _openWith = True
+                key.Close()
                 Try
                     key2 = Registry.ClassesRoot.OpenSubKey("Applications\" & _appname, True)
                     Dim subkey2 As RegistryKey
@@ -393,6 +401,7 @@ Friend Class dlgAssociateFiles
                 ' starts checked.
                 key3 = Registry.ClassesRoot.OpenSubKey(txt & "\Shell\Run with PowerShell\Command", False)
                 If Not key3 Is Nothing Then
+                    key3.Close()
                     CheckBox3.Checked = True
                     _RunInsert = True
                 Else
@@ -426,6 +435,7 @@ Friend Class dlgAssociateFiles
                         Dim icon As System.Drawing.Icon = System.Drawing.Icon.FromHandle(shinfo.hIcon)
 
                         Me.ImageList1.Images.Add(icon)
+                        DestroyIcon(shinfo.hIcon)
 
                         Dim item As ListViewItem = Me.ListView1.Items.Add(stext, count)
                         item.SubItems.Add(txt3)
@@ -442,7 +452,7 @@ Friend Class dlgAssociateFiles
                             Catch ex As Exception
                                 CLog.WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
                             End Try
-                        ElseIf stext = ".ps1" Or stext = ".psm1" Then
+                        ElseIf (stext = ".ps1" Or stext = ".psm1") AndAlso txt2.Contains("PowerShellPlus.Application") Then
                             Dim subkey3 As RegistryKey
                             subkey3 = key5.OpenSubKey("shell\Open", False)
                             If Not subkey3 Is Nothing Then
