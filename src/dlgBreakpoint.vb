@@ -81,7 +81,7 @@ Public Class dlgBreakpoint
                             Exit Sub
                         End Try
                     Next
-                    If Not TextBoxXLine.Text.Trim.Length > 0 Then
+                    If TextBoxXColumn.Text.Trim.Length > 0 AndAlso Not Integer.TryParse(TextBoxXColumn.Text.Trim, i) Then
                         DisplayValidationMessage("Column must be a number.")
                         Exit Sub
                     End If
