@@ -26,10 +26,10 @@ Public Class dlgCloneParam
             Select Case ComboBoxExType.SelectedIndex
                 Case 0
                     ' Single quotes are doubled so the name stays one literal inside a PowerShell
-                    ' single-quoted string. The selected list item is used, not the typed text.
-                    requestString = "$cmd = Get-Command -commandType cmdlet '" & Replace(CStr(ComboBoxExName.SelectedItem), "'", "''") & "';"
+                    ' single-quoted string. The name box's text is used, so typed and picked names both work.
+                    requestString = "$cmd = Get-Command -commandType cmdlet '" & Replace(ComboBoxExName.Text, "'", "''") & "';"
                 Case 1
-                    requestString = "$cmd = Get-Command -commandType function '" & Replace(CStr(ComboBoxExName.SelectedItem), "'", "''") & "';"
+                    requestString = "$cmd = Get-Command -commandType function '" & Replace(ComboBoxExName.Text, "'", "''") & "';"
             End Select
 
             requestString &= ";[system.Management.Automation.ProxyCommand]::GetParamBlock($cmd)"
