@@ -140,6 +140,7 @@ Public Class dlgDiagnoseOptions
                 End If
             End If
             If Me.CheckBoxCOM.Checked Then
+                _ManageCacheBuild = True
                 ' deletes cache COM files
                 Dim cachefile As String = IO.Path.Combine(m_cachefolder, "pids.bin")
                 If IO.File.Exists(cachefile) Then
