@@ -51,7 +51,7 @@ Public Class dlgDownloadPanels
         webRequestBuilder.Timeout = timeout
         ' User Proxy if necessary
         If _isProxyServer Then
-            Dim _wProxy As WebProxy = New WebProxy(UserSettingValues.GetUserSettingString(UserSettingValues.settingprops.ProxyServer), Integer.Parse(_proxyPort))
+            Dim _wProxy As WebProxy = New WebProxy(_proxyServer)
 
             If _proxyUser = "" Then
                 _wProxy.Credentials = Nothing
@@ -167,6 +167,7 @@ Public Class dlgDownloadPanels
                     Dim lvi As ListViewItem = .Items.Add("QuickClick Library")
                     lvi.ToolTipText = ""
                     lvi.SubItems.Add("Unknown")
+                    lvi.SubItems.AddRange(New String() {"", "", ""})
                     lvi.Tag = CInt(1) & ControlChars.Tab & xml
                     .Enabled = True
                     .EndUpdate()
@@ -204,7 +205,7 @@ Public Class dlgDownloadPanels
                             created2 = n("Created").InnerText.Replace("T", " ")
                             Dim dCrt As DateTime = DateTime.Parse(created2)
                             created2 = dCrt.ToString("MM/dd/yyyy hh:mm tt")
-                            If Not url2.ToLower().StartsWith("http://") Then
+                            If Not url2.ToLower().StartsWith("http://") AndAlso Not url2.ToLower().StartsWith("https://") Then
                                 url2 = url.Substring(0, url.LastIndexOfAny("\/".ToCharArray()) + 1) & url2
                             End If
                         Catch exc As System.Exception
@@ -241,6 +242,7 @@ Public Class dlgDownloadPanels
                 End If
 
             Else
+                e.Cancel = True
                 DevComponents.DotNetBar.MessageBoxEx.Show(Me, "Received malformed XML.", "Download Solution Sets", MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
