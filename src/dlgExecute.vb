@@ -157,6 +157,7 @@ Friend Class dlgExecute
     End Sub
 
     Private Sub ComboBoxExSetup_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBoxExSetup.SelectedIndexChanged
+        If Me.ComboBoxExSetup.SelectedIndex < 0 Then Exit Sub
 
         If Me.ComboBoxExSetup.SelectedIndex = 0 Then  'The first item.
 
