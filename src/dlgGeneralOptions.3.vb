@@ -331,9 +331,9 @@ Partial Friend Class dlgGeneralOptions
         ' saved when no real add-in is selected.
         UserSettingValues.SetUserSettingString(UserSettingValues.settingprops.SCCPlugin, ComboBoxItemSCCList.Text)
 
-        ' Needs an encoding to be selected, since SelectedItem is Nothing when the load above
+        ' Skipped when no encoding is selected, since SelectedItem is Nothing when the load above
         ' selected none.
-        UserSettingValues.SetUserSettingString(UserSettingValues.settingprops.Encoding, ComboBoxEncoding.SelectedItem.ToString)
+        If ComboBoxEncoding.SelectedItem IsNot Nothing Then UserSettingValues.SetUserSettingString(UserSettingValues.settingprops.Encoding, ComboBoxEncoding.SelectedItem.ToString)
 
 
         Dim index As Integer = -1
@@ -368,8 +368,9 @@ Partial Friend Class dlgGeneralOptions
     End Sub
 
     Private Sub ButtonItemUpdateBWLists_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonItemUpdateBWLists.Click
-        Dim bwlist As New dlgListManager
-        bwlist.ShowDialog()
+        Using bwlist As New dlgListManager
+            bwlist.ShowDialog()
+        End Using
     End Sub
 
     ''' <summary>
