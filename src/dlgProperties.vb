@@ -169,7 +169,7 @@ Public Class dlgProperties
                     Dim dataset As System.Data.DataSet = Global.PSP.Components.CodeExpansion.Database.GetEditorDatabase()
                     ' Single quotes are doubled because DataTable.Select takes a filter expression
                     ' with quoted string literals.
-                    Dim rows() As System.Data.DataRow = dataset.Tables("Editor").Select("Document_Filename = '" & txtContent.Text.Trim.Replace("'", "''") & "'")
+                    Dim rows() As System.Data.DataRow = dataset.Tables("Editor").Select("Document_Filename = '" & entry.Content.Trim.Replace("'", "''") & "'")
                     If rows.Length > 0 Then
                         Dim oldrow As System.Data.DataRow
                         Dim newrow As System.Data.DataRow
@@ -200,12 +200,17 @@ Public Class dlgProperties
                 _isModified = True
             End If
             If entry.Shortcut <> txtShortcut.Text Then
+                If Not String.IsNullOrEmpty(entry.Shortcut) Then GlobalVars.QuickClickShortcutRef.Remove(entry.Shortcut.ToLower)
                 entry.Shortcut = txtShortcut.Text
                 _isModified = True
                 ' Both maps are updated together: GUID to shortcut, and lowercased shortcut to
                 ' GUID. The GUID has already been assigned above, so it is final by this point.
-                GlobalVars.QuickClickShortcut(entry.GUID) = txtShortcut.Text
-                GlobalVars.QuickClickShortcutRef(txtShortcut.Text.ToLower) = entry.GUID
+                If txtShortcut.Text <> "" Then
+                    GlobalVars.QuickClickShortcut(entry.GUID) = txtShortcut.Text
+                    GlobalVars.QuickClickShortcutRef(txtShortcut.Text.ToLower) = entry.GUID
+                Else
+                    GlobalVars.QuickClickShortcut.Remove(entry.GUID)
+                End If
             End If
             ' Compare without the suffix so that the block flag alone does not count as a tag
             ' edit. Unblocking sets _isModified in its own handler.
