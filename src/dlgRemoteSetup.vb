@@ -55,7 +55,7 @@ Public Class dlgRemoteSetup
             res.SetupName = Me.TextBoxXSetupName.Text
             ' Turns spaces and line breaks into commas. For example, "srv1, srv2" + CrLf + "srv3"
             ' becomes "srv1,srv2,srv3".
-            res.Computers = Me.TextBoxXComputers.Text.Replace(vbCrLf, " ").Trim.Replace("  ", " ").Replace(" ", ",").Replace(",,", ",")
+            res.Computers = String.Join(",", Me.TextBoxXComputers.Text.Split(New Char() {" "c, ","c, ControlChars.Cr, ControlChars.Lf, ControlChars.Tab}, StringSplitOptions.RemoveEmptyEntries))
             If Me._credentialType = CredentialType.UserSpecified Then
                 res.Username = Me.TextBoxXUsername.Text
                 If Me.CheckBoxSavePassword.Checked Then
@@ -139,7 +139,7 @@ Public Class dlgRemoteSetup
         Me.ShowDialog()
         If Me.DialogResult = Windows.Forms.DialogResult.OK Then
             eds.SetupName = Me.TextBoxXSetupName.Text
-            eds.Computers = Me.TextBoxXComputers.Text.Replace(vbCrLf, " ").Trim.Replace("  ", " ").Replace(" ", ",").Replace(",,", ",")
+            eds.Computers = String.Join(",", Me.TextBoxXComputers.Text.Split(New Char() {" "c, ","c, ControlChars.Cr, ControlChars.Lf, ControlChars.Tab}, StringSplitOptions.RemoveEmptyEntries))
             If Me._credentialType = CredentialType.UserSpecified Then
                 eds.Username = Me.TextBoxXUsername.Text
                 If Me.CheckBoxSavePassword.Checked Then
