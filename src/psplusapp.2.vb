@@ -444,7 +444,7 @@ Partial Friend Class PSPlusApp
             ' The working set is only changed while the engine sits in its input loop.
             If PSP.Components.PlusHost.main.EngineState = PSP.Components.PlusHost.main.EngineStateMode.InputLoop Then
                 Try
-                    Dim p As Process = Process.GetCurrentProcess
+                    Using p As Process = Process.GetCurrentProcess
                     ' Both numbers are in bytes: a limit below 30,000,000 is raised to 40,000,000.
                     If p.MaxWorkingSet.ToInt64 < 30000000 Then
                         '30 megabytes set max working set to 40
@@ -452,6 +452,7 @@ Partial Friend Class PSPlusApp
                     Else
                         p.MaxWorkingSet = p.MaxWorkingSet
                     End If
+                    End Using
 
                 Catch ex As Exception
                     CLog.WriteLog("Error :" & ex.Message & ControlChars.CrLf & ex.Source & ControlChars.CrLf & ex.StackTrace)
@@ -495,7 +496,10 @@ Partial Friend Class PSPlusApp
             ' from the end of the save.
             TimerAutoSave.Enabled = False
             If _
-                PSP.Components.PlusHost.main._isExecuting Then Exit Sub
+                PSP.Components.PlusHost.main._isExecuting Then
+                TimerAutoSave.Enabled = True
+                Exit Sub
+            End If
             Dim out As String = PSP.FolderFactory.GetFolder(FolderFactory.FolderType.Backup)
             For Each item As BaseItem In BarMainApp.Items
                 ' Every entry in BarMainApp.Items is assumed to be a DockContainerItem. Only tabs
