@@ -56,6 +56,17 @@ Public Class VBScriptEditorTests
         Assert.True(ConsoleShows("'cscript.exe' is not recognized"))
     End Sub
 
+    ' Run up to the caret with the caret at the start of the script runs nothing.
+    <Fact>
+    Public Sub RunToCaretAtTheStartRunsNothing()
+        fx.Ui(Sub()
+                  ed.SyntaxEditorMain.Document.Text = "WScript.Echo ""hi""" & vbLf
+                  ed.SyntaxEditorMain.Caret.Offset = 0
+                  ed.Cmd_RunScript(UserControlEditorBase.run_options.normal, UserControlEditorBase.run_range.toPosition)
+              End Sub)
+        Assert.DoesNotContain("WScript", File.ReadAllText(ed._mytempname))
+    End Sub
+
     ' Format in the main window indents the lines of If blocks by one level per block; End If
     ' stands at the level of its If.
     <Fact>
@@ -78,6 +89,7 @@ Public Class VBScriptEditorTests
         Assert.Equal({"root\CIMV2", "Win32_Service", "Name='x'"}, {w.WMINamespace, w.WMIClass, w.Key})
         w = ed.ParseWMI("winmgmts:{impersonationLevel=impersonate}!//srv/root/default:StdRegProv")
         Assert.Equal({"{impersonationLevel=impersonate}", "srv", "root\default", "StdRegProv"}, {w.Attributes, w.Server, w.WMINamespace, w.WMIClass})
+        Assert.Equal("srv", ed.ParseWMI("winmgmts:\\srv\root\cimv2").Server)
         Assert.Equal(PSP.Components.EditorVBS.cWMIInfo.errorcodes.attributes_incomplete, ed.ParseWMI("winmgmts:impersonationLevel=impersonate!\\.").ErrorCode)
 
         Dim l = ed.ParseLDAP("LDAP://dc1/cn=Users,dc=example,dc=com")
