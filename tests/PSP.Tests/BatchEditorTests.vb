@@ -84,6 +84,20 @@ Public Class BatchEditorTests
         Assert.True(ConsoleShows(temp))
     End Sub
 
+    ' A selection below the first line runs from the temp file, the lines above it as comments.
+    <Fact>
+    Public Sub SelectionRunPadsTheLinesAboveWithComments()
+        Dim ed = Open("*.bat")
+        fx.Ui(Sub()
+                  ed.SyntaxEditorMain.Document.Text = "echo a" & vbCrLf & "echo b"
+                  Dim start As Integer = ed.SyntaxEditorMain.Document.Text.IndexOf("echo b")
+                  ed.SyntaxEditorMain.SelectedView.Selection.SelectRange(New ActiproSoftware.SyntaxEditor.TextRange(start, start + 6))
+              End Sub)
+        fx.Click(ed.ButtonItemRun)
+        Assert.Equal({"REM discarded", "echo b"}, IO.File.ReadAllLines(ed._mytempname))
+        Assert.True(ConsoleShows(ed._mytempname))
+    End Sub
+
     ' Leaving an edited line checks the file: a GOTO to a missing label or an open "(" block is
     ' marked and shown in the status bar; fixing it clears the mark.
     <Fact>
