@@ -185,7 +185,7 @@ Class EditorSnippets
     End Function
 
     Public Sub OpenFile(ByVal path As String)
-        OpenFile(path)
+        _parent.OpenFile(path)
     End Sub
 
     Public Overrides Sub ShowMenu()
