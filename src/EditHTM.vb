@@ -73,7 +73,7 @@ Partial Friend Class EditHTM
     End Function
 
     Public Sub OpenFile(ByVal path As String)
-        OpenFile(path)
+        _parent.OpenFile(path)
     End Sub
     Public Overrides Sub ShowMenu()
         Me.ActiveControl = SyntaxEditorMain
