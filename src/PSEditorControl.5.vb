@@ -516,9 +516,9 @@ Partial Class PSEditorControl
 
     <DoNotObfuscate()> _
     Friend Function GetDocumentLineText(ByVal index As Int32) As String
-        ' An index equal to Count, or a negative one, passes this check. On Error Resume Next then
-        ' makes the function return Nothing instead of throwing.
-        If index > SyntaxEditorMain.Document.Lines.Count Then
+        ' A negative index passes this check. On Error Resume Next then makes the function return
+        ' Nothing instead of throwing.
+        If index >= SyntaxEditorMain.Document.Lines.Count Then
             Return ""
         End If
         On Error Resume Next
@@ -549,8 +549,7 @@ Partial Class PSEditorControl
 
     <DoNotObfuscate()> _
     Friend Function GetLineOffset(ByVal index As Int32) As Int32
-        ' As in GetDocumentLineText, an out-of-range index that passes this check returns 0 rather
-        ' than throwing.
+        ' An out-of-range index that passes this check returns 0 rather than throwing.
         If index > SyntaxEditorMain.Document.Lines.Count Then
             Return 0
         End If
