@@ -91,7 +91,9 @@ Public Class FunctionAccessExpression
 
     Public Overrides ReadOnly Property DisplayText() As String
         Get
-            ' Expects FunctionName to be set. Example: a name "max" gives "Call to Function max".
+            ' Without a FunctionName only "Call to Function" is returned. Example: a name "max"
+            ' gives "Call to Function max".
+            If Me.FunctionName Is Nothing Then Return "Call to Function"
             Return "Call to Function " + Me.FunctionName.Text
         End Get
     End Property
