@@ -178,8 +178,8 @@ Public Class FunctionDeclaration
         Get
             Dim sb As New StringBuilder
             sb.Append("Function ")
-            ' Expects Name to be set, because Text is read without a check.
-            sb.Append(Me.Name.Text)
+            ' A missing Name leaves the name out.
+            If Me.Name IsNot Nothing Then sb.Append(Me.Name.Text)
             sb.Append("(")
 
             Dim parameterList As IAstNodeList = Me.Parameters
