@@ -47,7 +47,7 @@ Partial Friend Class VBSEditorControl
             End If
 
             path = path.Replace("""", "").Replace("'", "").Trim
-            If path.StartsWith(".") Then
+            If path.StartsWith(".") AndAlso Not path.StartsWith(".\") AndAlso Not path.StartsWith("..") Then
                 path = path.Substring(1).Trim
             End If
 
