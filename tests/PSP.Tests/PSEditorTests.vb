@@ -149,6 +149,20 @@ Public Class PSEditorTests
         Assert.Equal(2, fx.Ui(Function() ed.SyntaxEditorMain.Caret.DocumentPosition.Line))
     End Sub
 
+    ' With the caret on a line, the drop-down shows the innermost function around it: the outer
+    ' one again once a nested function has closed.
+    <Fact>
+    Public Sub FunctionDropDownShowsTheFunctionAroundTheCaret()
+        Dim ed = Open("around.ps1", "$x = 1" & vbLf & "function Outer {" & vbLf & "  function Inner {" & vbLf & "  }" & vbLf & "  1" & vbLf & "}" & vbLf)
+        Dim shown = Function(line As Integer) fx.Ui(Function()
+                                                        ed.FunctionList()
+                                                        ed.SyntaxEditorMain.Caret.Offset = ed.SyntaxEditorMain.Document.Lines(line).StartOffset
+                                                        Return ed.ComboBoxEx1.Text
+                                                    End Function)
+        Assert.Equal("Outer [Line:2]", shown(4))
+        Assert.Equal("Outer -> Inner [Line:3]", shown(2))
+    End Sub
+
     ' A script with a missing } gets its error mark where the block opens and a row in the shown
     ' error list, also after a line was run in the console; closing the block clears both.
     <Fact>
