@@ -196,6 +196,22 @@ Public Class PSEditorTests
         Assert.True(AppFixture.Within(20, Function() fx.Ui(Function() ed.ErrorLayer.Count = 0 AndAlso ed.UserControlErrorList1.errorsListViewEX.Items.Count = 0)))
     End Sub
 
+    ' With syntax errors corrected on Enter, a block left open gets its } right below its line;
+    ' the code on the next line stays whole.
+    <Fact>
+    Public Sub EnterClosesAnOpenBlockBelowItsLine()
+        Dim ed = Open("close.ps1", "if ($a) {" & vbLf & "Write-Output 'done'")
+        Dim correct As Boolean = fx.Ui(Function() UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.AutoCorrectSyntaxErrors))
+        fx.Ui(Sub() UserSettingValues.SetUserSettingBoolean(UserSettingValues.settingprops.AutoCorrectSyntaxErrors, True))
+        Try
+            fx.Ui(Sub() ed.SyntaxEditorMain.Caret.Offset = 9)
+            fx.PressKey(ed, Keys.Enter)
+        Finally
+            fx.Ui(Sub() UserSettingValues.SetUserSettingBoolean(UserSettingValues.settingprops.AutoCorrectSyntaxErrors, correct))
+        End Try
+        Assert.Matches("^if \(\$a\) \{\n[\t\n]*\}\n\s*Write-Output 'done'$", Text(ed))
+    End Sub
+
     ' A right click on selected text opens the editor's menu with Copy, Cut and Run Selection
     ' offered, and the selection kept for them.
     <Fact>
