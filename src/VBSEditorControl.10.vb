@@ -45,7 +45,7 @@ Partial Friend Class VBSEditorControl : Inherits UserControlEditorBase
     ''' Delete. Blank input, a failed read or Cancel leave the no-argument state.
     ''' </summary>
     Private Sub ButtonArgumentsNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonArgumentsNew.Click
-        Dim frm As New FormInputBox("Enter arguments you want to submit", "Arguments", "")
+        Using frm As New FormInputBox("Enter arguments you want to submit", "Arguments", "")
         frm.ShowDialog()
         If frm.DialogResult = Windows.Forms.DialogResult.OK Then
             ' Cleared first so that a failed read leaves no argument behind.
@@ -75,6 +75,7 @@ Partial Friend Class VBSEditorControl : Inherits UserControlEditorBase
             ButtonArgumentsEdit.Enabled = False
             ButtonArgumentsNew.Enabled = True
         End If
+        End Using
     End Sub
 
     ''' <summary>
@@ -82,7 +83,7 @@ Partial Friend Class VBSEditorControl : Inherits UserControlEditorBase
     ''' state. A blank OK switches to the no-argument state, but _txtArgument keeps the blank text.
     ''' </summary>
     Private Sub ButtonArgumentsEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonArgumentsEdit.Click
-        Dim frm As New FormInputBox("Enter arguments you want to submit", "Arguments", _txtArgument)
+        Using frm As New FormInputBox("Enter arguments you want to submit", "Arguments", _txtArgument)
 
         frm.ShowDialog()
         If frm.DialogResult = Windows.Forms.DialogResult.OK Then
@@ -111,6 +112,7 @@ Partial Friend Class VBSEditorControl : Inherits UserControlEditorBase
             ButtonArgumentsNew.Enabled = False
 
         End If
+        End Using
     End Sub
 
     Private Sub ButtonArgumentsDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonArgumentsDelete.Click
