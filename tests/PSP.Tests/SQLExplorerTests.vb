@@ -438,6 +438,18 @@ Public Class SQLExplorerTests
         Assert.Contains(taskName, _app.TypeLine("$psplus.SQLPlugin.ListTask('') | % { $_.Display }"))
     End Sub
 
+    ' $psplus.SQLPlugin.AddNode answers with the path of the node it added.
+    <Fact>
+    Public Sub AddNodeAnswersWithThePathOfTheAddedNode()
+        MachineServer()
+        Dim name As String = "Added" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Try
+            Assert.Contains(name, _app.TypeLine("$psplus.SQLPlugin.AddNode('folder', '" & name & "')"))
+        Finally
+            _app.Ui(Sub() AllNodes(Pane.AdvTreeObject.Nodes).Where(Function(n) n.Text = name).ToList().ForEach(Sub(n) n.Remove()))
+        End Try
+    End Sub
+
     ' A server name that does not exist: Connect shows the program's message for the server, with
     ' the provider's "could not connect", the server stays disconnected, and the tree and
     ' Configuration take input again.

@@ -94,4 +94,15 @@ Public Class SqlEditorTests
         fx.Ui(Sub() ed.AutoformatToolStripMenuItem.PerformClick())
         Assert.Equal("SELECT *" & vbLf & "FROM (" & vbLf & vbTab & "SELECT 1 AS x" & vbLf & ") t" & vbLf, ed.SyntaxEditorMain.Document.Text)
     End Sub
+
+    ' A bracket opening a line keeps the rest of that line right after it.
+    <Fact>
+    Public Sub FormatKeepsTheLineAfterALeadingBracket()
+        fx.Ui(Sub()
+                  ed.SyntaxEditorMain.Document.Text = "SELECT *" & vbLf & "FROM" & vbLf & "(SELECT 1 AS x) t" & vbLf
+                  ed.SyntaxEditorMain.Caret.Offset = 0
+              End Sub)
+        fx.Ui(Sub() ed.AutoformatToolStripMenuItem.PerformClick())
+        Assert.Equal("SELECT *" & vbLf & "FROM" & vbLf & "(SELECT 1 AS x) t" & vbLf, ed.SyntaxEditorMain.Document.Text)
+    End Sub
 End Class
