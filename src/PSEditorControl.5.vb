@@ -30,6 +30,7 @@ Partial Class PSEditorControl
         Dim selCode As String
 
         If _formloaded = False Then Exit Sub
+        Dim suspended As Boolean = False
 
         Try
             fileref = Me.SyntaxEditorMain.Document.Filename
@@ -101,6 +102,7 @@ Partial Class PSEditorControl
             ' Every exit below, up to the ResumePainting after the breakpoint refresh, must resume
             ' painting first.
             SyntaxEditorMain.SuspendPainting()
+            suspended = True
 
             Dim tr As ActiproSoftware.SyntaxEditor.TextRange
             ' Both partial ranges become a selection and then go down the temp-file path. For
@@ -211,6 +213,7 @@ Partial Class PSEditorControl
 
             SyntaxEditorMain.SelectedView.Selection.Collapse()
             SyntaxEditorMain.ResumePainting()
+            suspended = False
 
             main.debugShouldExit = False
 
@@ -338,6 +341,7 @@ Partial Class PSEditorControl
             End If
         Catch ex As Exception
             CLog.WriteLog("Run Host: " & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
+            If suspended Then SyntaxEditorMain.ResumePainting()
         End Try
 
     End Sub
