@@ -370,6 +370,25 @@ Public Class PSEditorRunTests
         Assert.False(fx.Ui(Function() ed.SyntaxEditorMain.Document.Lines(1).SpanIndicators.Contains("Breakpoint")))
     End Sub
 
+    ' The breakpoints window's Add sets a line breakpoint on the script named, also where its path has a space.
+    <Fact>
+    Public Sub AddedLineBreakpointTakesAScriptPathWithASpace()
+        Dim script = Path.Combine(dir, "my script.ps1")
+        File.WriteAllText(script, "$x = 1" & vbCrLf & "$y = 2" & vbCrLf)
+        Try
+            fx.Ui(Function() RemoteTests.Answer(Sub() fx.Click(app.UserControlBreakpoint1.ButtonItemAdd),
+                                                Sub(f)
+                                                    Dim d = CType(f, dlgBreakpoint)
+                                                    d.TextBoxXScript.Text = script
+                                                    d.TextBoxXLine.Text = "2"
+                                                    d.OK_Button.PerformClick()
+                                                End Sub))
+            Assert.Contains("bpline=2", fx.TypeLine("Get-PSBreakpoint | ForEach-Object { 'bpline=' + $_.Line }"))
+        Finally
+            fx.TypeLine("Get-PSBreakpoint | Remove-PSBreakpoint")
+        End Try
+    End Sub
+
     ' Typing "." after a variable lists the members of its value, none of them selected yet; Enter
     ' then closes the list unused and breaks the line.
     <Fact>

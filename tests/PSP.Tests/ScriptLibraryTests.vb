@@ -168,6 +168,17 @@ Public Class ScriptLibraryTests
         Assert.Equal(1, XDocument.Load(setfile).Root.Elements().Count(Function(x) CStr(x.Attribute("Name")) = "Getting Started"))
     End Sub
 
+    ' A merged set's empty folder (saved as an element without end tag) holds none of the entries after it.
+    <Fact>
+    Public Sub MergedEmptyFolderLeavesTheNextFolderAtItsLevel()
+        Dim tvs = OpenSet()
+        Dim other As String = WriteSet("Empty.xml", "<Folder Name=""Empty"" /><Folder Name=""Extra"">" & Entry("One-Liner", "Date", "Get-Date") & "</Folder>")
+        Choose(tvs, "Getting Started", tvs.MergeToolStripMenuItem, DocumentsTests.FileName(other))
+        Dim setfile As String = Path.Combine(folder, "GS.xml")
+        Assert.NotNull(Saved(setfile, "Extra\Date"))
+        Assert.False(Saved(setfile, "Empty").HasElements)
+    End Sub
+
     ' Job: export (embed all scripts) from a script: linked script files are written into the set as
     ' embedded scripts, so the single file can be shared.
     <Fact>

@@ -160,4 +160,17 @@ Public Class SnippetLibraryTests
         Assert.False(File.Exists(renamed))
         Assert.Null(snippet.TreeView)
     End Sub
+
+    ' The Delete key leaves a built-in folder on disk, as its context menu does.
+    <Fact>
+    Public Sub DeleteKeyKeepsTheBuiltInFolders()
+        Dim fv = window.FolderView1
+        Dim builtIn = Node("Snippets\EditorSnippets")
+        Dim asked = fx.Ui(Function() RemoteTests.Answer(Sub()
+                                                             fv.TreeView1.SelectedNode = builtIn
+                                                             GetType(PSP.FolderView).GetMethod("ProcessCmdKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(fv, {New Message(), Keys.Delete})
+                                                         End Sub, Sub(f) f.DialogResult = DialogResult.Yes))
+        Assert.Empty(asked)
+        Assert.True(File.Exists(Path.Combine(flow, "loop.snippet")))
+    End Sub
 End Class
