@@ -1247,7 +1247,7 @@ Namespace Components.CodeExpansion
 
                         ' In WQL, "meta_class" selects class definitions rather than instances, so
                         ' each result can be handled as a ManagementClass.
-                        Dim Searcher As New System.Management.ManagementObjectSearcher(New ManagementScope(ns), New System.Management.WqlObjectQuery("select * from meta_class"), opt)
+                        Using Searcher As New System.Management.ManagementObjectSearcher(New ManagementScope(ns), New System.Management.WqlObjectQuery("select * from meta_class"), opt)
                         Try
                             For Each mcl As System.Management.ManagementClass In Searcher.Get
                                 Dim name As String = mcl.ClassPath.ClassName
@@ -1358,6 +1358,7 @@ Namespace Components.CodeExpansion
                         Catch ex As Exception
                             CLog.WriteLog("Error :" + ex.Message + vbCrLf + ex.Source + vbCrLf + ex.StackTrace)
                         End Try
+                        End Using
                     End If
                     Dim row2 As DataRow
                     row2 = _wmiDatabase.Tables("Update").NewRow
