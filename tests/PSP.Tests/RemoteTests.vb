@@ -187,6 +187,19 @@ Public Class RemoteTests
         Dim re = _app.Ui(Function() CType(Remoting.DataGridViewXRemote.SelectedRows(0).Tag, ClassRemoteEntry))
         Assert.Equal({"Taken", "x,y", "CORP\u", "pw"}, {re.SetupName, re.Computers, re.Username, re.Password})
         Press(Remoting.ToolStripButtonDelete, Sub(f) f.DialogResult = DialogResult.Yes)
+        ' A comma with several spaces, or a line break with indentation, leaves no empty name,
+        ' in Add and in Edit.
+        Dim spaced As String = "p,   q" & vbCrLf & "   r"
+        Press(Remoting.ToolStripButtonAdd, Setup("Spaced", spaced, 1))
+        Pick("Spaced")
+        Dim computers = Function() _app.Ui(Function() CType(Remoting.DataGridViewXRemote.SelectedRows(0).Tag, ClassRemoteEntry).Computers)
+        Assert.Equal("p,q,r", computers())
+        Press(Remoting.ToolStripButtonEdit, Sub(f)
+                                                   CType(f, dlgRemoteSetup).TextBoxXComputers.Text = spaced
+                                                   CType(f, dlgRemoteSetup).OK_Button.PerformClick()
+                                               End Sub)
+        Assert.Equal("p,q,r", computers())
+        Press(Remoting.ToolStripButtonDelete, Sub(f) f.DialogResult = DialogResult.Yes)
     End Sub
 
     ' Job: start and end an interactive remote session from the Remoting window. Start sends
@@ -216,6 +229,33 @@ Public Class RemoteTests
             End If
             _app.Ui(Sub()
                         Remoting.RemoveRemote("Here")
+                        _app.App.SaveRemote()
+                    End Sub)
+        End Try
+    End Sub
+
+    ' A stored configuration whose computer list is empty: Start shows the error and sends no
+    ' command to the console.
+    <Fact>
+    Public Sub InteractiveSessionWithoutComputersSendsNothing()
+        _app.WaitForPrompt()
+        Dim entry As New ClassRemoteEntry With {.SetupName = "NoComputers", .Computers = "x", .Username = "<CurrentUser>"}
+        _app.Ui(Sub()
+                    Remoting.AddRemote(entry)
+                    entry.Computers = ""
+                    Remoting.SaveRemoteSetting(True)
+                    Remoting.LoadRemoteSetting()
+                End Sub)
+        Dim sent = Function() Regex.Matches(_app.ConsoleText, "Enter-PSSession").Count
+        Dim before As Integer = sent()
+        Try
+            Pick("NoComputers")
+            Assert.Single(Press(Remoting.ToolStripButtonInteractive, CloseIt))
+            Threading.Thread.Sleep(3000)
+            Assert.Equal(before, sent())
+        Finally
+            _app.Ui(Sub()
+                        Remoting.RemoveRemote("NoComputers")
                         _app.App.SaveRemote()
                     End Sub)
         End Try
