@@ -492,6 +492,16 @@ Public Class DocumentsTests
         MouseDownOn(app.lockbut1)
         Click(app.ButtonItemClear)
         Assert.Empty(RecentPaths(recents))
+        ' An entry stored as a bare file name stands for that file in the program's folder, also
+        ' when the working folder is another one.
+        Dim bare As String = Path.Combine(dir, "bare.xml"), cwd As String = Environment.CurrentDirectory
+        File.WriteAllText(bare, "<NewDataSet><recents><path>PSP.exe</path><lock>False</lock></recents></NewDataSet>")
+        Environment.CurrentDirectory = dir
+        fx.Ui(Sub() app.UserControlStartPage1.InitRecents(bare))
+        Environment.CurrentDirectory = cwd
+        Dim shown = fx.Ui(Function() app.UserControlStartPage1.ItemPanelRecent.Items.Cast(Of BaseItem).Select(Function(i) CStr(i.Tag)).ToArray())
+        fx.Ui(Sub() app.UserControlStartPage1.InitRecents(recents))
+        Assert.Equal({Path.Combine(PSP.PermissionCheck.PermissionChecker.public_appfolder, "PSP.exe")}, shown)
     End Sub
 
     Private Shared Function RecentPaths(ByVal recents As String) As String()
