@@ -208,6 +208,29 @@ Public Class OptionsTests
                 End Sub)
     End Sub
 
+    ' Options with a stored encoding the dialog does not list: OK still saves the edited values.
+    <Fact>
+    Public Sub OptionsWithAnUnlistedStoredEncodingAreSavedByOK()
+        Try
+            _app.Ui(Sub()
+                        SetUserSettingString(settingprops.Encoding, "ASCII")
+                        Using dlg As New PSP.dlgGeneralOptions()
+                            dlg.Show()
+                            dlg.SelectIndex(3)
+                            dlg.TextTabSize.Text = "7"
+                            dlg.OK_Button.PerformClick()
+                        End Using
+                    End Sub)
+            Assert.Equal("7", GetUserSettingString(settingprops.TabSize))
+        Finally
+            _app.Ui(Sub()
+                        SetUserSettingString(settingprops.Encoding, "Default")
+                        SetUserSettingString(settingprops.TabSize, "4")
+                        _app.App.SettingsChanged()
+                    End Sub)
+        End Try
+    End Sub
+
     ' Job: publish scripts as a module (ribbon Publish to Module): the checked scripts that pass
     ' the analysis (not runs.ps1, which would print "hi" on import) become a module in the user's
     ' module folder, which the engine imports.
@@ -295,6 +318,33 @@ Public Class OptionsTests
                             Assert.False(CBool(rows("runs").Cells(0).Value))
                             Assert.True(CBool(rows("tools").Cells(0).Value))
                             Assert.Equal("Selected scripts: 2  functions: 3", wiz.lblTotals.Text)
+                        End Using
+                    End Sub)
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+    ' Publish to module, analysis: a hashtable in a function does not end the function, so the
+    ' script passes; unchecking every row with the header box disables Next.
+    <Fact>
+    Public Sub PublishWizardAnalysisKeepsHashtablesInsideTheFunction()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        File.WriteAllText(Path.Combine(dir, "hash.ps1"), "function Get-H {" & vbLf & "$h = @{ a = 1 }" & vbLf & "Get-Date" & vbLf & "}")
+        Try
+            _app.Ui(Sub()
+                        Using wiz As New PublishToModuleWizard()
+                            wiz.Show()
+                            wiz.txtStartPath.Text = dir
+                            Turn(wiz, wiz.WizardPageScope, wiz.WizardPageSelectScripts)
+                            wiz.tvwSelectScripts.Nodes(0).Checked = True
+                            Turn(wiz, wiz.WizardPageSelectScripts, wiz.WizardPageAnalysis)
+                            Assert.True(CBool(wiz.DataGridViewXScript.Rows(0).Cells(0).Value), "the script failed the analysis")
+                            Dim all = CType(wiz.GetType().GetProperty("cbCheckUncheckALL", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(wiz, Nothing), CheckBox)
+                            all.Checked = True
+                            all.Checked = False
+                            Assert.Equal(eWizardButtonState.False, wiz.WizardPageAnalysis.NextButtonEnabled)
                         End Using
                     End Sub)
         Finally
