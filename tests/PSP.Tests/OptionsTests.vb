@@ -352,6 +352,24 @@ Public Class OptionsTests
         End Try
     End Sub
 
+    ' Publish to module with no user module folder ($env:PSModulePath empty): the summary reports
+    ' the failure, not success.
+    <Fact>
+    Public Sub PublishWithoutAModuleFolderReportsTheFailure()
+        _app.Ui(Function() _app.App.ExecuteSilentReturnString("$savedModulePath = $env:PSModulePath; $env:PSModulePath = ''"))
+        Try
+            Dim summary As String = _app.Ui(Function()
+                                                Using wiz As New PublishToModuleWizard()
+                                                    Run(wiz, "PublishToModule")
+                                                    Return wiz.lblSummary.Text
+                                                End Using
+                                            End Function)
+            Assert.Contains("Publish to module failed.", summary)
+        Finally
+            _app.Ui(Function() _app.App.ExecuteSilentReturnString("$env:PSModulePath = $savedModulePath"))
+        End Try
+    End Sub
+
     ' Profiles: the ribbon button opens the dialog with the five profiles; OK stores which of them
     ' are skipped (the check box means "run").
     <Fact>
