@@ -1374,7 +1374,7 @@ Partial Friend Class BATEditorControl
     ''' Cancel resets the buttons without touching _txtArgument.
     ''' </summary>
     Private Sub ButtonArgumentsNew_Click(sender As Object, e As EventArgs) Handles ButtonArgumentsNew.Click
-        Dim ArgumentInputBox As New FormInputBox("Enter arguments you want to submit", "Arguments", "")
+        Using ArgumentInputBox As New FormInputBox("Enter arguments you want to submit", "Arguments", "")
         ArgumentInputBox.ShowDialog()
         If ArgumentInputBox.DialogResult = Windows.Forms.DialogResult.OK Then
             _txtArgument = ""
@@ -1404,13 +1404,14 @@ Partial Friend Class BATEditorControl
 
         End If
 
+        End Using
     End Sub
 
     ''' <summary>
     ''' Cancel keeps the current arguments and leaves Edit and Delete enabled.
     ''' </summary>
     Private Sub ButtonArgumentsEdit_Click(sender As Object, e As EventArgs) Handles ButtonArgumentsEdit.Click
-        Dim ArgumentInputBox As New FormInputBox("Enter arguments you want to submit", "Arguments", _txtArgument)
+        Using ArgumentInputBox As New FormInputBox("Enter arguments you want to submit", "Arguments", _txtArgument)
         ArgumentInputBox.ShowDialog()
         If ArgumentInputBox.DialogResult = Windows.Forms.DialogResult.OK Then
 
@@ -1439,6 +1440,7 @@ Partial Friend Class BATEditorControl
 
         End If
 
+        End Using
     End Sub
 
     Private Sub ButtonArgumentsDelete_Click(sender As Object, e As EventArgs) Handles ButtonArgumentsDelete.Click
