@@ -1669,7 +1669,7 @@ Partial Class EditorSQL
 
     Overloads Sub OpenFile(ByVal path As String)
 
-        OpenFile(path)
+        _parent.OpenFile(path)
 
     End Sub
 
