@@ -1145,7 +1145,10 @@ Partial Class EditorSQL
             ' below. toPosition takes offset 0 to the caret, and fromPosition takes the caret to
             ' the document end.
             If range = UserControlEditorBase.run_range.toPosition Then
-
+                If SyntaxEditorMain.Caret.Offset = 0 Then
+                    SyntaxEditorMain.ResumePainting()
+                    Exit Sub
+                End If
                 Dim textRange As New TextRange(0, SyntaxEditorMain.Caret.Offset)
 
                 SyntaxEditorMain.SelectedView.Selection.SelectRange(textRange)
