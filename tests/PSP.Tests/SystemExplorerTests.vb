@@ -138,6 +138,14 @@ Public Class SystemExplorerTests
         _app.Ui(Sub() Remove("Test Computer"))
         Assert.Equal({"SQL Server", "My Computer"}, _app.Ui(Function() Buttons(Explorer)))
         Assert.False(listed())
+
+        ' a pane loaded while an earlier button is selected comes right after that button
+        _app.Ui(Sub() Explorer.NavigationPane1.Items.Cast(Of ButtonItem).First(Function(b) b.Text = "SQL Server").Checked = True)
+        Assert.Equal({"SQL Server", "Test Computer", "My Computer"}, _app.Ui(Function()
+                                                                         Load(plugin)
+                                                                         Return Buttons(Explorer)
+                                                                     End Function))
+        _app.Ui(Sub() Remove("Test Computer"))
     End Sub
 
     ' Job: create a new plug-in (Add > New... on the menu). The name asked for becomes a plug-in
