@@ -146,6 +146,28 @@ Public Class SystemExplorerTests
                                                                          Return Buttons(Explorer)
                                                                      End Function))
         _app.Ui(Sub() Remove("Test Computer"))
+
+        ' a newer version of a loaded plug-in (10.0 after 9.0) offers to replace the older one; kept
+        ' both, the older one is the one renamed with its version
+        Dim versioned = Function(v As String)
+                            Dim f As String = MyComputerCopy("Test Computer")
+                            File.WriteAllText(f, File.ReadAllText(f).Replace("Version=""1.0""", "Version=""" & v & """"))
+                            Return f
+                        End Function
+        Dim older As String = versioned("9.0"), newer As String = versioned("10.0")
+        Dim kept = _app.Ui(Function()
+                               Load(older)
+                               Load(newer, Sub(f)
+                                               CType(f, dlgCheckDuplicateFile).RadioButton2.Checked = True
+                                               CType(f, dlgCheckDuplicateFile).OK_Button.PerformClick()
+                                           End Sub)
+                               Dim names = Buttons(Explorer).Where(Function(b) b.StartsWith("Test Computer")).ToArray
+                               For Each b In names
+                                   Remove(b)
+                               Next
+                               Return names
+                           End Function)
+        Assert.Equal({"Test Computer(9.0)", "Test Computer"}, kept)
     End Sub
 
     ' Job: create a new plug-in (Add > New... on the menu). The name asked for becomes a plug-in
