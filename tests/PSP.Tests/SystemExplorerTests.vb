@@ -275,6 +275,20 @@ Public Class SystemExplorerTests
                              End Function)
         Assert.Equal({"Processes,Services,Drives,Environment,Users|Get-LocalUser", "3", "Processes,Drives,Environment,Users"}, result)
         Assert.Contains("Get-LocalUser", File.ReadAllText(plugin))
+
+        ' a configuration that cannot be saved (its folder is gone) says so and stays open
+        Dim gone As String = MyComputerCopy("Test Computer")
+        Dim failed = _app.Ui(Function()
+                                 Dim tvs = Load(gone)
+                                 Dim seen = RemoteTests.Answer(Sub() _app.Click(tvs.ButtonItemConfiguration),
+                                                               Sub(f)
+                                                                   Directory.Delete(Path.GetDirectoryName(gone), True)
+                                                                   config(f).ButtonOK.PerformClick()
+                                                               End Sub, CloseIt, CloseIt)
+                                 Remove("Test Computer")
+                                 Return seen
+                             End Function)
+        Assert.Contains("Save Error", failed)
     End Sub
 
     ' Helpers on tasks: the task list is exported as XML (Write to XML...) and imported into
