@@ -288,7 +288,7 @@ Public Class SystemExplorerTests
                                  Remove("Test Computer")
                                  Return seen
                              End Function)
-        Assert.Contains("Save Error", failed)
+        Assert.Equal({failed(0), "Save Error", failed(0)}, failed.ToArray)
     End Sub
 
     ' Helpers on tasks: the task list is exported as XML (Write to XML...) and imported into
