@@ -242,7 +242,7 @@ Public Class ScriptLibraryTests
     Public Sub ShortcutWordGivesTheEntrysCode()
         Dim script As String = Path.Combine(folder, "Top.ps1")
         File.WriteAllText(script, "Get-Process | Select-Object -First 5")
-        OpenSet(WriteSet("Short.xml", Entry("One-Liner", "Date", "Get-Date -Format s", "Shortcut=""now""") & Entry("Script", "Top", script, "Shortcut=""Top5""")))
+        Dim tvs = OpenSet(WriteSet("Short.xml", Entry("One-Liner", "Date", "Get-Date -Format s", "Shortcut=""now""") & Entry("Script", "Top", script, "Shortcut=""Top5""")))
         Dim ed = fx.NewEditor(Of PSP.PSEditorControl)(fx.App.ButtonItemNew)
         Dim expand = Function(word As String)
                          fx.Ui(Sub()
@@ -256,6 +256,13 @@ Public Class ScriptLibraryTests
         Try
             Assert.Equal("Get-Date -Format s", expand("now"))
             Assert.Equal("Get-Process | Select-Object -First 5", expand("top5"))
+            ' a shortcut changed in the entry's properties replaces the old word
+            Choose(tvs, "Date", tvs.EditToolStripMenuItem, Sub(f)
+                                                             CType(f, PSP.dlgProperties).txtShortcut.Text = "today"
+                                                             CType(f, PSP.dlgProperties).btnOK.PerformClick()
+                                                         End Sub)
+            Assert.Equal("Get-Date -Format s", expand("today"))
+            Assert.False(fx.Ui(Function() PSP.GlobalVars.QuickClickShortcutRef.ContainsKey("now")))
         Finally
             fx.CloseEditor(ed)
         End Try
