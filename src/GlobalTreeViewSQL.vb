@@ -298,7 +298,7 @@ Module GlobalTreeViewSQL
         Dim SQLExplorerProperties As SQLExplorerProperties
         Dim textWriter As XmlTextWriter = Nothing
         Try
-            textWriter = New XmlTextWriter(fileName, System.Text.Encoding.ASCII)
+            textWriter = New XmlTextWriter(fileName, System.Text.Encoding.UTF8)
             SQLExplorerProperties = TryCast(treeView.Tag, SQLExplorerProperties)
 
             textWriter.WriteStartDocument()
