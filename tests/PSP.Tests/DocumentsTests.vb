@@ -397,7 +397,8 @@ Public Class DocumentsTests
         Assert.True(app.DockContainerItemConsole.Visible)
     End Sub
 
-    ' Close all but this keeps the selected document; close all except console closes the rest.
+    ' Close all but this keeps the selected document, unsaved changes included; close all except
+    ' console closes the rest.
     <Fact>
     Public Sub CloseAllCommandsKeepTheConsole()
         Open(NewFile("k1.ps1", "1"), NewFile("k2.ps1", "2"), NewFile("k3.ps1", "3"))
@@ -405,7 +406,15 @@ Public Class DocumentsTests
         Click(app.CloseAllButThisAndTheConsoleToolStripMenuItem)
         Assert.Equal({"k2.ps1"}, Docs().Select(Function(d) d.Text))
         Assert.Equal("k2.ps1", Selected().Text)
-        Click(app.CloseAllExceptForConsoleToolStripMenuItem)
+        Open(NewFile("k4.ps1", "4"))
+        TypeText("x")
+        fx.Ui(Sub() app.SelectBarTabName("k2.ps1"))
+        TypeText("y")
+        ' No closes the others unsaved; the selected document keeps its changes.
+        Answering(Reply(DialogResult.No), Sub() Click(app.CloseAllButThisAndTheConsoleToolStripMenuItem))
+        Assert.Equal({"k2.ps1*"}, Docs().Select(Function(d) d.Text))
+        Assert.True(fx.Ui(Function() Editor(Selected()).SyntaxEditorMain.Document.Modified))
+        Answering(Reply(DialogResult.No), Sub() Click(app.CloseAllExceptForConsoleToolStripMenuItem))
         Assert.Empty(Docs())
         Assert.Same(app.DockContainerItemConsole, Selected())
         Assert.True(fx.Ui(Function() app.DockContainerItemConsole.Visible AndAlso app.BarMainApp.Items.Contains(app.newtab)))
