@@ -127,7 +127,7 @@ Class SnippetSelector
         Dim location As New Point(consoleLocation.X + pointX, _
                                   consoleLocation.Y + pointY)
 
-        Me.Location = PointToScreen(location)
+        Me.Location = location
 
     End Sub
 
