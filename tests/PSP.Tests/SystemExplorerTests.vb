@@ -126,6 +126,7 @@ Public Class SystemExplorerTests
                          End Using
                      End Function
         Dim shown = _app.Ui(Function()
+                                Explorer.NavigationPane1.Items.Cast(Of ButtonItem).First(Function(b) b.Text = "My Computer").Checked = True
                                 Dim tvs = Load(plugin)
                                 Return {String.Join(",", Buttons(Explorer)), tvs.FileName, String.Join(",", Folders(tvs)), CStr(listed())}
                             End Function)
