@@ -1,4 +1,4 @@
-' Keys typed into the main window as a keyboard gives them (issue 16): the editors keep their
+' Keys typed into the main window as a keyboard gives them: the editors keep their
 ' letters, their shortcuts act whichever ribbon tab is shown, and the ribbon's letters act only
 ' with Alt.
 Imports System.Linq

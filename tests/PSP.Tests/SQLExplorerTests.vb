@@ -472,7 +472,7 @@ Public Class SQLExplorerTests
     End Sub
 End Class
 
-' SQL Explorer on a later start (issue 31): the servers the welcome wizard added come back with
+' SQL Explorer on a later start: the servers the welcome wizard added come back with
 ' the pane. Each start is a program of its own, with a home folder of its own.
 Public Class SQLExplorerRestartTests
 

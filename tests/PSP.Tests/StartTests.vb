@@ -1,4 +1,4 @@
-' The start (issue 13): the main window runs with its console, and lines typed there run through
+' The start: the main window runs with its console, and lines typed there run through
 ' the program's own host (PlusHost, PSPlusHost, PlusHostUserInterface) and the engine.
 <Collection("App")>
 Public Class StartTests
