@@ -682,7 +682,7 @@ Partial Friend Class BATEditorControl
                 End If
             End If
 
-            SyntaxEditorMain.Document.ReplaceText(CType(0, DocumentModificationType), New TextRange(token.StartOffset, token.EndOffset), wrd)
+            SyntaxEditorMain.Document.ReplaceText(DocumentModificationType.Undefined, New TextRange(token.StartOffset, token.EndOffset), wrd)
             Me.Focus()
             Application.DoEvents()
             languageHelper.DoTrigger("autocomplete2", SyntaxEditorMain, _memberlist, "", "")
@@ -1196,7 +1196,7 @@ Partial Friend Class BATEditorControl
                 Exit Do
             End If
         Loop
-        SyntaxEditorMain.Document.ReplaceText(DocumentModificationType.Insert, triu, stringBuilder.ToString, CType(1, DocumentModificationOptions))
+        SyntaxEditorMain.Document.ReplaceText(DocumentModificationType.Insert, triu, stringBuilder.ToString, DocumentModificationOptions.CheckReadOnly)
     End Sub
 
     ''' <summary>

@@ -525,7 +525,7 @@ Partial Class EditorSQL
 
         Select Case e.Source
 
-            Case CType(4, PasteDragDropSource)
+            Case PasteDragDropSource.DragDrop
 
                 If e.DataObject.GetDataPresent(DataFormats.FileDrop) Then
 
@@ -729,7 +729,7 @@ Partial Class EditorSQL
 
         Select Case e.HitTestResult.Target
 
-            Case CType(10, SyntaxEditorHitTestTarget)
+            Case SyntaxEditorHitTestTarget.IndicatorMargin
 
                 If e.HitTestResult.DisplayLine.IsFirstForDocumentLine Then
 
@@ -760,7 +760,7 @@ Partial Class EditorSQL
 
                 End If
 
-            Case CType(14, SyntaxEditorHitTestTarget)
+            Case SyntaxEditorHitTestTarget.Text
                 ' Hovering over text
 
                 ' Check if over a token
@@ -799,7 +799,7 @@ Partial Class EditorSQL
             Dim hitTestResult As SyntaxEditorHitTestResult = SyntaxEditorMain.HitTest(e.Location)
 
             Select Case hitTestResult.Target
-                Case CType(14, SyntaxEditorHitTestTarget)
+                Case SyntaxEditorHitTestTarget.Text
                     ' The context menu opens only over text. Paste follows the clipboard, and the
                     ' copy, append and cut items need a selection.
                     Dim location As Point = e.Location
@@ -821,8 +821,8 @@ Partial Class EditorSQL
             Dim hitTestResult As SyntaxEditorHitTestResult = SyntaxEditorMain.HitTest(e.Location)
 
             Select Case hitTestResult.Target
-                Case CType(10, SyntaxEditorHitTestTarget)
-                    Dim offset As Integer = SyntaxEditorMain.SelectedView.LocationToOffset(e.Location, CType(0, LocationToPositionAlgorithm))
+                Case SyntaxEditorHitTestTarget.IndicatorMargin
+                    Dim offset As Integer = SyntaxEditorMain.SelectedView.LocationToOffset(e.Location, LocationToPositionAlgorithm.BestFit)
                     Dim line As Integer = SyntaxEditorMain.Document.OffsetToPosition(offset).Line
                     ' Clicking the margin of a line marked syntaxerror clears _lasterrmsg and
                     ' reruns the syntax check.
@@ -930,7 +930,7 @@ Partial Class EditorSQL
 
                 End If
 
-            ElseIf e.HitTestResult.Target = CType(10, SyntaxEditorHitTestTarget) Then
+            ElseIf e.HitTestResult.Target = SyntaxEditorHitTestTarget.IndicatorMargin Then
 
                 Dim documentLine As DocumentLine = e.HitTestResult.DocumentLine
 
@@ -1002,7 +1002,7 @@ Partial Class EditorSQL
             End If
 
             ' Replace the token text and end focus
-            SyntaxEditorMain.Document.ReplaceText(CType(0, DocumentModificationType), New TextRange(token.StartOffset, token.EndOffset), CStr(cimclass))
+            SyntaxEditorMain.Document.ReplaceText(DocumentModificationType.Undefined, New TextRange(token.StartOffset, token.EndOffset), CStr(cimclass))
             Me.Focus()
             Application.DoEvents()
 
@@ -1231,7 +1231,7 @@ Partial Class EditorSQL
                 Else
 
                     _isSelectionRun = False
-                    SyntaxEditorMain.Document.SaveFile(filename, Encoding, CType(2, LineTerminator))
+                    SyntaxEditorMain.Document.SaveFile(filename, Encoding, LineTerminator.CarriageReturnNewline)
                     ' For a temp-file run the Modified flag stays set, so the real document still
                     ' shows unsaved changes after its text was written elsewhere.
                     If _iscopyscript Then
@@ -1786,7 +1786,7 @@ Partial Class EditorSQL
         ' Without a selection the whole document is exported. The result is wrapped in <pre> so
         ' its whitespace survives when pasted as HTML.
         If SyntaxEditorMain.SelectedView.SelectedText = "" Then
-            tt = SyntaxEditorMain.Document.GetTextAsHtml(CType(1, HtmlExportType), CType(2, LineTerminator))
+            tt = SyntaxEditorMain.Document.GetTextAsHtml(HtmlExportType.InlineStyle, LineTerminator.CarriageReturnNewline)
         Else
 
             Dim writeStartOffset As Integer
@@ -1801,7 +1801,7 @@ Partial Class EditorSQL
             ' selection was made in.
             writeLength = r.LastOffset - r.FirstOffset
 
-            tt = SyntaxEditorMain.Document.GetSubstringAsHtml(CType(1, HtmlExportType), writeStartOffset, writeLength, CType(2, LineTerminator)) & vbCrLf
+            tt = SyntaxEditorMain.Document.GetSubstringAsHtml(HtmlExportType.InlineStyle, writeStartOffset, writeLength, LineTerminator.CarriageReturnNewline) & vbCrLf
         End If
 
         tt = "<pre>" & tt & "</pre>"

@@ -41,7 +41,7 @@ Partial Class PSEditorControl
             scriptName = SyntaxEditorMain.Document.Filename
         Else
             tempScriptName = GlobalData.GetTempScriptName(".VerifyScript", ".ps1")
-            SyntaxEditorMain.Document.SaveFile(tempScriptName, Encoding, CType(2, LineTerminator)) ' save raw FF FE
+            SyntaxEditorMain.Document.SaveFile(tempScriptName, Encoding, LineTerminator.CarriageReturnNewline) ' save raw FF FE
             scriptName = tempScriptName
         End If
         ' The path is passed as a single-quoted literal, so spaces in it survive.

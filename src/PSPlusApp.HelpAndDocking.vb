@@ -78,7 +78,7 @@ Partial Friend Class PSPlusApp
                         pseditor.SaveDocuemntSetting()
                     End If
                     QuickClickLibrary.InsertScript(editor.nodeIndex, editor.QCPath, editor.nodeFullPath, editor)
-                    syntaxeditor1.Document.SaveFile(syntaxeditor1.Document.Filename, CType(1, LineTerminator))
+                    syntaxeditor1.Document.SaveFile(syntaxeditor1.Document.Filename, LineTerminator.Newline)
                     syntaxeditor1.Document.Modified = False
                     Return True
                 Catch ex As Exception
@@ -184,11 +184,11 @@ Partial Friend Class PSPlusApp
                     ' XML and console files are always written as UTF-8, whatever encoding the
                     ' editor holds.
                     If filename.ToLower.EndsWith(".xml") Or filename.ToLower.EndsWith(".psc1") Then
-                        syntaxeditor1.Document.SaveFile(filename, System.Text.Encoding.UTF8, CType(2, LineTerminator))
+                        syntaxeditor1.Document.SaveFile(filename, System.Text.Encoding.UTF8, LineTerminator.CarriageReturnNewline)
                     ElseIf (filename.ToLower.EndsWith(".ps1") Or filename.ToLower.EndsWith(".psm1")) AndAlso GetUserSettingBoolean(settingprops.CertOnSave) AndAlso certSignature <> "" Then
                         'Among other things, this will resolve certificate path issues when coipying files to remote management locations. 
                         'The certificate root will always be persisted in these files.
-                        syntaxeditor1.Document.SaveFile(filename, editor.Encoding, CType(2, LineTerminator))
+                        syntaxeditor1.Document.SaveFile(filename, editor.Encoding, LineTerminator.CarriageReturnNewline)
                         ' Single quotes are doubled because the path sits inside a PowerShell
                         ' single-quoted string.
                         Dim sigCommand As String = "set-authenticodesignature -certificate (Get-Childitem cert:\currentuser\my\" & certSignature & ") -filepath '" & filename.Replace("'", "''") & "'"
@@ -200,7 +200,7 @@ Partial Friend Class PSPlusApp
                     ElseIf filename.ToLower.EndsWith(".snippet") Then
                         CType(editor, EditorSnippets).SaveSnippet(filename)
                     Else
-                        syntaxeditor1.Document.SaveFile(filename, editor.Encoding, CType(2, LineTerminator))
+                        syntaxeditor1.Document.SaveFile(filename, editor.Encoding, LineTerminator.CarriageReturnNewline)
                     End If
                     ' Clearing the library fields detaches the document from its library entry, so
                     ' later saves go to this file.
@@ -264,11 +264,11 @@ Partial Friend Class PSPlusApp
             QuickClickLibrary.InsertScript(editor.nodeIndex, editor.QCPath, editor.nodeFullPath, editor)
         ElseIf filename <> "" Then
             If filename.ToLower.EndsWith(".xml") Or filename.ToLower.EndsWith(".psc1") Then
-                syntaxeditor1.Document.SaveFile(filename, System.Text.Encoding.UTF8, CType(2, LineTerminator))
+                syntaxeditor1.Document.SaveFile(filename, System.Text.Encoding.UTF8, LineTerminator.CarriageReturnNewline)
             ElseIf (filename.ToLower.EndsWith(".ps1") Or filename.ToLower.EndsWith(".psm1")) AndAlso GetUserSettingBoolean(settingprops.CertOnSave) AndAlso certSignature <> "" Then
                 'Among other things, this will resolve certificate path issues when coipying files to remote management locations. 
                 'The certificate root will always be persisted in these files.
-                syntaxeditor1.Document.SaveFile(filename, editor.Encoding, CType(2, LineTerminator))
+                syntaxeditor1.Document.SaveFile(filename, editor.Encoding, LineTerminator.CarriageReturnNewline)
                 ' Single quotes are doubled because the path sits inside a PowerShell
                 ' single-quoted string.
                 Dim sigCommand As String = "set-authenticodesignature -certificate (Get-Childitem cert:\currentuser\my\" & certSignature & ") -filepath '" & filename.Replace("'", "''") & "'"
@@ -279,7 +279,7 @@ Partial Friend Class PSPlusApp
             ElseIf filename.ToLower.EndsWith(".snippet") Then
                 CType(editor, EditorSnippets).SaveSnippet(filename)
             Else
-                syntaxeditor1.Document.SaveFile(filename, editor.Encoding, CType(2, LineTerminator))
+                syntaxeditor1.Document.SaveFile(filename, editor.Encoding, LineTerminator.CarriageReturnNewline)
             End If
             editor.nodeFullPath = ""
             editor.nodeIndex = -1

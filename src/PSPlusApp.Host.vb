@@ -533,7 +533,7 @@ Partial Friend Class PSPlusApp
                                 End If
                                 Try
                                     'writes out to backup save directory even un-named tabs
-                                    src.SyntaxEditorMain.Document.SaveFile(src.TempName, src.Encoding, CType(2, ActiproSoftware.SyntaxEditor.LineTerminator))
+                                    src.SyntaxEditorMain.Document.SaveFile(src.TempName, src.Encoding, ActiproSoftware.SyntaxEditor.LineTerminator.CarriageReturnNewline)
                                 Catch ex As Exception
                                     CLog.WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
                                 End Try
@@ -574,7 +574,7 @@ Partial Friend Class PSPlusApp
         ''' </summary>
         Private strSystemMutex As String = "PSPLUSAPP"
         Private m_ColorSelected As Boolean = False
-        Private m_ManagerStyle As DevComponents.DotNetBar.eStyle = CType(4, DevComponents.DotNetBar.eStyle)
+        Private m_ManagerStyle As DevComponents.DotNetBar.eStyle = DevComponents.DotNetBar.eStyle.Office2010Silver
         Private consoleMAutoHide As Boolean = False
         Private consoleMVisable As Boolean = True
 

@@ -60,7 +60,7 @@ Class SnippetSelector
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Timer1.Enabled = False
         If isShown = False Then
-            SyntaxEditor1.IntelliPrompt.CodeSnippets.ShowInsertSnippetPopup(SyntaxEditor1.Caret.Offset, "Insert Code:", GlobalVars._snippetRoot, CType(1, ActiproSoftware.SyntaxEditor.CodeSnippetTypes))
+            SyntaxEditor1.IntelliPrompt.CodeSnippets.ShowInsertSnippetPopup(SyntaxEditor1.Caret.Offset, "Insert Code:", GlobalVars._snippetRoot, ActiproSoftware.SyntaxEditor.CodeSnippetTypes.Expansion)
             Dim cnt As Integer = 0
             ' Polls in 10 ms steps until another window, the popup, becomes foreground. Close is
             ' called once 20 checks have passed.

@@ -230,7 +230,7 @@ Class SQLPlusLanguage
             End If
         Loop
         ' Replace the entire region
-        document.ReplaceText(CType(1, ActiproSoftware.SyntaxEditor.DocumentModificationType), textRange, Formatted.ToString(), CType(1, ActiproSoftware.SyntaxEditor.DocumentModificationOptions))
+        document.ReplaceText(CType(1, ActiproSoftware.SyntaxEditor.DocumentModificationType), textRange, Formatted.ToString(), ActiproSoftware.SyntaxEditor.DocumentModificationOptions.CheckReadOnly)
     End Sub
 
     Public Sub New()
