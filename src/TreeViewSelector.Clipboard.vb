@@ -484,9 +484,6 @@ Partial Class TreeViewSelector
                 '3. if *not* nothing then process it
                 If Not pastedNode Is Nothing Then
 
-                    Dim le As TreeEntry = Nothing
-
-                    le = pastedNode.Tag
                     AssignNewGuids(pastedNode)
 
                     Dim elements As TreeNodeCollection = Nothing
