@@ -201,11 +201,11 @@ Public Class FormADComputer
                             Dim tmstream As New System.IO.MemoryStream(tarray)
                             ' TextFieldParser honours double quotes, so a quoted token may hold a
                             ' backslash. Only the first line of the box is read.
-                            Dim tttfp As New Microsoft.VisualBasic.FileIO.TextFieldParser(tmstream)
-                            tttfp.TextFieldType = Microsoft.VisualBasic.FileIO.FieldType.Delimited
-                            tttfp.SetDelimiters("\")
+                            Dim parser As New Microsoft.VisualBasic.FileIO.TextFieldParser(tmstream)
+                            parser.TextFieldType = Microsoft.VisualBasic.FileIO.FieldType.Delimited
+                            parser.SetDelimiters("\")
                             Dim currentRow As String()
-                            currentRow = tttfp.ReadFields()
+                            currentRow = parser.ReadFields()
                             ' Tokens run outermost to innermost and each is put in front, so
                             ' "HQ\Sales" builds "OU=Sales,OU=HQ,", which is then put in front of
                             ' the domain DN.
@@ -254,11 +254,11 @@ Public Class FormADComputer
                             tmp = ""
                             Dim tarray() As Byte = System.Text.Encoding.ASCII.GetBytes(TextBoxXOU.Text)
                             Dim tmstream As New System.IO.MemoryStream(tarray)
-                            Dim tttfp As New Microsoft.VisualBasic.FileIO.TextFieldParser(tmstream)
-                            tttfp.TextFieldType = Microsoft.VisualBasic.FileIO.FieldType.Delimited
-                            tttfp.SetDelimiters("\")
+                            Dim parser As New Microsoft.VisualBasic.FileIO.TextFieldParser(tmstream)
+                            parser.TextFieldType = Microsoft.VisualBasic.FileIO.FieldType.Delimited
+                            parser.SetDelimiters("\")
                             Dim currentRow As String()
-                            currentRow = tttfp.ReadFields()
+                            currentRow = parser.ReadFields()
                             For Each tok As String In currentRow
                                 ' Empty tokens, as from "HQ\\Sales", are skipped here, unlike in
                                 ' the domain branch.

@@ -604,9 +604,9 @@ Public Class FormSystemExplorerConfiguration
         Dim nf As Object = snode.FullPath
         Dim nkey As Object = TryCast(snode.Tag, SystemNodeProperties).Key
 
-        Dim tktk = _tskdb.Tables("Tasks")
+        Dim tasksTable = _tskdb.Tables("Tasks")
         Dim filterstringk As String = "Fullpath = '" & Replace(nf, "'", "''") & "' OR FolderGUID = '" & Replace(nkey, "'", "''") & "'"
-        Dim foundnodesk As DataRow() = tktk.Select(filterstringk)
+        Dim foundnodesk As DataRow() = tasksTable.Select(filterstringk)
         If foundnodesk.Length > 0 Then
             Return True
         End If

@@ -412,11 +412,11 @@ Partial Friend Class PSEditorControl
                 End If
                 ' Re-parse after the edit. The same error id at the same line and column means the
                 ' insertion did not help.
-                Dim fuzzyerror As System.Management.Automation.RuntimeException = Parser.ParseCode2(Me.SyntaxEditorMain.Document.Text.TrimEnd)
-                If fuzzyerror IsNot Nothing AndAlso fuzzyerror.ErrorRecord IsNot Nothing AndAlso fuzzyerror.ErrorRecord.InvocationInfo IsNot Nothing AndAlso _
-                   fuzzyerror.ErrorRecord.FullyQualifiedErrorId = pr.ErrorRecord.FullyQualifiedErrorId AndAlso _
-                   fuzzyerror.ErrorRecord.InvocationInfo.ScriptLineNumber = pr.ErrorRecord.InvocationInfo.ScriptLineNumber AndAlso _
-                   fuzzyerror.ErrorRecord.InvocationInfo.OffsetInLine = pr.ErrorRecord.InvocationInfo.OffsetInLine Then
+                Dim reparseError As System.Management.Automation.RuntimeException = Parser.ParseCode2(Me.SyntaxEditorMain.Document.Text.TrimEnd)
+                If reparseError IsNot Nothing AndAlso reparseError.ErrorRecord IsNot Nothing AndAlso reparseError.ErrorRecord.InvocationInfo IsNot Nothing AndAlso _
+                   reparseError.ErrorRecord.FullyQualifiedErrorId = pr.ErrorRecord.FullyQualifiedErrorId AndAlso _
+                   reparseError.ErrorRecord.InvocationInfo.ScriptLineNumber = pr.ErrorRecord.InvocationInfo.ScriptLineNumber AndAlso _
+                   reparseError.ErrorRecord.InvocationInfo.OffsetInLine = pr.ErrorRecord.InvocationInfo.OffsetInLine Then
                     ' Steps back once. If the document is empty afterwards, Redo restores the
                     ' edit.
                     Me.SyntaxEditorMain.Document.UndoRedo.Undo()

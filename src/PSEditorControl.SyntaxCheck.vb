@@ -458,7 +458,7 @@ Partial Friend Class PSEditorControl
         'Removes and re-sets all psbreakpoints.
         Dim useeditor As UserControlEditorBase = Nothing
         Dim names As String = ""
-        Dim mycvontrols As New Generic.List(Of String)
+        Dim openFiles As New Generic.List(Of String)
         Dim mydocuments As New Collections.ObjectModel.Collection(Of ActiproSoftware.SyntaxEditor.Document)
         ' Untitled documents are skipped, since they have no script path to set breakpoints on.
         For Each item As DevComponents.DotNetBar.DockContainerItem In GlobalVars._mainapp.BarMainApp.Items
@@ -467,7 +467,7 @@ Partial Friend Class PSEditorControl
                     useeditor = CType(item.Control.Controls(0), UserControlEditorBase)
                     names = useeditor.SyntaxEditorMain.Document.Filename
                     If names <> "" Then
-                        mycvontrols.Add(names)
+                        openFiles.Add(names)
                         mydocuments.Add(useeditor.SyntaxEditorMain.Document)
                     End If
                 End If
@@ -479,7 +479,7 @@ Partial Friend Class PSEditorControl
             oldbreakpoint = TryCast(breakpoints.Item(i).BaseObject, System.Management.Automation.LineBreakpoint)
             ' Only breakpoints in files open in an editor are removed. Breakpoints in other
             ' scripts are kept.
-            If oldbreakpoint IsNot Nothing AndAlso mycvontrols.Contains(oldbreakpoint.Script) Then
+            If oldbreakpoint IsNot Nothing AndAlso openFiles.Contains(oldbreakpoint.Script) Then
                 GlobalVars._mainapp.ExecuteSilent("remove-psbreakpoint -id " & oldbreakpoint.Id)
             End If
         Next

@@ -638,8 +638,8 @@ Partial Class TreeViewSelector
             If TreeView1.SelectedNode Is Nothing Then
                 entries = TreeView1.Nodes
             Else
-                Dim csnte As TreeEntry = TreeView1.SelectedNode.Tag
-                If csnte.Type = TreeEntry.EntryType.Folder Then
+                Dim selectedEntry As TreeEntry = TreeView1.SelectedNode.Tag
+                If selectedEntry.Type = TreeEntry.EntryType.Folder Then
                     entries = TreeView1.SelectedNode.Nodes
                 Else
                     idx = TreeView1.SelectedNode.Index

@@ -699,7 +699,7 @@ Partial Public Class UserControlEditorBase
             ' combination. For example, Ctrl+Shift+S does not count as Ctrl+S.
             Dim shiftPressed As Boolean = (System.Windows.Forms.Control.ModifierKeys = Keys.Shift)
             Dim ctrlPressed As Boolean = (System.Windows.Forms.Control.ModifierKeys = Keys.Control)
-            Dim shiftftPressed As Boolean = (System.Windows.Forms.Control.ModifierKeys = (Keys.Shift Or Keys.Alt))
+            Dim shiftAltPressed As Boolean = (System.Windows.Forms.Control.ModifierKeys = (Keys.Shift Or Keys.Alt))
 
             ' VB's And binds tighter than Or, so this reads as (Tab with Shift) or (Space with
             ' Ctrl). Both are only marked handled.
@@ -726,7 +726,7 @@ Partial Public Class UserControlEditorBase
             ElseIf e.KeyCode = Keys.PageUp And ctrlPressed Then
                 'handled by the jump to next tab and previous tab commands
                 Exit Sub
-            ElseIf e.KeyCode = Keys.F1 And Not ctrlPressed And Not shiftftPressed Then
+            ElseIf e.KeyCode = Keys.F1 And Not ctrlPressed And Not shiftAltPressed Then
                 InvokeHelp()
                 Exit Sub
             ElseIf e.KeyCode = Keys.F11 AndAlso PSP.GlobalVars._PSCodeSnippets IsNot Nothing Then
@@ -1168,7 +1168,7 @@ Partial Public Class UserControlEditorBase
     Public Overridable Sub SyntaxEditorMain_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles SyntaxEditorMain.KeyDown
         Dim shiftPressed As Boolean = (System.Windows.Forms.Control.ModifierKeys = Keys.Shift)
         Dim ctrlPressed As Boolean = (System.Windows.Forms.Control.ModifierKeys = Keys.Control)
-        Dim ctrlpshiftressed As Boolean = (System.Windows.Forms.Control.ModifierKeys = (Keys.Shift Or Keys.Control))
+        Dim ctrlShiftPressed As Boolean = (System.Windows.Forms.Control.ModifierKeys = (Keys.Shift Or Keys.Control))
 
         ' With a selection, none of the key handling here runs.
         If Me.SyntaxEditorMain.SelectedView.SelectedText <> "" Then Exit Sub 'if selection then exit

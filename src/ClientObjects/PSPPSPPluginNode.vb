@@ -15,8 +15,8 @@ Namespace ClientObjects
         Public ReadOnly Property Name() As String
             Get
                 ' The name is read-only; this class offers no way to rename a setup.
-                Dim ticket As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
-                Return ticket.SetupName
+                Dim entry As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
+                Return entry.SetupName
             End Get
         End Property
 
@@ -24,16 +24,16 @@ Namespace ClientObjects
         <Description("Gets or sets a property that represents the computers of the Remoting Configuration.")> _
         Public Property Computers() As String
             Get
-                Dim ticket As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
-                Return ticket.Computers
+                Dim entry As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
+                Return entry.Computers
             End Get
             Set(ByVal _value As String)
-                Dim ticket As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
-                ticket.Computers = _value
+                Dim entry As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
+                entry.Computers = _value
                 ' The entry is assigned back to the row's Tag after it is changed. This way the
                 ' change reaches the row whether ClassRemoteEntry is a reference type or a value
                 ' type. Every setter in this class keeps this read, modify, write-back order.
-                GlobalVars._CurrentRemoteRow.Tag = ticket
+                GlobalVars._CurrentRemoteRow.Tag = entry
             End Set
         End Property
 
@@ -41,13 +41,13 @@ Namespace ClientObjects
         <Description("Gets or sets a property that represents the user name of the Remoting Configuration.")> _
         Public Property UserName() As String
             Get
-                Dim ticket As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
-                Return ticket.Username
+                Dim entry As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
+                Return entry.Username
             End Get
             Set(ByVal _value As String)
-                Dim ticket As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
-                ticket.Username = _value
-                GlobalVars._CurrentRemoteRow.Tag = ticket
+                Dim entry As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
+                entry.Username = _value
+                GlobalVars._CurrentRemoteRow.Tag = entry
             End Set
         End Property
 
@@ -57,9 +57,9 @@ Namespace ClientObjects
             Set(ByVal _value As String)
                 ' Password has no getter, so scripts can replace the stored password but cannot
                 ' read it back.
-                Dim ticket As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
-                ticket.Password = _value
-                GlobalVars._CurrentRemoteRow.Tag = ticket
+                Dim entry As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
+                entry.Password = _value
+                GlobalVars._CurrentRemoteRow.Tag = entry
             End Set
         End Property
 
@@ -67,11 +67,11 @@ Namespace ClientObjects
         <Description("Gets or sets a property that represents the authentication type of the Remoting Configuration.")> _
         Public Property Authentication() As String
             Get
-                Dim ticket As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
+                Dim entry As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
                 Dim _tc As String = "default"
                 ' Codes outside "0" to "6" fall through the Select and are reported as "default",
                 ' since _tc starts with that value.
-                Select Case ticket.Authentication
+                Select Case entry.Authentication
                     Case "0" : _tc = "default"
                     Case "1" : _tc = "basic"
                     Case "2" : _tc = "credssp"
@@ -83,7 +83,7 @@ Namespace ClientObjects
                 Return _tc
             End Get
             Set(ByVal _value As String)
-                Dim ticket As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
+                Dim entry As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
                 Dim _tc As String = "0"
                 ' Matching is case-insensitive because the input is lowered first. For example,
                 ' "Kerberos" is stored as "4" and reads back as "kerberos".
@@ -100,8 +100,8 @@ Namespace ClientObjects
                         ' name leaves the stored code unchanged.
                         Throw New System.Exception("Invalid setting. Specify a valid Authentication type.")
                 End Select
-                ticket.Authentication = _tc
-                GlobalVars._CurrentRemoteRow.Tag = ticket
+                entry.Authentication = _tc
+                GlobalVars._CurrentRemoteRow.Tag = entry
             End Set
         End Property
 
@@ -109,8 +109,8 @@ Namespace ClientObjects
         <Description("Gets or sets a property that represents the port of the Remoting Configuration.")> _
         Public Property Port() As String
             Get
-                Dim ticket As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
-                Return ticket.Port
+                Dim entry As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
+                Return entry.Port
             End Get
             Set(ByVal _value As String)
                 ' An empty string skips validation and is stored as is, so a script can clear the
@@ -131,9 +131,9 @@ Namespace ClientObjects
                 End If
                 ' Validation runs before the entry is fetched, so a rejected port leaves the
                 ' stored value untouched.
-                Dim ticket As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
-                ticket.Port = _value
-                GlobalVars._CurrentRemoteRow.Tag = ticket
+                Dim entry As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
+                entry.Port = _value
+                GlobalVars._CurrentRemoteRow.Tag = entry
             End Set
         End Property
 
@@ -141,8 +141,8 @@ Namespace ClientObjects
         <Description("Gets or sets a property that represents the throttle limit of the Remoting Configuration.")> _
         Public Property ThrottleLimit() As String
             Get
-                Dim ticket As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
-                Return ticket.ThrottleLimit
+                Dim entry As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
+                Return entry.ThrottleLimit
             End Get
             Set(ByVal _value As String)
                 ' As with Port, an empty string bypasses the checks and is stored. Text that does
@@ -158,9 +158,9 @@ Namespace ClientObjects
                         Throw New System.Exception("Invalid setting. Specify a ThrottleLimit of 0 or greater.")
                     End If
                 End If
-                Dim ticket As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
-                ticket.ThrottleLimit = _value
-                GlobalVars._CurrentRemoteRow.Tag = ticket
+                Dim entry As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
+                entry.ThrottleLimit = _value
+                GlobalVars._CurrentRemoteRow.Tag = entry
             End Set
         End Property
 
@@ -168,13 +168,13 @@ Namespace ClientObjects
         <Description("Gets or sets a property that represents the UseSSL setting of the Remoting Configuration.")> _
         Public Property UseSSL() As Boolean
             Get
-                Dim ticket As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
-                Return ticket.UseSSL
+                Dim entry As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
+                Return entry.UseSSL
             End Get
             Set(ByVal _value As Boolean)
-                Dim ticket As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
-                ticket.UseSSL = _value
-                GlobalVars._CurrentRemoteRow.Tag = ticket
+                Dim entry As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
+                entry.UseSSL = _value
+                GlobalVars._CurrentRemoteRow.Tag = entry
             End Set
         End Property
 
@@ -182,13 +182,13 @@ Namespace ClientObjects
         <Description("Gets or sets a property that represents the hide computer name setting of the Remoting Configuration.")> _
         Public Property HideComputerName() As Boolean
             Get
-                Dim ticket As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
-                Return ticket.Hidecomputername
+                Dim entry As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
+                Return entry.Hidecomputername
             End Get
             Set(ByVal _value As Boolean)
-                Dim ticket As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
-                ticket.Hidecomputername = _value
-                GlobalVars._CurrentRemoteRow.Tag = ticket
+                Dim entry As ClassRemoteEntry = CType(GlobalVars._CurrentRemoteRow.Tag, ClassRemoteEntry)
+                entry.Hidecomputername = _value
+                GlobalVars._CurrentRemoteRow.Tag = entry
             End Set
         End Property
 
@@ -358,13 +358,13 @@ Namespace ClientObjects
                 If GlobalVars._CurrentPluginNode Is Nothing Then
                     Return "CurrentPluginEntry is not set."
                 End If
-                Dim ticket As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
-                Return ticket.Description
+                Dim entry As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
+                Return entry.Description
             End Get
             Set(ByVal _value As String)
-                Dim ticket As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
-                ticket.Description = _value
-                GlobalVars._CurrentPluginNode.Tag = ticket
+                Dim entry As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
+                entry.Description = _value
+                GlobalVars._CurrentPluginNode.Tag = entry
             End Set
         End Property
 
@@ -375,8 +375,8 @@ Namespace ClientObjects
                 If GlobalVars._CurrentPluginNode Is Nothing Then
                     Return "CurrentPluginEntry is not set."
                 End If
-                Dim ticket As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
-                Return ticket.Key
+                Dim entry As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
+                Return entry.Key
             End Get
         End Property
 
@@ -387,14 +387,14 @@ Namespace ClientObjects
                 If GlobalVars._CurrentPluginNode Is Nothing Then
                     Return Nothing
                 End If
-                Dim ticket As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
-                Return ticket.Image
+                Dim entry As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
+                Return entry.Image
             End Get
             Set(ByVal _value As Image)
                 ' Unlike the getter, the setter has no null check, so it needs a current node.
-                Dim ticket As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
-                ticket.Image = _value
-                GlobalVars._CurrentPluginNode.Tag = ticket
+                Dim entry As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
+                entry.Image = _value
+                GlobalVars._CurrentPluginNode.Tag = entry
             End Set
         End Property
 
@@ -405,13 +405,13 @@ Namespace ClientObjects
                 If GlobalVars._CurrentPluginNode Is Nothing Then
                     Return Nothing
                 End If
-                Dim ticket As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
-                Return ticket.Name
+                Dim entry As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
+                Return entry.Name
             End Get
             Set(ByVal _value As String)
-                Dim ticket As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
-                ticket.Name = _value
-                GlobalVars._CurrentPluginNode.Tag = ticket
+                Dim entry As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
+                entry.Name = _value
+                GlobalVars._CurrentPluginNode.Tag = entry
             End Set
         End Property
 
@@ -422,13 +422,13 @@ Namespace ClientObjects
                 If GlobalVars._CurrentPluginNode Is Nothing Then
                     Return "CurrentPluginEntry is not set."
                 End If
-                Dim ticket As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
-                Return ticket.Property
+                Dim entry As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
+                Return entry.Property
             End Get
             Set(ByVal _value As String)
-                Dim ticket As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
-                ticket.Property = _value
-                GlobalVars._CurrentPluginNode.Tag = ticket
+                Dim entry As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
+                entry.Property = _value
+                GlobalVars._CurrentPluginNode.Tag = entry
             End Set
         End Property
 
@@ -439,13 +439,13 @@ Namespace ClientObjects
                 If GlobalVars._CurrentPluginNode Is Nothing Then
                     Return "CurrentPluginEntry is not set."
                 End If
-                Dim ticket As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
-                Return ticket.Script
+                Dim entry As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
+                Return entry.Script
             End Get
             Set(ByVal _value As String)
-                Dim ticket As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
-                ticket.Script = _value
-                GlobalVars._CurrentPluginNode.Tag = ticket
+                Dim entry As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
+                entry.Script = _value
+                GlobalVars._CurrentPluginNode.Tag = entry
             End Set
         End Property
 
@@ -458,13 +458,13 @@ Namespace ClientObjects
                 If GlobalVars._CurrentPluginNode Is Nothing Then
                     Return "CurrentPluginNode is not set."
                 End If
-                Dim ticket As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
-                Return ticket._object
+                Dim entry As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
+                Return entry._object
             End Get
             Set(ByVal _value As Object)
-                Dim ticket As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
-                ticket._object = _value
-                GlobalVars._CurrentPluginNode.Tag = ticket
+                Dim entry As SystemNodeProperties = CType(GlobalVars._CurrentPluginNode.Tag, SystemNodeProperties)
+                entry._object = _value
+                GlobalVars._CurrentPluginNode.Tag = entry
             End Set
         End Property
 
@@ -488,8 +488,8 @@ Namespace ClientObjects
                 ' throws ArgumentOutOfRangeException. Each property of this class repeats this
                 ' lookup.
                 iRow = _selrows.Item(0).Index
-                Dim ticket As SystemTaskItem = CType(GlobalVars._CurrentPlugin.DataGridViewXTask.Rows.Item(iRow).Tag, SystemTaskItem)
-                Return ticket.Description
+                Dim entry As SystemTaskItem = CType(GlobalVars._CurrentPlugin.DataGridViewXTask.Rows.Item(iRow).Tag, SystemTaskItem)
+                Return entry.Description
             End Get
             Set(ByVal _value As String)
             End Set
@@ -502,8 +502,8 @@ Namespace ClientObjects
                 Dim iRow As Integer
                 Dim _selrows As DataGridViewSelectedRowCollection = GlobalVars._CurrentPlugin.DataGridViewXTask.SelectedRows
                 iRow = _selrows.Item(0).Index
-                Dim ticket As SystemTaskItem = CType(GlobalVars._CurrentPlugin.DataGridViewXTask.Rows.Item(iRow).Tag, SystemTaskItem)
-                Return ticket.FolderGUID
+                Dim entry As SystemTaskItem = CType(GlobalVars._CurrentPlugin.DataGridViewXTask.Rows.Item(iRow).Tag, SystemTaskItem)
+                Return entry.FolderGUID
             End Get
             Set(ByVal _value As String)
             End Set
@@ -516,8 +516,8 @@ Namespace ClientObjects
                 Dim iRow As Integer
                 Dim _selrows As DataGridViewSelectedRowCollection = GlobalVars._CurrentPlugin.DataGridViewXTask.SelectedRows
                 iRow = _selrows.Item(0).Index
-                Dim ticket As SystemTaskItem = CType(GlobalVars._CurrentPlugin.DataGridViewXTask.Rows.Item(iRow).Tag, SystemTaskItem)
-                Return ticket.Fullpath
+                Dim entry As SystemTaskItem = CType(GlobalVars._CurrentPlugin.DataGridViewXTask.Rows.Item(iRow).Tag, SystemTaskItem)
+                Return entry.Fullpath
             End Get
             Set(ByVal _value As String)
             End Set
@@ -530,8 +530,8 @@ Namespace ClientObjects
                 Dim iRow As Integer
                 Dim _selrows As DataGridViewSelectedRowCollection = GlobalVars._CurrentPlugin.DataGridViewXTask.SelectedRows
                 iRow = _selrows.Item(0).Index
-                Dim ticket As SystemTaskItem = CType(GlobalVars._CurrentPlugin.DataGridViewXTask.Rows.Item(iRow).Tag, SystemTaskItem)
-                Return ticket.GUID
+                Dim entry As SystemTaskItem = CType(GlobalVars._CurrentPlugin.DataGridViewXTask.Rows.Item(iRow).Tag, SystemTaskItem)
+                Return entry.GUID
             End Get
         End Property
 
@@ -542,8 +542,8 @@ Namespace ClientObjects
                 Dim iRow As Integer
                 Dim _selrows As DataGridViewSelectedRowCollection = GlobalVars._CurrentPlugin.DataGridViewXTask.SelectedRows
                 iRow = _selrows.Item(0).Index
-                Dim ticket As SystemTaskItem = CType(GlobalVars._CurrentPlugin.DataGridViewXTask.Rows.Item(iRow).Tag, SystemTaskItem)
-                Return ticket.Confirm
+                Dim entry As SystemTaskItem = CType(GlobalVars._CurrentPlugin.DataGridViewXTask.Rows.Item(iRow).Tag, SystemTaskItem)
+                Return entry.Confirm
             End Get
             Set(ByVal _value As Boolean)
             End Set
@@ -556,8 +556,8 @@ Namespace ClientObjects
                 Dim iRow As Integer
                 Dim _selrows As DataGridViewSelectedRowCollection = GlobalVars._CurrentPlugin.DataGridViewXTask.SelectedRows
                 iRow = _selrows.Item(0).Index
-                Dim ticket As SystemTaskItem = CType(GlobalVars._CurrentPlugin.DataGridViewXTask.Rows.Item(iRow).Tag, SystemTaskItem)
-                Return ticket.Log
+                Dim entry As SystemTaskItem = CType(GlobalVars._CurrentPlugin.DataGridViewXTask.Rows.Item(iRow).Tag, SystemTaskItem)
+                Return entry.Log
             End Get
             Set(ByVal _value As Boolean)
             End Set
@@ -570,8 +570,8 @@ Namespace ClientObjects
                 Dim iRow As Integer
                 Dim _selrows As DataGridViewSelectedRowCollection = GlobalVars._CurrentPlugin.DataGridViewXTask.SelectedRows
                 iRow = _selrows.Item(0).Index
-                Dim ticket As SystemTaskItem = CType(GlobalVars._CurrentPlugin.DataGridViewXTask.Rows.Item(iRow).Tag, SystemTaskItem)
-                Return ticket.Display
+                Dim entry As SystemTaskItem = CType(GlobalVars._CurrentPlugin.DataGridViewXTask.Rows.Item(iRow).Tag, SystemTaskItem)
+                Return entry.Display
             End Get
             Set(ByVal _value As String)
             End Set
@@ -584,8 +584,8 @@ Namespace ClientObjects
                 Dim iRow As Integer
                 Dim _selrows As DataGridViewSelectedRowCollection = GlobalVars._CurrentPlugin.DataGridViewXTask.SelectedRows
                 iRow = _selrows.Item(0).Index
-                Dim ticket As SystemTaskItem = CType(GlobalVars._CurrentPlugin.DataGridViewXTask.Rows.Item(iRow).Tag, SystemTaskItem)
-                Return ticket.Script
+                Dim entry As SystemTaskItem = CType(GlobalVars._CurrentPlugin.DataGridViewXTask.Rows.Item(iRow).Tag, SystemTaskItem)
+                Return entry.Script
             End Get
         End Property
 
