@@ -44,10 +44,10 @@ Public Class FormADComputer
             m_SelectComputerString = ""
             For Each lvi As ListViewItem In ListViewExComputer.Items
                 If lvi.SubItems(1).Text.Trim.Length > 0 Then
-                    m_SelectComputerString = (m_SelectComputerString + " " + (CStr(lvi.Text.Trim) + "." + CStr(lvi.SubItems(1).Text.Trim)))
+                    m_SelectComputerString = (m_SelectComputerString + " " + (lvi.Text.Trim + "." + lvi.SubItems(1).Text.Trim))
 
                 Else
-                    m_SelectComputerString = m_SelectComputerString + " " + CStr(lvi.Text.Trim)
+                    m_SelectComputerString = m_SelectComputerString + " " + lvi.Text.Trim
                 End If
 
             Next

@@ -346,7 +346,7 @@ Partial Friend Class TreeViewSelector
             xtw = Nothing
             xtread = Nothing
 
-            co = CType(_o, Object)
+            co = _o
         Catch ex As Exception
             CLog.WriteLog("Error :" & ex.Message & vbNewLine & ex.Source & vbNewLine & ex.StackTrace)
         End Try

@@ -263,7 +263,7 @@ Partial Friend Class VBSEditorControl
                             ' An empty Boolean field becomes False. Other text goes through CType,
                             ' which takes "True"/"False" or numeric text.
                             If arg(i) = "" Then
-                                c.SetValue(cg, CType(False, Boolean), Nothing)
+                                c.SetValue(cg, False, Nothing)
                             Else
                                 c.SetValue(cg, CType(arg(i), Boolean), Nothing)
                             End If

@@ -168,7 +168,7 @@ Public Class dlgDownloadPanels
                     lvi.ToolTipText = ""
                     lvi.SubItems.Add("Unknown")
                     lvi.SubItems.AddRange(New String() {"", "", ""})
-                    lvi.Tag = CInt(1) & ControlChars.Tab & xml
+                    lvi.Tag = 1 & ControlChars.Tab & xml
                     .Enabled = True
                     .EndUpdate()
                     .Refresh()
@@ -217,7 +217,7 @@ Public Class dlgDownloadPanels
                                 'add the entry
                                 Dim lvi As New ListViewItem(New String() {name, author, version2, modified2, created2}, -1)
                                 lvi.ToolTipText = description
-                                lvi.Tag = CInt(2) & ControlChars.Tab & name & ControlChars.Tab & url2 & ControlChars.Tab & link2
+                                lvi.Tag = 2 & ControlChars.Tab & name & ControlChars.Tab & url2 & ControlChars.Tab & link2
                                 lvi.StateImageIndex = 0
                                 Me.ListView1.Items.AddRange(New ListViewItem() {lvi})
                             End If

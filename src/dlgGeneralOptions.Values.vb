@@ -50,7 +50,7 @@ Partial Friend Class dlgGeneralOptions
                 i = 5
             End If
             Try
-                TextSaveInterval.Text = CInt(i)
+                TextSaveInterval.Text = i
             Catch ex As Exception
                 CLog.WriteLog("Error :" + ex.Message + vbNewLine + ex.Source + vbNewLine + ex.StackTrace)
             End Try

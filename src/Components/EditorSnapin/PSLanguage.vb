@@ -1589,9 +1589,9 @@ Namespace Components.EditorSnapin
 
 
             ' Cached before returning, so all editors share this one language object.
-            Globals.syntaxlanguage = CType(syntaxLanguage, DynamicSyntaxLanguage)
+            Globals.syntaxlanguage = syntaxLanguage
 
-            Return CType(syntaxLanguage, DynamicSyntaxLanguage)
+            Return syntaxLanguage
 
         End Function
 
