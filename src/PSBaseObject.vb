@@ -338,8 +338,7 @@ Friend Class PSObjectContainer
             tn = tn.Substring(0, tn.Length - (_psobject.ImmediateBaseObject.GetType.Name.Length))
 
             If _psobject.ToString.StartsWith(tn) Then
-                Dim outtext As String = _psobject.ToString.Substring(tn.Length)
-                Return outtext
+                Return _psobject.ToString.Substring(tn.Length)
             End If
         Catch ex As Exception
         End Try

@@ -277,8 +277,7 @@ Partial Friend Class PSEditorControl
     ''' The resume action, _stepOut and _isExit are all set before "exit" is sent to the host.
     ''' </summary>
     Friend Sub StepOut()
-        Dim _nsc As System.Management.Automation.DebuggerResumeAction = System.Management.Automation.DebuggerResumeAction.StepOut
-        GlobalVars.PSBreakPointAction = _nsc
+        GlobalVars.PSBreakPointAction = System.Management.Automation.DebuggerResumeAction.StepOut
         _waitSource = _previousSource
 
         GlobalVars._stepOut = True

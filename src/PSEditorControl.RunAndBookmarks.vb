@@ -175,8 +175,7 @@ Partial Class PSEditorControl
             ElseIf range <> run_range.all Then
                 ' fileref now points at the temp file, so the run commands below execute only the
                 ' selected part.
-                Dim tmp As String = GetTempScriptName(nodeFullPath, ".ps1")
-                fileref = tmp
+                fileref = GetTempScriptName(nodeFullPath, ".ps1")
                 Dim fs As TextWriter
                 fs = New StreamWriter(fileref, False, DetectEncoding(fileref))
                 For i = 0 To SyntaxEditorMain.SelectedView.Selection.StartDocumentPosition.Line - 1

@@ -51,8 +51,7 @@ Partial Public Class UserControlSQLExplorer
         Dim gi1 As GridItem
         Try
             For Each a1 In ti.Parameter.Split(New String() {"|Z|"}, StringSplitOptions.RemoveEmptyEntries)
-                Dim a2 As String = a1
-                y = a2.Split(New String() {"|X|"}, StringSplitOptions.None)
+                y = a1.Split(New String() {"|X|"}, StringSplitOptions.None)
                 If y(3) <> "" Then
                     s1 = ""
                     If (y(3).StartsWith("[") And y(3).EndsWith("]")) Then
@@ -146,8 +145,7 @@ Partial Public Class UserControlSQLExplorer
         Dim a1 As String
         Try
             For Each a1 In paramstr.Split(New String() {"|Z|"}, StringSplitOptions.RemoveEmptyEntries)
-                Dim a2 As String = a1
-                s = a2.Split(New String() {"|X|"}, StringSplitOptions.None)
+                s = a1.Split(New String() {"|X|"}, StringSplitOptions.None)
                 If s(3) = "" Then
                     Return True
                 End If
@@ -164,8 +162,7 @@ Partial Public Class UserControlSQLExplorer
         Dim a1 As String
         Try
             For Each a1 In paramstr.Split(New String() {"|Z|"}, StringSplitOptions.RemoveEmptyEntries)
-                Dim a2 As String = a1
-                s = a2.Split(New String() {"|X|"}, StringSplitOptions.None)
+                s = a1.Split(New String() {"|X|"}, StringSplitOptions.None)
                 If s(3) <> "" Then
                     Return True
                 End If

@@ -324,8 +324,7 @@ Friend Class dlgExecute
         Dim dlg As New FormADComputer
         dlg.SelectComputerString = Me.TextBoxXComputers.Text
         If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Dim id As Object = dlg.SelectComputerString
-            Me.TextBoxXComputers.Text = CType(id, String)
+            Me.TextBoxXComputers.Text = dlg.SelectComputerString
         End If
     End Sub
 

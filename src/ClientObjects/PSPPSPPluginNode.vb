@@ -744,8 +744,7 @@ Namespace ClientObjects
             nodetypeproperties._object = [Object]
             ' The string returned by AddNodeAPI is handed back unchanged. An empty parentpath is
             ' passed through as is.
-            Dim k As String = GlobalVars._CurrentSQLPlugin.AddNodeAPI(nodetypeproperties, parentpath)
-            Return k
+            Return GlobalVars._CurrentSQLPlugin.AddNodeAPI(nodetypeproperties, parentpath)
         End Function
 
         'Description:	Email the selected Solution Set entry.
