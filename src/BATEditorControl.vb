@@ -1148,14 +1148,14 @@ Partial Friend Class BATEditorControl
     ''' tokens, which are dropped. All other tokens are copied as they are.
     ''' </summary>
     Private Sub RemoveCommentsNow()
-        Dim triu As TextRange
+        Dim scanRange As TextRange
         If SyntaxEditorMain.SelectedView.SelectedText <> "" Then
-            triu = SyntaxEditorMain.SelectedView.Selection.TextRange
+            scanRange = SyntaxEditorMain.SelectedView.Selection.TextRange
         Else
-            triu = New TextRange(0, SyntaxEditorMain.Document.Length)
+            scanRange = New TextRange(0, SyntaxEditorMain.Document.Length)
         End If
 
-        Dim token As ActiproSoftware.SyntaxEditor.TokenStream = SyntaxEditorMain.Document.GetTokenStream(SyntaxEditorMain.Document.GetTextStream(triu.StartOffset).Token)
+        Dim token As ActiproSoftware.SyntaxEditor.TokenStream = SyntaxEditorMain.Document.GetTokenStream(SyntaxEditorMain.Document.GetTextStream(scanRange.StartOffset).Token)
         Dim stringBuilder As New System.Text.StringBuilder()
         Dim tabcount As Integer = 0
         Dim m As Boolean = True
@@ -1170,7 +1170,7 @@ Partial Friend Class BATEditorControl
 
             ' The first token reaching past the range end is left out, along with everything after
             ' it.
-            If (current.EndOffset > triu.EndOffset) Then
+            If (current.EndOffset > scanRange.EndOffset) Then
                 Exit Do
             End If
 
@@ -1196,7 +1196,7 @@ Partial Friend Class BATEditorControl
                 Exit Do
             End If
         Loop
-        SyntaxEditorMain.Document.ReplaceText(DocumentModificationType.Insert, triu, stringBuilder.ToString, DocumentModificationOptions.CheckReadOnly)
+        SyntaxEditorMain.Document.ReplaceText(DocumentModificationType.Insert, scanRange, stringBuilder.ToString, DocumentModificationOptions.CheckReadOnly)
     End Sub
 
     ''' <summary>
@@ -1821,7 +1821,7 @@ Partial Friend Class BATEditorControl
         Try
             Dim offset2 As Integer = SyntaxEditorMain.Document.Lines(line).StartOffset + rpos
             SyntaxEditorMain.SelectedView.EnsureVisible(offset2, True)
-            Dim triw As Rectangle = SyntaxEditorMain.SelectedView.GetCharacterBounds(offset2)
+            Dim charBounds As Rectangle = SyntaxEditorMain.SelectedView.GetCharacterBounds(offset2)
 
             If (ToolTip1.Active) Then
                 ToolTip1.Hide(SyntaxEditorMain)
@@ -1836,10 +1836,10 @@ Partial Friend Class BATEditorControl
             ToolTip1.ToolTipTitle = "Runtime Error"
             ToolTip1.ToolTipIcon = ToolTipIcon.Error
             message = ShortenTip(message)
-            ToolTip1.Show(message, SyntaxEditorMain, triw.Right, triw.Bottom)
+            ToolTip1.Show(message, SyntaxEditorMain, charBounds.Right, charBounds.Bottom)
             ToolTip1.Active = True
             ' This second Show call, made after Active is set, hides the balloon after 8000 ms.
-            ToolTip1.Show(message, SyntaxEditorMain, triw.Right, triw.Bottom, 8000)
+            ToolTip1.Show(message, SyntaxEditorMain, charBounds.Right, charBounds.Bottom, 8000)
 
 
         Catch ex As Exception

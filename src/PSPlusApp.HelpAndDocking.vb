@@ -222,15 +222,15 @@ Partial Friend Class PSPlusApp
                     If item IsNot Nothing Then item.Text = filenamex
                     ' Keeps the tab-name registry for this editor in step with the new file name.
                     _usedscriptnames.Item(editor._mytempname) = filenamex
-                    Dim effe As String
+                    Dim encodingText As String
                     ' Any encoding whose name contains "Western" is shown as "Default" in the
                     ' tooltip.
                     If editor.Encoding.EncodingName.Contains("Western") Then
-                        effe = "Default"
+                        encodingText = "Default"
                     Else
-                        effe = editor.Encoding.EncodingName
+                        encodingText = editor.Encoding.EncodingName
                     End If
-                    If item IsNot Nothing Then item.Tooltip = "Encoding:" & effe & vbCrLf & filename.Replace("\n", "\\n")
+                    If item IsNot Nothing Then item.Tooltip = "Encoding:" & encodingText & vbCrLf & filename.Replace("\n", "\\n")
                     AddToRecent(filename)
                     PSEditorControl.SavedFileName = filename
                 Catch ex As Exception

@@ -223,7 +223,7 @@ Partial Class PSPlusApp
     ''' <summary>
     ''' Handles UserControlEditorBase.eCheckoutFile of every editor tab.
     ''' </summary>
-    Private Sub ab(ByVal sender As Object, ByVal path As String)
+    Private Sub Editor_CheckoutFile(ByVal sender As Object, ByVal path As String)
         eCheckoutFile(CType(sender, UserControlEditorBase), path)
     End Sub
 

@@ -125,10 +125,10 @@ Partial Public Class UserControlSystemExplorer
             Try
                 If ctl.Controls.Count > 0 Then
                     Dim itemctrl = DirectCast(ctl.Controls.Item(0), UserControlSystemExplorer)
-                    Dim kkk As SystemExplorerProperties = CType(itemctrl.AdvTreeObject.Tag, SystemExplorerProperties)
+                    Dim explorerProps As SystemExplorerProperties = CType(itemctrl.AdvTreeObject.Tag, SystemExplorerProperties)
                     If itemctrl.FileName.ToLower = path.ToLower Then
                         If showwarning = True Then
-                            DevComponents.DotNetBar.MessageBoxEx.Show(Me, "The System Explorer '" & kkk.Name & "' is already loaded.", "File Exists", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                            DevComponents.DotNetBar.MessageBoxEx.Show(Me, "The System Explorer '" & explorerProps.Name & "' is already loaded.", "File Exists", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         End If
                         Return 0
                     End If

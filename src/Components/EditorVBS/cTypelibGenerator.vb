@@ -1651,11 +1651,11 @@ Namespace Components.EditorVBS
                                 For Each inparam As Object In onevar.inParameters.properties_
                                     Dim myargument As New cTypeLibArgInfo
                                     myargument.Name = inparam.name
-                                    Dim qwe As Boolean = False
+                                    Dim optionalArg As Boolean = False
                                     On Error Resume Next
-                                    qwe = inparam.Qualifiers_("Optional").value
+                                    optionalArg = inparam.Qualifiers_("Optional").value
                                     On Error GoTo 0
-                                    myargument.isOptional = qwe
+                                    myargument.isOptional = optionalArg
                                     myargument.VarType = inparam.CIMType
                                     ' CIM type 13 is an embedded object. It is listed as
                                     ' VT_DISPATCH (9), and the class name is taken from the
@@ -1715,9 +1715,9 @@ Namespace Components.EditorVBS
                                     Else
                                         Dim myargument As New cTypeLibArgInfo
                                         myargument.Name = inparam.name
-                                        Dim qwe As Boolean = False
-                                        qwe = inparam.Qualifiers_("Optional").value
-                                        myargument.isOptional = qwe
+                                        Dim optionalArg As Boolean = False
+                                        optionalArg = inparam.Qualifiers_("Optional").value
+                                        myargument.isOptional = optionalArg
                                         myargument.VarType = inparam.CIMType
                                         ' Out parameters are marked as passed by reference.
                                         myargument.isByVal = False
