@@ -186,67 +186,37 @@ Partial Friend Class PSPlusApp
     ''' <summary>
     ''' The state must be a ManualResetEvent, or DirectCast throws before any work. The event is set
     ''' once the update finishes, whether or not it throws; an error is logged.
-    ''' The same rule holds for the ThreadPoolUpd methods below.
+    ''' The ThreadPoolUpd methods below each run their update through it.
     ''' </summary>
-    Private Sub ThreadPoolUpdCOM(ByVal [state] As [Object])
+    Private Shared Sub UpdateThenSignal(ByVal update As Action, ByVal [state] As [Object])
         Dim callback As ManualResetEvent = DirectCast([state], ManualResetEvent)
-
         Try
-            ListFactoryCOM.GetPIDsAsString()
+            update()
         Catch ex As Exception
             CLog.WriteLog("Error :" & ex.Message & vbNewLine & ex.Source & vbNewLine & ex.StackTrace)
         Finally
             callback.[Set]()
         End Try
+    End Sub
+
+    Private Sub ThreadPoolUpdCOM(ByVal [state] As [Object])
+        UpdateThenSignal(Sub() ListFactoryCOM.GetPIDsAsString(), [state])
     End Sub
 
     Private Sub ThreadPoolUpdDBProviders(ByVal [state] As [Object])
-        Dim callback As ManualResetEvent = DirectCast([state], ManualResetEvent)
-
-        Try
-            CodeExpansion.Database.UpdateDBProviders(True)
-        Catch ex As Exception
-            CLog.WriteLog("Error :" & ex.Message & vbNewLine & ex.Source & vbNewLine & ex.StackTrace)
-        Finally
-            callback.[Set]()
-        End Try
+        UpdateThenSignal(Sub() CodeExpansion.Database.UpdateDBProviders(True), [state])
     End Sub
 
     Private Sub ThreadPoolUpdWMI(ByVal [state] As [Object])
-        Dim callback As ManualResetEvent = DirectCast([state], ManualResetEvent)
-
-        Try
-            CodeExpansion.Database.UpdateWMI()
-        Catch ex As Exception
-            CLog.WriteLog("Error :" & ex.Message & vbNewLine & ex.Source & vbNewLine & ex.StackTrace)
-        Finally
-            callback.[Set]()
-        End Try
+        UpdateThenSignal(Sub() CodeExpansion.Database.UpdateWMI(), [state])
     End Sub
 
     Private Sub ThreadPoolUpdDBModules(ByVal [state] As [Object])
-        Dim callback As ManualResetEvent = DirectCast([state], ManualResetEvent)
-        Try
-            CodeExpansion.Database.UpdateDBModules(False)
-        Catch ex As Exception
-            CLog.WriteLog("Error :" & ex.Message & vbNewLine & ex.Source & vbNewLine & ex.StackTrace)
-        Finally
-            callback.[Set]()
-        End Try
-
-
+        UpdateThenSignal(Sub() CodeExpansion.Database.UpdateDBModules(False), [state])
     End Sub
 
     Private Sub ThreadPoolUpdDBSnapins(ByVal [state] As [Object])
-        Dim callback As ManualResetEvent = DirectCast([state], ManualResetEvent)
-
-        Try
-            CodeExpansion.Database.UpdateDBSnapins(False)
-        Catch ex As Exception
-            CLog.WriteLog("Error :" & ex.Message & vbNewLine & ex.Source & vbNewLine & ex.StackTrace)
-        Finally
-            callback.[Set]()
-        End Try
+        UpdateThenSignal(Sub() CodeExpansion.Database.UpdateDBSnapins(False), [state])
     End Sub
 
 #End Region
