@@ -177,7 +177,7 @@ Class MatchSetGenerator
                                 Else
                                     ' Runs resolve-path in the session on the lowercased first
                                     ' entry. Any non-Nothing result discards the whole list.
-                                    Dim fps = exec.ExecuteCommandAndGetResultAsString("resolve-path " & QuotePSLiteral(firstpath))
+                                    Dim fps = exec.ExecuteCommandAndGetResultAsString("resolve-path " & PSEditorControl.QuotePSLiteral(firstpath))
 
                                     If fps IsNot Nothing Then
                                         _cachedMatchSet = Nothing
@@ -351,7 +351,7 @@ Class MatchSetGenerator
                                 Else
                                     ' If resolve-path on the first entry returns anything, the
                                     ' whole list is discarded.
-                                    Dim fps = exec.ExecuteCommandAndGetResultAsString("resolve-path " & QuotePSLiteral(firstpath))
+                                    Dim fps = exec.ExecuteCommandAndGetResultAsString("resolve-path " & PSEditorControl.QuotePSLiteral(firstpath))
 
                                     If fps IsNot Nothing Then
                                         _cachedMatchSet = Nothing
@@ -409,18 +409,5 @@ Class MatchSetGenerator
         database.Tables.Add(table)
 
         Return database
-    End Function
-
-    ''' <summary>
-    ''' Wraps value in a PowerShell single-quoted string, doubling any single-quote characters.
-    ''' </summary>
-    Private Shared Function QuotePSLiteral(ByVal value As String) As String
-        Dim sb As New System.Text.StringBuilder("'")
-        For Each c As Char In value
-            If c = "'"c OrElse c = ChrW(&H2018) OrElse c = ChrW(&H2019) OrElse c = ChrW(&H201A) OrElse c = ChrW(&H201B) Then sb.Append(c)
-            sb.Append(c)
-        Next
-        sb.Append("'")
-        Return sb.ToString
     End Function
 End Class

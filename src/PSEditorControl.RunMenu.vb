@@ -173,7 +173,7 @@ Partial Friend Class PSEditorControl
 	''' Wraps a value as a PowerShell single-quoted literal, so resolve-path receives it verbatim
 	''' and no variables or subexpressions in the path are expanded.
 	''' </summary>
-	Private Shared Function QuotePSLiteral(value As String) As String
+	Friend Shared Function QuotePSLiteral(value As String) As String
 		Dim sb As New StringBuilder("'")
 		For Each c As Char In value
 			' Each single quote is doubled, and so are the typographic single quotes U+2018 to
