@@ -30,7 +30,7 @@ Partial Class PSPlusApp
                 Dim recent As String = dr("path")
                 ' Embedded script entries are not files on disk, so they skip the existence check.
                 If Not recent.Contains("EmbedScript\.EMS.\") Then
-                    If Not File.Exists(If(Path.GetFileName(recent) = recent, Path.Combine(CommonTools.public_appfolder, recent), recent)) Then
+                    If Not File.Exists(RecentPath(recent)) Then
                         recentitems.Remove(dr)
                     End If
                 End If
@@ -71,15 +71,10 @@ Partial Class PSPlusApp
                                 btn2.Tag = "locked"
                             End If
                         Else
-                            If File.Exists(If(Path.GetFileName(recent) = recent, Path.Combine(CommonTools.public_appfolder, recent), recent)) Then
+                            If File.Exists(RecentPath(recent)) Then
                                 If Not filedist.ContainsKey(recent) Then
                                     filedist.Add(recent, True)
-                                    ' A bare file name is one that SaveRecents stored relative to
-                                    ' the public app folder. Example: "a.ps1" becomes
-                                    ' Path.Combine(public_appfolder, "a.ps1").
-                                    If Path.GetFileName(recent) = recent Then
-                                        recent = Path.Combine(CommonTools.public_appfolder, recent)
-                                    End If
+                                    recent = RecentPath(recent)
                                     btn1.Text = "&" & i & "   " & Path.GetFileName(recent).Replace("\n", "\\n").Replace("&", "&&")
                                     btn1.Tag = recent
                                     btn1.Tooltip = recent.Replace("\n", "\\n").Replace("&", "&&")
@@ -115,6 +110,14 @@ Partial Class PSPlusApp
             CommonTools.recents = Nothing
         End Try
     End Sub
+    ''' <summary>
+    ''' A bare file name is one that SaveRecents stored relative to the public app folder.
+    ''' Example: "a.ps1" becomes Path.Combine(public_appfolder, "a.ps1"); other paths stay.
+    ''' </summary>
+    Private Shared Function RecentPath(ByVal recent As String) As String
+        If Path.GetFileName(recent) = recent Then Return Path.Combine(CommonTools.public_appfolder, recent)
+        Return recent
+    End Function
     Public Sub SaveRecents()
         Try
             CommonTools.recents = CommonTools.CreateUniversalDatabase("recents", {"path", "lock"})
