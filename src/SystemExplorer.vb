@@ -122,10 +122,8 @@ Public Class SystemExplorer
                 Using fs As FileStream = File.Open(settingsfilename, FileMode.Create)
                     Using ds As Stream = New ICSharpCode.SharpZipLib.GZip.GZipOutputStream(fs)
                         cdb.WriteXml(ds)
-                        ' The gzip stream is closed before the file stream so its trailer is written into
-                        ' the file.
-                        ds.Close()
-                        fs.Close()
+                        ' The inner Using closes the gzip stream before the file stream, so its trailer is
+                        ' written into the file.
                     End Using
                 End Using
             End If
@@ -299,8 +297,6 @@ Public Class SystemExplorer
                     Using fs As FileStream = File.Open(bfileset, FileMode.Open)
                         Using ds As Stream = New ICSharpCode.SharpZipLib.GZip.GZipInputStream(fs)
                             cdb.ReadXml(ds)
-                            ds.Close()
-                            fs.Close()
                         End Using
                     End Using
                 Catch
