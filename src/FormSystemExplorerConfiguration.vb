@@ -19,7 +19,6 @@ Public Class FormSystemExplorerConfiguration
     Public _nsep As New SystemExplorerProperties
     Private TextBoxXDescription As New System.Windows.Forms.RichTextBox
     Private TextBoxXStartupScript As New System.Windows.Forms.RichTextBox
-    Private _savefailed As Boolean = False
 
     Public Function getGUID() As String
         ' A new GUID in braces, 38 characters in all.
@@ -446,8 +445,7 @@ Public Class FormSystemExplorerConfiguration
                 Loop While savedfile = False
                 _xmlfilename = filename
             End If
-            SaveXML(_xmlfilename)
-            If _savefailed Then
+            If Not SaveXML(_xmlfilename) Then
                 If wasnew Then _xmlfilename = ""
                 DevComponents.DotNetBar.MessageBoxEx.Show("The file could not be saved.", "Save Error", _
                     MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -462,18 +460,19 @@ Public Class FormSystemExplorerConfiguration
     ''' <summary>
     ''' The parameter hides the field of the same name. Modified is stamped on every save, and _nsep
     ''' is put back in the Tag because the serializer writes the plugin properties from there.
+    ''' Returns False when the file could not be written (the error is logged).
     ''' </summary>
-    Public Sub SaveXML(ByVal _xmlfilename As String)
+    Public Function SaveXML(ByVal _xmlfilename As String) As Boolean
         Try
-            _savefailed = False
             _nsep.Modified = Now
             AdvTreeSetting.Tag = _nsep
             GlobalTreeView.SerializeTreeViewSystem(AdvTreeSetting, _xmlfilename)
+            Return True
         Catch ex As Exception
-            _savefailed = True
             CLog.WriteLog("Error :" & ex.Message & vbCrLf + ex.Source + vbCrLf + ex.StackTrace)
+            Return False
         End Try
-    End Sub
+    End Function
 
     ''' <summary>
     ''' Returns 0 if a pane in the navigation pane already has this file open, and 1 otherwise. The
