@@ -342,7 +342,7 @@ Public Class DocumentsTests
     End Sub
 
     ' Save All lists the modified documents: Yes saves them all, Cancel none; with nothing
-    ' modified no dialog shows.
+    ' modified no dialog shows; a failed save is no success.
     <Fact>
     Public Sub SaveAllSavesEveryModifiedDocument()
         Dim a As String = NewFile("all1.ps1", "1")
@@ -366,6 +366,13 @@ Public Class DocumentsTests
         Assert.Equal("b2", File.ReadAllText(b))
         Assert.Empty(Answering(Reply(DialogResult.Cancel), Sub() result = app.SaveAllDocuments(False)))
         Assert.True(result)
+
+        ' A save that fails makes the result False (so an exit stops there).
+        File.Delete(b)
+        Directory.CreateDirectory(b)
+        TypeText("c")
+        Answering(Reply(DialogResult.Yes), Sub() result = app.SaveAllDocuments(False))
+        Assert.False(result)
     End Sub
 
     ' Closing a modified document asks first: Cancel keeps it, No drops the changes, Yes saves
