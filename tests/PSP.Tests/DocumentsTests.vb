@@ -428,7 +428,7 @@ Public Class DocumentsTests
     End Sub
 
     ' Next/previous tab walk the visible tabs and wrap at the "new" tab; tabs are also found and
-    ' removed by name.
+    ' removed by name (a name no tab has removes none).
     <Fact>
     Public Sub TabsAreWalkedAndFoundByName()
         Open(NewFile("m1.ps1", "1"), NewFile("m2.ps1", "2"))
@@ -457,6 +457,9 @@ Public Class DocumentsTests
         fx.Ui(Sub() app.DeleteBarTabName("m2.ps1"))
         Assert.Equal({"m1.ps1", "m1.ps1"}, Docs().Select(Function(d) d.Text))
         Assert.Same(app.DockContainerItemConsole, Selected())
+        fx.Ui(Sub() app.SelectBarTabName("m1.ps1"))
+        fx.Ui(Sub() app.DeleteBarTabName("none.ps1"))
+        Assert.Equal({"m1.ps1", "m1.ps1"}, Docs().Select(Function(d) d.Text))
     End Sub
 
     ' The tab menu copies the full path (the tab name when untitled) and reloads from disk,
