@@ -879,6 +879,7 @@ Friend Class PlusHost
             rect.Right = CShort(cols - 1)
 
             bufferPtr = Native.GetStdHandle(4294967285UI)
+            Native.ReadConsoleOutput(bufferPtr, buffer, coordBufferCoord, cTarget, rect)
             Dim i As Integer
             Dim sb As New System.Text.StringBuilder ' String
             Dim spaceCount As Integer = 0
@@ -895,7 +896,7 @@ Friend Class PlusHost
                 Else
                     spaceCount = 0
                 End If
-                sb.Append(Chr(buffer(i).UnicodeChar))
+                sb.Append(ChrW(buffer(i).UnicodeChar))
             Next
             text = sb.ToString.Trim
 

@@ -180,6 +180,21 @@ Namespace NativeAPI
             Return CUInt(t.Length)
         End Function
 
+        ''' <summary>
+        ''' Copies the characters of readRegion (its edges included) into buffer, bufferSize.X
+        ''' cells a row from bufferCoord on; cells past the end of buffer are left out.
+        ''' </summary>
+        Function ReadConsoleOutput(ByVal hConsoleOutput As IntPtr, ByVal buffer As CHAR_INFO(), ByVal bufferSize As Coord, ByVal bufferCoord As Coord, ByRef readRegion As SMALL_RECT) As Boolean
+            Dim cells As Host.BufferCell(,) = Con.GetCells(Rectangle.FromLTRB(readRegion.Left, readRegion.Top, readRegion.Right + 1, readRegion.Bottom + 1))
+            For y As Integer = 0 To cells.GetLength(0) - 1
+                For x As Integer = 0 To cells.GetLength(1) - 1
+                    Dim i As Integer = (bufferCoord.Y + y) * bufferSize.X + bufferCoord.X + x
+                    If i < buffer.Length Then buffer(i).UnicodeChar = BitConverter.ToInt16(BitConverter.GetBytes(cells(y, x).Character), 0)
+                Next
+            Next
+            Return True
+        End Function
+
         Function GetCurrentConsoleFont(ByVal hConsoleOutput As IntPtr, ByVal bMaximumWindow As Boolean, ByRef lpConsoleCurrentFont As CONSOLE_FONT_INFO) As Boolean
             lpConsoleCurrentFont.nFont = 0
             Return True

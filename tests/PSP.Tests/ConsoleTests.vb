@@ -466,6 +466,20 @@ Public Class ConsoleTests
         Assert.Contains("x", rows)
     End Sub
 
+    ' The host reads the command typed at the prompt back from the console: its text, the caret
+    ' in it, and whether the caret is at its end.
+    <Fact>
+    Public Sub TheHostReadsTheTypedCommandFromTheConsole()
+        _app.Click(_app.App.ButtonItemShowConsole)
+        _app.FocusKeys(_app.App.ct.p1)
+        _app.TypeKeys("echo 12")
+        WaitFor(Function() _app.Ui(Function() _app.App.PlusHost1.GetCurrentText()) = "echo 12", 30)
+        _app.PressKeys("Left")
+        WaitFor(Function() _app.Ui(Function() _app.App.PlusHost1.GetCurrentTextPos()) = "echo 1|2", 30)
+        Assert.False(_app.Ui(Function() _app.App.PlusHost1.isAtEnd()))
+        Assert.Contains(vbCrLf & "12" & vbCrLf, _app.TypeLineKeys(""))
+    End Sub
+
     ' Ctrl+V pastes what another program copied, also after the program itself put text on the
     ' clipboard (here the Screenshot button).
     <Fact>
