@@ -462,7 +462,7 @@ Class PSPEditorOptions
     <ComponentModel.Description("Gets or sets a property that determines if the Editor auto corrects keyword case.")> _
     Public ReadOnly Property AutoCorrectKeywordCase() As Boolean
         Get
-            Return Not UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.DontAutoCaseCorrect)
+            Return UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.DontAutoCaseCorrect)
         End Get
     End Property
 

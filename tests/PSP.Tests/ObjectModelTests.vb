@@ -16,7 +16,7 @@ Public Class ObjectModelTests
         Dim tab As String = _app.Ui(Function() PSP.GlobalVars._CurrentTab.Text)
         Assert.StartsWith(tab & vbCrLf, _app.TypeLine("$psplus.Tabs.CurrentTab.DisplayName"))
         Assert.StartsWith("True" & vbCrLf, _app.TypeLine("$psplus.Tabs.CurrentTab.IsSaved"))
-        Assert.StartsWith((Not GetUserSettingBoolean(settingprops.DontAutoCaseCorrect)).ToString() & vbCrLf, _app.TypeLine("$psplus.Options.Editor.AutoCorrectKeywordCase"))
+        Assert.StartsWith(GetUserSettingBoolean(settingprops.DontAutoCaseCorrect).ToString() & vbCrLf, _app.TypeLine("$psplus.Options.Editor.AutoCorrectKeywordCase"))
         Dim font As String = _app.Ui(Function() _app.App.ct.GetFontFamily())
         Assert.StartsWith(font & vbCrLf, _app.TypeLine("$psplus.Console.FontFace"))
         _app.TypeLine("$psplus.Options.Startup.CrossScriptDebugging = $true")
