@@ -98,6 +98,24 @@ Public Class StartTests
         ' The flag is cleared right after the cache is saved (a later test may delete the caches).
         Assert.False(PSP.UserSettingValues.GetUserSettingBoolean(PSP.UserSettingValues.settingprops.DoBuildCache))
     End Sub
+
+    ' A failed attempt to list the WMI namespaces (WMI cannot be queried here) does not keep
+    ' later attempts from answering: once the cache holds a namespace, it is listed.
+    <Fact>
+    Public Sub WmiNamespacesAreListedAfterAFailedAttempt()
+        Dim until As Date = Date.Now.AddSeconds(300)
+        While Not PSP.Components.PlusHost.main.isIsenseInitialized AndAlso Date.Now < until
+            Threading.Thread.Sleep(500)
+        End While
+        Assert.Null(PSP.Components.CodeExpansion.Database.GetWMINamespaceAsString())
+        Dim row As Data.DataRow = PSP.Components.CodeExpansion.Database.GetWMIDatabase().Tables("Namespaces").Rows.Add("root\psp")
+        Try
+            Assert.Equal({"root\psp"}, PSP.Components.CodeExpansion.Database.GetWMINamespaceAsString())
+        Finally
+            row.Table.Rows.Remove(row)
+            GetType(PSP.Components.CodeExpansion.Database).GetField("__WMINamespaces", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, Nothing)
+        End Try
+    End Sub
 End Class
 
 ' The command line: -noprofile skips the profiles, -command runs its script in the console at the

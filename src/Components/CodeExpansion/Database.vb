@@ -1413,6 +1413,7 @@ Namespace Components.CodeExpansion
 
             Catch ex As Exception
                 CLog.WriteLog("Error :" + ex.Message + vbCrLf + ex.Source + vbCrLf + ex.StackTrace)
+                _busy = False
             End Try
 
             Return Nothing
