@@ -373,10 +373,11 @@ Partial Friend Class EditHTM
 
     End Sub
     Private Sub HTMLOpenNewDoc()
-        ' Navigating to about:blank makes sure WebBrowser1.Document exists before it is written
-        ' to.
+        ' Before the browser has a document (navigation is asynchronous), the text is handed over
+        ' as DocumentText, which the browser shows once its document exists.
         If WebBrowser1.Document Is Nothing Then
-            WebBrowser1.Navigate("about:blank")
+            WebBrowser1.DocumentText = SyntaxEditorMain.Document.Text
+            Return
         End If
         Dim doc As HtmlDocument = WebBrowser1.Document
         ' The whole page is replaced with the current editor text on every call.

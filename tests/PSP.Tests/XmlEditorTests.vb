@@ -130,4 +130,13 @@ Public Class XmlEditorTests
         Assert.Single(errors)
         Assert.StartsWith("3:", errors(0))
     End Sub
+
+    ' Choosing the Preview tab the first time hands the page to the browser, which has no
+    ' document yet.
+    <Fact>
+    Public Sub PreviewTabIsChosenBeforeTheBrowserHasADocument()
+        Dim ed = Opened(Of EditHTM)(".htm", "<html><body><p>x</p></body></html>")
+        fx.Ui(Sub() ed.TabControl.SelectedTabIndex = 1)
+        Assert.Equal(1, fx.Ui(Function() ed.TabControl.SelectedTabIndex))
+    End Sub
 End Class
