@@ -229,6 +229,8 @@ Partial Friend Class EditDotNet
             ElseIf mode = EditorMode.csharp Then
                 results = csProvider.CompileAssemblyFromSource(parameters, Me.GetActiveEditor().Document.Text)
             End If
+            ' A project document has no compiler, so there is nothing to check or build.
+            If results Is Nothing Then Return Nothing
             ' Iterate through the compiler results, showing errors/warnings
             Dim compileError As CompilerError
             Dim dataArray() As String

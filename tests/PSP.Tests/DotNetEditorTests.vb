@@ -120,4 +120,17 @@ Public Class DotNetEditorTests
         Assert.StartsWith("Error|", shown(1))
         Assert.Equal(before, fx.Ui(Function() ed.ListViewReferences.Items.Count))
     End Sub
+    ' A project document has no compiler: editing it shows no message box.
+    <Fact>
+    Public Sub ProjectModeEditShowsNoMessage()
+        Dim ed As EditDotNet = Nothing
+        Dim boxes = fx.Answering(Sub()
+                                     ed = New EditDotNet(fx.App, EditDotNet.EditorMode.project)
+                                     fx.App.CreateNewTab("Project", "", ed, False)
+                                     Application.DoEvents()
+                                 End Sub, Sub(f) f.Close()).Count
+        editors.Add(ed)
+        boxes += SetText(ed, "<project />")
+        Assert.Equal(0, boxes)
+    End Sub
 End Class
