@@ -352,7 +352,6 @@ Class HelpPageGenerator
     ''' written.
     ''' </summary>
     Friend Shared Function CreateWMIHelpFile(ByVal cmdletname As String, ByVal helpfile As String) As String
-        _strBuffer.Length = 0
         ' This returns at once instead of waiting on the lock. A request that arrives while
         ' another page is being generated gets Nothing and writes no file.
         If busy Then Return Nothing
@@ -366,6 +365,7 @@ Class HelpPageGenerator
 
         SyncLock reentry1
             busy = True
+            _strBuffer.Length = 0
 
             Dim obj As ManagementClass = Nothing
             Dim options As ObjectGetOptions
@@ -555,7 +555,6 @@ Class HelpPageGenerator
     Friend Shared Function CreateProviderHelpFile(ByVal name As String, ByVal helpfile As String, Optional ByRef runspace As Runspace = Nothing, Optional ByVal isCmdLet As Boolean = True) As String
 
         Dim lineNumber As Integer = 0
-        _strBuffer.Length = 0
 
         Dim s As String = ""
         If busy Then Return Nothing
@@ -563,6 +562,7 @@ Class HelpPageGenerator
         Dim cmd As String
         SyncLock reentry1
             busy = True
+            _strBuffer.Length = 0
 
             Try
 
@@ -717,8 +717,6 @@ Class HelpPageGenerator
     ''' </summary>
     Friend Shared Function CreateHelpFile(ByVal cmdletname As String, ByVal helpfile As String, Optional ByRef runspace As Runspace = Nothing, Optional ByVal isCmdLet As Boolean = True) As String
 
-        _strBuffer.Length = 0
-
         Dim s As String = ""
         If busy Then Return Nothing
 
@@ -800,6 +798,7 @@ Class HelpPageGenerator
 
         SyncLock reentry1
             busy = True
+            _strBuffer.Length = 0
 
             Try
 
@@ -1093,12 +1092,12 @@ Class HelpPageGenerator
                 CLog.WriteLog("Error :" & ex.Message & vbNewLine & ex.Source & vbNewLine & ex.StackTrace)
             End Try
 
+            ' The buffer is cleared even when writing failed, so the next page starts empty.
+            _strBuffer.Length = 0
             busy = False
 
         End SyncLock
 
-        ' The buffer is cleared even when writing failed, so the next page starts empty.
-        _strBuffer.Length = 0
         Return helpfile
 
     End Function

@@ -215,4 +215,28 @@ Public Class ToolsTests
             Directory.Delete(dir, True)
         End Try
     End Sub
+    ' Help: a WMI class page asked for while a cmdlet page is being written leaves that page whole.
+    <Fact>
+    Public Sub HelpPageStaysWholeWhileAnotherIsAskedFor()
+        Dim dir As String = NewTempDir()
+        Dim rs As System.Management.Automation.Runspaces.Runspace = System.Management.Automation.Runspaces.RunspaceFactory.CreateRunspace()
+        rs.Open()
+        Dim done As Boolean = False
+        Dim other As New Threading.Thread(Sub()
+                                              While Not Threading.Volatile.Read(done)
+                                                  PSP.HelpPageGenerator.CreateWMIHelpFile("Win32_Process", Path.Combine(dir, "Win32_Process.htm"))
+                                              End While
+                                          End Sub)
+        Try
+            other.Start()
+            Dim html As String = File.ReadAllText(PSP.HelpPageGenerator.CreateHelpFile("Get-ChildItem", Path.Combine(dir, "Get-ChildItem.htm"), rs))
+            Assert.Contains("<h1 class=""Heading1"">Get-ChildItem</h1>", html)
+            Assert.Contains("-LiteralPath", html)
+        Finally
+            Threading.Volatile.Write(done, True)
+            other.Join()
+            rs.Close()
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
 End Class
