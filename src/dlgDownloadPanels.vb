@@ -4,7 +4,7 @@ Imports System.Xml
 
 Public Class dlgDownloadPanels
     Dim lvwColumnSorter As ListViewColumnSorter
-    Dim UrlAddress As String = "http://www.solutionsets.example/SolutionSets"
+    Dim UrlAddress As String = "https://www.solutionsets.example/SolutionSets"
     Dim _isProxyServer As Boolean = False
     Dim _proxyServer As String = ""
     Dim _proxyPort As String = ""
