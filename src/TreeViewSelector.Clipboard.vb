@@ -453,8 +453,8 @@ Partial Class TreeViewSelector
     Private Function Serialize(ByVal obj As Object)
         Dim serializationString As String = Nothing
         Using ms As MemoryStream = New MemoryStream
-            Dim bn As BinaryFormatter = New BinaryFormatter
-            bn.Serialize(ms, obj)
+            Dim bn As New System.Runtime.Serialization.DataContractSerializer(GetType(TreeNode), {GetType(TreeEntry)})
+            bn.WriteObject(ms, obj)
             Dim byteArray As Byte() = ms.ToArray
             serializationString = Convert.ToBase64String(byteArray)
         End Using
@@ -579,9 +579,8 @@ Partial Class TreeViewSelector
         Dim arrByte As Byte() = Convert.FromBase64String(serializationString)
 
         Using rms As MemoryStream = New MemoryStream(arrByte)
-            Dim bn As BinaryFormatter = New BinaryFormatter
-            bn.Binder = New MyBinder
-            obj = bn.Deserialize(rms)
+            Dim bn As New System.Runtime.Serialization.DataContractSerializer(GetType(TreeNode), {GetType(TreeEntry)})
+            obj = bn.ReadObject(rms)
         End Using
 
         Return obj
