@@ -379,11 +379,9 @@ Partial Friend Class TreeViewSelector
             If node.Checked Then
                 res = True
                 Exit For
-            ElseIf node.Nodes.Count > 0 Then
-                res = CheckFolder(node.Nodes)
-                If node.ImageIndex = 0 Then
-                    If res Then _autoselect.Add(node.GetHashCode, True)
-                End If
+            ElseIf node.Nodes.Count > 0 AndAlso CheckFolder(node.Nodes) Then
+                res = True
+                If node.ImageIndex = 0 Then _autoselect.Add(node.GetHashCode, True)
             End If
         Next
         Return res

@@ -215,6 +215,23 @@ Public Class ScriptLibraryTests
         Assert.Equal("Get-Date", Saved(setfile, "B\Date").Element("Content").Value)
     End Sub
 
+    ' With check boxes shown, a save writes the checked entries with their folders, also when a
+    ' later folder holds nothing checked.
+    <Fact>
+    Public Sub SaveWithCheckBoxesKeepsTheCheckedEntries()
+        Dim setfile As String = WriteSet("Checked.xml", "<Folder Name=""A"">" & Entry("One-Liner", "Date", "Get-Date") & "</Folder><Folder Name=""B"">" & Entry("One-Liner", "Host", "Get-Host") & "</Folder>")
+        Dim tvs = OpenSet(setfile)
+        Dim checkedEntry = Node(tvs, "A\Date")
+        fx.Ui(Sub()
+                  tvs.TreeView1.CheckBoxes = True
+                  checkedEntry.Checked = True
+                  tvs.Save()
+              End Sub)
+        Assert.True(fx.Ui(Function() tvs.TreeView1.CheckBoxes))
+        Assert.NotNull(Saved(setfile, "A\Date"))
+        Assert.Null(Saved(setfile, "B"))
+    End Sub
+
     ' Job: embed a linked script into the library, and save an embedded one out as a file again.
     <Fact>
     Public Sub EmbeddedScriptCanBeSavedOutAsAFileAgain()
