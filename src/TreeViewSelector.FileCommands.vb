@@ -116,11 +116,11 @@ Partial Friend Class TreeViewSelector
                     End Select
                     Dim statement As String = entry.Content.Trim
                     If entry.Type = TreeEntry.EntryType.Script Then
-                        ' A path containing a space that is not already quoted is wrapped in
-                        ' single quotes with inner quotes doubled. For example, C:\My
-                        ' Scripts\a.ps1 becomes -FilePath  'C:\My Scripts\a.ps1'. An already
-                        ' quoted path only gets the prefix.
-                        If statement.Contains(" ") AndAlso Not statement.StartsWith("'") AndAlso Not statement.StartsWith("""") Then
+                        ' A path that is not already quoted is wrapped in single quotes with
+                        ' inner quotes doubled. For example, C:\My Scripts\a.ps1 becomes
+                        ' -FilePath  'C:\My Scripts\a.ps1'. An already quoted path only gets the
+                        ' prefix.
+                        If Not statement.StartsWith("'") AndAlso Not statement.StartsWith("""") Then
                             statement = "-FilePath  '" & statement.Replace("'", "''") & "'"
                         ElseIf statement.StartsWith("""") OrElse statement.StartsWith("'") Then
                             statement = ("-FilePath  " & statement)
@@ -250,7 +250,7 @@ Partial Friend Class TreeViewSelector
                     End Select
                     Dim statement As String = entry.Content.Trim
                     If entry.Type = TreeEntry.EntryType.Script Then
-                        If statement.Contains(" ") AndAlso Not statement.StartsWith("'") AndAlso Not statement.StartsWith("""") Then
+                        If Not statement.StartsWith("'") AndAlso Not statement.StartsWith("""") Then
                             ' Script files run locally are dot-sourced, so their definitions stay
                             ' in the caller's scope. The quoting rules are the same as in the
                             ' remote -FilePath case.

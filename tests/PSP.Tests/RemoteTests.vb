@@ -335,6 +335,41 @@ Public Class RemoteTests
         End Try
     End Sub
 
+    ''' <summary>Opens a set holding one linked script (a name with an apostrophe, no spaces) that gives the marker and 42; it is selected.</summary>
+    Private Function LinkedScriptSet(ByVal marker As String) As PSP.TreeViewSelector
+        Dim folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Dim script As String = Path.Combine(folder, "it's.ps1")
+        File.WriteAllText(script, "'" & marker & "' + (6 * 7)")
+        Dim setfile As String = Path.Combine(folder, "Linked.xml")
+        File.WriteAllText(setfile, "<?xml version=""1.0"" encoding=""utf-8""?><TreeView Name=""Linked""><Script Name=""Run""><Content><![CDATA[" & script & "]]></Content></Script></TreeView>")
+        Return _app.Ui(Function()
+                           _app.App.QuickClickLibrary.LoadNewPane(setfile, "Linked", "Linked")
+                           Dim pane = _app.App.QuickClickLibrary.NavSelectedPanel()
+                           pane.TreeView1.SelectedNode = pane.TreeView1.Nodes(0)
+                           Return pane
+                       End Function)
+    End Function
+
+    ' A linked script run through the run dialog runs its file on the computer. The dialog answered
+    ' here is a new one (Press disposes it), the program's own is put back.
+    <Fact>
+    Public Sub LinkedScriptRunsOnTheComputerOfTheRunDialog()
+        Dim tvs = LinkedScriptSet("dlg")
+        Dim own = GlobalVars.RemoteExecuteDlg
+        GlobalVars.RemoteExecuteDlg = New dlgExecute
+        Try
+            Press(tvs.ToolStripButtonRemote, Sub(f)
+                                                 CType(f, dlgExecute).TextBoxXComputers.Text = "localhost"
+                                                 CType(f, dlgExecute).OK_Button.PerformClick()
+                                             End Sub)
+        Finally
+            GlobalVars.RemoteExecuteDlg = own
+        End Try
+        Assert.True(AppFixture.Within(60, Function() _app.ConsoleText.Contains("dlg42")))
+        AtPrompt("PS ")
+    End Sub
+
     ' Job: pick computers from Active Directory (the set-up dialog's browse button): the domain
     ' typed in (localhost, the local directory) is searched, its computers are listed by OU, and
     ' the ones ticked come back into the dialog by their DNS names.
