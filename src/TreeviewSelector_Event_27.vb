@@ -745,9 +745,9 @@ Partial Class TreeViewSelector
 
 
                 If entry.Type = TreeEntry.EntryType.Script Then
-                    ' An unquoted path with spaces is single-quoted, with embedded quotes doubled.
-                    ' A path that is already quoted is passed as it is.
-                    If item.Contains(" ") AndAlso Not item.StartsWith("'") AndAlso Not item.StartsWith("""") Then
+                    ' An unquoted path is single-quoted, with embedded quotes doubled. A path
+                    ' that is already quoted only gets the prefix.
+                    If Not item.StartsWith("'") AndAlso Not item.StartsWith("""") Then
                         item = "-FilePath  '" & item.Replace("'", "''") & "'"
                     ElseIf item.StartsWith("""") OrElse item.StartsWith("'") Then
                         item = "-FilePath  " & item

@@ -370,6 +370,15 @@ Public Class RemoteTests
         AtPrompt("PS ")
     End Sub
 
+    ' A linked script run remotely by a script ($psplus ... ExecuteRemotely) runs its file on the computer.
+    <Fact>
+    Public Sub LinkedScriptRunsOnTheComputerAScriptGives()
+        Dim tvs = LinkedScriptSet("api")
+        _app.Ui(Sub() tvs.ExecuteRemoteCurrentNodeAPI("Invoke-Command  -ComputerName localhost ", False))
+        Assert.True(AppFixture.Within(60, Function() _app.ConsoleText.Contains("api42")))
+        AtPrompt("PS ")
+    End Sub
+
     ' Job: pick computers from Active Directory (the set-up dialog's browse button): the domain
     ' typed in (localhost, the local directory) is searched, its computers are listed by OU, and
     ' the ones ticked come back into the dialog by their DNS names.
