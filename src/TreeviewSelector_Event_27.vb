@@ -443,7 +443,7 @@ Partial Class TreeViewSelector
         Dim dt As New Windows.Forms.DataObject
         dt.SetData(e.Item)
         Try
-            Dim te As TreeEntry = TryCast(TreeView1.SelectedNode.Tag, TreeEntry)
+            Dim te As TreeEntry = TryCast(CType(e.Item, TreeNode).Tag, TreeEntry)
             If te IsNot Nothing Then
                 If te.Type = TreeEntry.EntryType.Script Then
                     Dim f As String = te.Content
