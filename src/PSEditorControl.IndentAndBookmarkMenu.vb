@@ -44,8 +44,8 @@ Partial Class PSEditorControl
             SyntaxEditorMain.Document.SaveFile(tempScriptName, Encoding, LineTerminator.CarriageReturnNewline) ' save raw FF FE
             scriptName = tempScriptName
         End If
-        ' The path is passed as a single-quoted literal, so spaces in it survive.
-        Command = "get-authenticodesignature '" & scriptName & "'"
+        ' The path is passed as a single-quoted literal, so spaces and apostrophes in it survive.
+        Command = "get-authenticodesignature " & QuotePSLiteral(scriptName)
         output = _parent.ExecuteSilent(Command)
         SyntaxEditorMain.Document.Modified = ismodified 'restore modified value
         ' Only exactly one result is handled. Zero or several results show no dialog at all.

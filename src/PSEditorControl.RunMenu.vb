@@ -170,8 +170,8 @@ Partial Friend Class PSEditorControl
 	End Sub
 
 	''' <summary>
-	''' Wraps a value as a PowerShell single-quoted literal, so resolve-path receives it verbatim
-	''' and no variables or subexpressions in the path are expanded.
+	''' Wraps a value as a PowerShell single-quoted literal, so a command such as resolve-path
+	''' receives it verbatim and no variables or subexpressions in the path are expanded.
 	''' </summary>
 	Friend Shared Function QuotePSLiteral(value As String) As String
 		Dim sb As New StringBuilder("'")

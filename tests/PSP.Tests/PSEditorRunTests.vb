@@ -329,6 +329,20 @@ Public Class PSEditorRunTests
         Assert.Equal(f, fx.Ui(Function() ed.SyntaxEditorMain.Document.Filename))
     End Sub
 
+    ' Verify signature checks the script's own file, also where its name has an apostrophe.
+    <Fact>
+    Public Sub VerifyingTheSignatureTakesAScriptNameWithAnApostrophe()
+        Dim ed = Open("o'neil.ps1", "Get-ChildItem" & vbCrLf)
+        ' pwsh here has no Get-AuthenticodeSignature: a stand-in notes the file it is given.
+        fx.TypeLine("function global:Get-AuthenticodeSignature($FilePath) { $global:verified = 'verified=' + $FilePath }")
+        Try
+            fx.Click(ed.ButtonItem27)
+            Assert.Contains("verified=" & ed.SyntaxEditorMain.Document.Filename, fx.TypeLine("$verified"))
+        Finally
+            fx.TypeLine("Remove-Item function:Get-AuthenticodeSignature, variable:verified")
+        End Try
+    End Sub
+
     ' Toggle breakpoint sets a PowerShell breakpoint on the caret line and marks it; the run stops
     ' there with the line highlighted and listed in the call stack window, and Continue runs the
     ' script to its end.
