@@ -341,6 +341,10 @@ Partial Class PSEditorControl
         Catch ex As Exception
             CLog.WriteLog("Run Host: " & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
             If suspended Then SyntaxEditorMain.ResumePainting()
+            ' The run did not start, for example because the file could not be saved: the editor
+            ' and its run buttons are made ready again and the user is told why.
+            _ResetRunButtons()
+            MessageBoxEx.Show(ex.Message, "Run Scripts", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub

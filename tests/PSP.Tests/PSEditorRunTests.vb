@@ -134,6 +134,19 @@ Public Class PSEditorRunTests
         Assert.True(Ready(ed))
     End Sub
 
+    ' A run whose save fails (a folder has taken the file's place) says why and leaves the editor
+    ' ready to run again.
+    <Fact>
+    Public Sub ARunWhoseSaveFailsSaysSoAndLeavesTheEditorReady()
+        Dim ed = Open("gone.ps1", "1" & vbCrLf)
+        Dim f = fx.Ui(Function() ed.SyntaxEditorMain.Document.Filename)
+        fx.Ui(Sub() ed.SyntaxEditorMain.SelectedView.InsertText("2"))
+        File.Delete(f)
+        Directory.CreateDirectory(f)
+        Assert.Equal({"Run Scripts"}, Answering(DialogResult.OK, Key(ed, Keys.F5)).ToArray())
+        Assert.True(fx.Ui(Function() ed.ButtonItemRun.Enabled AndAlso ed.SyntaxEditorMain.Enabled))
+    End Sub
+
     ' A click on the face of the ribbon's Run button runs the script; its arrow offers the run modes.
     <Fact>
     Public Sub AClickOnTheRunButtonRunsTheScript()
