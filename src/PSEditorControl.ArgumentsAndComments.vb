@@ -134,6 +134,8 @@ Partial Friend Class PSEditorControl
                 End If
                 ' Every path after this point resumes painting before it returns.
                 Me.SyntaxEditorMain.SuspendPainting()
+                ' The text before any edit, which a completion that does not help returns to.
+                Dim original As String = Me.SyntaxEditorMain.Document.Text
                 ' Converted to a 0-based index into Document.Lines.
                 Dim linenumber As Integer = pr.ErrorRecord.InvocationInfo.ScriptLineNumber - 1
                 _errmsg = pr.ErrorRecord.InvocationInfo.PositionMessage.Substring(1) & vbNewLine & pr.Message
@@ -417,9 +419,10 @@ Partial Friend Class PSEditorControl
                    reparseError.ErrorRecord.FullyQualifiedErrorId = pr.ErrorRecord.FullyQualifiedErrorId AndAlso _
                    reparseError.ErrorRecord.InvocationInfo.ScriptLineNumber = pr.ErrorRecord.InvocationInfo.ScriptLineNumber AndAlso _
                    reparseError.ErrorRecord.InvocationInfo.OffsetInLine = pr.ErrorRecord.InvocationInfo.OffsetInLine Then
-                    ' Steps back once. If the document is empty afterwards, Redo restores the
-                    ' edit.
-                    Me.SyntaxEditorMain.Document.UndoRedo.Undo()
+                    ' Steps back over each edit of the completion until the text is as before
+                    ' it. If the document is empty afterwards, Redo restores the last edit.
+                    Do While Me.SyntaxEditorMain.Document.Text <> original AndAlso Me.SyntaxEditorMain.Document.UndoRedo.Undo()
+                    Loop
                     If Me.SyntaxEditorMain.Document.Text.Trim = "" Then Me.SyntaxEditorMain.Document.UndoRedo.Redo()
                     Me.SyntaxEditorMain.ResumePainting()
                     Return False

@@ -212,6 +212,22 @@ Public Class PSEditorTests
         Assert.Matches("^if \(\$a\) \{\n[\t\n]*\}\n\s*Write-Output 'done'$", Text(ed))
     End Sub
 
+    ' A correction on Enter that does not mend the error is taken back whole: a switch without
+    ' clauses gets only the Enter's own line break, no blank lines left behind.
+    <Fact>
+    Public Sub EnterTakesBackACorrectionThatDoesNotHelp()
+        Dim ed = Open("switch.ps1", "switch ($a) {}")
+        Dim correct As Boolean = fx.Ui(Function() UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.AutoCorrectSyntaxErrors))
+        fx.Ui(Sub() UserSettingValues.SetUserSettingBoolean(UserSettingValues.settingprops.AutoCorrectSyntaxErrors, True))
+        Try
+            fx.Ui(Sub() ed.SyntaxEditorMain.Caret.Offset = 14)
+            fx.PressKey(ed, Keys.Enter)
+        Finally
+            fx.Ui(Sub() UserSettingValues.SetUserSettingBoolean(UserSettingValues.settingprops.AutoCorrectSyntaxErrors, correct))
+        End Try
+        Assert.Equal("switch ($a) {}" & vbLf, Text(ed))
+    End Sub
+
     ' A right click on selected text opens the editor's menu with Copy, Cut and Run Selection
     ' offered, and the selection kept for them.
     <Fact>
