@@ -216,7 +216,10 @@ Public Class RemoteTests
             Assert.True(_app.Ui(Function() _app.App.PlusHost1.PSPlusHost.IsRunspacePushed))
             Dim there As String = FirstLine(_app.TypeLine("$PID"))
             Assert.NotEqual(here, there)
-            Assert.Equal("42", FirstLine(_app.TypeLine("6 * 7")))
+            ' The remote prompt can come a moment late and end the wait for this line early: the
+            ' answer is awaited on the console.
+            _app.TypeLine("6 * 7")
+            Assert.True(AppFixture.Within(30, Function() _app.ConsoleText.Contains("> 6 * 7" & vbCrLf & "42" & vbCrLf)))
 
             Press(Remoting.ToolStripButtonDisconnect)
             AtPrompt("PS ")
