@@ -294,7 +294,10 @@ Public Class SQLExplorerTests
             Assert.Equal({"public." & _db.Table}, Expand(Child(a, "Tables")))
             _app.TypeLine("Push-Location")
             ClickNode(Child(Child(a, "Tables"), "public." & _db.Table))
+            ' The menu's line runs on its own: its prompt is awaited before the next line is typed.
+            Dim prompts As Integer = _app.Prompts
             _app.Ui(Sub() Pane.SetPSPathToolStripMenuItem.PerformClick())
+            Assert.True(AppFixture.Within(60, Function() _app.Prompts > prompts))
             Assert.Contains("localhost-DEFAULT:/Databases/" & _db.Databases(0) & "/Tables", _app.TypeLine("cd ..; $pwd.Path; Pop-Location").Split({vbCrLf}, StringSplitOptions.None))
         Finally
             restore()
