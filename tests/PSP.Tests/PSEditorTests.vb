@@ -196,19 +196,24 @@ Public Class PSEditorTests
         Assert.True(AppFixture.Within(20, Function() fx.Ui(Function() ed.ErrorLayer.Count = 0 AndAlso ed.UserControlErrorList1.errorsListViewEX.Items.Count = 0)))
     End Sub
 
+    ''' <summary>Enter at the offset with "Correct syntax errors automatically" on (the setting is put back).</summary>
+    Private Sub PressEnterCorrecting(ByVal ed As PSEditorControl, ByVal offset As Integer)
+        Dim correct As Boolean = fx.Ui(Function() UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.AutoCorrectSyntaxErrors))
+        fx.Ui(Sub() UserSettingValues.SetUserSettingBoolean(UserSettingValues.settingprops.AutoCorrectSyntaxErrors, True))
+        Try
+            fx.Ui(Sub() ed.SyntaxEditorMain.Caret.Offset = offset)
+            fx.PressKey(ed, Keys.Enter)
+        Finally
+            fx.Ui(Sub() UserSettingValues.SetUserSettingBoolean(UserSettingValues.settingprops.AutoCorrectSyntaxErrors, correct))
+        End Try
+    End Sub
+
     ' With syntax errors corrected on Enter, a block left open gets its } right below its line;
     ' the code on the next line stays whole.
     <Fact>
     Public Sub EnterClosesAnOpenBlockBelowItsLine()
         Dim ed = Open("close.ps1", "if ($a) {" & vbLf & "Write-Output 'done'")
-        Dim correct As Boolean = fx.Ui(Function() UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.AutoCorrectSyntaxErrors))
-        fx.Ui(Sub() UserSettingValues.SetUserSettingBoolean(UserSettingValues.settingprops.AutoCorrectSyntaxErrors, True))
-        Try
-            fx.Ui(Sub() ed.SyntaxEditorMain.Caret.Offset = 9)
-            fx.PressKey(ed, Keys.Enter)
-        Finally
-            fx.Ui(Sub() UserSettingValues.SetUserSettingBoolean(UserSettingValues.settingprops.AutoCorrectSyntaxErrors, correct))
-        End Try
+        PressEnterCorrecting(ed, 9)
         Assert.Matches("^if \(\$a\) \{\n[\t\n]*\}\n\s*Write-Output 'done'$", Text(ed))
     End Sub
 
@@ -217,14 +222,7 @@ Public Class PSEditorTests
     <Fact>
     Public Sub EnterTakesBackACorrectionThatDoesNotHelp()
         Dim ed = Open("switch.ps1", "switch ($a) {}")
-        Dim correct As Boolean = fx.Ui(Function() UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.AutoCorrectSyntaxErrors))
-        fx.Ui(Sub() UserSettingValues.SetUserSettingBoolean(UserSettingValues.settingprops.AutoCorrectSyntaxErrors, True))
-        Try
-            fx.Ui(Sub() ed.SyntaxEditorMain.Caret.Offset = 14)
-            fx.PressKey(ed, Keys.Enter)
-        Finally
-            fx.Ui(Sub() UserSettingValues.SetUserSettingBoolean(UserSettingValues.settingprops.AutoCorrectSyntaxErrors, correct))
-        End Try
+        PressEnterCorrecting(ed, 14)
         Assert.Equal("switch ($a) {}" & vbLf, Text(ed))
     End Sub
 

@@ -339,7 +339,7 @@ Public Class RemoteTests
     End Sub
 
     ''' <summary>Opens a set holding one linked script (a name with an apostrophe, no spaces) that gives the marker and 42; it is selected.</summary>
-    Private Function LinkedScriptSet(ByVal marker As String) As PSP.TreeViewSelector
+    Friend Shared Function LinkedScriptSet(ByVal _app As AppFixture, ByVal marker As String) As PSP.TreeViewSelector
         Dim folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         Dim script As String = Path.Combine(folder, "it's.ps1")
@@ -358,7 +358,7 @@ Public Class RemoteTests
     ' here is a new one (Press disposes it), the program's own is put back.
     <Fact>
     Public Sub LinkedScriptRunsOnTheComputerOfTheRunDialog()
-        Dim tvs = LinkedScriptSet("dlg")
+        Dim tvs = LinkedScriptSet(_app, "dlg")
         Dim own = GlobalVars.RemoteExecuteDlg
         GlobalVars.RemoteExecuteDlg = New dlgExecute
         Try
@@ -376,7 +376,7 @@ Public Class RemoteTests
     ' A linked script run remotely by a script ($psplus ... ExecuteRemotely) runs its file on the computer.
     <Fact>
     Public Sub LinkedScriptRunsOnTheComputerAScriptGives()
-        Dim tvs = LinkedScriptSet("api")
+        Dim tvs = LinkedScriptSet(_app, "api")
         _app.Ui(Sub() tvs.ExecuteRemoteCurrentNodeAPI("Invoke-Command  -ComputerName localhost ", False))
         Assert.True(AppFixture.Within(60, Function() _app.ConsoleText.Contains("api42")))
         AtPrompt("PS ")

@@ -74,16 +74,8 @@ Public Class ScriptLibraryAppTests
     ' A linked script whose name has an apostrophe (and no spaces) runs in the console.
     <Fact>
     Public Sub LinkedScriptWithAnApostropheRunsInTheConsole()
-        Dim script As String = Path.Combine(folder, "it's.ps1")
-        File.WriteAllText(script, "'lnk' + (6 * 7)")
-        Dim setfile As String = Path.Combine(folder, "Linked.xml")
-        File.WriteAllText(setfile, "<?xml version=""1.0"" encoding=""utf-8""?><TreeView Name=""Linked""><Script Name=""Run""><Content><![CDATA[" & script & "]]></Content></Script></TreeView>")
-        _app.Ui(Sub()
-                    _app.App.QuickClickLibrary.LoadNewPane(setfile, "Linked", "Linked")
-                    Dim tvs = _app.App.QuickClickLibrary.NavSelectedPanel()
-                    tvs.TreeView1.SelectedNode = tvs.TreeView1.Nodes(0)
-                    _app.Click(tvs.ToolStripButtonLocal)
-                End Sub)
+        Dim tvs = RemoteTests.LinkedScriptSet(_app, "lnk")
+        _app.Ui(Sub() _app.Click(tvs.ToolStripButtonLocal))
         WaitFor(Function() _app.ConsoleText.Contains("lnk42"))
         Assert.Contains("lnk42", _app.ConsoleText)
     End Sub

@@ -85,15 +85,20 @@ Public Class StartTests
         End Try
     End Sub
 
+    ''' <summary>Waits (at most five minutes) until the first start's cache build has ended.</summary>
+    Private Shared Sub WaitForTheCache()
+        Dim until As Date = Date.Now.AddSeconds(300)
+        While Not PSP.Components.PlusHost.main.isIsenseInitialized AndAlso Date.Now < until
+            Threading.Thread.Sleep(500)
+        End While
+    End Sub
+
     ' Job: build the completion and help cache at the first start: the build ends (WMI cannot be
     ' queried here, so there are no WMI namespaces), saves the cache and clears the rebuild flag,
     ' so that the next start does not build it again.
     <Fact>
     Public Sub FirstStartBuildsAndSavesTheCompletionCache()
-        Dim until As Date = Date.Now.AddSeconds(300)
-        While Not PSP.Components.PlusHost.main.isIsenseInitialized AndAlso Date.Now < until
-            Threading.Thread.Sleep(500)
-        End While
+        WaitForTheCache()
         Assert.True(PSP.Components.PlusHost.main.isIsenseInitialized)
         ' The flag is cleared right after the cache is saved (a later test may delete the caches).
         Assert.False(PSP.UserSettingValues.GetUserSettingBoolean(PSP.UserSettingValues.settingprops.DoBuildCache))
@@ -103,10 +108,7 @@ Public Class StartTests
     ' later attempts from answering: once the cache holds a namespace, it is listed.
     <Fact>
     Public Sub WmiNamespacesAreListedAfterAFailedAttempt()
-        Dim until As Date = Date.Now.AddSeconds(300)
-        While Not PSP.Components.PlusHost.main.isIsenseInitialized AndAlso Date.Now < until
-            Threading.Thread.Sleep(500)
-        End While
+        WaitForTheCache()
         Assert.Null(PSP.Components.CodeExpansion.Database.GetWMINamespaceAsString())
         Dim row As Data.DataRow = PSP.Components.CodeExpansion.Database.GetWMIDatabase().Tables("Namespaces").Rows.Add("root\psp")
         Try
