@@ -100,10 +100,10 @@ Class HelpPageGenerator
         Dim maxRows As Object = 500
         Try
 
-            ' Splitting on single spaces means every word, not the whole phrase, is matched
-            ' against file names and WMI class names.
+            ' Splitting on spaces means every word, not the whole phrase, is matched against file
+            ' names and WMI class names. Doubled spaces make no empty word.
             If phrase.Contains(" ") Then
-                words = phrase.Split(" ")
+                words = phrase.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
             Else
                 ReDim Preserve words(0)
                 words(0) = phrase

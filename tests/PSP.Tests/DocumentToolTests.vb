@@ -377,6 +377,18 @@ Public Class DocumentToolTests
         Assert.StartsWith("Get-Date", page.TrimStart())
     End Sub
 
+    ' A doubled space between the searched words makes no empty word, which every page name holds.
+    <Fact>
+    Public Sub LearningCenterSearchListsOnlyPagesWithTheWords()
+        Directory.CreateDirectory(GlobalVars._manpagesfolder)
+        For Each name As String In {"alphatopic", "betatopic", "gammatopic"}
+            File.WriteAllText(Path.Combine(GlobalVars._manpagesfolder, name & ".htm"), "<html></html>")
+        Next
+        Dim page As String = File.ReadAllText(fx.Ui(Function() PSP.HelpPageGenerator.CreateSearchResult(New System.Data.DataTable(), "alphatopic  betatopic")))
+        Assert.Contains("betatopic", page)
+        Assert.DoesNotContain("gammatopic", page)
+    End Sub
+
     ' Job: Free Tools (ribbon) opens the vendor's page; where no browser starts, the address is
     ' copied and the user told so.
     <Fact>
