@@ -97,7 +97,6 @@ Partial Class FormSQLExplorerConfiguration
         Me.ButtonOK.AccessibleRole = System.Windows.Forms.AccessibleRole.PushButton
         Me.ButtonOK.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.ButtonOK.ColorTable = CType(3, DevComponents.DotNetBar.eButtonColor)
-        Me.ButtonOK.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.ButtonOK.Location = New System.Drawing.Point(512, 11)
         Me.ButtonOK.Name = "ButtonOK"
         Me.ButtonOK.Size = New System.Drawing.Size(75, 23)

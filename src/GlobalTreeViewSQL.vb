@@ -319,8 +319,9 @@ Module GlobalTreeViewSQL
             textWriter.WriteEndElement()
             textWriter.Close()
         Catch ex As Exception
-            ' Failures are logged only, and the caller gets no exception.
+            ' Failures are logged and passed on, so the caller learns the file was not saved.
             CLog.WriteLog("Error: " + ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
+            Throw
         Finally
             If textWriter IsNot Nothing Then
                 textWriter.Close()

@@ -437,9 +437,9 @@ Public Class UserControlSQLExplorerSetup
 #Region "Xml File loading and saving"
     ''' <summary>
     ''' The settings object is stamped and hung on the tree's Tag before the tree is written out.
-    ''' Errors are only logged, so the caller is not told whether the save worked.
+    ''' Returns False when the file could not be written (the error is logged).
     ''' </summary>
-    Sub SaveXML()
+    Function SaveXML() As Boolean
 
         Try
 
@@ -447,13 +447,15 @@ Public Class UserControlSQLExplorerSetup
             Me.AdvTreeSetting.Tag = _nsep
 
             GlobalTreeViewSQL.SerializeTreeViewSQL(Me.AdvTreeSetting, _xmlfilename)
+            Return True
 
         Catch ex As Exception
             CLog.WriteLog("Error :" & ex.Message & vbCrLf & ex.Source & vbCrLf & ex.StackTrace)
+            Return False
         End Try
 
 
-    End Sub
+    End Function
 
     ''' <summary>
     ''' Returns 0 if a loaded explorer already uses this file, comparing paths case-insensitively,

@@ -254,6 +254,33 @@ Public Class SQLExplorerTests
         End Try
     End Sub
 
+    ' Job: configure the SQL Explorer. When the explorer file cannot be written (a folder stands
+    ' in its place), OK says the file could not be saved and the dialog stays open.
+    <Fact>
+    Public Sub OkReportsAnExplorerFileThatCannotBeSaved()
+        Dim restore = ShowPane()
+        MachineServer()
+        Dim explorerFile As String = _app.Ui(Function() Pane.FileName)
+        Try
+            Dim seen = _app.Ui(Function() RemoteTests.Answer(Sub() _app.Click(Pane.ButtonItemConfiguration),
+                                                             Sub(f)
+                                                                 ' The dialog has read the file; now it cannot be written.
+                                                                 File.Move(explorerFile, explorerFile & ".aside")
+                                                                 Directory.CreateDirectory(explorerFile)
+                                                                 CType(f, FormSQLExplorerConfiguration).ButtonOK.PerformClick()
+                                                             End Sub,
+                                                             Sub(f) f.Close(),
+                                                             Sub(f) f.Close()))
+            Assert.Equal({"SQL Servers Configuration", "Save Error", "SQL Servers Configuration"}, seen.ToArray)
+        Finally
+            If Directory.Exists(explorerFile) Then
+                Directory.Delete(explorerFile)
+                File.Move(explorerFile & ".aside", explorerFile)
+            End If
+            restore()
+        End Try
+    End Sub
+
     ' Job: connect SQL servers. Connect maps the server's drive (in the pane's runspace and the
     ' console's) and shows the server the drive reads in the properties grid.
     <Fact>
