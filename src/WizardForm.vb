@@ -90,7 +90,7 @@ Friend Class WizardForm
                     MessageBoxEx.Show(error_message, "Wizard", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
             End If
-            UserControlSQLExplorerSetup1.SaveXML()
+            If Not UserControlSQLExplorerSetup1.SaveXML() Then MessageBoxEx.Show("The file could not be saved.", "Save Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.DialogResult = Windows.Forms.DialogResult.OK
         Catch ex As Exception
             ' After a failure DialogResult is not set to OK, but the form still closes below.
