@@ -578,18 +578,19 @@ Partial Class TreeViewSelector
             If TreeView1.SelectedNode.ImageIndex = 0 Then Exit Sub
             Dim content As String
             Dim entry As TreeEntry = CType(TreeView1.SelectedNode.Tag, TreeEntry)
+            Dim extension As String
             If entry.Type = TreeEntry.EntryType.EmbeddedScript Then
                 ' ImageIndex 9 to 12 marks VBScript nodes, and every other index is treated as
-                ' PowerShell. This writes Language back onto the stored entry.
+                ' PowerShell. The choice is kept in extension only; the stored entry's Language
+                ' is left as it is.
                 Select Case TreeView1.SelectedNode.ImageIndex
                     Case 9, 10, 11, 12
-                        entry.Language = ".vbs"
+                        extension = ".vbs"
                     Case Else
-                        entry.Language = ".ps1"
+                        extension = ".ps1"
 
                 End Select
                 content = entry.Content.Trim
-                Dim extension As String = entry.Language.ToLower
                 Select Case extension
                     Case ".ps1", ""
                         ' Strips the Authenticode signature block. Because the test is > 0, a
@@ -608,9 +609,9 @@ Partial Class TreeViewSelector
             Else
                 Select Case TreeView1.SelectedNode.ImageIndex
                     Case 9, 10, 11, 12
-                        entry.Language = ".vbs"
+                        extension = ".vbs"
                     Case Else
-                        entry.Language = ".ps1"
+                        extension = ".ps1"
                 End Select
 
                 Dim item As String = entry.Content.Trim

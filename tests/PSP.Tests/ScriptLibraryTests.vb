@@ -365,4 +365,19 @@ Public Class ScriptLibraryTests
                                                                            End Sub, count, count)
         Assert.Equal(2, options)
     End Sub
+
+    ' E-mailing an embedded script of another language (batch) leaves its Language as stored, so a
+    ' later run still checks it out as a file instead of running it as PowerShell.
+    <Fact>
+    Public Sub EmailedBatchScriptKeepsItsLanguage()
+        Dim tvs = OpenSet(WriteSet("Batch.xml", Entry("EmbeddedScript", "Hello", "@echo hello", "Language="".bat""")))
+        With PSP.GlobalVars.SMTPProvider
+            .ServerName = "127.0.0.1" : .Port = SharingTests.FreePort()
+        End With
+        Choose(tvs, "Hello", tvs.ToolStripMenuItemEmail, Sub(f)
+                                                             CType(f, PSP.FormInputBox).TextBoxInput.Text = "you@example.org"
+                                                             f.DialogResult = DialogResult.OK
+                                                         End Sub, Reply(DialogResult.Cancel), Reply(DialogResult.Cancel))
+        Assert.Equal(".bat", fx.Ui(Function() CType(Node(tvs, "Hello").Tag, PSP.TreeEntry).Language))
+    End Sub
 End Class
