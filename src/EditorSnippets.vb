@@ -590,7 +590,8 @@ Class EditorSnippets
 
     Private Sub TabControl_SelectedTabChanged(ByVal sender As Object, ByVal e As DevComponents.DotNetBar.TabStripTabChangedEventArgs) Handles TabControl.SelectedTabChanged
         ' Entering the XML tab serialises the form through the temp file so the XML shown is what
-        ' SaveToXml writes; leaving it parses that XML back into the form.
+        ' SaveToXml writes; leaving it parses that XML back into the form, or, when it is malformed or
+        ' holds no snippet, says so and leaves the form as it was.
         If e.NewTab.Text = "XML" Then
 
             Dim scriptText As String = ""
@@ -682,7 +683,12 @@ Class EditorSnippets
                     Dim xmlWriter As System.IO.StreamWriter = Microsoft.VisualBasic.FileIO.FileSystem.OpenTextFileWriter(_TempScriptName, False, GlobalData.DetectEncoding(_TempScriptName))
                     xmlWriter.Write(Me.XMLEditor.Document.Text)
                     xmlWriter.Close()
-                    Dim snippet As CodeSnippet = CodeSnippet.LoadFromXml(_TempScriptName, False)(0)
+                    Dim snippet As CodeSnippet = Nothing
+                    Try
+                        snippet = CodeSnippet.LoadFromXml(_TempScriptName, False)(0)
+                    Catch ex As Exception
+                        MsgBox("The XML is not a valid snippet, so its changes were not applied.", vbSystemModal)
+                    End Try
                     If (Not (snippet Is Nothing)) Then
                         _snippet = snippet
                         Dim text As String = snippet.CodeText

@@ -97,4 +97,27 @@ Public Class SnippetEditorTests
             fx.CloseEditor(ed)
         End Try
     End Sub
+
+    ' Malformed XML on the XML tab is reported: saving says so and leaves the file and the
+    ' modified document as they were, and leaving the tab says so and keeps the code.
+    <Fact>
+    Public Sub MalformedXmlIsReportedAndNotSaved()
+        Write()
+        Dim before = IO.File.ReadAllText(file)
+        Dim ed = fx.OpenEditor(Of EditorSnippets)(file)
+        Try
+            Boxes(Sub() ed.TabControl.SelectedTab = ed.TabItem2)
+            Assert.Equal(1, Boxes(Sub()
+                                      ed.XMLEditor.Document.Text = "<CodeSnippets><CodeSnippet>"
+                                      ed.txtAuthor.Text = "you"
+                                      fx.App.SaveFile()
+                                  End Sub))
+            Assert.Equal(before, IO.File.ReadAllText(file))
+            Assert.True(fx.Ui(Function() ed.SyntaxEditorMain.Document.Modified))
+            Assert.Equal(1, Boxes(Sub() ed.TabControl.SelectedTab = ed.TabItem1))
+            Assert.Equal("Write-Host ""Hello World""", fx.Ui(Function() ed.SyntaxEditorMain.Document.Text))
+        Finally
+            fx.CloseEditor(ed)
+        End Try
+    End Sub
 End Class
