@@ -305,9 +305,14 @@ Partial Class PSEditorControl
                 WriteStatus(My.Resources.Messages.debugStatus1 & " " & dbm, 3, "")
 
                 ' Module and manifest files are imported with -Force instead of run. In a pushed
-                ' runspace this path returns without running anything.
+                ' runspace this path runs nothing: the editor and its run buttons are made ready
+                ' again and the user is told why.
                 If fileref.ToLower.EndsWith(".psm1") Or fileref.ToLower.EndsWith(".psd1") Then
                     If GlobalVars._mainapp.PlusHost1.PSPlusHost.IsRunspacePushed = True Then
+                        _isExecuting = False
+                        isScriptExecuting = False
+                        _ResetRunButtons()
+                        MessageBoxEx.Show("You are attempting to run:" & vbCrLf & fileref & vbCrLf & vbCrLf & "A module can't be imported from the editor into a remote session. Exit the remote session before running it again.", "Run Scripts", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Exit Sub
                     Else
                         ' Single quotes inside the path are doubled to fit a single-quoted string.

@@ -283,6 +283,29 @@ Public Class RemoteTests
         End Try
     End Sub
 
+    ' A module run dot-sourced from its editor while the console is in a remote session is not
+    ' imported there (the file is on this side): the user is told why and the editor is ready to
+    ' run again.
+    <Fact>
+    Public Sub EditorModuleRunInTheRemoteSessionLeavesTheEditorReady()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Dim dotSource As Boolean = UserSettingValues.GetUserSettingBoolean(UserSettingValues.settingprops.ScriptDotSource)
+        _app.TypeLine("Enter-PSSession -ComputerName localhost")
+        Try
+            AtPrompt("[localhost]: PS ")
+            Dim ed = _app.OpenScript(Path.Combine(folder, "remote.psm1"), "function Get-RemoteMod { 1 }")
+            _app.Click(ed.ButtonItem10)
+            Dim seen = _app.Ui(Function() Answer(Sub() _app.PressKey(ed, Keys.F5), CloseIt))
+            Assert.True(_app.Ui(Function() ed.ButtonItemRun.Enabled AndAlso Not ed.ButtonItem6.Enabled AndAlso Not ed.isRunning() AndAlso Not GlobalVars.isScriptExecuting))
+            Assert.Equal({"Run Scripts"}, seen.ToArray)
+        Finally
+            UserSettingValues.SetUserSettingBoolean(UserSettingValues.settingprops.ScriptDotSource, dotSource)
+            _app.CloseScripts(folder)
+            If _app.Ui(Function() _app.App.PlusHost1.PSPlusHost.IsRunspacePushed) Then _app.TypeLine("Exit-PSSession")
+        End Try
+    End Sub
+
     ' Job: run a library entry on remote computers through the run dialog (the pane's Remote
     ' button), with its options saved as a configuration and picked again: localhost runs it in
     ' another pwsh and tags the output with the computer; an unknown computer gives the
