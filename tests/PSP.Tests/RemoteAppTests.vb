@@ -18,6 +18,8 @@ Public Class RemoteAppTests
         Dim prompts As Integer = _app.Prompts
         Try
             _app.Click(uc.ToolStripButtonInteractive)
+            ' The line's prompt is awaited: under load it can come after the wait below ends.
+            Assert.True(AppFixture.Within(60, Function() _app.Prompts > prompts))
             _app.WaitForPrompt()
         Finally
             _app.Ui(Sub() uc.RemoveRemote("NoWinRM"))
