@@ -17,6 +17,11 @@ Public Class ScriptLibraryTests
     Private ReadOnly savedPaneList As Byte() = If(File.Exists(paneList), File.ReadAllBytes(paneList), Nothing)
     Private ReadOnly panes As List(Of Object)
     Private ReadOnly paneControls As List(Of Control)
+    ' The e-mail command's address box, answered with an address.
+    Private ReadOnly TypeAddress As Action(Of Form) = Sub(f)
+                                                         CType(f, PSP.FormInputBox).TextBoxInput.Text = "you@example.org"
+                                                         f.DialogResult = DialogResult.OK
+                                                     End Sub
 
     Public Sub New(ByVal fixture As AppFixture)
         fx = fixture
@@ -295,10 +300,7 @@ Public Class ScriptLibraryTests
         With PSP.GlobalVars.SMTPProvider
             .ServerName = "127.0.0.1" : .Port = port
         End With
-        Choose(tvs, "Getting Started\Drives", tvs.ToolStripMenuItemEmail, Sub(f)
-                                                                               CType(f, PSP.FormInputBox).TextBoxInput.Text = "you@example.org"
-                                                                               f.DialogResult = DialogResult.OK
-                                                                           End Sub)
+        Choose(tvs, "Getting Started\Drives", tvs.ToolStripMenuItemEmail, TypeAddress)
         Assert.True(received.Wait(10000))
         Assert.Contains("RCPT TO:<you@example.org>", received.Result)
         Assert.Contains("Get-PSDrive -PSProvider FileSystem", received.Result)
@@ -359,10 +361,7 @@ Public Class ScriptLibraryTests
         With PSP.GlobalVars.SMTPProvider
             .ServerName = "127.0.0.1" : .Port = SharingTests.FreePort()
         End With
-        Choose(tvs, "Getting Started\Drives", tvs.ToolStripMenuItemEmail, Sub(f)
-                                                                               CType(f, PSP.FormInputBox).TextBoxInput.Text = "you@example.org"
-                                                                               f.DialogResult = DialogResult.OK
-                                                                           End Sub, count, count)
+        Choose(tvs, "Getting Started\Drives", tvs.ToolStripMenuItemEmail, TypeAddress, count, count)
         Assert.Equal(2, options)
     End Sub
 
@@ -374,10 +373,7 @@ Public Class ScriptLibraryTests
         With PSP.GlobalVars.SMTPProvider
             .ServerName = "127.0.0.1" : .Port = SharingTests.FreePort()
         End With
-        Choose(tvs, "Hello", tvs.ToolStripMenuItemEmail, Sub(f)
-                                                             CType(f, PSP.FormInputBox).TextBoxInput.Text = "you@example.org"
-                                                             f.DialogResult = DialogResult.OK
-                                                         End Sub, Reply(DialogResult.Cancel), Reply(DialogResult.Cancel))
+        Choose(tvs, "Hello", tvs.ToolStripMenuItemEmail, TypeAddress, Reply(DialogResult.Cancel), Reply(DialogResult.Cancel))
         Assert.Equal(".bat", fx.Ui(Function() CType(Node(tvs, "Hello").Tag, PSP.TreeEntry).Language))
     End Sub
 End Class
